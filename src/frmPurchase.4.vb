@@ -1,0 +1,316 @@
+Partial Public Class frmPurchase
+    Inherits System.Windows.Forms.Form
+
+    Public Sub SetSum()
+        lblFree.Visible = grd.Column(8).Visible
+        lblFree1.Visible = grd.Column(8).Visible
+        lblGrossAmt.Visible = grd.Column(16).Visible
+        lblGrossAmt1.Visible = grd.Column(16).Visible
+        lblItemDiscount.Visible = grd.Column(DisAmt).Visible
+        lblItemDiscount1.Visible = grd.Column(DisAmt).Visible
+        lblAmount.Visible = grd.Column(Amt).Visible
+        lblAmount1.Visible = grd.Column(Amt).Visible
+        Dim i1, h As Integer
+        ' h takes the value 13 from the MEP column constant, so changing MEP also moves the totals
+        ' row.
+        i1 = 7 : h = MEP
+        lblQty.Location = New Point(i1, h)
+        i1 += (lblQty.Width + 1)
+        If lblFree.Visible Then
+            lblFree.Location = New Point(i1, h)
+            ' Each caption is centred over its value label at y = 6. For example, a value at x 7
+            ' and width 60 with a caption of width 40 puts the caption at x 17.
+            lblFree1.Location = New Point(i1 + lblFree.Width / 2 - lblFree1.Width / 2, 6)
+            i1 += lblFree.Width + 1
+        End If
+        If lblGrossAmt.Visible = True Then
+            lblGrossAmt.Location = New Point(i1, h)
+            lblGrossAmt1.Location = New Point(i1 + lblGrossAmt.Width / 2 - lblGrossAmt1.Width / 2, 6)
+            i1 += lblGrossAmt.Width + 1
+        End If
+        If lblItemDiscount.Visible = True Then
+            lblItemDiscount.Location = New Point(i1, h)
+            lblItemDiscount1.Location = New Point(i1 + lblItemDiscount.Width / 2 - lblItemDiscount1.Width / 2, 6)
+            i1 += lblItemDiscount.Width + 1
+        End If
+        If lblAmount.Visible = True Then
+            lblAmount.Location = New Point(i1, h)
+            lblAmount1.Location = New Point(i1 + lblAmount.Width / 2 - lblAmount1.Width / 2, 6)
+
+            i1 += lblAmount.Width + 1
+        End If
+        ' Visibility for this label and the ones below is not set in this method, so they keep
+        ' whatever the form set.
+        If lblTaxableAmt.Visible = True Then
+            lblTaxableAmt.Location = New Point(i1, h)
+            lblTaxableAmt1.Location = New Point(i1 + lblTaxableAmt.Width / 2 - lblTaxableAmt1.Width / 2, 6)
+            i1 += lblTaxableAmt.Width + 1
+        End If
+        If lblNonTaxAmt.Visible = True Then
+            lblNonTaxAmt.Location = New Point(i1, h)
+            lblNonTaxAmt1.Location = New Point(i1 + lblNonTaxAmt.Width / 2 - lblNonTaxAmt1.Width / 2, 6)
+            i1 += lblNonTaxAmt.Width + 1
+        End If
+        If lblTaxAmt.Visible = True Then
+            lblTaxAmt.Location = New Point(i1, h)
+            lblTaxAmt1.Location = New Point(i1 + lblTaxAmt.Width / 2 - lblTaxAmt1.Width / 2, 6)
+            i1 += lblTaxAmt.Width + 1
+        End If
+        If lblNetAmt.Visible = True Then
+            lblNetAmt.Location = New Point(i1, h)
+            lblNetAmt1.Location = New Point(i1 + lblNetAmt.Width / 2 - lblNetAmt1.Width / 2, 6)
+            i1 += lblNetAmt.Width + 1
+        End If
+        lblSOH.Location = New Point(i1, h)
+        ' The y position 18 comes from DisAmt, so changing that column constant also moves this
+        ' label.
+        lblSOH1.Location = New Point(i1 + 5, DisAmt)
+        lblGrossAmt1.BringToFront()
+        lblAmount1.BringToFront()
+    End Sub
+    ''' <summary>
+    ''' Column 2 holds item ID and name pairs, and column 5 holds plain batch codes. Any exception
+    ''' is ignored.
+    ''' </summary>
+    Private Sub grd_ComboClick(ByVal Sender As Object, ByVal e As FlexCell.Grid.ComboClickEventArgs) Handles grd.ComboClick
+        Try
+            If grd.ActiveCell.Col = 2 Then
+                Dim id As Integer
+                id = CType(grd.ComboBox(2).Items(grd.ComboBox(2).SelectedIndex), ValueDescriptionPair).Value
+                ItemLoad(id)
+            End If
+            If grd.ActiveCell.Col = 5 Then
+                Dim bcode As String
+                bcode = grd.ComboBox(5).GetItemText(grd.ComboBox(5).SelectedIndex)
+                BatchLoad(bcode)
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+    Sub BatchLoad(ByVal BatchCode As String)
+        Try
+            Dim ds As DataSet
+            ds = obj.ExcuteSelectQuery("SELECT [BatchId],[BatchCode],[PRate],[CRate],[SRate],[MRP] FROM [tblBatch] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "'")
+            ' A code shared by several batches leaves the values of the last row. An unknown code
+            ' changes nothing.
+            For Each drw As DataRow In ds.Tables(0).Rows
+                grd.Cell(grd.ActiveCell.Row, MRP).Text = drw("MRP").ToString
+                grd.Cell(grd.ActiveCell.Row, PRate).Text = drw("PRate").ToString
+                grd.Cell(grd.ActiveCell.Row, CRat).Text = drw("CRate").ToString
+                grd.Cell(grd.ActiveCell.Row, Rat).Text = drw("SRate").ToString
+                Calculation(grd.ActiveCell.Row)
+                ' Stock on hand counts free quantities as well as paid ones, for this batch only.
+                lblSOH.Text = Math.Round(obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "'"), GQtyRound).ToString(FixQFormat)
+            Next drw
+        Catch exp As Exception
+
+        End Try
+    End Sub
+    Sub ItemLoad(ByVal ItemID As Integer,Optional ByVal TpEditMode As Boolean = False)
+        Try
+            Dim ds As DataSet
+            Dim dsBatch As DataSet
+            ds = obj.ExcuteSelectQuery("SELECT [ItemCode],[ItemName],[HSNCode],[MRP],[PRate],[CRate],[SRate],[IGST],[CGST],[SGST],[Cess],[CCess],[BarCodeType],[BatchCode],[PIncl],[SIncl],[Expiry],[Slab],[ItemType] FROM [tblItemMaster] WHERE [ItemID]=" & ItemID)
+            For Each drw As DataRow In ds.Tables(0).Rows
+                grd.Cell(grd.ActiveCell.Row, 1).Text = ItemID
+                If AdvancedSearch = True Then
+                    grd.Cell(grd.ActiveCell.Row, 2).Text = drw("ItemCode").ToString
+                End If
+                grd.Cell(grd.ActiveCell.Row, 3).Text = drw("ItemName").ToString
+                grd.Cell(grd.ActiveCell.Row, MRP).Text = drw("MRP").ToString
+                grd.Cell(grd.ActiveCell.Row, PRate).Text = drw("PRate").ToString
+                grd.Cell(grd.ActiveCell.Row, CRat).Text = drw("CRate").ToString
+                grd.Cell(grd.ActiveCell.Row, Rat).Text = drw("SRate").ToString
+                grd.Cell(grd.ActiveCell.Row, PInc).Text = drw("PIncl").ToString
+                grd.Cell(grd.ActiveCell.Row, HSN).Text = drw("HSNCode").ToString
+                grd.Cell(grd.ActiveCell.Row, Exp).Text = drw("Expiry").ToString
+                grd.Cell(grd.ActiveCell.Row, Slb).Text = drw("Slab").ToString
+                grd.Cell(grd.ActiveCell.Row, ItTp).Text = drw("ItemType").ToString
+                ' Every tax percentage is reset to 0 first, so a row that changes item or tax type
+                ' never keeps the previous item's rates. CCPer is not in this reset.
+                grd.Cell(grd.ActiveCell.Row, IPer).Text = 0
+                grd.Cell(grd.ActiveCell.Row, CPer).Text = 0
+                grd.Cell(grd.ActiveCell.Row, SPer).Text = 0
+                grd.Cell(grd.ActiveCell.Row, CSPer).Text = 0
+                grd.Cell(grd.ActiveCell.Row, FCPer).Text = 0
+                grd.Cell(grd.ActiveCell.Row, TPer).Text = 0
+                If cboTaxType.Text = "GST" Then
+                    ' TPer holds the full IGST rate even within the state, where the tax is split
+                    ' into CGST and SGST.
+                    grd.Cell(grd.ActiveCell.Row, TPer).Text = drw("IGST").ToString
+                    If cboState.Text = GCompanyState Then
+                        grd.Cell(grd.ActiveCell.Row, IPer).Text = 0
+                        grd.Cell(grd.ActiveCell.Row, CPer).Text = drw("CGST").ToString
+                        grd.Cell(grd.ActiveCell.Row, SPer).Text = drw("SGST").ToString
+                        If grd.Cell(grd.ActiveCell.Row, Slb).Text = "True" Then
+                            ' The slab lookup uses the item's master purchase rate, not the rate
+                            ' typed in the grid. If no slab matches, the item's own CGST and SGST
+                            ' stay.
+                            Slab(drw("HSNCode").ToString, Val(drw("PRate")), grd.ActiveCell.Row)
+                        End If
+                        ' Flood cess needs all of these: the party is in the company's own state,
+                        ' the state text is exactly "Kerala - 32", the bill type is NONE or B2CS,
+                        ' and the item's IGST rate is above 5.
+                        If cboState.Text = "Kerala - 32" Then
+                            If cboBillType.Text = "NONE" Or cboBillType.Text = "GSTR1 B2CS" Then
+                                Dim Rate As Double
+                                Rate = Val((drw("IGST")))
+                                If Rate > 5 Then
+                                    grd.Cell(grd.ActiveCell.Row, FCPer).Text = FloodCessPer
+                                End If
+                            End If
+                        End If
+                    Else
+                        grd.Cell(grd.ActiveCell.Row, CPer).Text = 0
+                        grd.Cell(grd.ActiveCell.Row, SPer).Text = 0
+                        grd.Cell(grd.ActiveCell.Row, IPer).Text = drw("IGST").ToString
+                        grd.Cell(grd.ActiveCell.Row, FCPer).Text = 0
+                    End If
+                    grd.Cell(grd.ActiveCell.Row, CSPer).Text = drw("Cess").ToString
+                    grd.Cell(grd.ActiveCell.Row, CCPer).Text = drw("CCess").ToString
+                End If
+                If BarCode = True Then
+                    ' In edit mode the existing batch code and barcode type are kept.
+                    If TpEditMode = False Then
+                        grd.Cell(grd.ActiveCell.Row, BCT).Text = drw("BarCodeType").ToString
+                        If drw("BarCodeType") = "Normal" Then
+                            Dim id As Integer = obj.GetBatchID("AN", "tblBatch", "Normal")
+                            Dim inc As Integer = 1000
+                            Dim cnt As Integer = 0
+                            ' The loop runs from row 1 to Rows - 2, so the last row of the grid is
+                            ' not counted.
+                            For i As Integer = 1 To grd.Rows - 2
+                                If grd.Cell(i, NBc).Text = "True" Then
+                                    cnt += 1
+                                End If
+                            Next
+                            ' A new batch code is the prefix plus 1000 plus the stored batch ID
+                            ' plus the rows already flagged as new. For example, ID 25 with two
+                            ' flagged rows gives prefix & 1027, so rows added before saving get
+                            ' distinct codes.
+                            grd.Cell(grd.ActiveCell.Row, 5).Text = GPrefixBatch & (inc + id + cnt)
+                            grd.Cell(grd.ActiveCell.Row, NBc).Text = "True"
+                            dsBatch = obj.ExcuteSelectQuery("SELECT [BatchCode] FROM [tblBatch] WHERE [Active]='True' AND [ItemID]=" & ItemID & " ORDER BY [BatchCode]")
+                            grd.ComboBox(5).Items.Clear()
+                            For Each batchdrw As DataRow In dsBatch.Tables(0).Rows
+                                grd.ComboBox(5).Items.Add(batchdrw("BatchCode").ToString)
+                            Next
+                        Else
+                            grd.Cell(grd.ActiveCell.Row, 5).Text = drw("BatchCode").ToString
+                        End If
+                    End If
+                    ' The expiry cell is only locked here and never unlocked.
+                    If drw("Expiry").ToString = "False" Then
+                        grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+                    End If
+                End If
+                ' Filling the last row adds another, so the grid always ends with an empty row.
+                If grd.ActiveCell.Row = grd.Rows - 1 Then
+                    grd.Rows = grd.Rows + 1
+                End If
+                If GSerialNo = True Then
+                    grd.Cell(grd.ActiveCell.Row, 6).SetFocus()
+                Else
+                    grd.Cell(grd.ActiveCell.Row, 7).SetFocus()
+                End If
+                Calculation(grd.ActiveCell.Row)
+                ' This item-wide figure replaces the batch figure in lblSOH and is also stored in
+                ' the row's SOH column.
+                lblSOH.Text = Math.Round(obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [ItemId]=" & ItemID), GQtyRound).ToString(FixQFormat)
+                grd.Cell(grd.ActiveCell.Row, SOH).Text = lblSOH.Text
+            Next drw
+        Catch ex As Exception
+        End Try
+    End Sub
+    Sub ThirdParty(ByVal DisplayMember As String,Optional ByVal TpEditMode As Boolean = False)
+        Try
+            Dim ID As Integer
+            ID = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & Replace(DisplayMember, "'", "''") & "'")
+            ' In the normal search mode the item combo must hold this pair, so the cell text
+            ' matches an entry the combo click can resolve.
+            If AdvancedSearch = False Then
+                grd.ComboBox(2).Items.Add(New ValueDescriptionPair(ID, DisplayMember))
+            End If
+            grd.Cell(grd.ActiveCell.Row, 2).Text = DisplayMember
+            ItemLoad(ID,TpEditMode)
+        Catch ex As Exception
+        End Try
+    End Sub
+    Sub Slab(HSNCode As String, Rate As Double, e As Integer)
+        Dim dt As DataTable = obj.GetDataTable("SELECT [tblHSNDetails].[SlabId],[tblHSNDetails].[IGST],[tblHSNDetails].[CGST],[tblHSNDetails].[SGST] FROM [tblHSN],[tblHSNDetails] WHERE [tblHSN].[HSNId]=[tblHSNDetails].[HSNId] AND [tblHSNDetails].[From]<=" & Rate & " AND [tblHSNDetails].[To]>=" & Rate & " AND [tblHSN].[HSNCode]='" & Replace(HSNCode, "'", "''") & "'", False)
+
+        ' If several slab ranges contain the rate, the last row returned wins.
+        For Each drw As DataRow In dt.Rows
+
+            If cboTaxType.Text = "GST" Then
+                grd.Cell(e, TPer).Text = drw("IGST").ToString
+                If cboState.Text = GCompanyState Then
+                    grd.Cell(e, CPer).Text = drw("CGST").ToString
+                    grd.Cell(e, SPer).Text = drw("SGST").ToString
+                    grd.Cell(e, IPer).Text = 0
+                Else
+                    grd.Cell(e, CPer).Text = 0
+                    grd.Cell(e, SPer).Text = 0
+                    grd.Cell(e, IPer).Text = drw("IGST").ToString
+                End If
+            End If
+        Next
+    End Sub
+    Sub BillType()
+        If cboTaxType.Text = "<NONE>" Then
+            cboBillType.Text = "NONE"
+        Else
+            If PartyGSTIN = "" Then
+                ' With no GSTIN, a total of 200000 or more to another state is B2CL. Anything else
+                ' is B2CS.
+                If Val(lblTotal.Text) >= 200000 And GCompanyState <> cboState.Text Then
+                    cboBillType.Text = "GSTR1 B2CL"
+                Else
+                    cboBillType.Text = "GSTR1 B2CS"
+                End If
+            Else
+                ' If there is a GSTIN but the party name is empty, the bill type is left as it
+                ' was.
+                If txtParty.Text <> "" Then
+                    cboBillType.Text = "GSTR1 B2B"
+                End If
+            End If
+        End If
+    End Sub
+    ''' <summary>
+    ''' The order matters. SRP sets the sale rate from cost, MEP sets MRP from that rate, then SMP
+    ''' resets the rate down from MRP. For example, PRate 100, SRP 20, MEP 10 and SMP 10 give Rate
+    ''' 120, MRP 132 and then Rate 118.8. A percentage of 0 skips its step.
+    ''' </summary>
+    Sub AutoPerCal(ByVal e As Integer)
+        If Val(grd.Cell(e, SRP).Text) <> 0 Then
+            grd.Cell(e, Rat).Text = Val(grd.Cell(e, PRate).Text) + Val(grd.Cell(e, PRate).Text) * (Val(grd.Cell(e, SRP).Text) / 100)
+        End If
+        If Val(grd.Cell(e, MEP).Text) <> 0 Then
+            grd.Cell(e, MRP).Text = Val(grd.Cell(e, Rat).Text) + Val(grd.Cell(e, Rat).Text) * (Val(grd.Cell(e, MEP).Text) / 100)
+        End If
+        If Val(grd.Cell(e, SMP).Text) <> 0 Then
+            grd.Cell(e, Rat).Text = Val(grd.Cell(e, MRP).Text) - Val(grd.Cell(e, MRP).Text) * (Val(grd.Cell(e, SMP).Text) / 100)
+        End If
+        Calculation(e)
+    End Sub
+    ''' <summary>
+    ''' This is the inverse of AutoPerCal: markup on cost, markup on rate, and margin on MRP. For
+    ''' example, PRate 100, Rate 120 and MRP 150 give 20, 25 and 20. A zero divisor gives Infinity
+    ''' or NaN in Double arithmetic, and that text goes into the cell.
+    ''' </summary>
+    Sub RevAutoPerCal(ByVal e As Integer)
+        grd.Cell(e, SRP).Text = Math.Round((Val(grd.Cell(e, Rat).Text) - Val(grd.Cell(e, PRate).Text)) / Val(grd.Cell(e, PRate).Text) * 100, 2).ToString
+        grd.Cell(e, MEP).Text = Math.Round((Val(grd.Cell(e, MRP).Text) - Val(grd.Cell(e, Rat).Text)) / Val(grd.Cell(e, Rat).Text) * 100, 2).ToString
+        grd.Cell(e, SMP).Text = Math.Round((Val(grd.Cell(e, MRP).Text) - Val(grd.Cell(e, Rat).Text)) / Val(grd.Cell(e, MRP).Text) * 100, 2).ToString
+    End Sub
+    Sub CalculateDisPer(ByVal e As Integer)
+        ' The discount is taken on gross, column 16. For example, 500 at 10% gives 50.00.
+        grd.Cell(e, DisAmt).Text = Math.Round(Val(grd.Cell(e, 16).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound).ToString("0.00")
+    End Sub
+    Sub CalculateRevDis(ByVal e As Integer)
+        ' A gross of 0 gives Infinity or NaN here as well.
+        grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, 16).Text), GCurrencyRound).ToString("0.00")
+    End Sub
+End Class

@@ -1,0 +1,1234 @@
+Partial Class frmPurchase
+    Inherits System.Windows.Forms.Form
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPurchase))
+        Me.ToolStrip = New System.Windows.Forms.ToolStrip()
+        Me.NewToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.SaveToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.PrintToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.PrintPreviewToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.PDFToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.HelpToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.lblRoundOff = New System.Windows.Forms.Label()
+        Me.txtRoundOff = New System.Windows.Forms.TextBox()
+        Me.lblTotal = New System.Windows.Forms.Label()
+        Me.lblAmount1 = New System.Windows.Forms.Label()
+        Me.lblAmount = New System.Windows.Forms.Label()
+        Me.lblQty1 = New System.Windows.Forms.Label()
+        Me.lblItemDiscount1 = New System.Windows.Forms.Label()
+        Me.lblTaxableAmt1 = New System.Windows.Forms.Label()
+        Me.lblTaxAmt1 = New System.Windows.Forms.Label()
+        Me.lblOtherExpense = New System.Windows.Forms.Label()
+        Me.txtOtherExpense = New System.Windows.Forms.TextBox()
+        Me.lblDiscount = New System.Windows.Forms.Label()
+        Me.txtDiscount = New System.Windows.Forms.TextBox()
+        Me.lblSalesMan = New System.Windows.Forms.Label()
+        Me.lblNarration = New System.Windows.Forms.Label()
+        Me.txtNarration = New System.Windows.Forms.TextBox()
+        Me.cboSalesMan = New System.Windows.Forms.ComboBox()
+        Me.lblTotal1 = New System.Windows.Forms.Label()
+        Me.lblItemDiscount = New System.Windows.Forms.Label()
+        Me.lblTaxAmt = New System.Windows.Forms.Label()
+        Me.lblTaxableAmt = New System.Windows.Forms.Label()
+        Me.lblQty = New System.Windows.Forms.Label()
+        Me.lblParty = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.cboTaxType = New System.Windows.Forms.ComboBox()
+        Me.cboMOP = New System.Windows.Forms.ComboBox()
+        Me.txtInvNo = New System.Windows.Forms.TextBox()
+        Me.dtpDate = New System.Windows.Forms.DateTimePicker()
+        Me.grd = New FlexCell.Grid()
+        Me.grdMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.ResetMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.txtDiscountPer = New System.Windows.Forms.TextBox()
+        Me.lblGrossAmt1 = New System.Windows.Forms.Label()
+        Me.lblGrossAmt = New System.Windows.Forms.Label()
+        Me.lblNonTaxAmt1 = New System.Windows.Forms.Label()
+        Me.lblNonTaxAmt = New System.Windows.Forms.Label()
+        Me.lblNetAmt1 = New System.Windows.Forms.Label()
+        Me.lblNetAmt = New System.Windows.Forms.Label()
+        Me.lblFree1 = New System.Windows.Forms.Label()
+        Me.lblFree = New System.Windows.Forms.Label()
+        Me.lblSOH1 = New System.Windows.Forms.Label()
+        Me.lblSOH = New System.Windows.Forms.Label()
+        Me.txtCustomsDuty = New System.Windows.Forms.TextBox()
+        Me.txtFreightCharge = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.txt = New System.Windows.Forms.TextBox()
+        Me.btnPrev = New System.Windows.Forms.Button()
+        Me.btnNext = New System.Windows.Forms.Button()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.txtParty = New System.Windows.Forms.TextBox()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.lblCessAmt = New System.Windows.Forms.Label()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.lblIGSTAmt = New System.Windows.Forms.Label()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.lblSGSTAmt = New System.Windows.Forms.Label()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.lblCGSTAmt = New System.Windows.Forms.Label()
+        Me.cboState = New System.Windows.Forms.ComboBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.cboBillType = New System.Windows.Forms.ComboBox()
+        Me.tabFooter = New System.Windows.Forms.TabControl()
+        Me.tabGeneral = New System.Windows.Forms.TabPage()
+        Me.txtInvDiscount = New System.Windows.Forms.TextBox()
+        Me.txtInvDisPer = New System.Windows.Forms.TextBox()
+        Me.tabDetails = New System.Windows.Forms.TabPage()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.lblFloodCessAmt = New System.Windows.Forms.Label()
+        Me.tabAdvanced = New System.Windows.Forms.TabPage()
+        Me.cboPurchaseOrder = New System.Windows.Forms.ComboBox()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.tabSettings = New System.Windows.Forms.TabPage()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.btnBCodePrint = New System.Windows.Forms.Button()
+        Me.Label15 = New System.Windows.Forms.Label()
+        Me.cboBarcodePrinter = New System.Windows.Forms.ComboBox()
+        Me.chkBarcodeAutoPrint = New System.Windows.Forms.CheckBox()
+        Me.gbxPrintDesign = New System.Windows.Forms.GroupBox()
+        Me.chkPrintPreview = New System.Windows.Forms.CheckBox()
+        Me.chkAutoPrint = New System.Windows.Forms.CheckBox()
+        Me.Label17 = New System.Windows.Forms.Label()
+        Me.cboPrinter = New System.Windows.Forms.ComboBox()
+        Me.cboPrintScheme = New System.Windows.Forms.ComboBox()
+        Me.btnPrintDesign = New System.Windows.Forms.Button()
+        Me.chkRatePerCal = New System.Windows.Forms.CheckBox()
+        Me.lblSupply = New System.Windows.Forms.Label()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.bw = New System.ComponentModel.BackgroundWorker()
+        Me.timer = New System.Windows.Forms.Timer(Me.components)
+        Me.lblLedgerBalance = New System.Windows.Forms.Label()
+        Me.ExcelToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStrip.SuspendLayout
+        Me.grdMenu.SuspendLayout
+        Me.tabFooter.SuspendLayout
+        Me.tabGeneral.SuspendLayout
+        Me.tabDetails.SuspendLayout
+        Me.tabAdvanced.SuspendLayout
+        Me.tabSettings.SuspendLayout
+        Me.GroupBox1.SuspendLayout
+        Me.gbxPrintDesign.SuspendLayout
+        Me.SuspendLayout
+        '
+        'ToolStrip
+        '
+        Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripButton, Me.SaveToolStripButton, Me.ToolStripSeparator1, Me.PrintToolStripButton, Me.PrintPreviewToolStripButton, Me.ToolStripSeparator2, Me.ExcelToolStripButton, Me.PDFToolStripButton, Me.ToolStripSeparator3, Me.HelpToolStripButton})
+        Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip.Name = "ToolStrip"
+        Me.ToolStrip.Size = New System.Drawing.Size(1002, SPer)
+        Me.ToolStrip.TabIndex = NBc
+        Me.ToolStrip.Text = "ToolStrip"
+        '
+        'NewToolStripButton
+        '
+        Me.NewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.NewToolStripButton.Image = CType(resources.GetObject("NewToolStripButton.Image"),System.Drawing.Image)
+        Me.NewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.NewToolStripButton.Name = "NewToolStripButton"
+        Me.NewToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.NewToolStripButton.Text = "New"
+        '
+        'SaveToolStripButton
+        '
+        Me.SaveToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.SaveToolStripButton.Image = CType(resources.GetObject("SaveToolStripButton.Image"),System.Drawing.Image)
+        Me.SaveToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.SaveToolStripButton.Name = "SaveToolStripButton"
+        Me.SaveToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.SaveToolStripButton.Text = "Save"
+        Me.SaveToolStripButton.ToolTipText = "Save[F2]"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, SPer)
+        '
+        'PrintToolStripButton
+        '
+        Me.PrintToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintToolStripButton.Image = CType(resources.GetObject("PrintToolStripButton.Image"),System.Drawing.Image)
+        Me.PrintToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.PrintToolStripButton.Name = "PrintToolStripButton"
+        Me.PrintToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PrintToolStripButton.Text = "Print"
+        '
+        'PrintPreviewToolStripButton
+        '
+        Me.PrintPreviewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintPreviewToolStripButton.Image = CType(resources.GetObject("PrintPreviewToolStripButton.Image"),System.Drawing.Image)
+        Me.PrintPreviewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
+        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PrintPreviewToolStripButton.Text = "Print Preview"
+        '
+        'ToolStripSeparator2
+        '
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, SPer)
+        '
+        'PDFToolStripButton
+        '
+        Me.PDFToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PDFToolStripButton.Image = My.Resources.Resources.PDF
+        Me.PDFToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.PDFToolStripButton.Name = "PDFToolStripButton"
+        Me.PDFToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PDFToolStripButton.Text = "PDF"
+        '
+        'HelpToolStripButton
+        '
+        Me.HelpToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.HelpToolStripButton.Image = CType(resources.GetObject("HelpToolStripButton.Image"),System.Drawing.Image)
+        Me.HelpToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.HelpToolStripButton.Name = "HelpToolStripButton"
+        Me.HelpToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.HelpToolStripButton.Text = "Help"
+        '
+        'lblRoundOff
+        '
+        Me.lblRoundOff.AutoSize = true
+        Me.lblRoundOff.Location = New System.Drawing.Point(764, 91)
+        Me.lblRoundOff.Name = "lblRoundOff"
+        Me.lblRoundOff.Size = New System.Drawing.Size(62, MEP)
+        Me.lblRoundOff.TabIndex = NetAmt
+        Me.lblRoundOff.Text = "Round Off :"
+        '
+        'txtRoundOff
+        '
+        Me.txtRoundOff.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtRoundOff.Location = New System.Drawing.Point(829, 88)
+        Me.txtRoundOff.MaxLength = 9
+        Me.txtRoundOff.Name = "txtRoundOff"
+        Me.txtRoundOff.Size = New System.Drawing.Size(153, Amt)
+        Me.txtRoundOff.TabIndex = PInc
+        Me.txtRoundOff.Text = "0.00"
+        Me.txtRoundOff.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblTotal
+        '
+        Me.lblTotal.BackColor = System.Drawing.Color.Black
+        Me.lblTotal.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblTotal.Font = New System.Drawing.Font("Times New Roman", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(178,Byte))
+        Me.lblTotal.ForeColor = System.Drawing.Color.White
+        Me.lblTotal.Location = New System.Drawing.Point(335, 53)
+        Me.lblTotal.Name = "lblTotal"
+        Me.lblTotal.Size = New System.Drawing.Size(321, FCAmt)
+        Me.lblTotal.TabIndex = CAmt
+        Me.lblTotal.Text = "0.00"
+        Me.lblTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'lblAmount1
+        '
+        Me.lblAmount1.AutoSize = true
+        Me.lblAmount1.Location = New System.Drawing.Point(380, 7)
+        Me.lblAmount1.Name = "lblAmount1"
+        Me.lblAmount1.Size = New System.Drawing.Size(TPer, MEP)
+        Me.lblAmount1.TabIndex = txbl
+        Me.lblAmount1.Text = "Amount"
+        '
+        'lblAmount
+        '
+        Me.lblAmount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblAmount.Location = New System.Drawing.Point(344, MEP)
+        Me.lblAmount.Name = "lblAmount"
+        Me.lblAmount.Size = New System.Drawing.Size(120, SPer)
+        Me.lblAmount.TabIndex = Ntxbl
+        Me.lblAmount.Text = "0.00"
+        Me.lblAmount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQty1
+        '
+        Me.lblQty1.AutoSize = true
+        Me.lblQty1.Location = New System.Drawing.Point(PInc, 7)
+        Me.lblQty1.Name = "lblQty1"
+        Me.lblQty1.Size = New System.Drawing.Size(46, MEP)
+        Me.lblQty1.TabIndex = EXD
+        Me.lblQty1.Text = "Quantity"
+        '
+        'lblItemDiscount1
+        '
+        Me.lblItemDiscount1.AutoSize = true
+        Me.lblItemDiscount1.Location = New System.Drawing.Point(247, 7)
+        Me.lblItemDiscount1.Name = "lblItemDiscount1"
+        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, MEP)
+        Me.lblItemDiscount1.TabIndex = DisPer
+        Me.lblItemDiscount1.Text = "Item Discount"
+        '
+        'lblTaxableAmt1
+        '
+        Me.lblTaxableAmt1.AutoSize = true
+        Me.lblTaxableAmt1.Location = New System.Drawing.Point(504, 7)
+        Me.lblTaxableAmt1.Name = "lblTaxableAmt1"
+        Me.lblTaxableAmt1.Size = New System.Drawing.Size(ItTp, MEP)
+        Me.lblTaxableAmt1.TabIndex = MEP
+        Me.lblTaxableAmt1.Text = "Taxable"
+        '
+        'lblTaxAmt1
+        '
+        Me.lblTaxAmt1.AutoSize = true
+        Me.lblTaxAmt1.Location = New System.Drawing.Point(613, 7)
+        Me.lblTaxAmt1.Name = "lblTaxAmt1"
+        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, MEP)
+        Me.lblTaxAmt1.TabIndex = SMP
+        Me.lblTaxAmt1.Text = "Tax Amount"
+        '
+        'lblOtherExpense
+        '
+        Me.lblOtherExpense.AutoSize = true
+        Me.lblOtherExpense.Location = New System.Drawing.Point(743, 47)
+        Me.lblOtherExpense.Name = "lblOtherExpense"
+        Me.lblOtherExpense.Size = New System.Drawing.Size(83, MEP)
+        Me.lblOtherExpense.TabIndex = CSPer
+        Me.lblOtherExpense.Text = "Other Expense :"
+        '
+        'txtOtherExpense
+        '
+        Me.txtOtherExpense.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtOtherExpense.Location = New System.Drawing.Point(829, SOH)
+        Me.txtOtherExpense.MaxLength = 9
+        Me.txtOtherExpense.Name = "txtOtherExpense"
+        Me.txtOtherExpense.Size = New System.Drawing.Size(153, Amt)
+        Me.txtOtherExpense.TabIndex = CSAmt
+        Me.txtOtherExpense.Text = "0.00"
+        Me.txtOtherExpense.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblDiscount
+        '
+        Me.lblDiscount.AutoSize = true
+        Me.lblDiscount.Location = New System.Drawing.Point(771, 69)
+        Me.lblDiscount.Name = "lblDiscount"
+        Me.lblDiscount.Size = New System.Drawing.Size(55, MEP)
+        Me.lblDiscount.TabIndex = FCPer
+        Me.lblDiscount.Text = "Discount :"
+        '
+        'txtDiscount
+        '
+        Me.txtDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtDiscount.Location = New System.Drawing.Point(882, 66)
+        Me.txtDiscount.MaxLength = 9
+        Me.txtDiscount.Name = "txtDiscount"
+        Me.txtDiscount.Size = New System.Drawing.Size(100, Amt)
+        Me.txtDiscount.TabIndex = TaxAmt
+        Me.txtDiscount.Text = "0.00"
+        Me.txtDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblSalesMan
+        '
+        Me.lblSalesMan.AutoSize = true
+        Me.lblSalesMan.Location = New System.Drawing.Point(-1, 49)
+        Me.lblSalesMan.Name = "lblSalesMan"
+        Me.lblSalesMan.Size = New System.Drawing.Size(60, MEP)
+        Me.lblSalesMan.TabIndex = SPer
+        Me.lblSalesMan.Text = "SalesMan :"
+        '
+        'lblNarration
+        '
+        Me.lblNarration.AutoSize = True
+        Me.lblNarration.Location = New System.Drawing.Point(461, 577)
+        Me.lblNarration.Name = "lblNarration"
+        Me.lblNarration.Size = New System.Drawing.Size(80, MEP)
+        Me.lblNarration.TabIndex = 68
+        Me.lblNarration.Text = "<< Narration >>"
+        '
+        'txtNarration
+        '
+        Me.txtNarration.Location = New System.Drawing.Point(7, 594)
+        Me.txtNarration.MaxLength = 150
+        Me.txtNarration.Name = "txtNarration"
+        Me.txtNarration.Size = New System.Drawing.Size(985, Amt)
+        Me.txtNarration.TabIndex = BCT
+        Me.txtNarration.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cboSalesMan
+        '
+        Me.cboSalesMan.Location = New System.Drawing.Point(1, 65)
+        Me.cboSalesMan.Name = "cboSalesMan"
+        Me.cboSalesMan.Size = New System.Drawing.Size(131, txbl)
+        Me.cboSalesMan.TabIndex = SAmt
+        '
+        'lblTotal1
+        '
+        Me.lblTotal1.BackColor = System.Drawing.Color.White
+        Me.lblTotal1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblTotal1.ForeColor = System.Drawing.Color.White
+        Me.lblTotal1.Location = New System.Drawing.Point(332, 49)
+        Me.lblTotal1.Name = "lblTotal1"
+        Me.lblTotal1.Size = New System.Drawing.Size(327, HSN)
+        Me.lblTotal1.TabIndex = CPer
+        '
+        'lblItemDiscount
+        '
+        Me.lblItemDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblItemDiscount.Location = New System.Drawing.Point(223, MEP)
+        Me.lblItemDiscount.Name = "lblItemDiscount"
+        Me.lblItemDiscount.Size = New System.Drawing.Size(120, SPer)
+        Me.lblItemDiscount.TabIndex = DisAmt
+        Me.lblItemDiscount.Text = "0.00"
+        Me.lblItemDiscount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblTaxAmt
+        '
+        Me.lblTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblTaxAmt.Location = New System.Drawing.Point(586, MEP)
+        Me.lblTaxAmt.Name = "lblTaxAmt"
+        Me.lblTaxAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblTaxAmt.TabIndex = 16
+        Me.lblTaxAmt.Text = "0.00"
+        Me.lblTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblTaxableAmt
+        '
+        Me.lblTaxableAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblTaxableAmt.Location = New System.Drawing.Point(465, MEP)
+        Me.lblTaxableAmt.Name = "lblTaxableAmt"
+        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblTaxableAmt.TabIndex = MRP
+        Me.lblTaxableAmt.Text = "0.00"
+        Me.lblTaxableAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQty
+        '
+        Me.lblQty.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblQty.Location = New System.Drawing.Point(1, MEP)
+        Me.lblQty.Name = "lblQty"
+        Me.lblQty.Size = New System.Drawing.Size(110, SPer)
+        Me.lblQty.TabIndex = Amt
+        Me.lblQty.Text = "0.00"
+        Me.lblQty.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblParty
+        '
+        Me.lblParty.AutoSize = true
+        Me.lblParty.Location = New System.Drawing.Point(527, CSAmt)
+        Me.lblParty.Name = "lblParty"
+        Me.lblParty.Size = New System.Drawing.Size(51, MEP)
+        Me.lblParty.TabIndex = CRat
+        Me.lblParty.Text = "Supplier :"
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = true
+        Me.Label4.Location = New System.Drawing.Point(210, FCPer)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(NBc, MEP)
+        Me.Label4.TabIndex = 4
+        Me.Label4.Text = "MOP :"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = true
+        Me.Label3.Location = New System.Drawing.Point(315, FCPer)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(58, MEP)
+        Me.Label3.TabIndex = 6
+        Me.Label3.Text = "Tax Type :"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = true
+        Me.Label2.Location = New System.Drawing.Point(112, FCPer)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(BCT, MEP)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Date :"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = true
+        Me.Label1.Location = New System.Drawing.Point(5, FCPer)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(Slb, MEP)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "InvNo :"
+        '
+        'cboTaxType
+        '
+        Me.cboTaxType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboTaxType.FormattingEnabled = true
+        Me.cboTaxType.Items.AddRange(New Object() {"<NONE>", "GST"})
+        Me.cboTaxType.Location = New System.Drawing.Point(318, 46)
+        Me.cboTaxType.Name = "cboTaxType"
+        Me.cboTaxType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboTaxType.TabIndex = 7
+        '
+        'cboMOP
+        '
+        Me.cboMOP.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboMOP.FormattingEnabled = true
+        Me.cboMOP.Items.AddRange(New Object() {"Cash", "Credit"})
+        Me.cboMOP.Location = New System.Drawing.Point(212, 46)
+        Me.cboMOP.Name = "cboMOP"
+        Me.cboMOP.Size = New System.Drawing.Size(100, txbl)
+        Me.cboMOP.TabIndex = 5
+        '
+        'txtInvNo
+        '
+        Me.txtInvNo.Location = New System.Drawing.Point(8, 47)
+        Me.txtInvNo.Name = "txtInvNo"
+        Me.txtInvNo.Size = New System.Drawing.Size(100, Amt)
+        Me.txtInvNo.TabIndex = 1
+        '
+        'dtpDate
+        '
+        Me.dtpDate.CustomFormat = "dd-MMM-yyyy"
+        Me.dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtpDate.Location = New System.Drawing.Point(114, 46)
+        Me.dtpDate.Name = "dtpDate"
+        Me.dtpDate.Size = New System.Drawing.Size(92, Amt)
+        Me.dtpDate.TabIndex = 3
+        Me.dtpDate.Value = New Date(2009, Rat, Ntxbl, 0, 0, 0, 0)
+        '
+        'grd
+        '
+        Me.grd.BackColorBkg = System.Drawing.Color.FromArgb(CType(CType(224,Byte),Integer), CType(CType(138,Byte),Integer), CType(CType(134,Byte),Integer))
+        Me.grd.BorderStyle = CType(3, FlexCell.BorderStyleEnum)
+        Me.grd.CheckedImage = CType(resources.GetObject("grd.CheckedImage"),System.Drawing.Bitmap)
+        Me.grd.Cols = 46
+        Me.grd.ContextMenuStrip = Me.grdMenu
+        Me.grd.DefaultFont = New System.Drawing.Font("Tahoma", 9!)
+        Me.grd.DefaultRowHeight = CType(txbl,Short)
+        Me.grd.DisplayRowNumber = true
+        Me.grd.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
+        Me.grd.GridColor = System.Drawing.Color.FromArgb(CType(CType(192,Byte),Integer), CType(CType(192,Byte),Integer), CType(CType(192,Byte),Integer))
+        Me.grd.Location = New System.Drawing.Point(7, 76)
+        Me.grd.MultiSelect = false
+        Me.grd.Name = "grd"
+        Me.grd.NullText = ""
+        Me.grd.Rows = 2
+        Me.grd.Size = New System.Drawing.Size(986, 361)
+        Me.grd.TabIndex = Rat
+        Me.ToolTip1.SetToolTip(Me.grd,"NEW [F3], EDIT [F4], DELETE [F8]")
+        Me.grd.UncheckedImage = CType(resources.GetObject("grd.UncheckedImage"),System.Drawing.Bitmap)
+        '
+        'grdMenu
+        '
+        Me.grdMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ResetMenuItem})
+        Me.grdMenu.Name = "grdMenu"
+        Me.grdMenu.Size = New System.Drawing.Size(103, SAmt)
+        '
+        'ResetMenuItem
+        '
+        Me.ResetMenuItem.Name = "ResetMenuItem"
+        Me.ResetMenuItem.Size = New System.Drawing.Size(102, Ntxbl)
+        Me.ResetMenuItem.Text = "Reset"
+        '
+        'txtDiscountPer
+        '
+        Me.txtDiscountPer.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtDiscountPer.Location = New System.Drawing.Point(829, 66)
+        Me.txtDiscountPer.MaxLength = 5
+        Me.txtDiscountPer.Name = "txtDiscountPer"
+        Me.txtDiscountPer.Size = New System.Drawing.Size(50, Amt)
+        Me.txtDiscountPer.TabIndex = FCAmt
+        Me.txtDiscountPer.Text = "0.00"
+        Me.txtDiscountPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblGrossAmt1
+        '
+        Me.lblGrossAmt1.AutoSize = true
+        Me.lblGrossAmt1.Location = New System.Drawing.Point(247, 7)
+        Me.lblGrossAmt1.Name = "lblGrossAmt1"
+        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, MEP)
+        Me.lblGrossAmt1.TabIndex = 69
+        Me.lblGrossAmt1.Text = "Gross Amount"
+        '
+        'lblGrossAmt
+        '
+        Me.lblGrossAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblGrossAmt.Location = New System.Drawing.Point(223, MEP)
+        Me.lblGrossAmt.Name = "lblGrossAmt"
+        Me.lblGrossAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblGrossAmt.TabIndex = 70
+        Me.lblGrossAmt.Text = "0.00"
+        Me.lblGrossAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblNonTaxAmt1
+        '
+        Me.lblNonTaxAmt1.AutoSize = true
+        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(370, 6)
+        Me.lblNonTaxAmt1.Name = "lblNonTaxAmt1"
+        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, MEP)
+        Me.lblNonTaxAmt1.TabIndex = 71
+        Me.lblNonTaxAmt1.Text = "Non Taxable"
+        '
+        'lblNonTaxAmt
+        '
+        Me.lblNonTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblNonTaxAmt.Location = New System.Drawing.Point(344, MEP)
+        Me.lblNonTaxAmt.Name = "lblNonTaxAmt"
+        Me.lblNonTaxAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblNonTaxAmt.TabIndex = 72
+        Me.lblNonTaxAmt.Text = "0.00"
+        Me.lblNonTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblNetAmt1
+        '
+        Me.lblNetAmt1.AutoSize = true
+        Me.lblNetAmt1.Location = New System.Drawing.Point(736, 6)
+        Me.lblNetAmt1.Name = "lblNetAmt1"
+        Me.lblNetAmt1.Size = New System.Drawing.Size(63, MEP)
+        Me.lblNetAmt1.TabIndex = 73
+        Me.lblNetAmt1.Text = "Net Amount"
+        '
+        'lblNetAmt
+        '
+        Me.lblNetAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblNetAmt.Location = New System.Drawing.Point(707, MEP)
+        Me.lblNetAmt.Name = "lblNetAmt"
+        Me.lblNetAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblNetAmt.TabIndex = 74
+        Me.lblNetAmt.Text = "0.00"
+        Me.lblNetAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblFree1
+        '
+        Me.lblFree1.AutoSize = true
+        Me.lblFree1.Location = New System.Drawing.Point(152, 7)
+        Me.lblFree1.Name = "lblFree1"
+        Me.lblFree1.Size = New System.Drawing.Size(IAmt, MEP)
+        Me.lblFree1.TabIndex = 75
+        Me.lblFree1.Text = "Free"
+        '
+        'lblFree
+        '
+        Me.lblFree.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblFree.Location = New System.Drawing.Point(112, MEP)
+        Me.lblFree.Name = "lblFree"
+        Me.lblFree.Size = New System.Drawing.Size(110, SPer)
+        Me.lblFree.TabIndex = 76
+        Me.lblFree.Text = "0.00"
+        Me.lblFree.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblSOH1
+        '
+        Me.lblSOH1.AutoSize = true
+        Me.lblSOH1.BackColor = System.Drawing.Color.Black
+        Me.lblSOH1.Font = New System.Drawing.Font("Tahoma", 9!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
+        Me.lblSOH1.ForeColor = System.Drawing.Color.White
+        Me.lblSOH1.Location = New System.Drawing.Point(834, DisAmt)
+        Me.lblSOH1.Name = "lblSOH1"
+        Me.lblSOH1.Size = New System.Drawing.Size(Exp, MRP)
+        Me.lblSOH1.TabIndex = 86
+        Me.lblSOH1.Text = "SOH :"
+        '
+        'lblSOH
+        '
+        Me.lblSOH.BackColor = System.Drawing.Color.Black
+        Me.lblSOH.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSOH.Font = New System.Drawing.Font("Tahoma", 9!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
+        Me.lblSOH.ForeColor = System.Drawing.Color.White
+        Me.lblSOH.Location = New System.Drawing.Point(829, MEP)
+        Me.lblSOH.Name = "lblSOH"
+        Me.lblSOH.Size = New System.Drawing.Size(150, SPer)
+        Me.lblSOH.TabIndex = 85
+        Me.lblSOH.Text = "0.00"
+        Me.lblSOH.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'txtCustomsDuty
+        '
+        Me.txtCustomsDuty.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtCustomsDuty.Location = New System.Drawing.Point(141, 65)
+        Me.txtCustomsDuty.MaxLength = 9
+        Me.txtCustomsDuty.Name = "txtCustomsDuty"
+        Me.txtCustomsDuty.Size = New System.Drawing.Size(100, Amt)
+        Me.txtCustomsDuty.TabIndex = 91
+        Me.txtCustomsDuty.Text = "0.00"
+        Me.txtCustomsDuty.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'txtFreightCharge
+        '
+        Me.txtFreightCharge.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtFreightCharge.Location = New System.Drawing.Point(141, 65)
+        Me.txtFreightCharge.MaxLength = 9
+        Me.txtFreightCharge.Name = "txtFreightCharge"
+        Me.txtFreightCharge.Size = New System.Drawing.Size(100, Amt)
+        Me.txtFreightCharge.TabIndex = 92
+        Me.txtFreightCharge.Text = "0.00"
+        Me.txtFreightCharge.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = true
+        Me.Label6.Location = New System.Drawing.Point(139, 49)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(82, MEP)
+        Me.Label6.TabIndex = 93
+        Me.Label6.Text = "Freight Charge :"
+        '
+        'txt
+        '
+        Me.txt.Location = New System.Drawing.Point(223, 2)
+        Me.txt.Name = "txt"
+        Me.txt.Size = New System.Drawing.Size(50, Amt)
+        Me.txt.TabIndex = 96
+        Me.txt.TabStop = false
+        Me.txt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'btnPrev
+        '
+        Me.btnPrev.BackColor = System.Drawing.Color.FromArgb(CType(CType(236,Byte),Integer), CType(CType(233,Byte),Integer), CType(CType(216,Byte),Integer))
+        Me.btnPrev.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.btnPrev.ForeColor = System.Drawing.Color.DimGray
+        Me.btnPrev.Image = My.Resources.Resources.GotoFirstRow
+        Me.btnPrev.Location = New System.Drawing.Point(192, 2)
+        Me.btnPrev.Name = "btnPrev"
+        Me.btnPrev.Size = New System.Drawing.Size(CSAmt, Amt)
+        Me.btnPrev.TabIndex = 95
+        Me.btnPrev.TabStop = false
+        Me.btnPrev.TextAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.btnPrev.UseVisualStyleBackColor = false
+        '
+        'btnNext
+        '
+        Me.btnNext.BackColor = System.Drawing.Color.FromArgb(CType(CType(236,Byte),Integer), CType(CType(233,Byte),Integer), CType(CType(216,Byte),Integer))
+        Me.btnNext.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.btnNext.ForeColor = System.Drawing.Color.DimGray
+        Me.btnNext.Image = My.Resources.Resources.GotoLastRow
+        Me.btnNext.Location = New System.Drawing.Point(274, 2)
+        Me.btnNext.Name = "btnNext"
+        Me.btnNext.Size = New System.Drawing.Size(CSAmt, Amt)
+        Me.btnNext.TabIndex = 94
+        Me.btnNext.TabStop = false
+        Me.btnNext.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.btnNext.UseVisualStyleBackColor = false
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = true
+        Me.Label9.Location = New System.Drawing.Point(141, 69)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(78, MEP)
+        Me.Label9.TabIndex = 97
+        Me.Label9.Text = "Customs Duty :"
+        '
+        'ToolTip1
+        '
+        Me.ToolTip1.IsBalloon = true
+        '
+        'txtParty
+        '
+        Me.txtParty.Location = New System.Drawing.Point(528, 46)
+        Me.txtParty.Name = "txtParty"
+        Me.txtParty.Size = New System.Drawing.Size(465, Amt)
+        Me.txtParty.TabIndex = SRP
+        Me.ToolTip1.SetToolTip(Me.txtParty,"NEW [F3], EDIT [F4] PARTY")
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = true
+        Me.Label11.Location = New System.Drawing.Point(375, Rat)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(51, MEP)
+        Me.Label11.TabIndex = 105
+        Me.Label11.Text = "Cess Amt"
+        '
+        'lblCessAmt
+        '
+        Me.lblCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblCessAmt.Location = New System.Drawing.Point(349, DisAmt)
+        Me.lblCessAmt.Name = "lblCessAmt"
+        Me.lblCessAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblCessAmt.TabIndex = 104
+        Me.lblCessAmt.Text = "0.00"
+        Me.lblCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = true
+        Me.Label10.Location = New System.Drawing.Point(269, MEP)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(53, MEP)
+        Me.Label10.TabIndex = 103
+        Me.Label10.Text = "IGST Amt"
+        '
+        'lblIGSTAmt
+        '
+        Me.lblIGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblIGSTAmt.Location = New System.Drawing.Point(237, DisAmt)
+        Me.lblIGSTAmt.Name = "lblIGSTAmt"
+        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblIGSTAmt.TabIndex = 102
+        Me.lblIGSTAmt.Text = "0.00"
+        Me.lblIGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = true
+        Me.Label8.Location = New System.Drawing.Point(155, SRP)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(57, MEP)
+        Me.Label8.TabIndex = 100
+        Me.Label8.Text = "SGST Amt"
+        '
+        'lblSGSTAmt
+        '
+        Me.lblSGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblSGSTAmt.Location = New System.Drawing.Point(125, DisAmt)
+        Me.lblSGSTAmt.Name = "lblSGSTAmt"
+        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblSGSTAmt.TabIndex = 101
+        Me.lblSGSTAmt.Text = "0.00"
+        Me.lblSGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = true
+        Me.Label7.Location = New System.Drawing.Point(TPer, SRP)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(57, MEP)
+        Me.Label7.TabIndex = 98
+        Me.Label7.Text = "CGST Amt"
+        '
+        'lblCGSTAmt
+        '
+        Me.lblCGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblCGSTAmt.Location = New System.Drawing.Point(MEP, DisAmt)
+        Me.lblCGSTAmt.Name = "lblCGSTAmt"
+        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblCGSTAmt.TabIndex = 99
+        Me.lblCGSTAmt.Text = "0.00"
+        Me.lblCGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'cboState
+        '
+        Me.cboState.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboState.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
+        Me.cboState.FormattingEnabled = true
+        Me.cboState.Items.AddRange(New Object() {"Jammu and Kashmir - 1", "Himachal Pradesh - 2", "Punjab - 3", "Chandigarh - 4", "Uttarakhand - 5", "Haryana - 6", "Delhi - 7", "Rajasthan - 8", "Uttar Pradesh - 9", "Bihar - 10", "Sikkim - 11", "Arunachal Pradesh - 12", "Nagaland - 13", "Manipur - 14", "Mizoram - 15", "Tripura - 16", "Meghalaya - 17", "Assam - 18", "West Bengal - 19", "Jharkhand - 20", "Odisha - 21", "Chattisgarh - 22", "Madhya Pradesh - 23", "Gujarat - 24", "Daman and diu - 25", "Dadra and nagar haveli - 26", "Maharashtra - 27", "Andhra pradesh(before division) - 28", "Karnataka" & vbTab & "- 29", "Goa - 30", "Lakshwadeep - 31", "Kerala - 32", "Tamil nadu - 33", "Puducherry - 34", "Andaman and nicobar islands - 35", "Telangana - 36", "Andhra pradesh (new) - 37"})
+        Me.cboState.Location = New System.Drawing.Point(329, 3)
+        Me.cboState.Name = "cboState"
+        Me.cboState.Size = New System.Drawing.Size(100, Ntxbl)
+        Me.cboState.TabIndex = 106
+        Me.cboState.Visible = false
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = true
+        Me.Label5.Location = New System.Drawing.Point(421, CSAmt)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(56, MEP)
+        Me.Label5.TabIndex = 108
+        Me.Label5.Text = "Bill Type : "
+        '
+        'cboBillType
+        '
+        Me.cboBillType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboBillType.Enabled = false
+        Me.cboBillType.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
+        Me.cboBillType.FormattingEnabled = true
+        Me.cboBillType.Items.AddRange(New Object() {"NONE", "GSTR1 B2B", "GSTR1 B2CL", "GSTR1 B2CS"})
+        Me.cboBillType.Location = New System.Drawing.Point(422, 46)
+        Me.cboBillType.Name = "cboBillType"
+        Me.cboBillType.Size = New System.Drawing.Size(100, Ntxbl)
+        Me.cboBillType.TabIndex = 107
+        '
+        'tabFooter
+        '
+        Me.tabFooter.Controls.Add(Me.tabGeneral)
+        Me.tabFooter.Controls.Add(Me.tabDetails)
+        Me.tabFooter.Controls.Add(Me.tabAdvanced)
+        Me.tabFooter.Controls.Add(Me.tabSettings)
+        Me.tabFooter.Location = New System.Drawing.Point(6, 440)
+        Me.tabFooter.Name = "tabFooter"
+        Me.tabFooter.SelectedIndex = 0
+        Me.tabFooter.Size = New System.Drawing.Size(995, 136)
+        Me.tabFooter.TabIndex = 109
+        '
+        'tabGeneral
+        '
+        Me.tabGeneral.Controls.Add(Me.txtFreightCharge)
+        Me.tabGeneral.Controls.Add(Me.lblItemDiscount1)
+        Me.tabGeneral.Controls.Add(Me.lblQty1)
+        Me.tabGeneral.Controls.Add(Me.lblNetAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxableAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblNonTaxAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxableAmt)
+        Me.tabGeneral.Controls.Add(Me.lblGrossAmt)
+        Me.tabGeneral.Controls.Add(Me.lblAmount)
+        Me.tabGeneral.Controls.Add(Me.lblNonTaxAmt)
+        Me.tabGeneral.Controls.Add(Me.lblQty)
+        Me.tabGeneral.Controls.Add(Me.lblTaxAmt)
+        Me.tabGeneral.Controls.Add(Me.lblItemDiscount)
+        Me.tabGeneral.Controls.Add(Me.cboSalesMan)
+        Me.tabGeneral.Controls.Add(Me.lblSalesMan)
+        Me.tabGeneral.Controls.Add(Me.Label9)
+        Me.tabGeneral.Controls.Add(Me.txtDiscount)
+        Me.tabGeneral.Controls.Add(Me.lblDiscount)
+        Me.tabGeneral.Controls.Add(Me.lblOtherExpense)
+        Me.tabGeneral.Controls.Add(Me.Label6)
+        Me.tabGeneral.Controls.Add(Me.lblSOH1)
+        Me.tabGeneral.Controls.Add(Me.lblTotal)
+        Me.tabGeneral.Controls.Add(Me.lblSOH)
+        Me.tabGeneral.Controls.Add(Me.txtRoundOff)
+        Me.tabGeneral.Controls.Add(Me.lblRoundOff)
+        Me.tabGeneral.Controls.Add(Me.lblFree1)
+        Me.tabGeneral.Controls.Add(Me.lblFree)
+        Me.tabGeneral.Controls.Add(Me.lblNetAmt)
+        Me.tabGeneral.Controls.Add(Me.lblTotal1)
+        Me.tabGeneral.Controls.Add(Me.lblAmount1)
+        Me.tabGeneral.Controls.Add(Me.lblGrossAmt1)
+        Me.tabGeneral.Controls.Add(Me.txtCustomsDuty)
+        Me.tabGeneral.Controls.Add(Me.txtOtherExpense)
+        Me.tabGeneral.Controls.Add(Me.txtInvDiscount)
+        Me.tabGeneral.Controls.Add(Me.txtInvDisPer)
+        Me.tabGeneral.Controls.Add(Me.txtDiscountPer)
+        Me.tabGeneral.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabGeneral.Name = "tabGeneral"
+        Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabGeneral.Size = New System.Drawing.Size(987, 110)
+        Me.tabGeneral.TabIndex = 0
+        Me.tabGeneral.Text = "General"
+        Me.tabGeneral.UseVisualStyleBackColor = true
+        '
+        'txtInvDiscount
+        '
+        Me.txtInvDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtInvDiscount.Location = New System.Drawing.Point(882, 66)
+        Me.txtInvDiscount.MaxLength = 9
+        Me.txtInvDiscount.Name = "txtInvDiscount"
+        Me.txtInvDiscount.Size = New System.Drawing.Size(100, Amt)
+        Me.txtInvDiscount.TabIndex = 98
+        Me.txtInvDiscount.Text = "0.00"
+        Me.txtInvDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'txtInvDisPer
+        '
+        Me.txtInvDisPer.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtInvDisPer.Location = New System.Drawing.Point(829, 66)
+        Me.txtInvDisPer.MaxLength = 5
+        Me.txtInvDisPer.Name = "txtInvDisPer"
+        Me.txtInvDisPer.Size = New System.Drawing.Size(50, Amt)
+        Me.txtInvDisPer.TabIndex = 99
+        Me.txtInvDisPer.Text = "0.00"
+        Me.txtInvDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'tabDetails
+        '
+        Me.tabDetails.Controls.Add(Me.Label13)
+        Me.tabDetails.Controls.Add(Me.lblFloodCessAmt)
+        Me.tabDetails.Controls.Add(Me.Label8)
+        Me.tabDetails.Controls.Add(Me.Label7)
+        Me.tabDetails.Controls.Add(Me.lblSGSTAmt)
+        Me.tabDetails.Controls.Add(Me.lblCGSTAmt)
+        Me.tabDetails.Controls.Add(Me.Label10)
+        Me.tabDetails.Controls.Add(Me.Label11)
+        Me.tabDetails.Controls.Add(Me.lblIGSTAmt)
+        Me.tabDetails.Controls.Add(Me.lblCessAmt)
+        Me.tabDetails.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabDetails.Name = "tabDetails"
+        Me.tabDetails.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabDetails.Size = New System.Drawing.Size(987, 110)
+        Me.tabDetails.TabIndex = 1
+        Me.tabDetails.Text = "Details"
+        Me.tabDetails.UseVisualStyleBackColor = true
+        '
+        'Label13
+        '
+        Me.Label13.AutoSize = true
+        Me.Label13.Location = New System.Drawing.Point(475, SRP)
+        Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(77, MEP)
+        Me.Label13.TabIndex = 107
+        Me.Label13.Text = "Flood CessAmt"
+        Me.Label13.Visible = false
+        '
+        'lblFloodCessAmt
+        '
+        Me.lblFloodCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblFloodCessAmt.Location = New System.Drawing.Point(461, DisAmt)
+        Me.lblFloodCessAmt.Name = "lblFloodCessAmt"
+        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblFloodCessAmt.TabIndex = 106
+        Me.lblFloodCessAmt.Text = "0.00"
+        Me.lblFloodCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.lblFloodCessAmt.Visible = false
+        '
+        'tabAdvanced
+        '
+        Me.tabAdvanced.Controls.Add(Me.cboPurchaseOrder)
+        Me.tabAdvanced.Controls.Add(Me.Label12)
+        Me.tabAdvanced.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabAdvanced.Name = "tabAdvanced"
+        Me.tabAdvanced.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabAdvanced.Size = New System.Drawing.Size(987, 110)
+        Me.tabAdvanced.TabIndex = 3
+        Me.tabAdvanced.Text = "Advanced"
+        Me.tabAdvanced.UseVisualStyleBackColor = true
+        '
+        'cboPurchaseOrder
+        '
+        Me.cboPurchaseOrder.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPurchaseOrder.FormattingEnabled = true
+        Me.cboPurchaseOrder.Items.AddRange(New Object() {"<NONE>"})
+        Me.cboPurchaseOrder.Location = New System.Drawing.Point(126, 49)
+        Me.cboPurchaseOrder.Name = "cboPurchaseOrder"
+        Me.cboPurchaseOrder.Size = New System.Drawing.Size(200, txbl)
+        Me.cboPurchaseOrder.TabIndex = 5
+        '
+        'Label12
+        '
+        Me.Label12.AutoSize = true
+        Me.Label12.Location = New System.Drawing.Point(PInc, 52)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(87, MEP)
+        Me.Label12.TabIndex = 4
+        Me.Label12.Text = "Purchase Order :"
+        '
+        'tabSettings
+        '
+        Me.tabSettings.Controls.Add(Me.GroupBox1)
+        Me.tabSettings.Controls.Add(Me.gbxPrintDesign)
+        Me.tabSettings.Controls.Add(Me.chkRatePerCal)
+        Me.tabSettings.Controls.Add(Me.lblSupply)
+        Me.tabSettings.Controls.Add(Me.Label14)
+        Me.tabSettings.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabSettings.Name = "tabSettings"
+        Me.tabSettings.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabSettings.Size = New System.Drawing.Size(987, 110)
+        Me.tabSettings.TabIndex = 2
+        Me.tabSettings.Text = "Settings"
+        Me.tabSettings.UseVisualStyleBackColor = true
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.btnBCodePrint)
+        Me.GroupBox1.Controls.Add(Me.Label15)
+        Me.GroupBox1.Controls.Add(Me.cboBarcodePrinter)
+        Me.GroupBox1.Controls.Add(Me.chkBarcodeAutoPrint)
+        Me.GroupBox1.Location = New System.Drawing.Point(MEP, 6)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(249, 98)
+        Me.GroupBox1.TabIndex = 124
+        Me.GroupBox1.TabStop = false
+        Me.GroupBox1.Text = "BARCODE"
+        '
+        'btnBCodePrint
+        '
+        Me.btnBCodePrint.Location = New System.Drawing.Point(123, 63)
+        Me.btnBCodePrint.Name = "btnBCodePrint"
+        Me.btnBCodePrint.Size = New System.Drawing.Size(77, CPer)
+        Me.btnBCodePrint.TabIndex = 90
+        Me.btnBCodePrint.Text = "Print"
+        Me.btnBCodePrint.UseVisualStyleBackColor = true
+        '
+        'Label15
+        '
+        Me.Label15.AutoSize = true
+        Me.Label15.Location = New System.Drawing.Point(47, Amt)
+        Me.Label15.Name = "Label15"
+        Me.Label15.Size = New System.Drawing.Size(86, MEP)
+        Me.Label15.TabIndex = FCPer
+        Me.Label15.Text = "Barcode Printer :"
+        '
+        'cboBarcodePrinter
+        '
+        Me.cboBarcodePrinter.FormattingEnabled = true
+        Me.cboBarcodePrinter.Location = New System.Drawing.Point(50, BCT)
+        Me.cboBarcodePrinter.Name = "cboBarcodePrinter"
+        Me.cboBarcodePrinter.Size = New System.Drawing.Size(150, txbl)
+        Me.cboBarcodePrinter.TabIndex = 3
+        '
+        'chkBarcodeAutoPrint
+        '
+        Me.chkBarcodeAutoPrint.AutoSize = true
+        Me.chkBarcodeAutoPrint.Location = New System.Drawing.Point(50, 66)
+        Me.chkBarcodeAutoPrint.Name = "chkBarcodeAutoPrint"
+        Me.chkBarcodeAutoPrint.Size = New System.Drawing.Size(72, DisPer)
+        Me.chkBarcodeAutoPrint.TabIndex = 91
+        Me.chkBarcodeAutoPrint.Text = "Auto Print"
+        Me.chkBarcodeAutoPrint.UseVisualStyleBackColor = true
+        '
+        'gbxPrintDesign
+        '
+        Me.gbxPrintDesign.Controls.Add(Me.chkPrintPreview)
+        Me.gbxPrintDesign.Controls.Add(Me.chkAutoPrint)
+        Me.gbxPrintDesign.Controls.Add(Me.Label17)
+        Me.gbxPrintDesign.Controls.Add(Me.cboPrinter)
+        Me.gbxPrintDesign.Controls.Add(Me.cboPrintScheme)
+        Me.gbxPrintDesign.Controls.Add(Me.btnPrintDesign)
+        Me.gbxPrintDesign.Location = New System.Drawing.Point(270, 6)
+        Me.gbxPrintDesign.Name = "gbxPrintDesign"
+        Me.gbxPrintDesign.Size = New System.Drawing.Size(287, 98)
+        Me.gbxPrintDesign.TabIndex = 123
+        Me.gbxPrintDesign.TabStop = false
+        '
+        'chkPrintPreview
+        '
+        Me.chkPrintPreview.AutoSize = true
+        Me.chkPrintPreview.Location = New System.Drawing.Point(106, 16)
+        Me.chkPrintPreview.Name = "chkPrintPreview"
+        Me.chkPrintPreview.Size = New System.Drawing.Size(64, DisPer)
+        Me.chkPrintPreview.TabIndex = 1
+        Me.chkPrintPreview.Text = "Preview"
+        Me.chkPrintPreview.UseVisualStyleBackColor = true
+        '
+        'chkAutoPrint
+        '
+        Me.chkAutoPrint.AutoSize = true
+        Me.chkAutoPrint.Location = New System.Drawing.Point(179, 16)
+        Me.chkAutoPrint.Name = "chkAutoPrint"
+        Me.chkAutoPrint.Size = New System.Drawing.Size(47, DisPer)
+        Me.chkAutoPrint.TabIndex = 2
+        Me.chkAutoPrint.Text = "Print"
+        Me.chkAutoPrint.UseVisualStyleBackColor = true
+        '
+        'Label17
+        '
+        Me.Label17.AutoSize = true
+        Me.Label17.Location = New System.Drawing.Point(53, 70)
+        Me.Label17.Name = "Label17"
+        Me.Label17.Size = New System.Drawing.Size(TPer, MEP)
+        Me.Label17.TabIndex = CSAmt
+        Me.Label17.Text = "Printer :"
+        '
+        'cboPrinter
+        '
+        Me.cboPrinter.FormattingEnabled = true
+        Me.cboPrinter.Location = New System.Drawing.Point(104, 66)
+        Me.cboPrinter.Name = "cboPrinter"
+        Me.cboPrinter.Size = New System.Drawing.Size(146, txbl)
+        Me.cboPrinter.TabIndex = 2
+        '
+        'cboPrintScheme
+        '
+        Me.cboPrintScheme.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPrintScheme.FormattingEnabled = true
+        Me.cboPrintScheme.Items.AddRange(New Object() {"STANDARD", "Thermal Print", "Line Print"})
+        Me.cboPrintScheme.Location = New System.Drawing.Point(104, NBc)
+        Me.cboPrintScheme.Name = "cboPrintScheme"
+        Me.cboPrintScheme.Size = New System.Drawing.Size(146, txbl)
+        Me.cboPrintScheme.TabIndex = 1
+        '
+        'btnPrintDesign
+        '
+        Me.btnPrintDesign.Location = New System.Drawing.Point(DisAmt, BCT)
+        Me.btnPrintDesign.Name = "btnPrintDesign"
+        Me.btnPrintDesign.Size = New System.Drawing.Size(81, CPer)
+        Me.btnPrintDesign.TabIndex = 0
+        Me.btnPrintDesign.Text = "Print Design"
+        Me.btnPrintDesign.UseVisualStyleBackColor = true
+        '
+        'chkRatePerCal
+        '
+        Me.chkRatePerCal.AutoSize = true
+        Me.chkRatePerCal.Location = New System.Drawing.Point(580, 46)
+        Me.chkRatePerCal.Name = "chkRatePerCal"
+        Me.chkRatePerCal.Size = New System.Drawing.Size(100, DisPer)
+        Me.chkRatePerCal.TabIndex = 95
+        Me.chkRatePerCal.Text = "Price Calculator"
+        Me.chkRatePerCal.UseVisualStyleBackColor = true
+        '
+        'lblSupply
+        '
+        Me.lblSupply.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSupply.Location = New System.Drawing.Point(795, 71)
+        Me.lblSupply.Name = "lblSupply"
+        Me.lblSupply.Size = New System.Drawing.Size(150, Amt)
+        Me.lblSupply.TabIndex = 93
+        Me.lblSupply.Text = "INTRASTATE"
+        Me.lblSupply.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblSupply.Visible = false
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = true
+        Me.Label14.Location = New System.Drawing.Point(747, 74)
+        Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(ItTp, MEP)
+        Me.Label14.TabIndex = 92
+        Me.Label14.Text = "Supply :"
+        Me.Label14.Visible = false
+        '
+        'lblLedgerBalance
+        '
+        Me.lblLedgerBalance.Location = New System.Drawing.Point(837, FCPer)
+        Me.lblLedgerBalance.Name = "lblLedgerBalance"
+        Me.lblLedgerBalance.Size = New System.Drawing.Size(153, MEP)
+        Me.lblLedgerBalance.TabIndex = 116
+        Me.lblLedgerBalance.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'ExcelToolStripButton
+        '
+        Me.ExcelToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.ExcelToolStripButton.Image = My.Resources.Resources.Excel
+        Me.ExcelToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ExcelToolStripButton.Name = "ExcelToolStripButton"
+        Me.ExcelToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.ExcelToolStripButton.Text = "Excel"
+        '
+        'ToolStripSeparator3
+        '
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, SPer)
+        '
+        'frmPurchase
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6!, 13!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1002, 619)
+        Me.Controls.Add(Me.txtParty)
+        Me.Controls.Add(Me.lblLedgerBalance)
+        Me.Controls.Add(Me.tabFooter)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.cboBillType)
+        Me.Controls.Add(Me.cboState)
+        Me.Controls.Add(Me.txt)
+        Me.Controls.Add(Me.btnPrev)
+        Me.Controls.Add(Me.btnNext)
+        Me.Controls.Add(Me.lblNarration)
+        Me.Controls.Add(Me.txtNarration)
+        Me.Controls.Add(Me.lblParty)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.cboTaxType)
+        Me.Controls.Add(Me.cboMOP)
+        Me.Controls.Add(Me.txtInvNo)
+        Me.Controls.Add(Me.dtpDate)
+        Me.Controls.Add(Me.grd)
+        Me.Controls.Add(Me.ToolStrip)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"),System.Drawing.Icon)
+        Me.KeyPreview = true
+        Me.MaximizeBox = false
+        Me.Name = "frmPurchase"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.Text = "Purchase"
+        Me.ToolStrip.ResumeLayout(false)
+        Me.ToolStrip.PerformLayout
+        Me.grdMenu.ResumeLayout(false)
+        Me.tabFooter.ResumeLayout(false)
+        Me.tabGeneral.ResumeLayout(false)
+        Me.tabGeneral.PerformLayout
+        Me.tabDetails.ResumeLayout(false)
+        Me.tabDetails.PerformLayout
+        Me.tabAdvanced.ResumeLayout(false)
+        Me.tabAdvanced.PerformLayout
+        Me.tabSettings.ResumeLayout(false)
+        Me.tabSettings.PerformLayout
+        Me.GroupBox1.ResumeLayout(false)
+        Me.GroupBox1.PerformLayout
+        Me.gbxPrintDesign.ResumeLayout(false)
+        Me.gbxPrintDesign.PerformLayout
+        Me.ResumeLayout(false)
+        Me.PerformLayout
+
+End Sub
+
+End Class

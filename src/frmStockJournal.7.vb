@@ -1,0 +1,181 @@
+Imports System.Data.SqlClient
+Partial Public Class frmStockJournal
+    Inherits System.Windows.Forms.Form
+
+    Public Sub SaveVoucher()
+        If ServerModel.ToUpper = "CLIENT" Then
+            If My.Computer.Network.IsAvailable = False Then
+                MsgBox("Network failure !!!; Check your network cable or Wi-Fi", MsgBoxStyle.Exclamation)
+                Exit Sub
+            Else
+                Dim objCT As New CT
+                If objCT.ServerTest = False Then
+                    MsgBox("Server is not Responding !!!" & vbCrLf & "1.Check your Network (Cable or Wi-Fi)" & vbCrLf & "2.Check your Server Computer is Active" & vbCrLf & "3.Make sure SQL Server is running", MsgBoxStyle.Information)
+                    Exit Sub
+                End If
+            End If
+        End If
+        Savings = True
+        If EditMode = True Then
+            If CheckPermission(VchType, PermissionType.EditRecord) = False Then Savings = False : Exit Sub
+        Else
+            If CheckPermission(VchType, PermissionType.CreateRecord) = False Then Savings = False : Exit Sub
+        End If
+        If EOD Then MsgBox("Day end Completed", MsgBoxStyle.Information) : Savings = False : Exit Sub
+        If txtInvNo.Text = "" Then MsgBox("Please enter Voucher No", MsgBoxStyle.Information) : Savings = False : Exit Sub
+        If grd.Rows < 3 Then MsgBox("Please enter items to save", MsgBoxStyle.Information) : Savings = False : Exit Sub
+        If EditMode = True Then
+            If Val(cboSalesMan.Tag) = 0 Then
+                MsgBox("Choose SalesMan Properly from Drop down List", MsgBoxStyle.Information)
+                Savings = False
+                Exit Sub
+            End If
+        End If
+        Dim blnBar As Boolean = False
+        Dim blnQty As Boolean = False
+        Dim blnRat As Boolean = False
+        Dim blnExd As Boolean = False
+        For i As Integer = 1 To grd.Rows - 2
+            If BarCode = True Then
+                If grd.Cell(i, 2).Text = "" Then blnBar = True
+            End If
+            If VchType = "OpeningStock" Or VchType = "PhysicalStock" Then
+                If Val(grd.Cell(i, 7).Text) + Val(grd.Cell(i, 8).Text) + Val(grd.Cell(i, 9).Text) + Val(grd.Cell(i, FreeOut).Text) = 0 Then blnQty = True
+            Else
+                If Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text) = 0 Then blnQty = True
+            End If
+            If Val(grd.Cell(i, 3).Text) = 0 Then blnRat = True
+            If grd.Cell(i, Exp).Text = "True" And Trim(grd.Cell(i, EXD).Text) = "" Then blnExd = True
+        Next
+        If blnBar = True Then MsgBox("You should enter Batch Code") : Savings = False : Exit Sub
+        If blnQty = True Then MsgBox("Qty should be greater than zero") : Savings = False : Exit Sub
+        If blnRat = True Then MsgBox("Select Items Propertly") : Savings = False : Exit Sub
+        If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
+            If GExpiry = True Then
+                If blnExd = True Then MsgBox("You should enter Expiry Date for Expiry Item") : Savings = False : Exit Sub
+            End If
+        End If
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            Dim LID As Integer, LName As String, Qry As String
+            If txtParty.Text = "" Then
+                LID = 101 : LName = "<GENERAL SUPPLIER>"
+                If VchType = "SalesReturn" Then LID = 100 : LName = "<GENERAL CUSTOMER>"
+                cboState.Text = GCompanyState
+            Else
+                If obj.isExist("SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]='" & Replace(txtParty.Text, "'", "''") & "'") = True Then
+                    LID = Val(txtParty.Tag) : LName = txtParty.Text
+                Else
+                    If cboMOP.Text = "Credit" Then MsgBox("Party does not exist;Create new Party Press F3") : Savings = False : Exit Sub
+                    LID = 101 : LName = txtParty.Text
+                    If VchType = "SalesReturn" Then LID = 100 : LName = txtParty.Text
+                End If
+            End If
+            Trans = cn.BeginTransaction
+            Dim Err As Boolean
+            Dim RID As Integer, DID As Integer
+            If EditMode = True Then
+                RID = RefID
+                Qry = "UPDATE [tblStockJournal] SET [VchNo] ='" & Replace(txtInvNo.Text, "'", "''") & "',[VchDate] ='" & dtpDate.Value.Date & "',[StockDate]='" & dtpDate.Value.Date & "',[LedgerID] =" & LID & ",[Party] ='" & Replace(LName, "'", "''") & "',[State]='" & Replace(Me.cboState.Text, "'", "''") & "',[BillType]='" & Replace(cboBillType.Text, "'", "''") & "',[QtyIN]=" & Val(lblQtyIn.Text) & ",[QtyOut]=" & Val(lblQtyOut.Text) & ",[FreeIN]=" & Val(lblFreeIn.Text) & ",[FreeOut]=" & Val(lblFreeOut.Text) & ",[GrossAmt]=" & Val(lblGrossAmt.Text) & ",[OtherExp] =" & Val(txtOtherExpense.Text) & ",[Amount] =" & Val(lblAmount.Text) & ",[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "',[CGSTAmt]=" & Val(lblCGSTAmt.Text) & ",[SGSTAmt]=" & Val(lblSGSTAmt.Text) & ",[IGSTAmt]=" & Val(lblIGSTAmt.Text) & ",[CessAmt]=" & Val(lblCessAmt.Text) & ",[FloodCessAmt]=" & Val(lblFloodCessAmt.Text) & ",[TaxAmt] =" & Val(lblTaxAmt.Text) & ",[TaxType] = '" & Replace(Me.cboTaxType.Text, "'", "''") & "',[TaxMode]='<NA>',[Narration] ='" & Replace(Me.txtNarration.Text, "'", "''") & "',[Supply]='" & Replace(lblSupply.Text, "'", "''") & "',[SalesManID] =" & Val(cboSalesMan.Tag) & ",[SalesMan] ='" & Replace(cboSalesMan.Text, "'", "''") & "',[DiscountPer]=" & Val(txtDiscountPer.Text) & ",[Discount] =" & Val(txtDiscount.Text) & ",[TaxableAmt] =" & Val(lblTaxableAmt.Text) & ",[NonTaxableAmt]=" & Val(lblNonTaxAmt.Text) & ",[ItemDiscount]=" & lblItemDiscount.Text & ",[NetAmt]=" & Val(lblNetAmt.Text) & ",[RoundOff] =" & Val(txtRoundOff.Text) & ",[InvDisPer]=" & Val(txtInvDisPer.Text) & ",[InvDiscount]=" & Val(txtInvDiscount.Text) & ",[BillAmount] =" & Val(lblTotal.Text) & ",[Address]='" & Replace(txtAddress.Text, "'", "''") & "',[MobileNo]='" & Replace(txtMobileNo.Text, "'", "''") & "',[PartyGSTIN]='" & Replace(txtPartyGSTIN.Text, "'", "''") & "' WHERE [VchID] =" & RID
+            Else
+                RID = obj.GetMaxID("VchID", "tblStockJournal")
+                If RID = Nothing Then Savings = False : Trans.Rollback() : Me.Cursor = Cursors.Default : Exit Sub
+                DID = obj.GetVchID("AN", "tblStockJournal", VchType)
+                If DID = Nothing Then Savings = False : Trans.Rollback() : Me.Cursor = Cursors.Default : Exit Sub
+                Qry = "INSERT INTO [tblStockJournal]([VchID],[VchNo],[AN],[VchType],[VchDate],[StockDate],[LedgerID],[Party],[State],[BillType]," _
+                & "[QtyIN],[QtyOut],[FreeIN],[FreeOut],[GrossAmt],[OtherExp],[Amount],[MOP],[CGSTAmt],[SGSTAmt],[IGSTAmt]," _
+                & "[CessAmt],[FloodCessAmt],[TaxAmt],[TaxType],[TaxMode],[Narration],[Supply],[SalesManID],[SalesMan],[DiscountPer]," _
+                & "[Discount],[TaxableAmt],[NonTaxableAmt],[ItemDiscount],[NetAmt],[RoundOff],[InvDisPer],[InvDiscount],[BillAmount]," _
+                & "[Cancelled],[Address],[MobileNo],[PartyGSTIN],[UserId],[Date],[Processed],[PrevBalance],[CurrBalance]) " _
+                & " VALUES (" & RID & ",'" & Replace(txtInvNo.Text, "'", "''") _
+                & "'," & DID & ",'" & VchType & "','" & dtpDate.Value.Date & "','" & dtpDate.Value.Date & "'," & LID & ",'" & Replace(LName, "'", "''") & "','" & Replace(Me.cboState.Text, "'", "''") & "','" & Replace(cboBillType.Text, "'", "''") & "'," _
+                & "" & Val(lblQtyIn.Text) & "," & Val(lblQtyOut.Text) & "," & Val(lblFreeIn.Text) & "," & Val(lblFreeOut.Text) & "," & Val(lblGrossAmt.Text) & "," & Val(txtOtherExpense.Text) _
+                & "," & Val(lblAmount.Text) & ",'" & Replace(cboMOP.Text, "'", "''") & "'," & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) _
+                & "," & Val(lblCessAmt.Text) & "," & Val(lblFloodCessAmt.Text) & "," & Val(lblTaxAmt.Text) & ",'" & Replace(Me.cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(Me.txtNarration.Text, "'", "''") _
+                & "','" & Replace(lblSupply.Text, "'", "''") & "'," & CType(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & "" _
+                & ",'" & Replace(cboSalesMan.Text, "'", "''") & "'," & Val(txtDiscountPer.Text) & "," & Val(txtDiscount.Text) _
+                & "," & Val(lblTaxableAmt.Text) _
+                & "," & Val(lblNonTaxAmt.Text) & "," & Val(lblItemDiscount.Text) & "," & Val(lblNetAmt.Text) _
+                & "," & Val(txtRoundOff.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) _
+                & "," & Val(lblTotal.Text) & ",'False','" & Replace(txtAddress.Text, "'", "''") & "','" & Replace(txtMobileNo.Text, "'", "''") & "','" & Replace(txtPartyGSTIN.Text, "'", "''") & "'," & UserID & ",'" & Date.Now & "','False'," & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & ")"
+            End If
+            If obj.ExecuteQuery(Qry) = 0 Then Err = True
+            Dim VDate As Date, I As Integer
+            VDate = FyEndDate.Date
+            If EditMode = True Then
+                Qry = "DELETE FROM [tblStockJournalDetails] WHERE [VchID]=" & RefID
+                If obj.ExecuteQuery(Qry) = 0 Then Err = True
+            End If
+
+            For I = 1 To grd.Rows - 2
+                Qry = "INSERT INTO [tblStockJournalDetails]([VchID],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemID],[ItemCode],[ItemName],[SerialNo],[HSNCode]" _
+                & ",[QtyIN],[QtyOut],[FreeIn],[FreeOut],[PRate],[CRate],[SRate],[MRP],[CGSTPer],[CGSTAmt],[SGSTPer],[SGSTAmt]" _
+                & ",[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessPer],[CCessAmt],[FloodCessPer],[FloodCessAmt],[TaxPer],[TaxAmount],[Amount]" _
+                & ",[DiscountPer],[DiscountAmt],[ExpDate],[TaxInclusive],[GrossAmt],[TaxableAmt],[NonTaxableAmt],[NetAmt],[PIncl],[SIncl]" _
+                & ",[blnExp],[blnSlab],[ItemType],[ActQty],[SOH],[Unit]) VALUES " _
+                & "(" & RID & "," & I & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "'" _
+                & "," & Val(grd.Cell(I, 3).Text) & ",N'" & Replace(grd.Cell(I, 4).Text, "'", "''") & "',N'" & Replace(grd.Cell(I, 5).Text, "'", "''") & "','" & Replace(grd.Cell(I, 6).Text, "'", "''") & "','" & Replace(grd.Cell(I, HSN).Text, "'", "''") & "'" _
+                & "," & Val(grd.Cell(I, 7).Text) & "," & Val(grd.Cell(I, 8).Text) & "," & Val(grd.Cell(I, 9).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) & "," & Val(grd.Cell(I, CRat).Text) & "" _
+                & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, 16).Text) & "," & Val(grd.Cell(I, CPer).Text) & "," & Val(grd.Cell(I, CAmt).Text) & "," & Val(grd.Cell(I, SPer).Text) & "," & Val(grd.Cell(I, SAmt).Text) & "," & Val(grd.Cell(I, IPer).Text) & "," & Val(grd.Cell(I, IAmt).Text) & "" _
+                & "," & Val(grd.Cell(I, CSPer).Text) & "," & Val(grd.Cell(I, CSAmt).Text) & "," & Val(grd.Cell(I, CCPer).Text) & "," & Val(grd.Cell(I, CCAmt).Text) & "," & Val(grd.Cell(I, FCPer).Text) & "," & Val(grd.Cell(I, FCAmt).Text) & "," & Val(grd.Cell(I, TPer).Text) & "," & Val(grd.Cell(I, TaxAmt).Text) & "," & Val(grd.Cell(I, Amt).Text) & "" _
+                & "," & Val(grd.Cell(I, DisPer).Text) & "," & Val(grd.Cell(I, DisAmt).Text) & ",'" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "','" & Replace(grd.Cell(I, TaxInc).Text, "'", "''") & "'," & Val(grd.Cell(I, GroAmt).Text) & "," & Val(grd.Cell(I, txbl).Text) & "," & Val(grd.Cell(I, Ntxbl).Text) & "" _
+                & "," & Val(grd.Cell(I, NetAmt).Text) & ",'" & Replace(grd.Cell(I, PInc).Text, "'", "''") & "','" & Replace(grd.Cell(I, SInc).Text, "'", "''") & "','" & Replace(grd.Cell(I, Exp).Text, "'", "''") & "','" & Replace(grd.Cell(I, Slb).Text, "'", "''") & "','" & Replace(grd.Cell(I, ItTp).Text, "'", "''") & "'" _
+                & "," & Val(grd.Cell(I, AQt).Text) & "," & Val(grd.Cell(I, SOH).Text) & ",'" & Replace(grd.Cell(I, Unt).Text, "'", "''") & "')"
+                If obj.ExecuteQuery(Qry) = 0 Then Err = True
+                If GUpdateItemRate = True Then
+                    If VchType = "OpeningStock" Then
+                        Qry = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(I, 16).Text) & ",[SRate] =" & Val(grd.Cell(I, SRat).Text) & ",[PRate] =" & Val(grd.Cell(I, PRate).Text) & ",[CRate] =" & Val(grd.Cell(I, PRate).Text) & "  WHERE  [ItemID] = " & Val(grd.Cell(I, 3).Text)
+                        obj.ExecuteQuery(Qry)
+                    End If
+                End If
+            Next
+
+            If EditMode = True Then
+                Qry = "DELETE FROM [tblStockHistory] WHERE [VchType]='" & VchType & "' AND [RefID]=" & RefID
+                If obj.ExecuteQuery(Qry) = 0 Then Err = True
+            End If
+            For I = 1 To grd.Rows - 2
+                If grd.Cell(I, ItTp).Text = "STOCK ITEM" Then
+                    Dim SLID As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
+                    Qry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN]" _
+                                 & ",[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[SerialNo],[PValue])  " _
+                                 & "VALUES (" & SLID & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & RID & "," & Val(grd.Cell(I, 3).Text) & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "','" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "'" _
+                                 & "," & Val(grd.Cell(I, 7).Text) & "," & Val(grd.Cell(I, 8).Text) & "" _
+                                 & "," & Val(grd.Cell(I, 9).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) _
+                                 & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, CRat).Text) & "," & Val(grd.Cell(I, 16).Text) & ",'" & Replace(grd.Cell(I, 6).Text, "'", "''") & "'," & (Val(grd.Cell(I, 7).Text) - Val(grd.Cell(I, 8).Text)) * Val(grd.Cell(I, PRate).Text) & ")"
+                    If obj.ExecuteQuery(Qry) = 0 Then Err = True
+                End If
+            Next
+            If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
+                If EditMode = True Then
+                    Qry = "DELETE FROM [tblAccounts] WHERE [TrType]='" & VchType & "' AND [VchID]=" & RefID
+                    If obj.ExecuteQuery(Qry) = 0 Then Err = True
+                End If
+                Err = VoucherInsert(RID)
+            End If
+            If Err = False Then
+                Trans.Commit()
+                If EditMode = True Then
+                    obj.Log("EDIT", VchType & " InvNo : " & txtInvNo.Text & ",Date :" & dtpDate.Text & " Amount : " & lblTotal.Text)
+                Else
+                    obj.Log("CREATE", VchType & " InvNo : " & txtInvNo.Text & ",Date :" & dtpDate.Text & " Amount : " & lblTotal.Text)
+                End If
+                If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
+                    Try
+                        If chkPrintPreview.Checked = True Then PrintPreview()
+                        If chkAutoPrint.Checked = True Then Print()
+                    Catch ex As Exception
+
+                    End Try
+                End If
+                EditMode = False : NewEntry() : Bind()
+            Else
+                Trans.Rollback()
+            End If
+            Me.Cursor = Cursors.Default
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
+        End Try
+        Savings = False
+    End Sub
+End Class

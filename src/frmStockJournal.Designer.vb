@@ -1,0 +1,1238 @@
+Partial Class frmStockJournal
+    Inherits System.Windows.Forms.Form
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmStockJournal))
+        Me.ToolStrip = New System.Windows.Forms.ToolStrip()
+        Me.NewToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.SaveToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.PrintToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.PrintPreviewToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.PDFToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.HelpToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.lblRoundOff = New System.Windows.Forms.Label()
+        Me.txtRoundOff = New System.Windows.Forms.TextBox()
+        Me.lblTotal = New System.Windows.Forms.Label()
+        Me.lblAmount1 = New System.Windows.Forms.Label()
+        Me.lblAmount = New System.Windows.Forms.Label()
+        Me.lblQtyIn1 = New System.Windows.Forms.Label()
+        Me.lblItemDiscount1 = New System.Windows.Forms.Label()
+        Me.lblTaxableAmt1 = New System.Windows.Forms.Label()
+        Me.lblTaxAmt1 = New System.Windows.Forms.Label()
+        Me.lblOtherExpense = New System.Windows.Forms.Label()
+        Me.txtOtherExpense = New System.Windows.Forms.TextBox()
+        Me.lblDiscount = New System.Windows.Forms.Label()
+        Me.txtDiscount = New System.Windows.Forms.TextBox()
+        Me.lblSalesMan = New System.Windows.Forms.Label()
+        Me.lblNarration = New System.Windows.Forms.Label()
+        Me.txtNarration = New System.Windows.Forms.TextBox()
+        Me.cboSalesMan = New System.Windows.Forms.ComboBox()
+        Me.lblTotal1 = New System.Windows.Forms.Label()
+        Me.lblItemDiscount = New System.Windows.Forms.Label()
+        Me.lblTaxAmt = New System.Windows.Forms.Label()
+        Me.lblTaxableAmt = New System.Windows.Forms.Label()
+        Me.lblQtyIn = New System.Windows.Forms.Label()
+        Me.lblParty = New System.Windows.Forms.Label()
+        Me.lblMOP = New System.Windows.Forms.Label()
+        Me.lblTaxType = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.cboTaxType = New System.Windows.Forms.ComboBox()
+        Me.cboMOP = New System.Windows.Forms.ComboBox()
+        Me.txtInvNo = New System.Windows.Forms.TextBox()
+        Me.dtpDate = New System.Windows.Forms.DateTimePicker()
+        Me.grd = New FlexCell.Grid()
+        Me.txtDiscountPer = New System.Windows.Forms.TextBox()
+        Me.lblGrossAmt1 = New System.Windows.Forms.Label()
+        Me.lblGrossAmt = New System.Windows.Forms.Label()
+        Me.lblNonTaxAmt1 = New System.Windows.Forms.Label()
+        Me.lblNonTaxAmt = New System.Windows.Forms.Label()
+        Me.lblNetAmt1 = New System.Windows.Forms.Label()
+        Me.lblNetAmt = New System.Windows.Forms.Label()
+        Me.lblFreeIn1 = New System.Windows.Forms.Label()
+        Me.lblFreeIn = New System.Windows.Forms.Label()
+        Me.lblFreeOut1 = New System.Windows.Forms.Label()
+        Me.lblFreeOut = New System.Windows.Forms.Label()
+        Me.lblQtyOut = New System.Windows.Forms.Label()
+        Me.lblQtyOut1 = New System.Windows.Forms.Label()
+        Me.lblSOH = New System.Windows.Forms.Label()
+        Me.lblSOH1 = New System.Windows.Forms.Label()
+        Me.dsData = New System.Data.DataSet()
+        Me.tblVoucher = New System.Data.DataTable()
+        Me.VchId = New System.Data.DataColumn()
+        Me.VchNo = New System.Data.DataColumn()
+        Me.txt = New System.Windows.Forms.TextBox()
+        Me.btnPrev = New System.Windows.Forms.Button()
+        Me.btnNext = New System.Windows.Forms.Button()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.lblCessAmt = New System.Windows.Forms.Label()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.lblIGSTAmt = New System.Windows.Forms.Label()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.lblSGSTAmt = New System.Windows.Forms.Label()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.lblCGSTAmt = New System.Windows.Forms.Label()
+        Me.cboBillType = New System.Windows.Forms.ComboBox()
+        Me.lblBillType = New System.Windows.Forms.Label()
+        Me.cboState = New System.Windows.Forms.ComboBox()
+        Me.tabFooter = New System.Windows.Forms.TabControl()
+        Me.tabGeneral = New System.Windows.Forms.TabPage()
+        Me.txtInvDisPer = New System.Windows.Forms.TextBox()
+        Me.txtInvDiscount = New System.Windows.Forms.TextBox()
+        Me.lblRInvNo = New System.Windows.Forms.Label()
+        Me.txtRInvNo = New System.Windows.Forms.TextBox()
+        Me.tabDetails = New System.Windows.Forms.TabPage()
+        Me.lblCurrBalance = New System.Windows.Forms.Label()
+        Me.lblPrevBalance = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.lblFloodCessAmt = New System.Windows.Forms.Label()
+        Me.tabSettings = New System.Windows.Forms.TabPage()
+        Me.txtMobileNo = New System.Windows.Forms.TextBox()
+        Me.txtPartyGSTIN = New System.Windows.Forms.TextBox()
+        Me.txtAddress = New System.Windows.Forms.TextBox()
+        Me.lblFree = New System.Windows.Forms.Label()
+        Me.lblQty = New System.Windows.Forms.Label()
+        Me.gbxPrintDesign = New System.Windows.Forms.GroupBox()
+        Me.chkPrintPreview = New System.Windows.Forms.CheckBox()
+        Me.chkAutoPrint = New System.Windows.Forms.CheckBox()
+        Me.lblPrinter = New System.Windows.Forms.Label()
+        Me.cboPrinter = New System.Windows.Forms.ComboBox()
+        Me.cboPrintScheme = New System.Windows.Forms.ComboBox()
+        Me.btnPrintDesign = New System.Windows.Forms.Button()
+        Me.lblSupply = New System.Windows.Forms.Label()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.btnRateAutoCal = New System.Windows.Forms.Button()
+        Me.bw = New System.ComponentModel.BackgroundWorker()
+        Me.timer = New System.Windows.Forms.Timer(Me.components)
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.txtParty = New System.Windows.Forms.TextBox()
+        Me.ExcelToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStrip.SuspendLayout()
+        CType(Me.dsData, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.tblVoucher, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tabFooter.SuspendLayout()
+        Me.tabGeneral.SuspendLayout()
+        Me.tabDetails.SuspendLayout()
+        Me.tabSettings.SuspendLayout()
+        Me.gbxPrintDesign.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip
+        '
+        Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripButton, Me.SaveToolStripButton, Me.ToolStripSeparator1, Me.PrintToolStripButton, Me.PrintPreviewToolStripButton, Me.ToolStripSeparator2, Me.ExcelToolStripButton, Me.PDFToolStripButton, Me.ToolStripSeparator3, Me.HelpToolStripButton})
+        Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip.Name = "ToolStrip"
+        Me.ToolStrip.Size = New System.Drawing.Size(1002, CAmt)
+        Me.ToolStrip.TabIndex = SInc
+        Me.ToolStrip.Text = "ToolStrip"
+        '
+        'NewToolStripButton
+        '
+        Me.NewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.NewToolStripButton.Image = CType(resources.GetObject("NewToolStripButton.Image"), System.Drawing.Image)
+        Me.NewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.NewToolStripButton.Name = "NewToolStripButton"
+        Me.NewToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.NewToolStripButton.Text = "New"
+        '
+        'SaveToolStripButton
+        '
+        Me.SaveToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.SaveToolStripButton.Image = CType(resources.GetObject("SaveToolStripButton.Image"), System.Drawing.Image)
+        Me.SaveToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.SaveToolStripButton.Name = "SaveToolStripButton"
+        Me.SaveToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.SaveToolStripButton.Text = "Save"
+        Me.SaveToolStripButton.ToolTipText = "Save[F2]"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, CAmt)
+        '
+        'PrintToolStripButton
+        '
+        Me.PrintToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintToolStripButton.Image = CType(resources.GetObject("PrintToolStripButton.Image"), System.Drawing.Image)
+        Me.PrintToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.PrintToolStripButton.Name = "PrintToolStripButton"
+        Me.PrintToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PrintToolStripButton.Text = "Print"
+        '
+        'PrintPreviewToolStripButton
+        '
+        Me.PrintPreviewToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PrintPreviewToolStripButton.Image = CType(resources.GetObject("PrintPreviewToolStripButton.Image"), System.Drawing.Image)
+        Me.PrintPreviewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
+        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PrintPreviewToolStripButton.Text = "Print Preview"
+        '
+        'ToolStripSeparator2
+        '
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, CAmt)
+        '
+        'PDFToolStripButton
+        '
+        Me.PDFToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.PDFToolStripButton.Image = My.Resources.Resources.PDF
+        Me.PDFToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.PDFToolStripButton.Name = "PDFToolStripButton"
+        Me.PDFToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PDFToolStripButton.Text = "PDF"
+        '
+        'HelpToolStripButton
+        '
+        Me.HelpToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.HelpToolStripButton.Image = CType(resources.GetObject("HelpToolStripButton.Image"), System.Drawing.Image)
+        Me.HelpToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
+        Me.HelpToolStripButton.Name = "HelpToolStripButton"
+        Me.HelpToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.HelpToolStripButton.Text = "Help"
+        '
+        'lblRoundOff
+        '
+        Me.lblRoundOff.AutoSize = True
+        Me.lblRoundOff.Location = New System.Drawing.Point(766, 90)
+        Me.lblRoundOff.Name = "lblRoundOff"
+        Me.lblRoundOff.Size = New System.Drawing.Size(62, SRP)
+        Me.lblRoundOff.TabIndex = TaxAmt
+        Me.lblRoundOff.Text = "Round Off :"
+        '
+        'txtRoundOff
+        '
+        Me.txtRoundOff.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtRoundOff.Location = New System.Drawing.Point(831, 87)
+        Me.txtRoundOff.MaxLength = 9
+        Me.txtRoundOff.Name = "txtRoundOff"
+        Me.txtRoundOff.Size = New System.Drawing.Size(153, EXD)
+        Me.txtRoundOff.TabIndex = NetAmt
+        Me.txtRoundOff.Text = "0.00"
+        Me.txtRoundOff.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblTotal
+        '
+        Me.lblTotal.BackColor = System.Drawing.Color.Black
+        Me.lblTotal.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblTotal.Font = New System.Drawing.Font("Times New Roman", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(178, Byte))
+        Me.lblTotal.ForeColor = System.Drawing.Color.White
+        Me.lblTotal.Location = New System.Drawing.Point(332, 52)
+        Me.lblTotal.Name = "lblTotal"
+        Me.lblTotal.Size = New System.Drawing.Size(321, FCPer)
+        Me.lblTotal.TabIndex = CPer
+        Me.lblTotal.Text = "0.00"
+        Me.lblTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'lblAmount1
+        '
+        Me.lblAmount1.AutoSize = True
+        Me.lblAmount1.Location = New System.Drawing.Point(484, EXD)
+        Me.lblAmount1.Name = "lblAmount1"
+        Me.lblAmount1.Size = New System.Drawing.Size(Slb, SRP)
+        Me.lblAmount1.TabIndex = Amt
+        Me.lblAmount1.Text = "Amount"
+        '
+        'lblAmount
+        '
+        Me.lblAmount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblAmount.Location = New System.Drawing.Point(461, CRat)
+        Me.lblAmount.Name = "lblAmount"
+        Me.lblAmount.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblAmount.TabIndex = txbl
+        Me.lblAmount.Text = "0.00"
+        Me.lblAmount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQtyIn1
+        '
+        Me.lblQtyIn1.AutoSize = True
+        Me.lblQtyIn1.Location = New System.Drawing.Point(BCT, 6)
+        Me.lblQtyIn1.Name = "lblQtyIn1"
+        Me.lblQtyIn1.Size = New System.Drawing.Size(SInc, SRP)
+        Me.lblQtyIn1.TabIndex = DisAmt
+        Me.lblQtyIn1.Text = "Qty IN"
+        '
+        'lblItemDiscount1
+        '
+        Me.lblItemDiscount1.AutoSize = True
+        Me.lblItemDiscount1.Location = New System.Drawing.Point(369, 5)
+        Me.lblItemDiscount1.Name = "lblItemDiscount1"
+        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, SRP)
+        Me.lblItemDiscount1.TabIndex = GroAmt
+        Me.lblItemDiscount1.Text = "Item Discount"
+        '
+        'lblTaxableAmt1
+        '
+        Me.lblTaxableAmt1.AutoSize = True
+        Me.lblTaxableAmt1.Location = New System.Drawing.Point(499, 6)
+        Me.lblTaxableAmt1.Name = "lblTaxableAmt1"
+        Me.lblTaxableAmt1.Size = New System.Drawing.Size(SOH, SRP)
+        Me.lblTaxableAmt1.TabIndex = SRP
+        Me.lblTaxableAmt1.Text = "Taxable"
+        '
+        'lblTaxAmt1
+        '
+        Me.lblTaxAmt1.AutoSize = True
+        Me.lblTaxAmt1.Location = New System.Drawing.Point(603, 5)
+        Me.lblTaxAmt1.Name = "lblTaxAmt1"
+        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, SRP)
+        Me.lblTaxAmt1.TabIndex = MEP
+        Me.lblTaxAmt1.Text = "Tax Amount"
+        '
+        'lblOtherExpense
+        '
+        Me.lblOtherExpense.AutoSize = True
+        Me.lblOtherExpense.Location = New System.Drawing.Point(745, ItTp)
+        Me.lblOtherExpense.Name = "lblOtherExpense"
+        Me.lblOtherExpense.Size = New System.Drawing.Size(83, SRP)
+        Me.lblOtherExpense.TabIndex = IAmt
+        Me.lblOtherExpense.Text = "Other Expense :"
+        '
+        'txtOtherExpense
+        '
+        Me.txtOtherExpense.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtOtherExpense.Location = New System.Drawing.Point(831, Slb)
+        Me.txtOtherExpense.MaxLength = 9
+        Me.txtOtherExpense.Name = "txtOtherExpense"
+        Me.txtOtherExpense.Size = New System.Drawing.Size(153, EXD)
+        Me.txtOtherExpense.TabIndex = CSPer
+        Me.txtOtherExpense.Text = "0.00"
+        Me.txtOtherExpense.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblDiscount
+        '
+        Me.lblDiscount.AutoSize = True
+        Me.lblDiscount.Location = New System.Drawing.Point(773, 68)
+        Me.lblDiscount.Name = "lblDiscount"
+        Me.lblDiscount.Size = New System.Drawing.Size(55, SRP)
+        Me.lblDiscount.TabIndex = CSAmt
+        Me.lblDiscount.Text = "Discount :"
+        '
+        'txtDiscount
+        '
+        Me.txtDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtDiscount.Location = New System.Drawing.Point(884, 65)
+        Me.txtDiscount.MaxLength = 9
+        Me.txtDiscount.Name = "txtDiscount"
+        Me.txtDiscount.Size = New System.Drawing.Size(100, EXD)
+        Me.txtDiscount.TabIndex = FCAmt
+        Me.txtDiscount.Text = "0.00"
+        Me.txtDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblSalesMan
+        '
+        Me.lblSalesMan.AutoSize = True
+        Me.lblSalesMan.Location = New System.Drawing.Point(0, 52)
+        Me.lblSalesMan.Name = "lblSalesMan"
+        Me.lblSalesMan.Size = New System.Drawing.Size(60, SRP)
+        Me.lblSalesMan.TabIndex = CAmt
+        Me.lblSalesMan.Text = "SalesMan :"
+        '
+        'lblNarration
+        '
+        Me.lblNarration.AutoSize = True
+        Me.lblNarration.Location = New System.Drawing.Point(461, 577)
+        Me.lblNarration.Name = "lblNarration"
+        Me.lblNarration.Size = New System.Drawing.Size(80, SRP)
+        Me.lblNarration.TabIndex = 68
+        Me.lblNarration.Text = "<< Narration >>"
+        '
+        'txtNarration
+        '
+        Me.txtNarration.Location = New System.Drawing.Point(7, 594)
+        Me.txtNarration.MaxLength = 150
+        Me.txtNarration.Name = "txtNarration"
+        Me.txtNarration.Size = New System.Drawing.Size(985, EXD)
+        Me.txtNarration.TabIndex = PInc
+        Me.txtNarration.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cboSalesMan
+        '
+        Me.cboSalesMan.Location = New System.Drawing.Point(2, 68)
+        Me.cboSalesMan.Name = "cboSalesMan"
+        Me.cboSalesMan.Size = New System.Drawing.Size(131, Amt)
+        Me.cboSalesMan.TabIndex = SPer
+        '
+        'lblTotal1
+        '
+        Me.lblTotal1.BackColor = System.Drawing.Color.White
+        Me.lblTotal1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblTotal1.ForeColor = System.Drawing.Color.White
+        Me.lblTotal1.Location = New System.Drawing.Point(329, Unt)
+        Me.lblTotal1.Name = "lblTotal1"
+        Me.lblTotal1.Size = New System.Drawing.Size(327, BCT)
+        Me.lblTotal1.TabIndex = Ntxbl
+        '
+        'lblItemDiscount
+        '
+        Me.lblItemDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblItemDiscount.Location = New System.Drawing.Point(349, CRat)
+        Me.lblItemDiscount.Name = "lblItemDiscount"
+        Me.lblItemDiscount.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblItemDiscount.TabIndex = DisPer
+        Me.lblItemDiscount.Text = "0.00"
+        Me.lblItemDiscount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblTaxAmt
+        '
+        Me.lblTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblTaxAmt.Location = New System.Drawing.Point(583, CRat)
+        Me.lblTaxAmt.Name = "lblTaxAmt"
+        Me.lblTaxAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblTaxAmt.TabIndex = 16
+        Me.lblTaxAmt.Text = "0.00"
+        Me.lblTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblTaxableAmt
+        '
+        Me.lblTaxableAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblTaxableAmt.Location = New System.Drawing.Point(461, CRat)
+        Me.lblTaxableAmt.Name = "lblTaxableAmt"
+        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblTaxableAmt.TabIndex = SRat
+        Me.lblTaxableAmt.Text = "0.00"
+        Me.lblTaxableAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQtyIn
+        '
+        Me.lblQtyIn.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblQtyIn.Location = New System.Drawing.Point(2, CRat)
+        Me.lblQtyIn.Name = "lblQtyIn"
+        Me.lblQtyIn.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblQtyIn.TabIndex = EXD
+        Me.lblQtyIn.Text = "0"
+        Me.lblQtyIn.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblParty
+        '
+        Me.lblParty.AutoSize = True
+        Me.lblParty.Location = New System.Drawing.Point(532, CSAmt)
+        Me.lblParty.Name = "lblParty"
+        Me.lblParty.Size = New System.Drawing.Size(51, SRP)
+        Me.lblParty.TabIndex = FreeOut
+        Me.lblParty.Text = "Supplier :"
+        '
+        'lblMOP
+        '
+        Me.lblMOP.AutoSize = True
+        Me.lblMOP.Location = New System.Drawing.Point(218, CSPer)
+        Me.lblMOP.Name = "lblMOP"
+        Me.lblMOP.Size = New System.Drawing.Size(SInc, SRP)
+        Me.lblMOP.TabIndex = 4
+        Me.lblMOP.Text = "MOP :"
+        '
+        'lblTaxType
+        '
+        Me.lblTaxType.AutoSize = True
+        Me.lblTaxType.Location = New System.Drawing.Point(321, CSPer)
+        Me.lblTaxType.Name = "lblTaxType"
+        Me.lblTaxType.Size = New System.Drawing.Size(58, SRP)
+        Me.lblTaxType.TabIndex = 6
+        Me.lblTaxType.Text = "Tax Type :"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(112, CSAmt)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(PInc, SRP)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Date :"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(6, CSAmt)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(ItTp, SRP)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Tag = ""
+        Me.Label1.Text = "VchNo :"
+        '
+        'cboTaxType
+        '
+        Me.cboTaxType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboTaxType.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.cboTaxType.Font = New System.Drawing.Font("Arial", 8.25!)
+        Me.cboTaxType.FormattingEnabled = True
+        Me.cboTaxType.Items.AddRange(New Object() {"<NONE>", "GST"})
+        Me.cboTaxType.Location = New System.Drawing.Point(323, ItTp)
+        Me.cboTaxType.Name = "cboTaxType"
+        Me.cboTaxType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboTaxType.TabIndex = 7
+        '
+        'cboMOP
+        '
+        Me.cboMOP.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboMOP.FormattingEnabled = True
+        Me.cboMOP.Items.AddRange(New Object() {"Cash", "Credit"})
+        Me.cboMOP.Location = New System.Drawing.Point(218, ItTp)
+        Me.cboMOP.Name = "cboMOP"
+        Me.cboMOP.Size = New System.Drawing.Size(100, Amt)
+        Me.cboMOP.TabIndex = 5
+        '
+        'txtInvNo
+        '
+        Me.txtInvNo.Location = New System.Drawing.Point(7, AQt)
+        Me.txtInvNo.Name = "txtInvNo"
+        Me.txtInvNo.Size = New System.Drawing.Size(100, EXD)
+        Me.txtInvNo.TabIndex = 1
+        '
+        'dtpDate
+        '
+        Me.dtpDate.CustomFormat = "dd-MMM-yyyy"
+        Me.dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtpDate.Location = New System.Drawing.Point(113, AQt)
+        Me.dtpDate.Name = "dtpDate"
+        Me.dtpDate.Size = New System.Drawing.Size(100, EXD)
+        Me.dtpDate.TabIndex = 3
+        Me.dtpDate.Value = New Date(2009, CRat, txbl, 0, 0, 0, 0)
+        '
+        'grd
+        '
+        Me.grd.BackColorBkg = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(138, Byte), Integer), CType(CType(134, Byte), Integer))
+        Me.grd.BorderStyle = CType(3, FlexCell.BorderStyleEnum)
+        Me.grd.CheckedImage = CType(resources.GetObject("grd.CheckedImage"), System.Drawing.Bitmap)
+        Me.grd.Cols = 49
+        Me.grd.DefaultFont = New System.Drawing.Font("Tahoma", 9.0!)
+        Me.grd.DefaultRowHeight = CType(Amt, Short)
+        Me.grd.DisplayRowNumber = True
+        Me.grd.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.grd.GridColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.grd.Location = New System.Drawing.Point(7, 76)
+        Me.grd.MultiSelect = False
+        Me.grd.Name = "grd"
+        Me.grd.NullText = ""
+        Me.grd.Rows = 2
+        Me.grd.Size = New System.Drawing.Size(986, 361)
+        Me.grd.TabIndex = CRat
+        Me.ToolTip1.SetToolTip(Me.grd, "NEW [F3], EDIT [F4], DELETE [F8]")
+        Me.grd.UncheckedImage = CType(resources.GetObject("grd.UncheckedImage"), System.Drawing.Bitmap)
+        '
+        'txtDiscountPer
+        '
+        Me.txtDiscountPer.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtDiscountPer.Location = New System.Drawing.Point(831, 65)
+        Me.txtDiscountPer.MaxLength = 5
+        Me.txtDiscountPer.Name = "txtDiscountPer"
+        Me.txtDiscountPer.Size = New System.Drawing.Size(50, EXD)
+        Me.txtDiscountPer.TabIndex = FCPer
+        Me.txtDiscountPer.Text = "0.00"
+        Me.txtDiscountPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblGrossAmt1
+        '
+        Me.lblGrossAmt1.AutoSize = True
+        Me.lblGrossAmt1.Location = New System.Drawing.Point(251, 6)
+        Me.lblGrossAmt1.Name = "lblGrossAmt1"
+        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, SRP)
+        Me.lblGrossAmt1.TabIndex = 69
+        Me.lblGrossAmt1.Text = "Gross Amount"
+        '
+        'lblGrossAmt
+        '
+        Me.lblGrossAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblGrossAmt.Location = New System.Drawing.Point(226, CRat)
+        Me.lblGrossAmt.Name = "lblGrossAmt"
+        Me.lblGrossAmt.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblGrossAmt.TabIndex = 70
+        Me.lblGrossAmt.Text = "0.00"
+        Me.lblGrossAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblNonTaxAmt1
+        '
+        Me.lblNonTaxAmt1.AutoSize = True
+        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(369, EXD)
+        Me.lblNonTaxAmt1.Name = "lblNonTaxAmt1"
+        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, SRP)
+        Me.lblNonTaxAmt1.TabIndex = 71
+        Me.lblNonTaxAmt1.Text = "Non Taxable"
+        '
+        'lblNonTaxAmt
+        '
+        Me.lblNonTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblNonTaxAmt.Location = New System.Drawing.Point(349, CRat)
+        Me.lblNonTaxAmt.Name = "lblNonTaxAmt"
+        Me.lblNonTaxAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblNonTaxAmt.TabIndex = 72
+        Me.lblNonTaxAmt.Text = "0.00"
+        Me.lblNonTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblNetAmt1
+        '
+        Me.lblNetAmt1.AutoSize = True
+        Me.lblNetAmt1.Location = New System.Drawing.Point(722, 6)
+        Me.lblNetAmt1.Name = "lblNetAmt1"
+        Me.lblNetAmt1.Size = New System.Drawing.Size(63, SRP)
+        Me.lblNetAmt1.TabIndex = 73
+        Me.lblNetAmt1.Text = "Net Amount"
+        '
+        'lblNetAmt
+        '
+        Me.lblNetAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblNetAmt.Location = New System.Drawing.Point(695, CRat)
+        Me.lblNetAmt.Name = "lblNetAmt"
+        Me.lblNetAmt.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblNetAmt.TabIndex = 74
+        Me.lblNetAmt.Text = "0.00"
+        Me.lblNetAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblFreeIn1
+        '
+        Me.lblFreeIn1.AutoSize = True
+        Me.lblFreeIn1.Location = New System.Drawing.Point(149, 6)
+        Me.lblFreeIn1.Name = "lblFreeIn1"
+        Me.lblFreeIn1.Size = New System.Drawing.Size(Exp, SRP)
+        Me.lblFreeIn1.TabIndex = 75
+        Me.lblFreeIn1.Text = "Free IN"
+        '
+        'lblFreeIn
+        '
+        Me.lblFreeIn.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblFreeIn.Location = New System.Drawing.Point(114, CRat)
+        Me.lblFreeIn.Name = "lblFreeIn"
+        Me.lblFreeIn.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFreeIn.TabIndex = 76
+        Me.lblFreeIn.Text = "0.00"
+        Me.lblFreeIn.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblFreeOut1
+        '
+        Me.lblFreeOut1.AutoSize = True
+        Me.lblFreeOut1.Location = New System.Drawing.Point(146, 6)
+        Me.lblFreeOut1.Name = "lblFreeOut1"
+        Me.lblFreeOut1.Size = New System.Drawing.Size(Unt, SRP)
+        Me.lblFreeOut1.TabIndex = 77
+        Me.lblFreeOut1.Text = "Free Out"
+        '
+        'lblFreeOut
+        '
+        Me.lblFreeOut.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblFreeOut.Location = New System.Drawing.Point(114, CRat)
+        Me.lblFreeOut.Name = "lblFreeOut"
+        Me.lblFreeOut.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFreeOut.TabIndex = 78
+        Me.lblFreeOut.Text = "0.00"
+        Me.lblFreeOut.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQtyOut
+        '
+        Me.lblQtyOut.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblQtyOut.Location = New System.Drawing.Point(2, CRat)
+        Me.lblQtyOut.Name = "lblQtyOut"
+        Me.lblQtyOut.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblQtyOut.TabIndex = 79
+        Me.lblQtyOut.Text = "0.00"
+        Me.lblQtyOut.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'lblQtyOut1
+        '
+        Me.lblQtyOut1.AutoSize = True
+        Me.lblQtyOut1.Location = New System.Drawing.Point(NetAmt, 6)
+        Me.lblQtyOut1.Name = "lblQtyOut1"
+        Me.lblQtyOut1.Size = New System.Drawing.Size(Slb, SRP)
+        Me.lblQtyOut1.TabIndex = 80
+        Me.lblQtyOut1.Text = "Qty Out"
+        '
+        'lblSOH
+        '
+        Me.lblSOH.BackColor = System.Drawing.Color.Black
+        Me.lblSOH.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSOH.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblSOH.ForeColor = System.Drawing.Color.White
+        Me.lblSOH.Location = New System.Drawing.Point(818, CRat)
+        Me.lblSOH.Name = "lblSOH"
+        Me.lblSOH.Size = New System.Drawing.Size(150, CAmt)
+        Me.lblSOH.TabIndex = 82
+        Me.lblSOH.Text = "0.00"
+        Me.lblSOH.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'lblSOH1
+        '
+        Me.lblSOH1.AutoSize = True
+        Me.lblSOH1.BackColor = System.Drawing.Color.Black
+        Me.lblSOH1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblSOH1.ForeColor = System.Drawing.Color.White
+        Me.lblSOH1.Location = New System.Drawing.Point(822, GroAmt)
+        Me.lblSOH1.Name = "lblSOH1"
+        Me.lblSOH1.Size = New System.Drawing.Size(CCAmt, SRat)
+        Me.lblSOH1.TabIndex = 83
+        Me.lblSOH1.Text = "SOH :"
+        '
+        'dsData
+        '
+        Me.dsData.DataSetName = "dsData"
+        Me.dsData.Tables.AddRange(New System.Data.DataTable() {Me.tblVoucher})
+        '
+        'tblVoucher
+        '
+        Me.tblVoucher.Columns.AddRange(New System.Data.DataColumn() {Me.VchId, Me.VchNo})
+        Me.tblVoucher.TableName = "tblVoucher"
+        '
+        'VchId
+        '
+        Me.VchId.ColumnName = "VchId"
+        '
+        'VchNo
+        '
+        Me.VchNo.ColumnName = "VchNo"
+        '
+        'txt
+        '
+        Me.txt.Location = New System.Drawing.Point(221, 1)
+        Me.txt.Name = "txt"
+        Me.txt.Size = New System.Drawing.Size(50, EXD)
+        Me.txt.TabIndex = 92
+        Me.txt.TabStop = False
+        Me.txt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'btnPrev
+        '
+        Me.btnPrev.BackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(216, Byte), Integer))
+        Me.btnPrev.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.btnPrev.ForeColor = System.Drawing.Color.DimGray
+        Me.btnPrev.Image = My.Resources.Resources.GotoFirstRow
+        Me.btnPrev.Location = New System.Drawing.Point(190, 1)
+        Me.btnPrev.Name = "btnPrev"
+        Me.btnPrev.Size = New System.Drawing.Size(CSPer, EXD)
+        Me.btnPrev.TabIndex = 91
+        Me.btnPrev.TabStop = False
+        Me.btnPrev.TextAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.btnPrev.UseVisualStyleBackColor = False
+        '
+        'btnNext
+        '
+        Me.btnNext.BackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(216, Byte), Integer))
+        Me.btnNext.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.btnNext.ForeColor = System.Drawing.Color.DimGray
+        Me.btnNext.Image = My.Resources.Resources.GotoLastRow
+        Me.btnNext.Location = New System.Drawing.Point(272, 1)
+        Me.btnNext.Name = "btnNext"
+        Me.btnNext.Size = New System.Drawing.Size(CSPer, EXD)
+        Me.btnNext.TabIndex = 90
+        Me.btnNext.TabStop = False
+        Me.btnNext.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.btnNext.UseVisualStyleBackColor = False
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Location = New System.Drawing.Point(367, MEP)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(69, SRP)
+        Me.Label11.TabIndex = 113
+        Me.Label11.Text = "Cess Amount"
+        '
+        'lblCessAmt
+        '
+        Me.lblCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblCessAmt.Location = New System.Drawing.Point(347, txbl)
+        Me.lblCessAmt.Name = "lblCessAmt"
+        Me.lblCessAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblCessAmt.TabIndex = 112
+        Me.lblCessAmt.Text = "0.00"
+        Me.lblCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Location = New System.Drawing.Point(IAmt, MEP)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(71, SRP)
+        Me.Label10.TabIndex = 111
+        Me.Label10.Text = "IGST Amount"
+        '
+        'lblIGSTAmt
+        '
+        Me.lblIGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblIGSTAmt.Location = New System.Drawing.Point(8, txbl)
+        Me.lblIGSTAmt.Name = "lblIGSTAmt"
+        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblIGSTAmt.TabIndex = 110
+        Me.lblIGSTAmt.Text = "0.00"
+        Me.lblIGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Location = New System.Drawing.Point(256, MEP)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(75, SRP)
+        Me.Label8.TabIndex = 108
+        Me.Label8.Text = "SGST Amount"
+        '
+        'lblSGSTAmt
+        '
+        Me.lblSGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblSGSTAmt.Location = New System.Drawing.Point(234, txbl)
+        Me.lblSGSTAmt.Name = "lblSGSTAmt"
+        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblSGSTAmt.TabIndex = 109
+        Me.lblSGSTAmt.Text = "0.00"
+        Me.lblSGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Location = New System.Drawing.Point(138, MEP)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(75, SRP)
+        Me.Label7.TabIndex = 106
+        Me.Label7.Text = "CGST Amount"
+        '
+        'lblCGSTAmt
+        '
+        Me.lblCGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblCGSTAmt.Location = New System.Drawing.Point(121, txbl)
+        Me.lblCGSTAmt.Name = "lblCGSTAmt"
+        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblCGSTAmt.TabIndex = 107
+        Me.lblCGSTAmt.Text = "0.00"
+        Me.lblCGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'cboBillType
+        '
+        Me.cboBillType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboBillType.Enabled = False
+        Me.cboBillType.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboBillType.FormattingEnabled = True
+        Me.cboBillType.Items.AddRange(New Object() {"NONE", "GSTR1 B2B", "GSTR1 B2CL", "GSTR1 B2CS"})
+        Me.cboBillType.Location = New System.Drawing.Point(427, ItTp)
+        Me.cboBillType.Name = "cboBillType"
+        Me.cboBillType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboBillType.TabIndex = 115
+        '
+        'lblBillType
+        '
+        Me.lblBillType.AutoSize = True
+        Me.lblBillType.Location = New System.Drawing.Point(425, CSAmt)
+        Me.lblBillType.Name = "lblBillType"
+        Me.lblBillType.Size = New System.Drawing.Size(56, SRP)
+        Me.lblBillType.TabIndex = 116
+        Me.lblBillType.Text = "Bill Type : "
+        '
+        'cboState
+        '
+        Me.cboState.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboState.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboState.FormattingEnabled = True
+        Me.cboState.Items.AddRange(New Object() {"Jammu and Kashmir - 1", "Himachal Pradesh - 2", "Punjab - 3", "Chandigarh - 4", "Uttarakhand - 5", "Haryana - 6", "Delhi - 7", "Rajasthan - 8", "Uttar Pradesh - 9", "Bihar - 10", "Sikkim - 11", "Arunachal Pradesh - 12", "Nagaland - 13", "Manipur - 14", "Mizoram - 15", "Tripura - 16", "Meghalaya - 17", "Assam - 18", "West Bengal - 19", "Jharkhand - 20", "Odisha - 21", "Chattisgarh - 22", "Madhya Pradesh - 23", "Gujarat - 24", "Daman and diu - 25", "Dadra and nagar haveli - 26", "Maharashtra - 27", "Andhra pradesh(before division) - 28", "Karnataka" & vbTab & "- 29", "Goa - 30", "Lakshwadeep - 31", "Kerala - 32", "Tamil nadu - 33", "Puducherry - 34", "Andaman and nicobar islands - 35", "Telangana - 36", "Andhra pradesh (new) - 37"})
+        Me.cboState.Location = New System.Drawing.Point(346, 2)
+        Me.cboState.Name = "cboState"
+        Me.cboState.Size = New System.Drawing.Size(100, txbl)
+        Me.cboState.TabIndex = 117
+        Me.cboState.Visible = False
+        '
+        'tabFooter
+        '
+        Me.tabFooter.Controls.Add(Me.tabGeneral)
+        Me.tabFooter.Controls.Add(Me.tabDetails)
+        Me.tabFooter.Controls.Add(Me.tabSettings)
+        Me.tabFooter.Location = New System.Drawing.Point(5, 439)
+        Me.tabFooter.Name = "tabFooter"
+        Me.tabFooter.SelectedIndex = 0
+        Me.tabFooter.Size = New System.Drawing.Size(995, 136)
+        Me.tabFooter.TabIndex = 118
+        '
+        'tabGeneral
+        '
+        Me.tabGeneral.Controls.Add(Me.txtInvDisPer)
+        Me.tabGeneral.Controls.Add(Me.txtInvDiscount)
+        Me.tabGeneral.Controls.Add(Me.lblRInvNo)
+        Me.tabGeneral.Controls.Add(Me.txtRInvNo)
+        Me.tabGeneral.Controls.Add(Me.lblNetAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxableAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblItemDiscount1)
+        Me.tabGeneral.Controls.Add(Me.lblQtyIn1)
+        Me.tabGeneral.Controls.Add(Me.lblGrossAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblGrossAmt)
+        Me.tabGeneral.Controls.Add(Me.lblNonTaxAmt)
+        Me.tabGeneral.Controls.Add(Me.lblNonTaxAmt1)
+        Me.tabGeneral.Controls.Add(Me.lblQtyIn)
+        Me.tabGeneral.Controls.Add(Me.lblTaxAmt)
+        Me.tabGeneral.Controls.Add(Me.lblItemDiscount)
+        Me.tabGeneral.Controls.Add(Me.cboSalesMan)
+        Me.tabGeneral.Controls.Add(Me.lblSalesMan)
+        Me.tabGeneral.Controls.Add(Me.txtDiscount)
+        Me.tabGeneral.Controls.Add(Me.lblDiscount)
+        Me.tabGeneral.Controls.Add(Me.txtOtherExpense)
+        Me.tabGeneral.Controls.Add(Me.lblOtherExpense)
+        Me.tabGeneral.Controls.Add(Me.lblSOH1)
+        Me.tabGeneral.Controls.Add(Me.lblSOH)
+        Me.tabGeneral.Controls.Add(Me.lblAmount)
+        Me.tabGeneral.Controls.Add(Me.lblAmount1)
+        Me.tabGeneral.Controls.Add(Me.lblTaxableAmt)
+        Me.tabGeneral.Controls.Add(Me.lblTotal)
+        Me.tabGeneral.Controls.Add(Me.lblQtyOut1)
+        Me.tabGeneral.Controls.Add(Me.txtRoundOff)
+        Me.tabGeneral.Controls.Add(Me.lblQtyOut)
+        Me.tabGeneral.Controls.Add(Me.lblRoundOff)
+        Me.tabGeneral.Controls.Add(Me.lblFreeOut1)
+        Me.tabGeneral.Controls.Add(Me.txtDiscountPer)
+        Me.tabGeneral.Controls.Add(Me.lblFreeOut)
+        Me.tabGeneral.Controls.Add(Me.lblFreeIn1)
+        Me.tabGeneral.Controls.Add(Me.lblNetAmt)
+        Me.tabGeneral.Controls.Add(Me.lblFreeIn)
+        Me.tabGeneral.Controls.Add(Me.lblTotal1)
+        Me.tabGeneral.Location = New System.Drawing.Point(4, txbl)
+        Me.tabGeneral.Name = "tabGeneral"
+        Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabGeneral.Size = New System.Drawing.Size(987, 110)
+        Me.tabGeneral.TabIndex = 0
+        Me.tabGeneral.Text = "General"
+        Me.tabGeneral.UseVisualStyleBackColor = True
+        '
+        'txtInvDisPer
+        '
+        Me.txtInvDisPer.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtInvDisPer.Location = New System.Drawing.Point(831, 65)
+        Me.txtInvDisPer.MaxLength = 5
+        Me.txtInvDisPer.Name = "txtInvDisPer"
+        Me.txtInvDisPer.Size = New System.Drawing.Size(50, EXD)
+        Me.txtInvDisPer.TabIndex = 100
+        Me.txtInvDisPer.Text = "0.00"
+        Me.txtInvDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'txtInvDiscount
+        '
+        Me.txtInvDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtInvDiscount.Location = New System.Drawing.Point(884, 65)
+        Me.txtInvDiscount.MaxLength = 9
+        Me.txtInvDiscount.Name = "txtInvDiscount"
+        Me.txtInvDiscount.Size = New System.Drawing.Size(100, EXD)
+        Me.txtInvDiscount.TabIndex = 99
+        Me.txtInvDiscount.Text = "0.00"
+        Me.txtInvDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'lblRInvNo
+        '
+        Me.lblRInvNo.AutoSize = True
+        Me.lblRInvNo.Location = New System.Drawing.Point(137, 52)
+        Me.lblRInvNo.Name = "lblRInvNo"
+        Me.lblRInvNo.Size = New System.Drawing.Size(Exp, SRP)
+        Me.lblRInvNo.TabIndex = 85
+        Me.lblRInvNo.Text = "InvNo :"
+        Me.lblRInvNo.Visible = False
+        '
+        'txtRInvNo
+        '
+        Me.txtRInvNo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtRInvNo.Location = New System.Drawing.Point(139, 68)
+        Me.txtRInvNo.MaxLength = EXD
+        Me.txtRInvNo.Name = "txtRInvNo"
+        Me.txtRInvNo.Size = New System.Drawing.Size(100, EXD)
+        Me.txtRInvNo.TabIndex = 84
+        Me.txtRInvNo.Text = "0.00"
+        Me.txtRInvNo.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.txtRInvNo.Visible = False
+        '
+        'tabDetails
+        '
+        Me.tabDetails.Controls.Add(Me.lblCurrBalance)
+        Me.tabDetails.Controls.Add(Me.lblPrevBalance)
+        Me.tabDetails.Controls.Add(Me.Label3)
+        Me.tabDetails.Controls.Add(Me.lblFloodCessAmt)
+        Me.tabDetails.Controls.Add(Me.Label8)
+        Me.tabDetails.Controls.Add(Me.Label10)
+        Me.tabDetails.Controls.Add(Me.lblSGSTAmt)
+        Me.tabDetails.Controls.Add(Me.Label7)
+        Me.tabDetails.Controls.Add(Me.Label11)
+        Me.tabDetails.Controls.Add(Me.lblIGSTAmt)
+        Me.tabDetails.Controls.Add(Me.lblCessAmt)
+        Me.tabDetails.Controls.Add(Me.lblCGSTAmt)
+        Me.tabDetails.Location = New System.Drawing.Point(4, txbl)
+        Me.tabDetails.Name = "tabDetails"
+        Me.tabDetails.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabDetails.Size = New System.Drawing.Size(987, 110)
+        Me.tabDetails.TabIndex = 1
+        Me.tabDetails.Text = "Details"
+        Me.tabDetails.UseVisualStyleBackColor = True
+        '
+        'lblCurrBalance
+        '
+        Me.lblCurrBalance.AutoSize = True
+        Me.lblCurrBalance.Location = New System.Drawing.Point(396, 75)
+        Me.lblCurrBalance.Name = "lblCurrBalance"
+        Me.lblCurrBalance.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblCurrBalance.TabIndex = 117
+        Me.lblCurrBalance.Text = "0.00"
+        Me.lblCurrBalance.Visible = False
+        '
+        'lblPrevBalance
+        '
+        Me.lblPrevBalance.AutoSize = True
+        Me.lblPrevBalance.Location = New System.Drawing.Point(349, 75)
+        Me.lblPrevBalance.Name = "lblPrevBalance"
+        Me.lblPrevBalance.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblPrevBalance.TabIndex = 116
+        Me.lblPrevBalance.Text = "0.00"
+        Me.lblPrevBalance.Visible = False
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(476, MEP)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(77, SRP)
+        Me.Label3.TabIndex = 115
+        Me.Label3.Text = "Flood CessAmt"
+        Me.Label3.Visible = False
+        '
+        'lblFloodCessAmt
+        '
+        Me.lblFloodCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblFloodCessAmt.Location = New System.Drawing.Point(460, txbl)
+        Me.lblFloodCessAmt.Name = "lblFloodCessAmt"
+        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFloodCessAmt.TabIndex = 114
+        Me.lblFloodCessAmt.Text = "0.00"
+        Me.lblFloodCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.lblFloodCessAmt.Visible = False
+        '
+        'tabSettings
+        '
+        Me.tabSettings.Controls.Add(Me.txtMobileNo)
+        Me.tabSettings.Controls.Add(Me.txtPartyGSTIN)
+        Me.tabSettings.Controls.Add(Me.txtAddress)
+        Me.tabSettings.Controls.Add(Me.lblFree)
+        Me.tabSettings.Controls.Add(Me.lblQty)
+        Me.tabSettings.Controls.Add(Me.gbxPrintDesign)
+        Me.tabSettings.Controls.Add(Me.lblSupply)
+        Me.tabSettings.Controls.Add(Me.Label14)
+        Me.tabSettings.Controls.Add(Me.btnRateAutoCal)
+        Me.tabSettings.Location = New System.Drawing.Point(4, txbl)
+        Me.tabSettings.Name = "tabSettings"
+        Me.tabSettings.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabSettings.Size = New System.Drawing.Size(987, 110)
+        Me.tabSettings.TabIndex = 2
+        Me.tabSettings.Text = "Settings"
+        Me.tabSettings.UseVisualStyleBackColor = True
+        '
+        'txtMobileNo
+        '
+        Me.txtMobileNo.Location = New System.Drawing.Point(780, SRat)
+        Me.txtMobileNo.Name = "txtMobileNo"
+        Me.txtMobileNo.Size = New System.Drawing.Size(200, EXD)
+        Me.txtMobileNo.TabIndex = 123
+        Me.txtMobileNo.Visible = False
+        '
+        'txtPartyGSTIN
+        '
+        Me.txtPartyGSTIN.Location = New System.Drawing.Point(780, 81)
+        Me.txtPartyGSTIN.Name = "txtPartyGSTIN"
+        Me.txtPartyGSTIN.Size = New System.Drawing.Size(200, EXD)
+        Me.txtPartyGSTIN.TabIndex = 122
+        Me.txtPartyGSTIN.Visible = False
+        '
+        'txtAddress
+        '
+        Me.txtAddress.Location = New System.Drawing.Point(780, BCT)
+        Me.txtAddress.Multiline = True
+        Me.txtAddress.Name = "txtAddress"
+        Me.txtAddress.Size = New System.Drawing.Size(200, CCPer)
+        Me.txtAddress.TabIndex = 121
+        Me.txtAddress.Visible = False
+        '
+        'lblFree
+        '
+        Me.lblFree.AutoSize = True
+        Me.lblFree.Location = New System.Drawing.Point(657, 77)
+        Me.lblFree.Name = "lblFree"
+        Me.lblFree.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblFree.TabIndex = 49
+        Me.lblFree.Text = "0.00"
+        Me.lblFree.Visible = False
+        '
+        'lblQty
+        '
+        Me.lblQty.AutoSize = True
+        Me.lblQty.Location = New System.Drawing.Point(607, 77)
+        Me.lblQty.Name = "lblQty"
+        Me.lblQty.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblQty.TabIndex = Unt
+        Me.lblQty.Text = "0.00"
+        Me.lblQty.Visible = False
+        '
+        'gbxPrintDesign
+        '
+        Me.gbxPrintDesign.Controls.Add(Me.chkPrintPreview)
+        Me.gbxPrintDesign.Controls.Add(Me.chkAutoPrint)
+        Me.gbxPrintDesign.Controls.Add(Me.lblPrinter)
+        Me.gbxPrintDesign.Controls.Add(Me.cboPrinter)
+        Me.gbxPrintDesign.Controls.Add(Me.cboPrintScheme)
+        Me.gbxPrintDesign.Controls.Add(Me.btnPrintDesign)
+        Me.gbxPrintDesign.Location = New System.Drawing.Point(CCPer, 4)
+        Me.gbxPrintDesign.Name = "gbxPrintDesign"
+        Me.gbxPrintDesign.Size = New System.Drawing.Size(287, 98)
+        Me.gbxPrintDesign.TabIndex = AQt
+        Me.gbxPrintDesign.TabStop = False
+        '
+        'chkPrintPreview
+        '
+        Me.chkPrintPreview.AutoSize = True
+        Me.chkPrintPreview.Location = New System.Drawing.Point(106, SRat)
+        Me.chkPrintPreview.Name = "chkPrintPreview"
+        Me.chkPrintPreview.Size = New System.Drawing.Size(64, GroAmt)
+        Me.chkPrintPreview.TabIndex = 1
+        Me.chkPrintPreview.Text = "Preview"
+        Me.chkPrintPreview.UseVisualStyleBackColor = True
+        '
+        'chkAutoPrint
+        '
+        Me.chkAutoPrint.AutoSize = True
+        Me.chkAutoPrint.Location = New System.Drawing.Point(179, SRat)
+        Me.chkAutoPrint.Name = "chkAutoPrint"
+        Me.chkAutoPrint.Size = New System.Drawing.Size(AQt, GroAmt)
+        Me.chkAutoPrint.TabIndex = 2
+        Me.chkAutoPrint.Text = "Print"
+        Me.chkAutoPrint.UseVisualStyleBackColor = True
+        '
+        'lblPrinter
+        '
+        Me.lblPrinter.AutoSize = True
+        Me.lblPrinter.Location = New System.Drawing.Point(53, 69)
+        Me.lblPrinter.Name = "lblPrinter"
+        Me.lblPrinter.Size = New System.Drawing.Size(Slb, SRP)
+        Me.lblPrinter.TabIndex = CSPer
+        Me.lblPrinter.Text = "Printer :"
+        '
+        'cboPrinter
+        '
+        Me.cboPrinter.FormattingEnabled = True
+        Me.cboPrinter.Location = New System.Drawing.Point(104, 65)
+        Me.cboPrinter.Name = "cboPrinter"
+        Me.cboPrinter.Size = New System.Drawing.Size(146, Amt)
+        Me.cboPrinter.TabIndex = 2
+        '
+        'cboPrintScheme
+        '
+        Me.cboPrintScheme.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPrintScheme.FormattingEnabled = True
+        Me.cboPrintScheme.Items.AddRange(New Object() {"STANDARD", "WHOLESALE", "Thermal Print", "Line Print", "Half A4 Print", "A4 PRINT"})
+        Me.cboPrintScheme.Location = New System.Drawing.Point(104, NetAmt)
+        Me.cboPrintScheme.Name = "cboPrintScheme"
+        Me.cboPrintScheme.Size = New System.Drawing.Size(146, Amt)
+        Me.cboPrintScheme.TabIndex = 1
+        '
+        'btnPrintDesign
+        '
+        Me.btnPrintDesign.Location = New System.Drawing.Point(GroAmt, TaxAmt)
+        Me.btnPrintDesign.Name = "btnPrintDesign"
+        Me.btnPrintDesign.Size = New System.Drawing.Size(81, Ntxbl)
+        Me.btnPrintDesign.TabIndex = 0
+        Me.btnPrintDesign.Text = "Print Design"
+        Me.btnPrintDesign.UseVisualStyleBackColor = True
+        '
+        'lblSupply
+        '
+        Me.lblSupply.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.lblSupply.Location = New System.Drawing.Point(607, SOH)
+        Me.lblSupply.Name = "lblSupply"
+        Me.lblSupply.Size = New System.Drawing.Size(150, EXD)
+        Me.lblSupply.TabIndex = ItTp
+        Me.lblSupply.Text = "INTRASTATE"
+        Me.lblSupply.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblSupply.Visible = False
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = True
+        Me.Label14.Location = New System.Drawing.Point(559, Unt)
+        Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(SOH, SRP)
+        Me.Label14.TabIndex = SOH
+        Me.Label14.Text = "Supply :"
+        Me.Label14.Visible = False
+        '
+        'btnRateAutoCal
+        '
+        Me.btnRateAutoCal.Location = New System.Drawing.Point(396, BCT)
+        Me.btnRateAutoCal.Name = "btnRateAutoCal"
+        Me.btnRateAutoCal.Size = New System.Drawing.Size(136, Ntxbl)
+        Me.btnRateAutoCal.TabIndex = 0
+        Me.btnRateAutoCal.Text = "Price Calculator"
+        Me.btnRateAutoCal.UseVisualStyleBackColor = True
+        Me.btnRateAutoCal.Visible = False
+        '
+        'txtParty
+        '
+        Me.txtParty.Location = New System.Drawing.Point(533, ItTp)
+        Me.txtParty.Name = "txtParty"
+        Me.txtParty.Size = New System.Drawing.Size(457, EXD)
+        Me.txtParty.TabIndex = PRate
+        Me.ToolTip1.SetToolTip(Me.txtParty, "NEW [F3], EDIT [F4] PARTY")
+        '
+        'ExcelToolStripButton
+        '
+        Me.ExcelToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.ExcelToolStripButton.Image = My.Resources.Resources.Excel
+        Me.ExcelToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ExcelToolStripButton.Name = "ExcelToolStripButton"
+        Me.ExcelToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.ExcelToolStripButton.Text = "Excel"
+        '
+        'ToolStripSeparator3
+        '
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, CAmt)
+        '
+        'frmStockJournal
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1002, 619)
+        Me.Controls.Add(Me.txtParty)
+        Me.Controls.Add(Me.tabFooter)
+        Me.Controls.Add(Me.cboState)
+        Me.Controls.Add(Me.lblBillType)
+        Me.Controls.Add(Me.cboBillType)
+        Me.Controls.Add(Me.txt)
+        Me.Controls.Add(Me.btnPrev)
+        Me.Controls.Add(Me.btnNext)
+        Me.Controls.Add(Me.lblNarration)
+        Me.Controls.Add(Me.txtNarration)
+        Me.Controls.Add(Me.lblParty)
+        Me.Controls.Add(Me.lblMOP)
+        Me.Controls.Add(Me.lblTaxType)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.cboTaxType)
+        Me.Controls.Add(Me.cboMOP)
+        Me.Controls.Add(Me.txtInvNo)
+        Me.Controls.Add(Me.dtpDate)
+        Me.Controls.Add(Me.grd)
+        Me.Controls.Add(Me.ToolStrip)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.KeyPreview = True
+        Me.MaximizeBox = False
+        Me.Name = "frmStockJournal"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.Text = "frmStockJournal"
+        Me.ToolStrip.ResumeLayout(False)
+        Me.ToolStrip.PerformLayout()
+        CType(Me.dsData, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.tblVoucher, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabFooter.ResumeLayout(False)
+        Me.tabGeneral.ResumeLayout(False)
+        Me.tabGeneral.PerformLayout()
+        Me.tabDetails.ResumeLayout(False)
+        Me.tabDetails.PerformLayout()
+        Me.tabSettings.ResumeLayout(False)
+        Me.tabSettings.PerformLayout()
+        Me.gbxPrintDesign.ResumeLayout(False)
+        Me.gbxPrintDesign.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+End Class
