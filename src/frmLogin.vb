@@ -237,8 +237,8 @@ Public Class frmLogin
     End Sub
     Public Function LoginCheck() As Boolean
         Dim Company As String = CType(cboCompany.SelectedItem, ValueDescriptionPair).Value
-        Dim TObj As New clsdbConnect("BRARIMEX" & Company)
-        LoginCheck = TObj.isExist("SELECT [UserID] FROM [tblUser] WHERE [UserName]='" & txtUserName.Text.Replace("'", "''") & "' AND [Password]='" & txtPassword.Text.Replace("'", "''") & "' AND [Active]='True'")
+        obj = New clsdbConnect("BRARIMEX" & Company)
+        LoginCheck = obj.isExist("SELECT [UserID] FROM [tblUser] WHERE [UserName]='" & txtUserName.Text.Replace("'", "''") & "' AND [Password]='" & txtPassword.Text.Replace("'", "''") & "' AND [Active]='True'")
     End Function
     Public Sub SaveWindow()
         SetRegValue("Login", "Company", cboCompany.Text)

@@ -190,4 +190,11 @@ Partial Public Class frmMain
     ''' </summary>
     Dim IL As Boolean
 
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        DataSource = My.Settings.DataSource
+        mnuMain.Enabled = False
+        StatusStrip.Enabled = False
+        frmLogin.Show(Me)
+    End Sub
+
 End Class

@@ -245,9 +245,9 @@ Module mdlMain
             Crores = Crores & Units(Val(Right(Left(Temp, 2), 1)))
         End If
         Temp = Mid(Temp, 4)
-        If Val(Left(Temp, 9)) > 1 Then
+        If Int(Val(Format(amt, "FIXED"))) > 1 Then
             Crores = Crores & " Rupees "
-        ElseIf Val(Left(Temp, 9)) = 1 Then
+        ElseIf Int(Val(Format(amt, "FIXED"))) = 1 Then
             Crores = Crores & " Rupee "
         End If
         If Val(Temp) > 0 Then
