@@ -14,6 +14,8 @@ CREATE TABLE [tblCompanyMaster] ([CompanyId] [int] NULL,[CompanyCode] [varchar](
     [BatchCode] [bit] NULL)
 CREATE TABLE [tblSettings] ([ID] [int] NULL,[KeyName] [varchar](100) NULL,[KeyValue] [varchar](500) NULL,
     [SystemName] [varchar](50) NULL)
+CREATE TABLE [tblLog] ([LogID] [int] NULL,[LogDate] [datetime] NULL,[UserName] [varchar](50) NULL,[Action] [varchar](20) NULL,
+    [Details] [varchar](500) NULL,[SystemName] [varchar](50) NULL)
 CREATE TABLE [tblUserGroup] ([UserGroupId] [int] NULL,[UserGroup] [varchar](50) NULL)
 CREATE TABLE [tblUser] ([UserID] [int] NULL,[DisplayName] [varchar](100) NULL,[UserName] [varchar](50) NULL,
     [Password] [varchar](50) NULL,[UserGroupID] [int] NULL,[Active] [bit] NULL)
