@@ -672,7 +672,7 @@ Partial Public Class Grid
         Dim h As Integer = Math.Min(items.Count, 8) * mList.ItemHeight + 4
         Dim y As Integer = If(rect.Bottom + h > mCanvas.Height AndAlso rect.Y - h >= 0, rect.Y - h, rect.Bottom)
         mList.SetBounds(rect.X, y, Math.Max(rect.Width, 160), h)
-        mList.SelectedIndex = If(index >= 0, index, mColumns(mCol).Combo.SelectedIndex)
+        mList.SelectedIndex = If(index >= 0, index, FindItem(items, mEditor.Text, False))
         mList.Visible = True
         mList.BringToFront()
     End Sub

@@ -200,6 +200,7 @@ Partial Public Class Grid
             Dim row As SS.IRow = sheet.CreateRow(n)
             For i As Integer = 0 To cols.Count - 1
                 Dim text As String = mCells(r)(cols(i)).Text
+                If text = "" Then Continue For
                 Dim cell As SS.ICell = row.CreateCell(i)
                 Dim m As Match = number.Match(text)
                 If r = 0 Then
