@@ -32,7 +32,7 @@ Friend Class Catalog
     Public Shared ReadOnly Lock As New Object
 
     Public Shared Sub Load(ByVal folder As String)
-        Catalog.Folder = folder
+        Catalog.Folder = Path.GetFullPath(folder)
         Directory.CreateDirectory(folder)
         Dim f = Path.Combine(folder, "catalog.txt")
         If File.Exists(f) Then

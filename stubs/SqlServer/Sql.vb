@@ -235,7 +235,7 @@ Friend Module TSqlText
                 ElseIf u = "END" AndAlso caseDepth > 0 Then
                     caseDepth -= 1
                 ElseIf caseDepth = 0 AndAlso StartWords.Contains(u) Then
-                    Dim goesOn As Boolean
+                    Dim goesOn = False
                     Select Case u
                         Case "SELECT"
                             goesOn = (first = "INSERT" AndAlso Not sawRows) OrElse prev.IsWord("UNION", "ALL", "EXCEPT", "INTERSECT")
