@@ -37,7 +37,8 @@ Partial Public Class Grid
         Dim form As Form = FindForm()
         doc.DocumentName = If(form IsNot Nothing, form.Text, Name)
         AddHandler doc.BeginPrint, Sub(s, e) mPrintRow = 1
-        AddHandler doc.PrintPage, Sub(s, e) e.HasMorePages = DrawPage(e.Graphics, e.MarginBounds)
+        AddHandler doc.PrintPage,
+            Sub(s, e) e.HasMorePages = DrawPage(e.Graphics, e.MarginBounds, doc.PrintController Is Nothing OrElse Not doc.PrintController.IsPreview)
         Return doc
     End Function
 
@@ -50,8 +51,8 @@ Partial Public Class Grid
     End Function
 
     ''' <summary>Draws the titles (first page only), the header row and the rows from mPrintRow
-    ''' that fit in bounds, shrunk to the page width; True while rows are left.</summary>
-    Private Function DrawPage(g As Graphics, bounds As Rectangle) As Boolean
+    ''' that fit in bounds (hundredths of an inch), shrunk to the page width; True while rows are left.</summary>
+    Private Function DrawPage(g As Graphics, bounds As Rectangle, toPrinter As Boolean) As Boolean
         Dim cols As List(Of Integer) = OutputCols(False)
         Dim total As Integer = 0
         For Each c In cols
@@ -59,6 +60,14 @@ Partial Public Class Grid
         Next
         Dim scale As Single = If(total > bounds.Width, CSng(bounds.Width / total), 1.0F)
         Dim state As Drawing2D.GraphicsState = g.Save()
+        Dim fontScale As Single = 1
+        If toPrinter AndAlso g.PageUnit = GraphicsUnit.Display Then
+            ' Printer pages: Mono places text in points whatever the unit, so the page is drawn in
+            ' points, scaled back to hundredths of an inch, with the fonts enlarged to match.
+            g.PageUnit = GraphicsUnit.Point
+            g.ScaleTransform(0.72F, 0.72F)
+            fontScale = 1 / 0.72F
+        End If
         g.TranslateTransform(bounds.Left, bounds.Top)
         g.ScaleTransform(scale, scale)
         Dim height As Single = bounds.Height / scale
@@ -66,20 +75,20 @@ Partial Public Class Grid
         If mPrintRow = 1 Then
             For Each t In mTitles.List
                 If Not t.Visible Then Continue For
-                Dim f As Font = If(t.Font, DefaultFont)
                 y += t.Offset
-                Using b As New SolidBrush(t.Color), sf As New StringFormat
-                    sf.Alignment = If(t.Alignment = HorizontalAlignment.Center, StringAlignment.Center,
-                                      If(t.Alignment = HorizontalAlignment.Right, StringAlignment.Far, StringAlignment.Near))
+                Using b As New SolidBrush(t.Color), f As New Font(If(t.Font, DefaultFont).FontFamily, If(t.Font, DefaultFont).SizeInPoints * fontScale, If(t.Font, DefaultFont).Style, GraphicsUnit.Point)
                     Dim h As Single = f.GetHeight(g)
-                    g.DrawString(t.Text, f, b, New RectangleF(0, y, Math.Max(total, bounds.Width / scale), h), sf)
+                    PrintText(g, t.Text, f, b, New RectangleF(0, y, Math.Max(total, bounds.Width / scale), h),
+                              If(t.Alignment = HorizontalAlignment.Center, StringAlignment.Center,
+                                 If(t.Alignment = HorizontalAlignment.Right, StringAlignment.Far, StringAlignment.Near)))
                     y += h
                 End Using
             Next
             If y > 0 Then y += 10
         End If
         Dim rowH As Single = mRowHeight
-        Using bold As New Font(DefaultFont, FontStyle.Bold), pen As New Pen(Color.Black, 1 / scale)
+        Using font As New Font(DefaultFont.FontFamily, DefaultFont.SizeInPoints * fontScale, DefaultFont.Style, GraphicsUnit.Point),
+              bold As New Font(font, FontStyle.Bold), pen As New Pen(Color.Black, 1 / scale)
             Dim r As Integer = 0
             Do
                 Dim x As Single = 0
@@ -87,10 +96,8 @@ Partial Public Class Grid
                     Dim rect As New RectangleF(x, y, ColWidth(c), rowH)
                     If r = 0 Then g.FillRectangle(Brushes.Gainsboro, rect)
                     g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
-                    Using sf As StringFormat = AlignFormat(If(r = 0, 0, mColumns(c).Alignment))
-                        If r = 0 Then sf.Alignment = StringAlignment.Center
-                        g.DrawString(mCells(r)(c).Text, If(r = 0, bold, DefaultFont), Brushes.Black, RectangleF.Inflate(rect, -2, 0), sf)
-                    End Using
+                    PrintText(g, mCells(r)(c).Text, If(r = 0, bold, font), Brushes.Black, RectangleF.Inflate(rect, -2, 0),
+                              If(r = 0, StringAlignment.Center, If(IsRight(mColumns(c).Alignment), StringAlignment.Far, StringAlignment.Near)))
                     x += ColWidth(c)
                 Next
                 y += rowH
@@ -102,6 +109,18 @@ Partial Public Class Grid
         Return mPrintRow < Rows
     End Function
 
+    ''' <summary>Draws text at a point, cut to the width: Mono's printer graphics drop text drawn
+    ''' into a layout rectangle, with a StringFormat alignment or under a clip.</summary>
+    Private Shared Sub PrintText(g As Graphics, text As String, font As Font, brush As Brush, rect As RectangleF, align As StringAlignment)
+        Dim size As SizeF = g.MeasureString(text, font)
+        While text.Length > 0 AndAlso size.Width > rect.Width
+            text = text.Substring(0, text.Length - 1)
+            size = g.MeasureString(text, font)
+        End While
+        Dim x As Single = If(align = StringAlignment.Far, rect.Right - size.Width, If(align = StringAlignment.Center, rect.X + (rect.Width - size.Width) / 2, rect.X))
+        g.DrawString(text, font, brush, x, rect.Y + (rect.Height - size.Height) / 2)
+    End Sub
+
     ''' <summary>Writes the printed pages as images into a PDF file.</summary>
     Public Sub ExportToPDF(fileName As String)
         Dim pages As New List(Of Byte())
@@ -111,7 +130,7 @@ Partial Public Class Grid
             Using bmp As New Bitmap(pageW * zoom, pageH * zoom), g As Graphics = Graphics.FromImage(bmp), ms As New MemoryStream
                 g.Clear(Color.White)
                 g.ScaleTransform(zoom, zoom)
-                Dim more As Boolean = DrawPage(g, New Rectangle(60, 60, pageW - 120, pageH - 120))
+                Dim more As Boolean = DrawPage(g, New Rectangle(60, 60, pageW - 120, pageH - 120), False)
                 bmp.Save(ms, Imaging.ImageFormat.Jpeg)
                 pages.Add(ms.ToArray())
                 If Not more Then Exit Do
