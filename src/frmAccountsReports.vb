@@ -12,7 +12,7 @@ Public Class frmAccountsReports
         Try
             ' The permission check runs before anything else, and a refusal exits without any
             ' message.
-            If CheckPermission("AccountsReport", PrintMode.Normal) = False Then Exit Sub
+            If CheckPermission("AccountsReport", PermissionAction.View) = False Then Exit Sub
             Dim FromDate As Date = dtpFrom.Value.Date
             Dim ToDate As Date = dtpTo.Value.Date
             ' The end date is moved to 23:59:59 so that BETWEEN also takes in entries timed later

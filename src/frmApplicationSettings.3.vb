@@ -468,7 +468,7 @@ Partial Public Class frmApplicationSettings
     ''' <summary>
     ''' F2 saves the settings on the current tab, and Escape closes the form.
     ''' </summary>
-    Private Sub frmApplicationSettings_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmApplicationSettings_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F2 Then
             btnSave_Click(sender, e)
         End If
@@ -479,7 +479,7 @@ Partial Public Class frmApplicationSettings
     ''' <summary>
     ''' The controls are filled from the in-memory globals, not read back from tblSettings.
     ''' </summary>
-    Private Sub frmApplicationSettings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmApplicationSettings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Setting SelectedIndex to 0 requires cboVchType to hold at least one item; otherwise an
         ' ArgumentOutOfRangeException is thrown.
         cboVchType.SelectedIndex = 0

@@ -33,7 +33,7 @@ Partial Public Class frmApplicationSettings
 
 #End Region
 
-    Private Sub frmApplicationSettings_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmApplicationSettings_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Positions the form against frmMain's size. For example, with frmMain 1000 wide and this
         ' form 400 wide, Left = 500 - 200 - 105 = 195.
         Me.Left = frmMain.Size.Width / 2 - Me.Size.Width / 2 - 105

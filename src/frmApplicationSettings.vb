@@ -57,7 +57,7 @@ Partial Public Class frmApplicationSettings
     Friend WithEvents chkAutoRoundoff As CheckBox
     Friend WithEvents chkSummarizeInvoice As CheckBox
 
-    Private obj As clsdbConnect
+    Private obj As New clsdbConnect("")
     ''' <summary>
     ''' A Boolean field starts as False, so any code that reads it before it is assigned sees False.
     ''' </summary>

@@ -10,9 +10,9 @@ Public Class frmCategory
             Dim sw As Boolean
             Dim SQL As String
             If EditMode Then
-                If CheckPermission("Category", PermissionMode.Modify) = False Then Exit Sub
+                If CheckPermission("Category", PermissionAction.Edit) = False Then Exit Sub
             Else
-                If CheckPermission("Category", PermissionMode.Add) = False Then Exit Sub
+                If CheckPermission("Category", PermissionAction.Create) = False Then Exit Sub
                 ' Duplicate names are checked only when adding. A rename in edit mode is not
                 ' checked here.
                 If obj.isExist("SELECT [Category] FROM [tblCategories] WHERE [Category] ='" + txtCategory.Text.Replace("'", "''") + "'") = True Then

@@ -7,7 +7,7 @@ Public Class frmCompany
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 
         Try
-            If CheckPermission("Company", AcPermission.AcAdd) = False Then Exit Sub
+            If CheckPermission("Company", PermissionAction.Create) = False Then Exit Sub
 
             Dim Query As String
 
@@ -91,7 +91,7 @@ Public Class frmCompany
 
 
             If tabMain.SelectedIndex = 0 Then
-                If CheckPermission("Company", AcPermission.AcEdit) = False Then Exit Sub
+                If CheckPermission("Company", PermissionAction.Edit) = False Then Exit Sub
 
                 If txtCompanyCode1.Text = "" Then
                     MsgBox("Please Enter Company Code", MsgBoxStyle.Information)

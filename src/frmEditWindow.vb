@@ -498,7 +498,7 @@ Public Class frmEditWindow
             Dim query As String = ""
             Select Case trvMain.SelectedNode.Name
                 Case "Category"
-                    If Not CheckPermission("Category", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Category", PermissionAction.Delete) Then Exit Sub
                     ' Master deletes are blocked while any dependent row exists. Each check that
                     ' isDuplicate reports as True sets Duplicate, and the later checks still run
                     ' after the first hit.
@@ -513,7 +513,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Manufacturer"
-                    If Not CheckPermission("Manufacturer", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Manufacturer", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblItemMaster] WHERE [MnfID]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -525,7 +525,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Item"
-                    If Not CheckPermission("Item", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Item", PermissionAction.Delete) Then Exit Sub
                     ' An item is kept while stock history, or any sales, stock journal or purchase
                     ' detail line, refers to it.
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblStockHistory] WHERE [ItemId]=" & RefId
@@ -558,7 +558,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers.you can deactivate this item", MsgBoxStyle.Information)
                     End If
                 Case "AccountGroup"
-                    If Not CheckPermission("AccountGroup", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("AccountGroup", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblLedger] WHERE [AccountGroupID]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -570,7 +570,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Ledger"
-                    If Not CheckPermission("Ledger", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Ledger", PermissionAction.Delete) Then Exit Sub
                     ' Ledger IDs below 102 are refused before any dependency check runs.
                     If RefId < 102 Then
                         MsgBox("You Can't Delete this default Ledger", MsgBoxStyle.Information)
@@ -601,7 +601,7 @@ Public Class frmEditWindow
                     End If
 
                 Case "Customer"
-                    If Not CheckPermission("Customer", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Customer", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblSales] WHERE [LedgerId]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -621,7 +621,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Supplier"
-                    If Not CheckPermission("Supplier", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Supplier", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblSales] WHERE [LedgerId]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -641,7 +641,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Salesman"
-                    If Not CheckPermission("Salesman", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Salesman", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblSales] WHERE [SalesManId]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -667,7 +667,7 @@ Public Class frmEditWindow
                 Case "HSNCODE"
                     ' The permission name here is "HSN", the node's Tag, while the Case matches
                     ' its Name "HSNCODE".
-                    If Not CheckPermission("HSN", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("HSN", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblItemMaster] WHERE [HSNId]=" & RefId
                     If obj.isDuplicate(Query1) = True Then
                         Duplicate = True
@@ -684,7 +684,7 @@ Public Class frmEditWindow
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
                 Case "Sales"
-                    If Not CheckPermission("Sales", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Sales", PermissionAction.Delete) Then Exit Sub
                     ' Column 2 holds the row's InvNo or VchNo. It is used only for the log text.
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     ' A sales row may point through its RefId column to another tblSales row. That
@@ -713,7 +713,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "PettySales"
-                    If Not CheckPermission("PettySales", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("PettySales", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Dim quoRefId As Integer = obj.GetID("SELECT [RefId] FROM [tblSales] WHERE [InvId]=" & RefId)
                     If quoRefId <> 0 Then
@@ -733,7 +733,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "POS"
-                    If Not CheckPermission("POS", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("POS", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblSales] WHERE [InvId]=" & RefId
                     query = query & Str & vbNewLine
@@ -749,7 +749,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Quotation"
-                    If Not CheckPermission("Quotation", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Quotation", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblSales] WHERE [InvId]=" & RefId
                     query = query & Str & vbNewLine
@@ -763,7 +763,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "DeliveryNote"
-                    If Not CheckPermission("DeliveryNote", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("DeliveryNote", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblSales] WHERE [InvId]=" & RefId
                     query = query & Str & vbNewLine
@@ -778,7 +778,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "SalesOrder"
-                    If Not CheckPermission("SalesOrder", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("SalesOrder", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblSales] WHERE [InvId]=" & RefId
                     query = query & Str & vbNewLine
@@ -790,7 +790,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "SalesReturn"
-                    If Not CheckPermission("SalesReturn", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("SalesReturn", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     ' Sales return rows live in tblStockJournal and its details, keyed by VchId,
                     ' not in tblSales.
@@ -808,7 +808,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Purchase"
-                    If Not CheckPermission("Purchase", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Purchase", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblPurchase] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -824,7 +824,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "LocalPurchase"
-                    If Not CheckPermission("LocalPurchase", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("LocalPurchase", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblPurchase] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -840,7 +840,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "ReceiptNote"
-                    If Not CheckPermission("ReceiptNote", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("ReceiptNote", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblPurchase] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -854,7 +854,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "PurchaseOrder"
-                    If Not CheckPermission("PurchaseOrder", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("PurchaseOrder", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblPurchase] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -866,7 +866,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "PurchaseReturn"
-                    If Not CheckPermission("PurchaseReturn", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("PurchaseReturn", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblStockJournal] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -882,7 +882,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "OpeningStock"
-                    If Not CheckPermission("OpeningStock", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("OpeningStock", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblStockJournal] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -896,7 +896,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Receipt"
-                    If Not CheckPermission("Receipt", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Receipt", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblAccountsVoucher] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -910,7 +910,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Payment"
-                    If Not CheckPermission("Payment", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Payment", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblAccountsVoucher] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -924,7 +924,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Journal"
-                    If Not CheckPermission("Journal", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Journal", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblJournal] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -940,7 +940,7 @@ Public Class frmEditWindow
                 Case "Contra"
                     ' Contra is gated by the Journal delete permission. Both types live in
                     ' tblJournal.
-                    If Not CheckPermission("Journal", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Journal", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblJournal] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -954,7 +954,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "CreditNote"
-                    If Not CheckPermission("CreditNote", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("CreditNote", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblAccountsVoucher] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -968,7 +968,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "DebitNote"
-                    If Not CheckPermission("DebitNote", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("DebitNote", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblAccountsVoucher] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -982,7 +982,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "PhysicalStock"
-                    If Not CheckPermission("PhysicalStock", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("PhysicalStock", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblStockJournal] WHERE [VchId]=" & RefId
                     query = query & Str & vbNewLine
@@ -996,7 +996,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "Production"
-                    If Not CheckPermission("Production", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Production", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     ' Production removes its header, the rows in tblPurchaseItem and tblSalesItem
                     ' that share its VchId, and its stock history.
@@ -1014,7 +1014,7 @@ Public Class frmEditWindow
                         Success = True
                     End If
                 Case "ServiceReceipt"
-                    If Not CheckPermission("Service", PermOptions.Delete) Then Exit Sub
+                    If Not CheckPermission("Service", PermissionAction.Delete) Then Exit Sub
                     Dim VchNo As String = grd.Cell(grd.ActiveCell.Row, 2).Text
                     Str = "DELETE FROM [tblSales] WHERE [InvId]=" & RefId
                     query = query & Str & vbNewLine
@@ -1060,7 +1060,7 @@ Public Class frmEditWindow
             ' "Service". The Masters and Transactions nodes have no Tag. ToString on Nothing
             ' throws there, and the Catch shows the message.
             Dim vchtype As String = trvMain.SelectedNode.Tag.ToString
-            If Not CheckPermission(vchtype, PermOptions.Cancel) Then Exit Sub
+            If Not CheckPermission(vchtype, PermissionAction.Cancel) Then Exit Sub
             Dim Success As Boolean
             Dim Str As String = ""
             Select Case trvMain.SelectedNode.Name
@@ -1364,7 +1364,7 @@ Public Class frmEditWindow
                     FrmAcc.Show()
                     FrmAcc.Activate()
                 Case "DebitNote"
-                    If Not CheckPermission(PermOptions.Delete, PermOptions.Print) Then Exit Sub
+                    If Not CheckPermission(PermissionAction.Delete, PermissionAction.Print) Then Exit Sub
                     RefId = Val(grd.Cell(grd.ActiveCell.Row, 1).Text)
                     If RefId = 0 Then Exit Sub
                     Dim FrmAcc As New frmAccounts

@@ -2,7 +2,7 @@ Public Class frmGSTReport
 
     Private Sub btnShow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShow.Click
         ' Without select permission on GSTReport, nothing is built or opened.
-        If CheckPermission("GSTReport", ENTRY_MODE.SELECT_MODE) = False Then Exit Sub
+        If CheckPermission("GSTReport", PermissionAction.View) = False Then Exit Sub
         Dim db As clsdbConnect = New clsdbConnect("")
         Dim sql As String, vch As String, vchTpe As String
         ' Taking .Date drops any time part from the picker, so the range always starts at midnight

@@ -197,4 +197,284 @@ Partial Public Class frmMain
         frmLogin.Show(Me)
     End Sub
 
+    Private Sub ShowMaster(ByVal frm As Form)
+        frm.MdiParent = Me
+        frm.Show()
+        frm.Activate()
+    End Sub
+
+    Private Sub CreateCompanyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreateCompanyToolStripMenuItem.Click
+        ShowMaster(frmCompany)
+    End Sub
+
+    Private Sub ApplicatonSettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplicatonSettingsToolStripMenuItem.Click
+        ShowMaster(frmApplicationSettings)
+    End Sub
+
+    Private Sub UserToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UserToolStripMenuItem.Click
+        frmUser.LoadWindow(False, 0)
+        ShowMaster(frmUser)
+    End Sub
+
+    Private Sub DayEndToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DayEndToolStripMenuItem.Click
+        ShowMaster(frmEOD)
+    End Sub
+
+    Private Sub RegisterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterToolStripMenuItem.Click
+        ShowMaster(frmRegister)
+    End Sub
+
+    Private Sub CategoryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CategoryToolStripMenuItem.Click
+        frmCategory.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmCategory)
+    End Sub
+
+    Private Sub ItemMasterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemMasterToolStripMenuItem.Click, btnItem.Click
+        frmItem.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmItem)
+    End Sub
+
+    Private Sub ManufacturerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManufacturerToolStripMenuItem.Click
+        frmManufacturer.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmManufacturer)
+    End Sub
+
+    Private Sub AccountGroupToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AccountGroupToolStripMenuItem.Click
+        frmAccountGroup.LoadWindow(False, 0, False)
+        ShowMaster(frmAccountGroup)
+    End Sub
+
+    Private Sub LedgerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LedgerToolStripMenuItem.Click, btnLedger.Click
+        frmLedger.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmLedger)
+    End Sub
+
+    Private Sub CustomerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CustomerToolStripMenuItem.Click, btnCustomer.Click
+        frmParty.LoadWindow("Customer", False, 0, False, Nothing)
+        ShowMaster(frmParty)
+    End Sub
+
+    Private Sub SupplierToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupplierToolStripMenuItem.Click, btnSupplier.Click
+        frmParty.LoadWindow("Supplier", False, 0, False, Nothing)
+        ShowMaster(frmParty)
+    End Sub
+
+    Private Sub SalesmanToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesmanToolStripMenuItem.Click
+        frmEmployee.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmEmployee)
+    End Sub
+
+    Private Sub HSNCodeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HSNCodeToolStripMenuItem.Click
+        frmHSN.LoadWindow(False, 0, False, Nothing)
+        ShowMaster(frmHSN)
+    End Sub
+
+    Private Sub PriceListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PriceListToolStripMenuItem.Click
+        ShowMaster(frmPriceList)
+    End Sub
+
+    ''' <summary>
+    ''' Vouchers open as new windows, so several of one type can be open at once.
+    ''' </summary>
+    Private Sub Voucher_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesToolStripMenuItem.Click, btnSales.Click, PettySalesToolStripMenuItem.Click, QuotationToolStripMenuItem.Click, SalesOrderToolStripMenuItem.Click, DeliveryNoteToolStripMenuItem.Click, ServiceToolStripMenuItem.Click, POSToolStripMenuItem.Click, btnPOS.Click, PurchaseToolStripMenuItem.Click, btnPurchase.Click, LocalPurchaseMenuItem.Click, PurchaseOrderToolStripMenuItem.Click, ReceiptNoteToolStripMenuItem.Click, SalesReturnToolStripMenuItem.Click, PurchaseReturnToolStripMenuItem.Click, OpeningStockToolStripMenuItem.Click, PhysicalStockRegisterToolStripMenuItem.Click, RecieptToolStripMenuItem.Click, btnReceipt.Click, PaymentToolStripMenuItem.Click, btnPayment.Click, CreditNoteToolStripMenuItem.Click, DebitNoteToolStripMenuItem.Click, JournalToolStripMenuItem.Click, btnJournal.Click, ContraToolStripMenuItem.Click, ProductionToolStripMenuItem.Click, btnProduction.Click
+        Dim frm As Object
+        Dim VchType As String
+        If sender Is SalesToolStripMenuItem Or sender Is btnSales Then
+            frm = New frmSales : VchType = "Sales"
+        ElseIf sender Is PettySalesToolStripMenuItem Then
+            frm = New frmSales : VchType = "PettySales"
+        ElseIf sender Is QuotationToolStripMenuItem Then
+            frm = New frmSales : VchType = "Quotation"
+        ElseIf sender Is SalesOrderToolStripMenuItem Then
+            frm = New frmSales : VchType = "SalesOrder"
+        ElseIf sender Is DeliveryNoteToolStripMenuItem Then
+            frm = New frmSales : VchType = "DeliveryNote"
+        ElseIf sender Is ServiceToolStripMenuItem Then
+            frm = New frmSales : VchType = "Service"
+        ElseIf sender Is POSToolStripMenuItem Or sender Is btnPOS Then
+            frm = New frmPOS : VchType = "POS"
+        ElseIf sender Is PurchaseToolStripMenuItem Or sender Is btnPurchase Then
+            frm = New frmPurchase : VchType = "Purchase"
+        ElseIf sender Is LocalPurchaseMenuItem Then
+            frm = New frmPurchase : VchType = "LocalPurchase"
+        ElseIf sender Is PurchaseOrderToolStripMenuItem Then
+            frm = New frmPurchase : VchType = "PurchaseOrder"
+        ElseIf sender Is ReceiptNoteToolStripMenuItem Then
+            frm = New frmPurchase : VchType = "ReceiptNote"
+        ElseIf sender Is SalesReturnToolStripMenuItem Then
+            frm = New frmStockJournal : VchType = "SalesReturn"
+        ElseIf sender Is PurchaseReturnToolStripMenuItem Then
+            frm = New frmStockJournal : VchType = "PurchaseReturn"
+        ElseIf sender Is OpeningStockToolStripMenuItem Then
+            frm = New frmStockJournal : VchType = "OpeningStock"
+        ElseIf sender Is PhysicalStockRegisterToolStripMenuItem Then
+            frm = New frmStockJournal : VchType = "PhysicalStock"
+        ElseIf sender Is RecieptToolStripMenuItem Or sender Is btnReceipt Then
+            frm = New frmAccounts : VchType = "Receipt"
+        ElseIf sender Is PaymentToolStripMenuItem Or sender Is btnPayment Then
+            frm = New frmAccounts : VchType = "Payment"
+        ElseIf sender Is CreditNoteToolStripMenuItem Then
+            frm = New frmAccounts : VchType = "CreditNote"
+        ElseIf sender Is DebitNoteToolStripMenuItem Then
+            frm = New frmAccounts : VchType = "DebitNote"
+        ElseIf sender Is JournalToolStripMenuItem Or sender Is btnJournal Then
+            frm = New frmJournal : VchType = "Journal"
+        ElseIf sender Is ContraToolStripMenuItem Then
+            frm = New frmJournal : VchType = "Contra"
+        Else
+            frm = New frmProduction : VchType = "Production"
+        End If
+        frm.MdiParent = Me
+        frm.LoadWindow(VchType, False, 0)
+        frm.Show()
+        frm.Activate()
+    End Sub
+
+    Private Sub SalesRepToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesRepToolStripMenuItem.Click, btnSalesReport.Click
+        ShowMaster(frmSalesReport)
+    End Sub
+
+    Private Sub StockReportsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StockReportsToolStripMenuItem.Click, btnStockReport.Click
+        ShowMaster(frmStockReports)
+    End Sub
+
+    Private Sub AccountsReportsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AccountsReportsToolStripMenuItem.Click, btnAccReport.Click
+        ShowMaster(frmAccountsReports)
+    End Sub
+
+    Private Sub GSTReportsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GSTReportsToolStripMenuItem.Click
+        ShowMaster(frmGSTReport)
+    End Sub
+
+    Private Sub GSTR1ReturnToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GSTR1ReturnToolStripMenuItem.Click
+        ShowMaster(frmGSTR1Report)
+    End Sub
+
+    Private Sub EndOfYearToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EndOfYearToolStripMenuItem.Click
+        ShowMaster(frmEOY)
+    End Sub
+
+    Private Sub EditWindowToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditWindowToolStripMenuItem.Click, btnAnalysis.Click
+        ShowMaster(frmEditWindow)
+    End Sub
+
+    Private Sub BoardRateUpdateToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BoardRateUpdateToolStripMenuItem.Click
+        ShowMaster(frmBoardRateUpdate)
+    End Sub
+
+    Private Sub CustomerSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CustomerSearchToolStripMenuItem.Click
+        frmPartySearch.LoadWindow("Customer")
+        ShowMaster(frmPartySearch)
+    End Sub
+
+    Private Sub SupplierSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupplierSearchToolStripMenuItem.Click
+        frmPartySearch.LoadWindow("Supplier")
+        ShowMaster(frmPartySearch)
+    End Sub
+
+    Private Sub BarcodeManagerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarcodeManagerToolStripMenuItem.Click
+        ShowMaster(frmBarcodeManager)
+    End Sub
+
+    Private Sub BarcodePrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarcodePrintToolStripMenuItem.Click
+        ShowMaster(frmBarcodePrint)
+    End Sub
+
+    Private Sub PrintManagerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintManagerToolStripMenuItem.Click
+        ShowMaster(frmPrintManager)
+    End Sub
+
+    Private Sub LabelPrintingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelPrintingToolStripMenuItem.Click
+        ShowMaster(frmLabelPrint)
+    End Sub
+
+    Private Sub TTMToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TTMToolStripMenuItem.Click
+        ShowMaster(frmTTM)
+    End Sub
+
+    Private Sub TestToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestToolStripMenuItem.Click
+        ShowMaster(Test)
+    End Sub
+
+    Private Sub CloseAllFormsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseAllFormsToolStripMenuItem.Click, btnCloseAll.Click
+        For Each frm As Form In Me.MdiChildren
+            frm.Close()
+        Next
+    End Sub
+
+    Private Sub LogToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LogToolStripMenuItem.Click
+        CloseAllFormsToolStripMenuItem_Click(sender, e)
+        tmMain.Stop()
+        IL = False
+        mnuMain.Enabled = False
+        StatusStrip.Enabled = False
+        plMenu.Enabled = False
+        frmLogin.Show(Me)
+    End Sub
+
+    Private Sub btnMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMenu.Click
+        plMenu.Visible = Not plMenu.Visible
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Application.Exit()
+    End Sub
+
+    ''' <summary>
+    ''' The first tick after a login shows the menu items the company's settings switch on, then
+    ''' loads the item and ledger lists that the masters and vouchers share.
+    ''' </summary>
+    Private Sub tmMain_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmMain.Tick
+        If IL = False And Not bwItem.IsBusy Then
+            ApplySettings()
+            bwItem.RunWorkerAsync()
+        End If
+    End Sub
+
+    Private Sub ApplySettings()
+        DebitNoteToolStripMenuItem.Visible = GDebitCreditNote
+        CreditNoteToolStripMenuItem.Visible = GDebitCreditNote
+        CreditDebitToolStripSep.Visible = GDebitCreditNote
+        PurchaseOrderToolStripMenuItem.Visible = GPurchaseSalesOrder
+        SalesOrderToolStripMenuItem.Visible = GPurchaseSalesOrder
+        DeliveryNoteToolStripMenuItem.Visible = GDeliveryReceiptNote
+        ReceiptNoteToolStripMenuItem.Visible = GDeliveryReceiptNote
+        DeliveryReceiptToolStripSep.Visible = GDeliveryReceiptNote
+        JournalToolStripMenuItem.Visible = GJournalContra
+        ContraToolStripMenuItem.Visible = GJournalContra
+        POSToolStripMenuItem.Visible = GPOS
+        btnPOS.Enabled = GPOS
+        OpeningStockToolStripMenuItem.Visible = GOpeningStock
+        PettySalesToolStripMenuItem.Visible = GPettySales
+        QuotationToolStripMenuItem.Visible = GQuotation
+        LocalPurchaseMenuItem.Visible = GLocalPurchase
+        PhysicalStockRegisterToolStripMenuItem.Visible = GPhysicalStock
+        ProductionToolStripMenuItem.Visible = GProduction
+        ServiceToolStripMenuItem.Visible = GServiceReceipt
+        PriceListToolStripMenuItem.Visible = GPriceList
+        LabelPrintingToolStripMenuItem.Visible = GLabelPrint
+        If GTTM Then TTMToolStripMenuItem.Visible = True
+    End Sub
+
+    Private Sub bwItem_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwItem.DoWork
+        Dim obj As New clsdbConnect("")
+        e.Result = {obj.GetDataTable("SELECT [ItemID],[ItemCode],[ItemName],[Active] FROM [tblItemMaster] ORDER BY [ItemID]"),
+                    obj.GetDataTable("SELECT [LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup] FROM [tblLedger] ORDER BY [LedgerID]")}
+    End Sub
+
+    Private Sub bwItem_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwItem.RunWorkerCompleted
+        If e.Error IsNot Nothing Then Exit Sub
+        dtIM = e.Result(0)
+        dtLM = e.Result(1)
+        acsItem = New AutoCompleteStringCollection
+        For Each r As DataRow In dtIM.Rows
+            acsItem.Add(r("ItemName").ToString)
+        Next
+        ascLM = New AutoCompleteStringCollection
+        For Each r As DataRow In dtLM.Rows
+            ascLM.Add(r("LedgerName").ToString)
+        Next
+        IL = True
+    End Sub
+
 End Class

@@ -4,40 +4,6 @@ Imports System.Math
 Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Column indexes into grd used by LoadData. Columns 1 to 5, 9 and 16 have no constant here and
-    ''' are written by their literal numbers, so a column move must update both places.
-    ''' </summary>
-    Public Const MRP As Int32 = 6
-    Public Const Qty As Int32 = 7
-    Public Const Free As Int32 = 8
-    Public Const prt As Int32 = 10
-    Public Const CRat As Int32 = 11
-    Public Const Rat As Int32 = 12
-    Public Const groAmt As Int32 = 13
-    Public Const DisPer As Int32 = 14
-    Public Const DisAmt As Int32 = 15
-    Public Const Amt As Int32 = 17
-    Public Const txbl As Int32 = 18
-    Public Const Ntxbl As Int32 = 19
-    Public Const CPer As Int32 = 20
-    Public Const CAmt As Int32 = 21
-    Public Const SPer As Int32 = 22
-    Public Const SAmt As Int32 = 23
-    Public Const IPer As Int32 = 24
-    Public Const IAmt As Int32 = 25
-    Public Const CSPer As Int32 = 26
-    Public Const CSAmt As Int32 = 27
-    Public Const TaxAmt As Int32 = 28
-    Public Const NetAmt As Int32 = 29
-    Public Const taxInc As Int32 = 30
-    Public Const BCT As Int32 = 31
-    Public Const HSN As Int32 = 32
-    Public Const CCPer As Int32 = 33
-    Public Const CCAmt As Int32 = 34
-    Public Const Exp As Int32 = 35
-    Public Const Slb As Int32 = 36
-    Public Const TPer As Int32 = 37
 
     ''' <summary>
     ''' Fills the form from the saved bill with this InvId: first the tblSales header, then the

@@ -4,13 +4,6 @@ Imports FlexCell
 Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Grid column indexes used throughout. Columns 1 to 5, 9 and 16 are addressed by number
-    ''' instead. Column 3 holds the ItemID that ItemLoad uses to find duplicate lines. Column 2
-    ''' holds the batch code that the price-list lookups read.
-    ''' </summary>
-    Public Const MRP = 6, Qty = 7, Free = 8, prt = 10, CRat = 11, Rat = 12, groAmt = 13, DisPer = 14, DisAmt = 15, Amt = 17, txbl = 18, Ntxbl = 19, CPer = 20, CAmt = 21,
-                   SPer = 22, SAmt = 23, IPer = 24, IAmt = 25, CSPer = 26, CSAmt = 27, TaxAmt = 28, NetAmt = 29, taxInc = 30, BCT = 31, HSN = 32, CCPer = 33, CCAmt = 34, Exp = 35, Slb = 36, TPer = 37
     Public Sub SetWindow()
         Try
             With grd

@@ -1,12 +1,6 @@
 Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' These are column indices into grd. Columns 1 to 5, 7 (quantity), 9 (unit) and 16 (expiry)
-    ''' are used by literal number instead. Changing a value moves where every routine reads and
-    ''' writes.
-    ''' </summary>
-    Public Const MRP = 6
 
     Public Sub SetSettings(ByVal KeyName As String, ByVal KeyValue As String)
         Try

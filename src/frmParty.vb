@@ -110,9 +110,9 @@ Public Class frmParty
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         If EditMode = True Then
-            If CheckPermission(Party, AccessMode.Modify) = False Then Exit Sub
+            If CheckPermission(Party, PermissionAction.Edit) = False Then Exit Sub
         Else
-            If CheckPermission(Party, AccessMode.Create) = False Then Exit Sub
+            If CheckPermission(Party, PermissionAction.Create) = False Then Exit Sub
         End If
         Dim TyPe As String
         If rdoCr.Checked = True Then

@@ -126,8 +126,8 @@ Partial Public Class frmPurchase
     ''' dtSalesMan afterwards.
     ''' </summary>
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
-        dtSalesMan = SQL.GetDataTable("SELECT [EmpID],[EmpCode] FROM [tblEmployeeMaster] WHERE [Active]='True' AND [Designation]='SALES MAN'")
-        dtLedger = SQL.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
+        dtSalesMan = obj.GetDataTable("SELECT [EmpID],[EmpCode] FROM [tblEmployeeMaster] WHERE [Active]='True' AND [Designation]='SALES MAN'")
+        dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
         For Each Printer As String In PrinterSettings.InstalledPrinters
             cboBarcodePrinter.Items.Add(Printer)
             cboPrinter.Items.Add(Printer)

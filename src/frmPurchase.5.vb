@@ -19,12 +19,12 @@ Partial Public Class frmPurchase
         ' Savings is True while a save is in progress, and every later exit clears it.
         Savings = True
         If EditMode Then
-            If CheckPermission(VchType, Permission.Alter) = False Then
+            If CheckPermission(VchType, PermissionAction.Edit) = False Then
                 Savings = False
                 Exit Sub
             End If
         Else
-            If CheckPermission(VchType, Permission.Create) = False Then
+            If CheckPermission(VchType, PermissionAction.Create) = False Then
                 Savings = False
                 Exit Sub
             End If

@@ -37,7 +37,7 @@ Partial Public Class frmPurchase
     Private Sub txtOtherExpense_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOtherExpense.KeyPress
         ' Tests the text with the key added at the end, whatever the caret position. Backspace is
         ' always let through.
-        If Not (IsNumeric(txtOtherExpense.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = vbKeyBack) Then e.Handled = True
+        If Not (IsNumeric(txtOtherExpense.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtOtherExpense_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOtherExpense.TextChanged
         ' Any exception stops the loop quietly. Rows already updated keep their new cost, and the
@@ -81,7 +81,7 @@ Partial Public Class frmPurchase
     Private Sub txtRoundOff_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRoundOff.KeyPress
         ' Minus and point are always accepted because "-" or "." alone is not numeric while
         ' typing.
-        If IsNumeric(txtRoundOff.Text + e.KeyChar) Or Asc(e.KeyChar) = vbKeyBack Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
+        If IsNumeric(txtRoundOff.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
             e.Handled = False
         Else
             e.Handled = True
@@ -109,7 +109,7 @@ Partial Public Class frmPurchase
         SetFocus(e)
     End Sub
     Private Sub txtDisPer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDiscountPer.KeyPress
-        If Not (IsNumeric(txtDiscountPer.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = vbKeyBack) Then e.Handled = True
+        If Not (IsNumeric(txtDiscountPer.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtDisPer_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDiscountPer.TextChanged
         ' Example: net 2000 at 5% gives 100. Setting txtDiscount fires its TextChanged, which
@@ -121,7 +121,7 @@ Partial Public Class frmPurchase
         SetFocus(e)
     End Sub
     Private Sub txtDiscount_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDiscount.KeyPress
-        If Not (IsNumeric(txtDiscount.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = vbKeyBack) Then e.Handled = True
+        If Not (IsNumeric(txtDiscount.Text + e.KeyChar)) Then If Not (Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtDiscount_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDiscount.TextChanged
         Try

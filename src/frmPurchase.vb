@@ -20,7 +20,7 @@ Partial Public Class frmPurchase
     ''' until assigned, so calling a String method on it before then throws NullReferenceException.
     ''' </summary>
     Public VchType As String
-    Dim obj As clsdbConnect
+    Dim obj As New clsdbConnect("")
     ''' <summary>
     ''' Numeric fields start at 0 and Boolean flags at False. Code that reads them before any
     ''' assignment sees those values, not an error.

@@ -10,8 +10,6 @@ Partial Public Class frmSales
     Public WithEvents cboQuotation As System.Windows.Forms.ComboBox
     Public WithEvents lblProfit As System.Windows.Forms.Label
 
-    Public Const txbl As Int32 = 20
-    Public Const ROL As Int32 = 40
 
 
     Private Sub frmSales_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated

@@ -154,7 +154,7 @@ Partial Public Class frmSales
         grd.Cell(e, CCAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, CCPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
         ' The third argument 1 is MidpointRounding.AwayFromZero, so a .5 rounds up rather than to
         ' even.
-        grd.Cell(e, NetAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) + Val(grd.Cell(e, TaxAmt).Text), GCurrencyRound, 1).ToString(FixCFormat)
+        grd.Cell(e, NetAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) + Val(grd.Cell(e, TaxAmt).Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
         Summation()
     End Sub
     Public Sub Summation()
@@ -200,30 +200,30 @@ Partial Public Class frmSales
         ' discount was typed.
         If chkPartyDiscount.Checked = True Then txtDiscount.Text = (Math.Round((Val(lblNetAmt.Text) * Val(lblPartyDisPer.Text) / 100), 2)).ToString("0.00")
         lblTotal.Text = Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text)
-        lblTotal.Text = (Math.Round(Val(lblTotal.Text), GBillAmtRound, 1)).ToString(FixBFormat)
+        lblTotal.Text = (Math.Round(Val(lblTotal.Text), GBillAmtRound, MidpointRounding.AwayFromZero)).ToString(FixBFormat)
         ' Auto round-off throws away any round-off typed by hand and rounds the total to a whole
         ' unit. For example, 1234.56 becomes 1235.00 with a round-off of 0.44.
         If GAutoRoundoff Then
             lblTotal.Text = Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text)
-            Dim GTotal As Double = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text), 0, 1)
+            Dim GTotal As Double = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text), 0, MidpointRounding.AwayFromZero)
             txtRoundOff.Text = (GTotal - Val(lblTotal.Text)).ToString("0.00")
             lblTotal.Text = GTotal.ToString("0.00")
         End If
 
         'Cosmetic
-        lblQty.Text = (Math.Round(Val(lblQty.Text), GQtyRound, 1)).ToString(FixQFormat)
-        lblFree.Text = (Math.Round(Val(lblFree.Text), GQtyRound, 1)).ToString(FixQFormat)
-        lblGrossAmt.Text = (Math.Round(Val(lblGrossAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblItemDiscount.Text = (Math.Round(Val(lblItemDiscount.Text), GCurrencyRound, 1)).ToString("0.00")
-        lblAmount.Text = (Math.Round(Val(lblAmount.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblCGSTAmt.Text = (Math.Round(Val(lblCGSTAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblSGSTAmt.Text = (Math.Round(Val(lblSGSTAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblIGSTAmt.Text = (Math.Round(Val(lblIGSTAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblCessAmt.Text = (Math.Round(Val(lblCessAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblTaxAmt.Text = (Math.Round(Val(lblTaxAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblTaxableAmt.Text = (Math.Round(Val(lblTaxableAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblNonTaxAmt.Text = (Math.Round(Val(lblNonTaxAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
-        lblNetAmt.Text = (Math.Round(Val(lblNetAmt.Text), GCurrencyRound, 1)).ToString(FixCFormat)
+        lblQty.Text = (Math.Round(Val(lblQty.Text), GQtyRound, MidpointRounding.AwayFromZero)).ToString(FixQFormat)
+        lblFree.Text = (Math.Round(Val(lblFree.Text), GQtyRound, MidpointRounding.AwayFromZero)).ToString(FixQFormat)
+        lblGrossAmt.Text = (Math.Round(Val(lblGrossAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblItemDiscount.Text = (Math.Round(Val(lblItemDiscount.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString("0.00")
+        lblAmount.Text = (Math.Round(Val(lblAmount.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblCGSTAmt.Text = (Math.Round(Val(lblCGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblSGSTAmt.Text = (Math.Round(Val(lblSGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblIGSTAmt.Text = (Math.Round(Val(lblIGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblCessAmt.Text = (Math.Round(Val(lblCessAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblTaxAmt.Text = (Math.Round(Val(lblTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblTaxableAmt.Text = (Math.Round(Val(lblTaxableAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblNonTaxAmt.Text = (Math.Round(Val(lblNonTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
+        lblNetAmt.Text = (Math.Round(Val(lblNetAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero)).ToString(FixCFormat)
         ' BillType reads lblTotal, so it has to run after the total is final.
         Call BillType()
     End Sub

@@ -1,16 +1,6 @@
 Partial Public Class frmStockJournal
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Column indexes into grd; each constant names the grid column that holds that line value.
-    ''' </summary>
-    Public Const PRate As Integer = 11
-    Public Const GroAmt As Integer = 17
-    Public Const Amt As Integer = 21
-    Public Const CAmt As Integer = 25
-    Public Const IAmt As Integer = 29
-    Public Const FCAmt As Integer = 33
-    Public Const HSN As Integer = 39
 
     ''' <summary>
     ''' Clears the form, then fills the header from tblSales and the line items from tblSalesDetails

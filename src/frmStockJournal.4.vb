@@ -6,20 +6,6 @@ Partial Public Class frmStockJournal
 
 #End Region
 
-#Region "Constants"
-
-    Public Const FreeOut As Integer = 10
-    Public Const PRate As Integer = 11
-    Public Const SRat As Integer = 14
-    Public Const GroAmt As Integer = 17
-    Public Const Amt As Integer = 21
-    Public Const CAmt As Integer = 25
-    Public Const IAmt As Integer = 29
-    Public Const FCAmt As Integer = 33
-    Public Const HSN As Integer = 39
-    Public Const SOH As Integer = 45
-
-#End Region
 
 #Region "Load Data"
 

@@ -1,24 +1,6 @@
 Partial Public Class frmStockJournal
     Inherits System.Windows.Forms.Form
 
-#Region "Constant"
-	''' <summary>
-	''' Column indices into grd, not values. Columns 0 to 9 have no constant and are addressed by
-	''' literal number: 2 BatchCode, 4 Item Code, 5 Item Name, 6 Serial No, 7 Qty IN, 8 Qty Out, 9
-	''' Free In. Renumbering a constant also changes every plain number taken from it below, such as
-	''' MaxLength, widths and label positions.
-	''' </summary>
-	Public Const FreeOut As Integer = 10
-	Public Const PRate As Integer = 11
-	Public Const SRat As Integer = 14
-	Public Const GroAmt As Integer = 17
-	Public Const Amt As Integer = 21
-	Public Const CAmt As Integer = 25
-	Public Const IAmt As Integer = 29
-	Public Const FCAmt As Integer = 33
-	Public Const HSN As Integer = 39
-	Public Const SOH As Integer = 45
-#End Region
 
     ''' <summary>
     ''' Builds the grid and the form for the current VchType, so VchType must be set before this

@@ -3,15 +3,6 @@ Partial Public Class frmStockJournal
     Inherits System.Windows.Forms.Form
 #Region " Windows Code "
 
-    Public Const PRate As Integer = 11, CRat As Integer = 12, SRP As Integer = 13
-    Public Const SRat As Integer = 14, MEP As Integer = 15, MRP As Integer = 16
-    Public Const GroAmt As Integer = 17, DisPer As Integer = 18, DisAmt As Integer = 19
-    Public Const Amt As Integer = 21, txbl As Integer = 22, Ntxbl As Integer = 23, CPer As Integer = 24
-    Public Const CAmt As Integer = 25, SPer As Integer = 26, SAmt As Integer = 27, IPer As Integer = 28
-    Public Const IAmt As Integer = 29, CSPer As Integer = 30, CSAmt As Integer = 31, FCPer As Integer = 32
-    Public Const FCAmt As Integer = 33, TaxAmt As Integer = 34, NetAmt As Integer = 35, PInc As Integer = 36, SInc As Integer = 37
-    Public Const HSN As Integer = 39, CCPer As Integer = 40, CCAmt As Integer = 41, Exp As Integer = 42, Slb As Integer = 43, TPer As Integer = 44
-    Public Const SOH As Integer = 45, ItTp As Integer = 46, AQt As Integer = 47, Unt As Integer = 48
     'Grid Columns
 #End Region
     Public Sub ItemLoad(ByVal ItemID As Integer) 'Common Item Loading Code to All Items Load

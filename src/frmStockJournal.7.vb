@@ -17,9 +17,9 @@ Partial Public Class frmStockJournal
         End If
         Savings = True
         If EditMode = True Then
-            If CheckPermission(VchType, PermissionType.EditRecord) = False Then Savings = False : Exit Sub
+            If CheckPermission(VchType, PermissionAction.Edit) = False Then Savings = False : Exit Sub
         Else
-            If CheckPermission(VchType, PermissionType.CreateRecord) = False Then Savings = False : Exit Sub
+            If CheckPermission(VchType, PermissionAction.Create) = False Then Savings = False : Exit Sub
         End If
         If EOD Then MsgBox("Day end Completed", MsgBoxStyle.Information) : Savings = False : Exit Sub
         If txtInvNo.Text = "" Then MsgBox("Please enter Voucher No", MsgBoxStyle.Information) : Savings = False : Exit Sub

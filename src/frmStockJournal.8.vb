@@ -1,12 +1,7 @@
 Partial Public Class frmStockJournal
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents VchId, VchNo As System.Data.DataColumn
-    ''' <summary>
-    ''' These values serve several roles: pixel margins in Resize, the barcode length (CRat),
-    ''' character codes in txtRoundOff_KeyPress, and ledger IDs in VoucherInsert.
-    ''' </summary>
-    Public Const FreeOut = 10, CRat = 12, MEP = 15, DisPer = 18, EXD = 20, txbl = 22, Ntxbl = 23, CAmt = 25, CSPer = 30, NetAmt = 35, SOH = 45, ItTp = 46
+    Friend WithEvents VchId As System.Data.DataColumn
 
 
 #Region "Footer Events"

@@ -168,7 +168,7 @@ Public Class frmStockReports
     End Sub
     Private Sub btnShow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnShow.Click
         ' Stops here when CheckPermission returns False for StockReport.
-        If CheckPermission("StockReport", Access.Accessibility) = False Then Exit Sub
+        If CheckPermission("StockReport", PermissionAction.View) = False Then Exit Sub
         ' From is cut to midnight for the same reason. Both dates go into the SQL as text in the
         ' current culture's default Date format, so the database has to read that format.
         Dim dtFrom As Date = dtpFrom.Value.Date

@@ -1,0 +1,7 @@
+'TODO skeleton: written in full by its own issue
+Public Class frmEmployee
+    Inherits System.Windows.Forms.Form
+    Public Sub LoadWindow(ByVal _EditMode As Boolean, Optional ByVal _RefId As Integer = 0, Optional ByVal _tp As Boolean = False, Optional ByVal _obj As Object = Nothing)
+        'TODO skeleton
+    End Sub
+End Class
