@@ -746,7 +746,6 @@ Partial Public Class Grid
                     Dim index As Integer = If(listOpen, mList.SelectedIndex, FindItem(mColumns(mCol).Combo.Items.List, mEditor.Text, False))
                     If listOpen OrElse (Not mPicked AndAlso mEditor.Text <> mOriginal) Then PickItem(index)
                 End If
-                If mCalendar IsNot Nothing AndAlso mCalendar.Visible Then mEditor.Text = mCalendar.SelectionStart.ToShortDateString()
                 If r = mRow AndAlso c = mCol Then MoveNext(1)
             Case Keys.Tab
                 MoveNext(If(e.Shift, -1, 1))
@@ -876,7 +875,7 @@ Partial Public Class Grid
         Dim t As CellTypeEnum = mColumns(c).CellType
         If t = CellTypeEnum.CheckBox Then
             ToggleCheck()
-        ElseIf t <> 0 AndAlso e.X >= rect.Right - 17 Then
+        ElseIf t <> 0 AndAlso wasActive AndAlso e.X >= rect.Right - 17 Then
             OpenDropDown()
         ElseIf wasActive Then
             BeginEdit(False)
