@@ -313,4 +313,145 @@ Partial Public Class frmPurchase
         ' A gross of 0 gives Infinity or NaN here as well.
         grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, 16).Text), GCurrencyRound).ToString("0.00")
     End Sub
+    Public Sub Calculation(ByVal e As Integer)
+        If grd.Cell(e, Slb).Text = "True" Then Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, PRate).Text), e)
+        grd.Cell(e, GroAmt).Text = Math.Round(Val(grd.Cell(e, Qty).Text) * Val(grd.Cell(e, PRate).Text), GCurrencyRound).ToString(FixCFormat)
+        ' While the discount amount itself is being typed it is kept as it is.
+        If grd.ActiveCell.Col <> DisAmt Then grd.Cell(e, DisAmt).Text = Math.Round(Val(grd.Cell(e, GroAmt).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound).ToString("0.00")
+        Dim Tot As Double = Val(grd.Cell(e, IPer).Text) + Val(grd.Cell(e, CPer).Text) + Val(grd.Cell(e, SPer).Text) + Val(grd.Cell(e, CSPer).Text) + Val(grd.Cell(e, CCPer).Text) + Val(grd.Cell(e, FCPer).Text)
+        grd.Cell(e, Amt).Text = Math.Round(Val(grd.Cell(e, GroAmt).Text) - Val(grd.Cell(e, DisAmt).Text), GCurrencyRound).ToString(FixCFormat)
+        If grd.Cell(e, PInc).Text = "True" Then
+            ' The purchase rate includes the tax, so it is taken back out of the amount.
+            grd.Cell(e, TaxAmt).Text = Math.Round(Val(grd.Cell(e, Amt).Text) * Tot / (100 + Tot), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(e, txbl).Text = Math.Round(Val(grd.Cell(e, Amt).Text) - Val(grd.Cell(e, TaxAmt).Text), GCurrencyRound).ToString(FixCFormat)
+        Else
+            grd.Cell(e, TaxAmt).Text = Math.Round(Val(grd.Cell(e, Amt).Text) * Tot / 100, GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(e, txbl).Text = Math.Round(Val(grd.Cell(e, Amt).Text), GCurrencyRound).ToString(FixCFormat)
+        End If
+        If Tot = 0 Then
+            grd.Cell(e, Ntxbl).Text = Math.Round(Val(grd.Cell(e, txbl).Text), GCurrencyRound).ToString(FixCFormat)
+        Else
+            grd.Cell(e, Ntxbl).Text = 0
+        End If
+        grd.Cell(e, IAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, IPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, CAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, CPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, SAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, SPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, CSAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, CSPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, CCAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, CCPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, FCAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) * Val(grd.Cell(e, FCPer).Text) / 100, GCurrencyRound).ToString(FixCFormat)
+        grd.Cell(e, NetAmt).Text = Math.Round(Val(grd.Cell(e, txbl).Text) + Val(grd.Cell(e, TaxAmt).Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        ' The cost rate is the line's cost per unit, tax included, as the expense boxes work it out.
+        If Val(grd.Cell(e, Qty).Text) <> 0 Then
+            If grd.Cell(e, PInc).Text = "True" Then
+                grd.Cell(e, CRat).Text = Math.Round(Val(grd.Cell(e, Amt).Text) / Val(grd.Cell(e, Qty).Text), GPriceRound).ToString(FixPFormat)
+            Else
+                grd.Cell(e, CRat).Text = Math.Round((Val(grd.Cell(e, Amt).Text) + Val(grd.Cell(e, TaxAmt).Text)) / Val(grd.Cell(e, Qty).Text), GPriceRound).ToString(FixPFormat)
+            End If
+        End If
+        Summation()
+    End Sub
+    Public Sub Summation()
+        lblQty.Text = 0
+        lblFree.Text = 0
+        lblGrossAmt.Text = 0
+        lblItemDiscount.Text = 0
+        lblAmount.Text = 0
+        lblCGSTAmt.Text = 0
+        lblSGSTAmt.Text = 0
+        lblIGSTAmt.Text = 0
+        lblCessAmt.Text = 0
+        lblFloodCessAmt.Text = 0
+        lblTaxAmt.Text = 0
+        lblTaxableAmt.Text = 0
+        lblNonTaxAmt.Text = 0
+        lblNetAmt.Text = 0
+        For i As Integer = 1 To grd.Rows - 2
+            ' The quantity total includes free quantity, which is also kept on its own.
+            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text)
+            lblFree.Text = Val(lblFree.Text) + Val(grd.Cell(i, Free).Text)
+            lblGrossAmt.Text = Val(lblGrossAmt.Text) + Val(grd.Cell(i, GroAmt).Text)
+            lblItemDiscount.Text = Val(lblItemDiscount.Text) + Val(grd.Cell(i, DisAmt).Text)
+            lblAmount.Text = Val(lblAmount.Text) + Val(grd.Cell(i, Amt).Text)
+            lblCGSTAmt.Text = Val(lblCGSTAmt.Text) + Val(grd.Cell(i, CAmt).Text)
+            lblSGSTAmt.Text = Val(lblSGSTAmt.Text) + Val(grd.Cell(i, SAmt).Text)
+            lblIGSTAmt.Text = Val(lblIGSTAmt.Text) + Val(grd.Cell(i, IAmt).Text)
+            lblCessAmt.Text = Val(lblCessAmt.Text) + Val(grd.Cell(i, CSAmt).Text) + Val(grd.Cell(i, CCAmt).Text)
+            lblFloodCessAmt.Text = Val(lblFloodCessAmt.Text) + Val(grd.Cell(i, FCAmt).Text)
+            lblTaxAmt.Text = Val(lblTaxAmt.Text) + Val(grd.Cell(i, TaxAmt).Text)
+            If Val(grd.Cell(i, TPer).Text) Then lblTaxableAmt.Text = Val(lblTaxableAmt.Text) + Val(grd.Cell(i, txbl).Text)
+            lblNonTaxAmt.Text = Val(lblNonTaxAmt.Text) + Val(grd.Cell(i, Ntxbl).Text)
+            lblNetAmt.Text = Val(lblNetAmt.Text) + Val(grd.Cell(i, NetAmt).Text)
+        Next
+        ' The same total as the discount, round-off and expense boxes give.
+        Dim Expense As Double = 0
+        If GIncludeExpense Then Expense = Val(txtOtherExpense.Text) + Val(txtFreightCharge.Text)
+        lblTotal.Text = Val(lblNetAmt.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text) + Expense
+        lblTotal.Text = Math.Round(Val(lblTotal.Text), GBillAmtRound, MidpointRounding.AwayFromZero).ToString(FixBFormat)
+        If GAutoRoundoff Then
+            Dim GTotal As Double = Math.Round(Val(lblNetAmt.Text) - Val(txtDiscount.Text) + Expense, 0, MidpointRounding.AwayFromZero)
+            txtRoundOff.Text = (GTotal - (Val(lblNetAmt.Text) - Val(txtDiscount.Text) + Expense)).ToString("0.00")
+            lblTotal.Text = GTotal.ToString("0.00")
+        End If
+
+        lblQty.Text = Math.Round(Val(lblQty.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblFree.Text = Math.Round(Val(lblFree.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblGrossAmt.Text = Math.Round(Val(lblGrossAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblItemDiscount.Text = Math.Round(Val(lblItemDiscount.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString("0.00")
+        lblAmount.Text = Math.Round(Val(lblAmount.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblCGSTAmt.Text = Math.Round(Val(lblCGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblSGSTAmt.Text = Math.Round(Val(lblSGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblIGSTAmt.Text = Math.Round(Val(lblIGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblCessAmt.Text = Math.Round(Val(lblCessAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblFloodCessAmt.Text = Math.Round(Val(lblFloodCessAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblTaxAmt.Text = Math.Round(Val(lblTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblTaxableAmt.Text = Math.Round(Val(lblTaxableAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblNonTaxAmt.Text = Math.Round(Val(lblNonTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblNetAmt.Text = Math.Round(Val(lblNetAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        ' BillType reads lblTotal, so it runs once the total is final.
+        Call BillType()
+    End Sub
+    Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyDown
+        If grd.ActiveCell.Col = ICo Then
+            If e.KeyCode = Keys.F3 Then
+                Dim oForm As New frmItem
+                oForm.MdiParent = frmMain
+                oForm.LoadWindow(False, 0, True, Me)
+                oForm.Show()
+                oForm.Activate()
+            End If
+            If e.KeyCode = Keys.F4 Then
+                Dim ItemID As Integer = Val(grd.Cell(grd.ActiveCell.Row, IId).Text)
+                If ItemID Then
+                    Dim oForm As New frmItem
+                    oForm.MdiParent = frmMain
+                    oForm.LoadWindow(True, ItemID, True, Me)
+                    oForm.Show()
+                    oForm.Activate()
+                End If
+            End If
+        End If
+        If e.KeyCode = Keys.F8 Then
+            ' Row 0 and the blank last row cannot be deleted.
+            If grd.ActiveCell.Row > 0 And grd.ActiveCell.Row < grd.Rows - 1 Then
+                grd.Row(grd.ActiveCell.Row).Delete()
+                Call Summation()
+            End If
+        End If
+    End Sub
+    Private Sub grd_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyUp
+        Dim c As Integer = grd.ActiveCell.Col
+        ' Enter that lands on the taxable column goes on to the item code of the blank last row.
+        If e.KeyCode = Keys.Enter And c = txbl Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
+        If c = Qty Or c = PRate Or c = DisPer Then Call Calculation(grd.ActiveCell.Row)
+        If c = DisAmt Then
+            Call CalculateRevDis(grd.ActiveCell.Row)
+            Call Calculation(grd.ActiveCell.Row)
+        End If
+        If c = Free Then Call Summation()
+        ' The price calculator keeps the sale rate and MRP in step with the percentages.
+        If chkRatePerCal.Checked Then
+            If c = PRate Or c = SRP Or c = MEP Or c = SMP Then Call AutoPerCal(grd.ActiveCell.Row)
+            If c = Rat Or c = MRP Then Call RevAutoPerCal(grd.ActiveCell.Row)
+        End If
+    End Sub
 End Class

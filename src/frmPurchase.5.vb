@@ -585,4 +585,23 @@ Partial Public Class frmPurchase
         Savings = False
     End Sub
 
+    ''' <summary>
+    ''' Whether tblBatch already holds this code, as read into dtBatch by SaveBill.
+    ''' </summary>
+    Function CheckBatchExist(ByVal BatchCode As String) As Boolean
+        For Each dr As DataRow In dtBatch.Rows
+            If String.Equals(dr("BatchCode").ToString, BatchCode, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Whether the code already belongs to a batch of another item.
+    ''' </summary>
+    Function CheckDuplicateExist(ByVal BatchCode As String, ByVal ItemId As Integer) As Boolean
+        For Each dr As DataRow In dtBatch.Rows
+            If String.Equals(dr("BatchCode").ToString, BatchCode, StringComparison.OrdinalIgnoreCase) And Val(dr("ItemID")) <> ItemId Then Return True
+        Next
+        Return False
+    End Function
 End Class

@@ -197,4 +197,83 @@ Partial Public Class frmPurchase
         End If
     End Sub
 
+    Sub NewEntry()
+        ' Setting Rows to 1 and then 2 clears the lines of the last bill and leaves one blank row.
+        grd.Rows = 1
+        grd.Rows = 2
+
+        lblQty.Text = Val("0").ToString(FixQFormat)
+        lblFree.Text = Val("0").ToString(FixQFormat)
+        lblGrossAmt.Text = Val("0").ToString(FixCFormat)
+        lblItemDiscount.Text = "0.00"
+        lblAmount.Text = Val("0").ToString(FixCFormat)
+        lblCGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblSGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblIGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblCessAmt.Text = Val("0").ToString(FixCFormat)
+        lblFloodCessAmt.Text = Val("0").ToString(FixCFormat)
+        lblTaxAmt.Text = Val("0").ToString(FixCFormat)
+        lblTaxableAmt.Text = Val("0").ToString(FixCFormat)
+        lblNonTaxAmt.Text = Val("0").ToString(FixCFormat)
+        lblNetAmt.Text = Val("0").ToString(FixCFormat)
+        lblSOH.Text = Val("0").ToString(FixQFormat)
+
+        txtOtherExpense.Text = "0.00"
+        txtCustomsDuty.Text = "0.00"
+        txtFreightCharge.Text = "0.00"
+        txtDiscountPer.Text = "0.00"
+        txtDiscount.Text = "0.00"
+        txtInvDisPer.Text = "0.00"
+        txtInvDiscount.Text = "0.00"
+        txtRoundOff.Text = "0.00"
+        lblTotal.Text = Val("0").ToString(FixBFormat)
+        txtNarration.Text = ""
+
+        ' The invoice number is the supplier's, so it is typed for every bill.
+        txtInvNo.Text = ""
+        cboMOP.SelectedIndex = 0
+        txtParty.Text = ""
+        txtParty.Tag = ""
+        PartyGSTIN = ""
+        CreditLimit = 0
+        cboState.Text = GCompanyState
+        lblSupply.Text = "INTRASTATE"
+        lblLedgerBalance.Text = ""
+        cboSalesMan.Tag = "0"
+        strSql = ""
+
+        dtpDate.Focus()
+        If GSetFocusonItem Then grd.Cell(grd.Rows - 1, 2).SetFocus()
+
+        Try
+            dtpDate.Value = LoginDate
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Returns True only when a warning was shown: a credit bill that takes the supplier past a
+    ''' positive credit limit.
+    ''' </summary>
+    Function CreditManager(ByVal LID As Integer) As Boolean
+        If cboMOP.Text <> "Credit" Then Exit Function
+        If CreditLimit <= 0 Then Exit Function
+        Dim strSql As String = "SELECT SUM([AmountC]) AS Amount,SUM([AmountD]) AS Paid,SUM([AmountC])- SUM([AmountD]) AS Balance FROM [tblAccounts] WHERE [CrLID]=" & LID
+
+        Dim rsTemp As DataTable = obj.GetDataTable(strSql, False)
+        Dim BalAmt As Double
+        For Each r As DataRow In rsTemp.Rows
+            Try : BalAmt += Math.Abs(Val(r.Item("Balance"))) : Catch : End Try
+        Next
+
+        If BalAmt + Val(lblTotal.Text) > CreditLimit Then
+            MsgBox("Credit Limit Exceeded !!!")
+            CreditManager = True
+        End If
+    End Function
+
+    Private Sub Save(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+        ' A click while Savings is True does nothing.
+        If Not Savings Then SaveBill()
+    End Sub
 End Class
