@@ -229,7 +229,7 @@ Partial Public Class frmPurchase
         lblTotal.Text = Val("0").ToString(FixBFormat)
         txtNarration.Text = ""
 
-        ' The invoice number is the supplier's, so it is typed for every bill.
+        ' SaveBill asks for the invoice number, so a new bill starts without one.
         txtInvNo.Text = ""
         cboMOP.SelectedIndex = 0
         txtParty.Text = ""

@@ -138,14 +138,19 @@ Public Class PurchaseTests
     End Sub
 
     <Test>
-    Public Sub SaveIsRefusedWithoutSupplierOrLines()
+    Public Sub SaveIsRefusedWithoutSupplierLinesOrCredit()
         Dim E As String = NewItem("E", "Normal", 12, False, 10)
+        Dim Supplier As String = "Lean Supplies " & Key
+        Dim SupplierID As Integer = NewSupplier(Supplier, 5)
         Dim f As frmPurchase = Open(Forms.frmMain.btnPurchase)
         Dim o As frmPurchase = Open(Forms.frmMain.PurchaseOrderToolStripMenuItem)
+        GLimitCredit = True
         Using Boxes As New MessageBoxes
             f.cboMOP.Text = "Credit"
             f.txtInvNo.Text = "R" & Key
             AddItem(f, E, "1")
+            f.SaveToolStripButton.PerformClick()
+            f.LedgerLoad(SupplierID, Supplier)
             f.SaveToolStripButton.PerformClick()
             f.NewToolStripButton.PerformClick()
             f.txtInvNo.Text = "R" & Key
@@ -153,8 +158,9 @@ Public Class PurchaseTests
             o.txtInvNo.Text = "R" & Key
             AddItem(o, E, "1")
             o.SaveToolStripButton.PerformClick()
-            Assert.That(Boxes.Texts, [Is].EqualTo({"You must select a Party for Credit Purchase", "Please enter items to save", "You must select a Party for Purchase Order"}))
+            Assert.That(Boxes.Texts, [Is].EqualTo({"You must select a Party for Credit Purchase", "Credit Limit Exceeded !!!", "Please enter items to save", "You must select a Party for Purchase Order"}))
         End Using
+        GLimitCredit = False
         Assert.That(obj.isExist("SELECT [VchID] FROM [tblPurchase] WHERE [VchNo]='R" & Key & "'"), [Is].False)
     End Sub
 
@@ -210,9 +216,9 @@ Public Class PurchaseTests
         End While
     End Sub
 
-    Private Function NewSupplier(ByVal Name As String) As Integer
+    Private Function NewSupplier(ByVal Name As String, Optional ByVal CreditLimit As Double = 0) As Integer
         Dim ID As Integer = obj.GetMaxID("[LedgerID]", "[tblLedger]")
-        obj.ExecuteQuery("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[State],[GSTIN],[CreditLimit],[Active]) VALUES (" & ID & ",'" & Name & "','" & Name & "',11,'SUPPLIER','Cr','Kerala - 32','',0,'True')")
+        obj.ExecuteQuery("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[State],[GSTIN],[CreditLimit],[Active]) VALUES (" & ID & ",'" & Name & "','" & Name & "',11,'SUPPLIER','Cr','Kerala - 32',''," & CreditLimit & ",'True')")
         Return ID
     End Function
 
