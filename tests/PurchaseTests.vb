@@ -71,9 +71,8 @@ Public Class PurchaseTests
         Assert.That(obj.GetAmount("SELECT SUM([AmountC]) FROM [tblAccounts] WHERE [TrType]='Purchase' AND [DrLID]=" & SupplierID), [Is].EqualTo(1356))
 
         ' The new batch's stock shows on the sales form.
-        Dim s As frmSales = Forms.frmMain.MdiChildren.OfType(Of frmSales).LastOrDefault()
         Forms.frmMain.btnSales.PerformClick()
-        s = Forms.frmMain.MdiChildren.OfType(Of frmSales).Last()
+        Dim s As frmSales = Forms.frmMain.MdiChildren.OfType(Of frmSales).Last()
         s.grd.Cell(s.grd.Rows - 1, 2).SetFocus()
         s.grd.Cell(s.grd.Rows - 1, 2).Text = BatchA
         Assert.That(s.lblSOH.Text, [Is].EqualTo("10.00"))
