@@ -435,6 +435,114 @@ Partial Public Class frmHalfA4
     End Sub
 #End Region
 
+    Private Sub Box_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Box1.Click, Box2.Click, Box3.Click, Box4.Click, Box5.Click, Box6.Click, Box7.Click
+        Ctrl_Click(sender, e)
+    End Sub
+
+    Private Sub btnUpdate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate3.Click
+        Try
+            pbBox.Location = New Point(Convert.ToInt32(txtX3.Text), Convert.ToInt32(txtY3.Text))
+            pbBox.Width = Convert.ToInt32(txtWidth3.Text)
+            pbBox.Height = Convert.ToInt32(txtHeight3.Text)
+            pl.Refresh()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub btnPageUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPageUpdate.Click
+        Try
+            Call Ctrl_Settings()
+            pl.Refresh()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draws the page box and the footer line where pd_PrintPage prints them.
+    ''' </summary>
+    Private Sub pl_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pl.Paint
+        Try
+            Dim r As New Rectangle(Convert.ToInt32(txtMarginL.Text), Convert.ToInt32(txtMarginT.Text), Convert.ToInt32(txtMarginW.Text), Convert.ToInt32(txtMarginH.Text))
+            Using p As New Pen(Color.Gray)
+                p.DashStyle = Drawing2D.DashStyle.Dash
+                e.Graphics.DrawRectangle(p, r)
+                e.Graphics.DrawLine(p, r.Left, r.Bottom - Convert.ToInt32(txtFooterHeight.Text), r.Right, r.Bottom - Convert.ToInt32(txtFooterHeight.Text))
+            End Using
+        Catch ex As FormatException
+        End Try
+    End Sub
+
+    Private Sub tv_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tv.AfterSelect
+        NodeSelect(e.Node)
+    End Sub
+
+    Private Sub tv_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tv.NodeMouseClick
+        NodeSelect(e.Node)
+    End Sub
+
+    ''' <summary>
+    ''' A Header or Footer node makes its control, when checked, the one that can be dragged and
+    ''' clicked, and loads it for editing. A Detail node loads its column for editing.
+    ''' </summary>
+    Private Sub NodeSelect(ByVal TN As TreeNode)
+        If TN.Level <> 1 Then Exit Sub
+        If TN.Parent.Name = "Detail" Then
+            Index = dgv.Columns(TN.Name).Index
+            txtCaption1.Text = dgv.Columns(Index).HeaderText
+            txtWidth1.Text = dgv.Columns(Index).Width.ToString
+            cboAlignment.Text = "Left"
+            If dgv.Columns(Index).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter Then cboAlignment.Text = "Center"
+            If dgv.Columns(Index).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight Then cboAlignment.Text = "Right"
+            gbDetail.Visible = True
+            gbControl.Visible = False
+            gbLogo.Visible = False
+            gbBox.Visible = False
+        End If
+        If TN.Parent.Name = "Header" Or TN.Parent.Name = "Footer" Then
+            For Each c As Control In pl.Controls
+                If TypeOf c Is Label Or TypeOf c Is PictureBox Then
+                    RemoveHandler c.MouseDown, AddressOf startDrag
+                    RemoveHandler c.MouseMove, AddressOf whileDragging
+                    RemoveHandler c.MouseUp, AddressOf endDrag
+                    If TypeOf c Is Label Then RemoveHandler c.Click, AddressOf Ctrl_Click
+                    If c.Name = TN.Name And TN.Checked Then
+                        AddHandler c.MouseDown, AddressOf startDrag
+                        AddHandler c.MouseMove, AddressOf whileDragging
+                        AddHandler c.MouseUp, AddressOf endDrag
+                        If TypeOf c Is Label Then AddHandler c.Click, AddressOf Ctrl_Click
+                        c.BringToFront()
+                        Ctrl_Click(c, EventArgs.Empty)
+                    End If
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' KeyPreview is on, so F2 saves and Escape closes while a text box has focus.
+    ''' </summary>
+    Private Sub frmHalfA4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.F2 Then Call Save(sender, e)
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
+
+    Private Sub frmHalfA4_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        ' Centred in the main window; a print-only instance has no parent.
+        If Me.MdiParent Is Nothing Then Exit Sub
+        Me.Left = (Me.MdiParent.ClientSize.Width - Me.Width) / 2
+        Me.Top = (Me.MdiParent.ClientSize.Height - Me.Height) / 2
+    End Sub
+
+    Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+        Call Save(sender, e)
+    End Sub
+
+    Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
+        Call btnPreview_Click(sender, e)
+    End Sub
+
 #Region "Declaration"
 
 #End Region

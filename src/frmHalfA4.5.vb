@@ -21,6 +21,8 @@ Partial Public Class frmHalfA4
             pdlg.Width = 1000
             pdlg.Height = 700
             'Change the print button on the preview print dialog box to custom one
+            ' Mono's preview dialog has no ToolStrip there; its own print button prints the document.
+            If TypeOf pdlg.Controls(1) Is ToolStrip Then
             Dim btnPrint As New ToolStripButton()
             ' This assumes the preview dialog's second child control is its ToolStrip and that
             ' item 0 is the built-in print button. Its icon is copied before the button is removed
@@ -34,6 +36,7 @@ Partial Public Class frmHalfA4
             ' routine.
             CType(pdlg.Controls(1), ToolStrip).Items.RemoveAt(0)
             CType(pdlg.Controls(1), ToolStrip).Items.Insert(0, btnPrint)
+            End If
             Dim PrintDoc As PrintDocument = New PrintDocument()
             ' The preview shows whatever document PreparePrintDocument returns.
             PrintDoc = PreparePrintDocument()
@@ -79,7 +82,7 @@ Partial Public Class frmHalfA4
             Dim xmlDoc As New Xml.XmlDocument
             ' With no resolver, loading the file fetches no external DTDs or entities.
             xmlDoc.XmlResolver = Nothing
-            xmlDoc.Load(xmlPath)
+            xmlDoc.LoadXml(File.ReadAllText(xmlPath))
             Dim setN As Xml.XmlNodeList = xmlDoc.DocumentElement.SelectNodes("/WindowsPrint/Settings")
             For Each dNode As Xml.XmlNode In setN
                 Dim setC As Xml.XmlNodeList = dNode.ChildNodes
@@ -291,6 +294,95 @@ Partial Public Class frmHalfA4
 
             Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Loads the layout of the voucher type of _frm and shows that voucher in it. Must run before
+    ''' Print or PrintPreview; _Printer, when given, wins over the voucher form's printer.
+    ''' </summary>
+    Public Sub LoadWindow(ByVal _frm As Object, Optional ByVal _Printer As String = "")
+        frm = _frm
+        Printer = _Printer
+        ' Without a saved layout the company lines start from the company's own details.
+        If Not File.Exists(Path & "\" & frm.VchType & "_HalfA4Print.xml") Then
+            CompanyName.Text = GCompanyName
+            CompanyAddress.Text = GCompanyAddress
+            GSTIN.Text = "GSTIN - " & GCompanyGSTIN
+        End If
+        Call LoadTemplate()
+        Call TreeLoad()
+        SetValue(InvoiceNo, frm.txtInvNo.Text)
+        SetValue(InvoiceDate, Format(frm.dtpDate.Value, "dd-MM-yyyy"))
+        SetValue(MOP, frm.cboMOP.Text)
+        SetValue(BillType, frm.cboBillType.Text)
+        SetValue(State, frm.cboState.Text)
+        SetValue(PartyGSTIN, frm.txtPartyGSTIN.Text)
+        PartyDetails.Text = frm.txtParty.Text & vbCrLf & frm.txtAddress.Text
+        SetValue(BillAmount, frm.lblTotal.Text)
+        BillAmountInWords.Text = InWords(Val(frm.lblTotal.Text))
+        SetValue(SalesMan, frm.cboSalesMan.Text)
+        SetValue(CGST, frm.lblCGSTAmt.Text)
+        SetValue(SGST, frm.lblSGSTAmt.Text)
+        SetValue(IGST, frm.lblIGSTAmt.Text)
+        SetValue(Cess, frm.lblCessAmt.Text)
+        SetValue(OtherExpense, frm.txtOtherExpense.Text)
+        SetValue(Discount, frm.txtDiscount.Text)
+        SetValue(RoundOff, frm.txtRoundOff.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the value after the label's caption: "Invoice No :" becomes "Invoice No : 12". Save
+    ''' keeps only the caption.
+    ''' </summary>
+    Private Sub SetValue(ByVal lbl As Label, ByVal Value As String)
+        lbl.Text = lbl.Text.Split(":"c)(0) & ": " & Value
+    End Sub
+
+    Private Function PreparePrintDocument() As PrintDocument
+        Dim Document As New PrintDocument()
+        ' Resets the paging state kept by pd_PrintPage, so every print starts at the first item.
+        AddHandler Document.BeginPrint, Sub(s, e)
+                                            LineCount = 0
+                                            Lines = 0
+                                            PageNo = 0
+                                        End Sub
+        Dim MarginL As Integer = Convert.ToInt32(txtMarginL.Text)
+        Dim MarginT As Integer = Convert.ToInt32(txtMarginT.Text)
+        ' A4 in hundredths of an inch; the margin bounds are the layout's page box (Left, Top,
+        ' Width, Height).
+        Document.DefaultPageSettings.PaperSize = New PaperSize("A4", 827, 1169)
+        Document.DefaultPageSettings.Margins = New Margins(MarginL, Math.Max(0, 827 - MarginL - Convert.ToInt32(txtMarginW.Text)), MarginT, Math.Max(0, 1169 - MarginT - Convert.ToInt32(txtMarginH.Text)))
+        If frm.cboPrinter.Text <> "" Then Document.PrinterSettings.PrinterName = frm.cboPrinter.Text
+        If Printer <> "" Then Document.PrinterSettings.PrinterName = Printer
+        AddHandler Document.PrintPage, AddressOf pd_PageUnit
+        AddHandler Document.PrintPage, AddressOf pd_PrintPage
+        Return Document
+    End Function
+
+    ''' <summary>
+    ''' Mono's printer pages place text in points whatever the page unit, so there the page is
+    ''' drawn in points scaled back to hundredths of an inch (fonts come out at 72%).
+    ''' </summary>
+    Private Sub pd_PageUnit(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        Dim Document As PrintDocument = sender
+        If System.Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        If Document.PrintController IsNot Nothing AndAlso Document.PrintController.IsPreview Then Exit Sub
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
+    End Sub
+
+    Public Sub Print()
+        Try
+            Dim Document As PrintDocument = PreparePrintDocument()
+            Document.Print()
+            Document.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub PrintToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PrintToolStripButton.Click
+        Call Print()
     End Sub
 
 End Class

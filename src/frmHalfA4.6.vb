@@ -17,7 +17,7 @@ Partial Public Class frmHalfA4
         Dim File As String = Path & "\" & frm.VchType & "_HalfA4Print.xml"
         If System.IO.File.Exists(File) = True Then
             Dim load As New XmlDocument
-            load.Load(File)
+            load.LoadXml(System.IO.File.ReadAllText(File))
 
             '=====================================================Load Header====================================================
             Dim lists As XmlNodeList

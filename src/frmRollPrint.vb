@@ -1,13 +1,61 @@
-'TODO skeleton: written in full by its own issue
+Imports System.Drawing.Printing
+''' <summary>
+''' Thermal roll print of a voucher, read from the voucher form given to
+''' LoadWindow. The window shows the page and prints it.
+''' </summary>
 Public Class frmRollPrint
-    Inherits System.Windows.Forms.Form
+    Private Voucher As clsVoucherPrint
+    Private Printer As String = ""
+
     Public Sub LoadWindow(ByVal _frm As Object, ByVal _PrintScheme As String, ByVal _Printer As String)
-        'TODO skeleton
+        ' A 3 inch roll.
+        Voucher = New clsVoucherPrint(_frm, "Item|INa|17|L;Qty|Qty,QtyOut,QtyIn|6|R;Rate|Rat,SRat,PRate|8|R;Amount|NetAmt|9|R", 300, 7)
+        ' The voucher form's printer, unless the caller names one.
+        Printer = _frm.cboPrinter.Text
+        If _Printer <> "" Then Printer = _Printer
+        Me.Text = "Windows [" & _PrintScheme & "] Print"
     End Sub
+
+    Private Sub frmRollPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            ppc.Document = Voucher.Document(Printer)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
     Public Sub Print()
-        'TODO skeleton
+        Try
+            Using Doc As PrintDocument = Voucher.Document(Printer)
+                Doc.Print()
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
+
     Public Sub PrintPreview()
-        'TODO skeleton
+        Try
+            Using Doc As PrintDocument = Voucher.Document(Printer), dlg As New PrintPreviewDialog
+                dlg.Document = Doc
+                dlg.Width = 1000
+                dlg.Height = 700
+                dlg.ShowDialog()
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
+        Print()
+    End Sub
+
+    Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
+        PrintPreview()
+    End Sub
+
+    Private Sub frmRollPrint_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 End Class
