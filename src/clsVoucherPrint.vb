@@ -185,7 +185,7 @@ Public Class clsVoucherPrint
         Doc.DocumentName = frm.VchType & " " & Value("txtInvNo")
         If PrinterName <> "" Then Doc.PrinterSettings.PrinterName = PrinterName
         Dim Margin As Integer = If(PaperWidth < 827, 10, 50)
-        Dim Height As Integer = If(PaperWidth < 827, CInt(Rows.Count * LineHeight(100)) + 2 * Margin, 1169)
+        Dim Height As Integer = If(PaperWidth < 827, CInt(Rows.Count * LineHeight()) + 2 * Margin, 1169)
         Doc.DefaultPageSettings.PaperSize = New PaperSize("Voucher", PaperWidth, Height)
         Doc.DefaultPageSettings.Margins = New Margins(Margin, Margin, Margin, Margin)
         AddHandler Doc.BeginPrint, Sub(s, e) RowNo = 0
@@ -194,33 +194,40 @@ Public Class clsVoucherPrint
     End Function
 
     ''' <summary>
-    ''' The height of a row at Dpi dots per inch (72 gives points).
+    ''' The height of a row in hundredths of an inch.
     ''' </summary>
-    Private Function LineHeight(ByVal Dpi As Single) As Single
-        Return PrintFont.GetHeight(Dpi) * 1.2F
+    Private Function LineHeight() As Single
+        Return PrintFont.GetHeight(100) * 1.2F
     End Function
 
     ''' <summary>
-    ''' Draws the rows from RowNo that fit the page. Drawn in points, at points (Mono's printer
-    ''' pages place text in points and drop text given a layout rectangle).
+    ''' Draws the rows from RowNo that fit the page, in hundredths of an inch. Printer pages are
+    ''' drawn in points scaled back, with the font enlarged to match: Mono places text in points
+    ''' there whatever the unit. Text is drawn at a point, as Mono drops text given a rectangle.
     ''' </summary>
     Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Dim g As Graphics = e.Graphics
-        g.PageUnit = GraphicsUnit.Point
-        Dim Left As Single = e.MarginBounds.Left * 0.72F
-        Dim Right As Single = e.MarginBounds.Right * 0.72F
-        Dim Bottom As Single = e.MarginBounds.Bottom * 0.72F
-        Dim Y As Single = e.MarginBounds.Top * 0.72F
+        Dim Doc As PrintDocument = sender
+        Dim FontScale As Single = 1
+        If Doc.PrintController Is Nothing OrElse Not Doc.PrintController.IsPreview Then
+            g.PageUnit = GraphicsUnit.Point
+            g.ScaleTransform(0.72F, 0.72F)
+            FontScale = 1 / 0.72F
+        End If
+        Dim Left As Single = e.MarginBounds.Left
+        Dim Right As Single = e.MarginBounds.Right
+        Dim Y As Single = e.MarginBounds.Top
         Dim Unit As Single = (Right - Left) / Width
-        Using Bold As New Font(PrintFont, FontStyle.Bold)
-            Dim h As Single = LineHeight(72)
+        Dim h As Single = LineHeight()
+        Using Normal As New Font(PrintFont.FontFamily, PrintFont.SizeInPoints * FontScale, FontStyle.Regular, GraphicsUnit.Point),
+              Bold As New Font(Normal, FontStyle.Bold)
             Do While RowNo < Rows.Count
-                If Y + h > Bottom Then Exit Do
+                If Y + h > e.MarginBounds.Bottom Then Exit Do
                 Dim r As Row = Rows(RowNo)
                 If r.Kind = "-" Then
                     g.DrawLine(Pens.Black, Left, Y + h / 2, Right, Y + h / 2)
                 Else
-                    Dim f As Font = If(r.Bold, Bold, PrintFont)
+                    Dim f As Font = If(r.Bold, Bold, Normal)
                     For Each c In Place(r)
                         Dim w As Single = g.MeasureString(c.Item1, f).Width
                         Dim x As Single = If(c.Item2 < 0, (Left + Right - w) / 2, Left + c.Item2 * Unit - If(c.Item3, w, 0))

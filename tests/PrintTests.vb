@@ -117,4 +117,25 @@ Public Class PrintTests
             File.Delete(FileName)
         End Try
     End Sub
+    <Test>
+    Public Sub PrintManagerCopiesTemplateToAnotherVoucherType()
+        Dim Folder As String = Application.StartupPath & "\Resources\" & GCompanyCode
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(Folder & "\Sales_ThermalWSPrint.xml", "<WindowsPrint>" & InvNo & "</WindowsPrint>")
+        Forms.frmMain.PrintManagerToolStripMenuItem.PerformClick()
+        With Forms.frmPrintManager
+            .chkCopy.Checked = True
+            .cboScheme.Text = "Thermal Print"
+            .cboVchType.Text = "Sales"
+            .cboDestVchType.Text = "Purchase"
+            Using Boxes As New MessageBoxes
+                .btnCopy.PerformClick()
+                Assert.That(Boxes.Texts, [Is].EqualTo({"Print Template Copied"}))
+            End Using
+            .Close()
+        End With
+        Assert.That(File.ReadAllText(Folder & "\Purchase_ThermalWSPrint.xml"), Does.Contain(InvNo))
+        File.Delete(Folder & "\Sales_ThermalWSPrint.xml")
+        File.Delete(Folder & "\Purchase_ThermalWSPrint.xml")
+    End Sub
 End Class
