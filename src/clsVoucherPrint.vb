@@ -21,7 +21,7 @@ Public Class clsVoucherPrint
     Private Titles() As String
     Private Widths() As Integer
     Private Rights() As Boolean
-    Public Width As Integer
+    Private Width As Integer
     Private PrintFont As Font
     Private PaperWidth As Integer
     Private RowNo As Integer
@@ -127,7 +127,8 @@ Public Class clsVoucherPrint
     End Function
 
     ''' <summary>
-    ''' The cells of a row placed in Width characters: (text, first character, right aligned).
+    ''' The cells of a row placed in Width characters: (text, the character it starts at, or ends
+    ''' at when right aligned, -1 when centred; right aligned).
     ''' </summary>
     Private Function Place(ByVal r As Row) As List(Of Tuple(Of String, Integer, Boolean))
         Dim p As New List(Of Tuple(Of String, Integer, Boolean))

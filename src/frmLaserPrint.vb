@@ -1,7 +1,7 @@
 Imports System.Drawing.Printing
 ''' <summary>
-''' A4 laser print of a voucher with its GST split, read from the voucher form given to
-''' LoadWindow. The window shows the page and prints it.
+''' A4 laser print of a voucher with its GST split, read from the voucher form given to LoadWindow.
+''' The window shows the page and prints it.
 ''' </summary>
 Public Class frmLaserPrint
     Private Voucher As clsVoucherPrint
@@ -13,14 +13,8 @@ Public Class frmLaserPrint
         Printer = _frm.cboPrinter.Text
         If _Printer <> "" Then Printer = _Printer
         Me.Text = "Windows [" & _PrintScheme & "] Print"
-    End Sub
-
-    Private Sub frmLaserPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Try
-            ppc.Document = Voucher.Document(Printer)
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        ' The page shown in the window; Print makes its own for the printer.
+        ppc.Document = Voucher.Document("")
     End Sub
 
     Public Sub Print()

@@ -1,7 +1,7 @@
 Imports System.Drawing.Printing
 ''' <summary>
-''' Thermal roll print of a voucher, read from the voucher form given to
-''' LoadWindow. The window shows the page and prints it.
+''' Thermal roll print of a voucher, read from the voucher form given to LoadWindow. The window
+''' shows the page and prints it.
 ''' </summary>
 Public Class frmRollPrint
     Private Voucher As clsVoucherPrint
@@ -14,14 +14,8 @@ Public Class frmRollPrint
         Printer = _frm.cboPrinter.Text
         If _Printer <> "" Then Printer = _Printer
         Me.Text = "Windows [" & _PrintScheme & "] Print"
-    End Sub
-
-    Private Sub frmRollPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Try
-            ppc.Document = Voucher.Document(Printer)
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        ' The page shown in the window; Print makes its own for the printer.
+        ppc.Document = Voucher.Document("")
     End Sub
 
     Public Sub Print()

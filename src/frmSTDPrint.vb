@@ -15,14 +15,8 @@ Public Class frmSTDPrint
         Printer = _frm.cboPrinter.Text
         If _Printer <> "" Then Printer = _Printer
         Me.Text = "Windows [" & _PrintScheme & "] Print"
-    End Sub
-
-    Private Sub frmSTDPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Try
-            ppc.Document = Voucher.Document(Printer)
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        ' The page shown in the window; Print makes its own for the printer.
+        ppc.Document = Voucher.Document("")
     End Sub
 
     Public Sub Print()
