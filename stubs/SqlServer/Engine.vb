@@ -141,6 +141,8 @@ Friend Class Session
     Private ConnDb As String
     Private ReadOnly Attached As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private Shared TranIds As Long
+    ''' <summary>True once the client has sent an attention: the request stops at the next statement.</summary>
+    Public Attention As Func(Of Boolean) = Function() False
 
     ' ---- connection ----
 
@@ -214,6 +216,7 @@ Friend Class Session
     Private Sub RunList(ByVal stmts As List(Of Stmt), ByVal sc As Scope)
         For Each st In stmts
             If sc.Returned Then Exit For
+            If Attention() Then Throw New SqlError(0, "Operation cancelled by user.")
             Select Case st.Kind
                 Case "block" : RunList(st.Body, sc)
                 Case "if"

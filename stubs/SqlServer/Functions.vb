@@ -50,7 +50,7 @@ Module Dates
     End Function
 
     Public Function CompareText(ByVal a As String, ByVal b As String) As Integer
-        Return CultureInfo.InvariantCulture.CompareInfo.Compare(a.TrimEnd(" "c), b.TrimEnd(" "c), CompareOptions.IgnoreCase)
+        Return String.Compare(a.TrimEnd(" "c), b.TrimEnd(" "c), StringComparison.OrdinalIgnoreCase)
     End Function
 End Module
 

@@ -238,7 +238,7 @@ Friend Module TSqlText
                     Dim goesOn = False
                     Select Case u
                         Case "SELECT"
-                            goesOn = (first = "INSERT" AndAlso Not sawRows) OrElse prev.IsWord("UNION", "ALL", "EXCEPT", "INTERSECT")
+                            goesOn = ((first = "INSERT" OrElse first = "WITH") AndAlso Not sawRows) OrElse prev.IsWord("UNION", "ALL", "EXCEPT", "INTERSECT")
                             sawRows = True
                         Case "SET"
                             goesOn = (first = "UPDATE" AndAlso Not sawSet) OrElse first = "ALTER"

@@ -186,10 +186,22 @@ Friend Class TdsConnection
     Private PacketId As Byte
     Private ReadOnly Sess As New Session
 
+    Private Attention As Boolean
+
     Public Sub New(ByVal c As TcpClient)
         Client = c
         S = c.GetStream()
+        Sess.Attention = AddressOf Attended
     End Sub
+
+    ''' <summary>Whether the client has sent an attention during the current request.</summary>
+    Private Function Attended() As Boolean
+        If Not Attention AndAlso Client.Available >= 8 Then
+            Dim t As Byte, st As Byte
+            Attention = ReadMessage(t, st) Is Nothing OrElse t = 6
+        End If
+        Return Attention
+    End Function
 
     Private Function ReadFull(ByVal n As Integer) As Byte()
         Dim b(n - 1) As Byte
@@ -257,6 +269,7 @@ Friend Class TdsConnection
                             r.Env(18, New Byte() {}, New Byte() {})
                         End If
                         Sess.Out = r
+                        Attention = False
                         Try
                             If type = &H1 Then
                                 Dim text = Encoding.Unicode.GetString(msg, SkipHeaders(msg), msg.Length - SkipHeaders(msg))
@@ -274,6 +287,7 @@ Friend Class TdsConnection
                         Finally
                             Sess.EndRequest()
                         End Try
+                        If Attention Then r.Done(-1, 0, &H20)
                         Send(r.Finish())
                 End Select
             Loop
