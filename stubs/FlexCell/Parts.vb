@@ -253,13 +253,13 @@ End Class
 
 ''' <summary>A line printed and exported above the grid.</summary>
 Public Class ReportTitle
-    Public Property Text As String
-    Public Property Font As Font
-    Public Property Alignment As HorizontalAlignment
-    Public Property Color As Color
-    Public Property Visible As Boolean
+    Friend ReadOnly Text As String
+    Friend ReadOnly Font As Font
+    Friend ReadOnly Alignment As HorizontalAlignment
+    Friend ReadOnly Color As Color
+    Friend ReadOnly Visible As Boolean
     ''' <summary>Space left above the title, in hundredths of an inch when printed.</summary>
-    Public Property Offset As Integer
+    Friend ReadOnly Offset As Integer
 
     Public Sub New(text As String, font As Font, alignment As HorizontalAlignment, color As Color, visible As Boolean, offset As Integer)
         Me.Text = text : Me.Font = font : Me.Alignment = alignment
