@@ -171,7 +171,7 @@ Friend Class Session
     End Sub
 
     Private Sub Release()
-        If TranCount > 0 Then Throw New SqlError(3701, "The operation cannot be performed inside a transaction.")
+        If TranCount > 0 Then Throw New SqlError(226, "The statement is not allowed within a multi-statement transaction.")
         EndRequest()
     End Sub
 

@@ -1,6 +1,7 @@
-' A stand-in for SQL Server, for this program only (not a general server). It answers Mono's
-' SqlClient over TDS 7.4 on 127.0.0.1 and runs the T-SQL this program sends on SQLite, one file per
-' database, keeping the SQL Server rules the program relies on.
+' A stand-in for SQL Server, for this program only (not a general server), written from the
+' program's SqlClient calls and the T-SQL it sends. It answers Mono's SqlClient over TDS 7.4 on
+' 127.0.0.1 and runs that T-SQL on SQLite, one file per database, keeping the SQL Server rules the
+' program relies on.
 '   mono SqlServer.exe <port> <dataFolder> [-v NAME=value ...] [-i script.sql ...]
 ' The -i scripts run, like sqlcmd, only while the data folder holds no database yet.
 Imports System.Net

@@ -282,8 +282,10 @@ Friend Class TdsConnection
                             End If
                         Catch ex As SqlError
                             r.Error(ex.Number, ex.Message, ex.Class)
+                            If type = &H3 Then r.Done(-1, &HE0, 2, &HFE)
                         Catch ex As Exception
                             r.Error(50000, ex.Message)
+                            If type = &H3 Then r.Done(-1, &HE0, 2, &HFE)
                         Finally
                             Sess.EndRequest()
                         End Try
