@@ -5,7 +5,7 @@ Partial Public Class frmSales
     ''' Each scheme is tested on its own against the exact combo text, case included. Text that
     ''' matches no scheme prints nothing.
     ''' </summary>
-    Public Sub Print() Handles PrintToolStripButton.Click
+    Public Sub Print()
         If cboPrintScheme.Text = "STANDARD" Then
             Dim fobj As New frmSTDPrint
             fobj.LoadWindow(Me, "STANDARD", "")
