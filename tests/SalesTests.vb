@@ -60,6 +60,8 @@ Public Class SalesTests
 
         f.btnPrev.PerformClick()
         Assert.That({f.txtInvNo.Text, f.grd.Cell(1, 4).Text, f.grd.Cell(2, 4).Text, f.lblTotal.Text}, [Is].EqualTo({InvNo, "A" & Tag, "B" & Tag, "384.00"}))
+        f.btnNext.PerformClick()
+        Assert.That({f.grd.Rows, f.EditMode}, [Is].EqualTo({2, False}))
     End Sub
 
     <Test>
@@ -139,7 +141,7 @@ Public Class SalesTests
     End Sub
 
     <Test>
-    Public Sub UnregisteredCopySavesAHundredBillsOfAType()
+    Public Sub UnregisteredCopyRefusesTheHundredAndFirstBillOfAType()
         IsRegistered = False : AdvancedSearch = False
         Dim First As Integer = db.GetMaxID("InvId", "tblSales") + 1000
         Dim Have As Integer = db.GetCount("SELECT COUNT(*) FROM [tblSales] WHERE [VchType]='Quotation'")
