@@ -119,8 +119,9 @@ CREATE TABLE [tblAccounts] ([AccountID] [int] NULL,[VchId] [int] NULL,[VchNo] [v
     [Narration] [varchar](500) NULL,[Set] [int] NULL)
 CREATE TABLE [tblAccountsVoucher] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[AN] [int] NULL,
     [VchType] [varchar](20) NULL,[VchDate] [datetime] NULL,[Ledger] [varchar](100) NULL,[Amount] [money] NULL,
-    [SalesMan] [varchar](50) NULL,[Narration] [varchar](500) NULL)
-CREATE TABLE [tblAccountsVoucherDetails] ([VchId] [int] NULL)
+    [SalesMan] [varchar](50) NULL,[Narration] [varchar](500) NULL,[LedgerID] [int] NULL,[AccLedgerID] [int] NULL,
+    [SalesManID] [int] NULL)
+CREATE TABLE [tblAccountsVoucherDetails] ([VchId] [int] NULL,[SlNo] [int] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblJournal] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[AN] [int] NULL,[VchType] [varchar](20) NULL,
     [VchDate] [datetime] NULL,[Amount] [money] NULL,[Narration] [varchar](500) NULL)
 CREATE TABLE [tblJournalDetails] ([VchId] [int] NULL)

@@ -1,0 +1,64 @@
+Imports System.Windows.Forms
+
+<TestFixture>
+Public Class AccountsTests
+    Private ReadOnly obj As New clsdbConnect("")
+
+    <OneTimeSetUp>
+    Public Sub Start()
+        Using New MessageBoxes
+            Login()
+        End Using
+        Forms.frmMain.Show()
+    End Sub
+
+    Private Function NewLedger(ByVal Name As String, ByVal Group As Integer) As Integer
+        Dim ID As Integer = obj.GetMaxID("[LedgerID]", "[tblLedger]")
+        obj.ExecuteQuery("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[Active]) VALUES (" & ID & ",'" & Name & "','" & Name & "'," & Group & ",'True')")
+        Return ID
+    End Function
+
+    ''' <summary>Opens a voucher the way the main window's menu does.</summary>
+    Private Function Open(Of T As Form)(ByVal Item As ToolStripMenuItem) As T
+        Item.PerformClick()
+        Return Forms.frmMain.MdiChildren.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>Saves with F2 and returns the messages it showed.</summary>
+    Private Function Save(ByVal f As Form) As List(Of String)
+        Using b As New MessageBoxes
+            f.GetType().GetMethod("Save", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+            Return b.Texts
+        End Using
+    End Function
+
+    ''' <summary>The balance the party search lists for a customer or supplier.</summary>
+    Private Function PartyBalance(ByVal Party As String, ByVal Name As String) As Double
+        Dim s As frmPartySearch = Forms.frmPartySearch
+        s.LoadWindow(Party)
+        s.chkBalance.Checked = True
+        s.txtItem.Text = Name
+        s.btnSearch.PerformClick()
+        s.bw.RunWorkerAsync()
+        While s.bw.IsBusy OrElse s.dgv.Rows.Count = 0
+            Application.DoEvents()
+        End While
+        Return CDbl(s.dgv.Rows(0).Cells("Balance").Value)
+    End Function
+
+    <Test>
+    Public Sub ReceiptFromCustomerLowersItsBalanceAndReloads()
+        NewLedger("RECEIPT CUSTOMER", 10)
+        Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.RecieptToolStripMenuItem)
+        f.cboLedger.Text = "RECEIPT CUSTOMER"
+        f.txtAmount.Text = "500"
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Assert.That(PartyBalance("Customer", "RECEIPT CUSTOMER"), [Is].EqualTo(-500))
+        Dim g As New frmAccounts
+        g.LoadWindow("Receipt", True, obj.GetID("SELECT MAX([VchId]) FROM [tblAccountsVoucher] WHERE [VchType]='Receipt'"))
+        g.Show()
+        Assert.That({g.cboLedger.Text, g.cboAccount.Text, g.txtAmount.Text}, [Is].EqualTo({"RECEIPT CUSTOMER", "CASH", "500"}))
+        g.Close()
+    End Sub
+End Class
