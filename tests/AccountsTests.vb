@@ -32,6 +32,17 @@ Public Class AccountsTests
         End Using
     End Function
 
+    ''' <summary>A ledger's balance as the ledger report sums it.</summary>
+    Private Function Balance(ByVal LedgerID As Integer) As Double
+        Return obj.GetAmount("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [DrLID]=" & LedgerID)
+    End Function
+
+    Private Sub Line(ByVal grd As FlexCell.Grid, ByVal Row As Integer, ByVal Ledger As String, ByVal Debit As String, ByVal Credit As String)
+        grd.Cell(Row, 2).Text = Ledger
+        grd.Cell(Row, 3).Text = Debit
+        grd.Cell(Row, 4).Text = Credit
+    End Sub
+
     ''' <summary>The balance the party search lists for a customer or supplier.</summary>
     Private Function PartyBalance(ByVal Party As String, ByVal Name As String) As Double
         Dim s As frmPartySearch = Forms.frmPartySearch
@@ -60,5 +71,34 @@ Public Class AccountsTests
         g.Show()
         Assert.That({g.cboLedger.Text, g.cboAccount.Text, g.txtAmount.Text}, [Is].EqualTo({"RECEIPT CUSTOMER", "CASH", "500"}))
         g.Close()
+    End Sub
+
+    <Test>
+    Public Sub JournalBetweenTwoLedgersBalancesAndReloads()
+        Dim A As Integer = NewLedger("JOURNAL DEBIT", 6), B As Integer = NewLedger("JOURNAL CREDIT", 5)
+        Dim f As frmJournal = Open(Of frmJournal)(Forms.frmMain.JournalToolStripMenuItem)
+        Line(f.grd, 1, "JOURNAL DEBIT", "300", "")
+        Line(f.grd, 2, "JOURNAL CREDIT", "", "300")
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Dim ID As Integer = obj.GetID("SELECT MAX([VchId]) FROM [tblJournal] WHERE [VchType]='Journal'")
+        Assert.That({Balance(A), Balance(B)}, [Is].EqualTo({300, -300}))
+        Assert.That(obj.GetAmount("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [TrType]='Journal' AND [VchId]=" & ID), [Is].EqualTo(0))
+        Dim g As New frmJournal
+        g.LoadWindow("Journal", True, ID)
+        g.Show()
+        Assert.That({g.grd.Cell(1, 2).Text, g.grd.Cell(2, 2).Text, g.lblDebit.Text, g.lblCredit.Text}, [Is].EqualTo({"JOURNAL DEBIT", "JOURNAL CREDIT", "300.00", "300.00"}))
+        g.Close()
+    End Sub
+
+    <Test>
+    Public Sub ContraMovesCashToBank()
+        Dim Cash As Double = Balance(LI.Cash), Bank As Double = Balance(LI.Bank)
+        Dim f As frmJournal = Open(Of frmJournal)(Forms.frmMain.ContraToolStripMenuItem)
+        Line(f.grd, 1, "BANK", "200", "")
+        Line(f.grd, 2, "CASH", "", "200")
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Assert.That({Balance(LI.Cash) - Cash, Balance(LI.Bank) - Bank}, [Is].EqualTo({-200, 200}))
     End Sub
 End Class

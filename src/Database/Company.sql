@@ -124,7 +124,8 @@ CREATE TABLE [tblAccountsVoucher] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL
 CREATE TABLE [tblAccountsVoucherDetails] ([VchId] [int] NULL,[SlNo] [int] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblJournal] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[AN] [int] NULL,[VchType] [varchar](20) NULL,
     [VchDate] [datetime] NULL,[Amount] [money] NULL,[Narration] [varchar](500) NULL)
-CREATE TABLE [tblJournalDetails] ([VchId] [int] NULL)
+CREATE TABLE [tblJournalDetails] ([VchId] [int] NULL,[SlNo] [int] NULL,[LedgerID] [int] NULL,[Ledger] [varchar](100) NULL,
+    [Debit] [money] NULL,[Credit] [money] NULL)
 CREATE TABLE [tblProduction] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[VchDate] [datetime] NULL,
     [QtyIN] [float] NULL,[QtyOut] [float] NULL,[SalesMan] [varchar](50) NULL,[Amount] [money] NULL,
     [Narration] [varchar](500) NULL)
