@@ -121,7 +121,7 @@ Public Class frmAccounts
         MoveTo("SELECT MIN([VchId]) FROM [tblAccountsVoucher] WHERE [VchType]=@p0 AND [VchId]>@p1")
     End Sub
 
-    Private Sub cboLedger_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLedger.TextChanged
+    Private Sub cboLedger_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLedger.TextChanged, cboLedger.SelectedIndexChanged
         Dim LID As Integer = LedgerID(cboLedger)
         If LID = 0 Then Exit Sub
         Dim Bal As Object = Table("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [DrLID]=@p0 AND NOT ([TrType]=@p1 AND [VchId]=@p2)", LID, VchType, RefId).Rows(0)(0)

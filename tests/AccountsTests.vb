@@ -101,4 +101,85 @@ Public Class AccountsTests
         f.Close()
         Assert.That({Balance(LI.Cash) - Cash, Balance(LI.Bank) - Bank}, [Is].EqualTo({-200, 200}))
     End Sub
+
+    <Test>
+    Public Sub PaymentToSupplierLowersWhatIsOwed()
+        NewLedger("PAYMENT SUPPLIER", 11)
+        Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.PaymentToolStripMenuItem)
+        f.cboLedger.Text = "PAYMENT SUPPLIER"
+        f.cboAccount.Text = "BANK"
+        f.txtAmount.Text = "400"
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Assert.That(PartyBalance("Supplier", "PAYMENT SUPPLIER"), [Is].EqualTo(-400))
+    End Sub
+
+    <Test>
+    Public Sub BillWiseReceiptSettlesPartOfACreditBill()
+        Dim Cust As Integer = NewLedger("BILLWISE CUSTOMER", 10)
+        Dim Inv As Integer = obj.GetMaxID("[InvId]", "[tblSales]")
+        obj.ExecuteQuery("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType],[MOP],[LedgerId],[Party],[BillAmt],[Cancelled]) VALUES (" & Inv & ",'BW" & Inv & "','" & LoginDate & "','Sales','Credit'," & Cust & ",'BILLWISE CUSTOMER',1000,'False')")
+        BillWise = True
+        Try
+            Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.RecieptToolStripMenuItem)
+            f.cboLedger.Text = "BILLWISE CUSTOMER"
+            Assert.That({f.grd.Rows, Val(f.grd.Cell(1, 5).Text)}, [Is].EqualTo({2, 1000}))
+            f.grd.Cell(1, 6).Text = "250"
+            Assert.That(f.txtAmount.Text, [Is].EqualTo("250"))
+            Assert.That(Save(f), [Is].Empty)
+            Dim d As DataTable = obj.GetDataTable("SELECT [InvId],[InvNo],[BillAmt],[Amount] FROM [tblAccountsVoucherDetails] WHERE [InvId]=" & Inv)
+            Assert.That(d.Rows(0).ItemArray.Select(Function(v) Val(v.ToString.Replace("BW", ""))), [Is].EqualTo({Inv, Inv, 1000, 250}))
+            f.cboLedger.Text = "BILLWISE CUSTOMER"
+            Assert.That(Val(f.grd.Cell(1, 5).Text), [Is].EqualTo(750))
+            f.Close()
+        Finally
+            BillWise = False
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub ProductionTurnsRawItemsIntoFinishedStockAndReloads()
+        Dim Items As New List(Of Integer)
+        For Each Code As String In {"PROD RAW A", "PROD RAW B", "PROD FINISHED"}
+            Dim ID As Integer = obj.GetMaxID("[ItemID]", "[tblItemMaster]")
+            obj.ExecuteQuery("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[PRate],[SRate],[MRP],[CRate],[ItemType],[Active]) VALUES (" & ID & ",'" & Code & "','" & Code & "',10,15,20,10,'STOCK ITEM','True')")
+            Items.Add(ID)
+        Next
+        Dim f As frmProduction = Open(Of frmProduction)(Forms.frmMain.ProductionToolStripMenuItem)
+        f.grdRaw.Cell(1, 2).Text = "PROD RAW A"
+        f.grdRaw.Cell(1, 4).Text = "2"
+        f.grdRaw.Cell(2, 2).Text = "PROD RAW B"
+        f.grdRaw.Cell(2, 4).Text = "3"
+        f.grdFinished.Cell(1, 2).Text = "PROD FINISHED"
+        f.grdFinished.Cell(1, 4).Text = "1"
+        f.grdFinished.Cell(1, 5).Text = "50"
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Dim Stock = Items.Select(Function(i) obj.GetAmount("SELECT SUM([QtyIN])-SUM([QtyOut]) FROM [tblStockHistory] WHERE [ItemID]=" & i))
+        Assert.That(Stock, [Is].EqualTo({-2, -3, 1}))
+        Dim g As New frmProduction
+        g.LoadWindow("Production", True, obj.GetID("SELECT MAX([VchId]) FROM [tblProduction]"))
+        g.Show()
+        Assert.That({g.grdRaw.Cell(2, 2).Text, g.grdFinished.Cell(1, 2).Text, g.lblQtyOut.Text, g.lblAmount.Text}, [Is].EqualTo({"PROD RAW B", "PROD FINISHED", "5", "50.00"}))
+        g.Close()
+    End Sub
+
+    <Test>
+    Public Sub VoucherWithoutLedgerOrAmountIsRefused()
+        Dim Rows As Integer = obj.GetCount("SELECT COUNT(*) FROM [tblAccounts]")
+        Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.PaymentToolStripMenuItem)
+        f.txtAmount.Text = "100"
+        Assert.That(Save(f), [Is].EqualTo({"Select the Ledger from the list"}))
+        f.cboLedger.Text = "<GENERAL SUPPLIER>"
+        f.txtAmount.Text = ""
+        Assert.That(Save(f), [Is].EqualTo({"Amount should be greater than zero"}))
+        f.Close()
+        Dim j As frmJournal = Open(Of frmJournal)(Forms.frmMain.JournalToolStripMenuItem)
+        Line(j.grd, 1, "NO SUCH LEDGER", "100", "")
+        Assert.That(Save(j), [Is].EqualTo({"Select the Ledger from the list"}))
+        Line(j.grd, 1, "CASH", "100", "")
+        Assert.That(Save(j), [Is].EqualTo({"Debit and Credit totals should be equal"}))
+        j.Close()
+        Assert.That(obj.GetCount("SELECT COUNT(*) FROM [tblAccounts]"), [Is].EqualTo(Rows))
+    End Sub
 End Class

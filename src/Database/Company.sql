@@ -133,7 +133,8 @@ CREATE TABLE [tblSalesItem] ([VchId] [int] NULL,[SlNo] [int] NULL,[BatchId] [int
     [ItemID] [int] NULL,[ItemCode] [nvarchar](50) NULL,[ItemName] [nvarchar](100) NULL,[Qty] [float] NULL,
     [PRate] [float] NULL,[CRate] [float] NULL,[SRate] [float] NULL,[MRP] [float] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblPurchaseItem] ([VchId] [int] NULL,[ItemID] [int] NULL,[ItemCode] [nvarchar](50) NULL,
-    [ItemName] [nvarchar](100) NULL,[BatchCode] [varchar](50) NULL)
+    [ItemName] [nvarchar](100) NULL,[BatchCode] [varchar](50) NULL,[SlNo] [int] NULL,[BatchId] [int] NULL,[Qty] [float] NULL,
+    [PRate] [float] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblService] ([VchId] [int] NULL)
 CREATE TABLE [tblServiceDetails] ([VchId] [int] NULL)
 GO
