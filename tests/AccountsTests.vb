@@ -182,4 +182,18 @@ Public Class AccountsTests
         j.Close()
         Assert.That(obj.GetCount("SELECT COUNT(*) FROM [tblAccounts]"), [Is].EqualTo(Rows))
     End Sub
+
+    <Test>
+    Public Sub DeletingAVoucherRemovesAllItWrote()
+        NewLedger("DELETED CUSTOMER", 10)
+        Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.RecieptToolStripMenuItem)
+        f.cboLedger.Text = "DELETED CUSTOMER"
+        f.txtAmount.Text = "75"
+        Assert.That(Save(f), [Is].Empty)
+        f.Close()
+        Dim ID As Integer = obj.GetID("SELECT MAX([VchId]) FROM [tblAccountsVoucher]")
+        Assert.That(obj.SP_TransDelete(4, ID, "Receipt"), [Is].True)
+        Assert.That({"tblAccountsVoucher", "tblAccountsVoucherDetails"}.Select(Function(t) obj.GetCount("SELECT COUNT(*) FROM [" & t & "] WHERE [VchId]=" & ID)), [Is].EqualTo({0, 0}))
+        Assert.That(obj.GetCount("SELECT COUNT(*) FROM [tblAccounts] WHERE [TrType]='Receipt' AND [VchId]=" & ID), [Is].EqualTo(0))
+    End Sub
 End Class
