@@ -13,7 +13,6 @@ Public Class SalesTests
 
     <OneTimeSetUp>
     Public Sub StartProgram()
-        Trader.My.MySettings.Default.DataSource = DataSource
         Forms.frmMain.Show()
         Forms.frmLogin.Hide()
         Login()

@@ -37,6 +37,7 @@ Public Class TestServer
         If Not Ready.WaitOne(60000) Then Throw New Exception("The SQL Server stand-in did not start")
         Environment.CurrentDirectory = Folder
         DataSource = "127.0.0.1," & Port
+        Trader.My.MySettings.Default.DataSource = DataSource
     End Sub
 
     <OneTimeTearDown>
