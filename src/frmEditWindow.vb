@@ -1531,7 +1531,7 @@ Public Class frmEditWindow
                     frm.Show()
                     frm.Activate()
                 Case "Purchase"
-                    Dim frm As New frmStockJournal
+                    Dim frm As New frmPurchase
                     frm.MdiParent = frmMain
                     frm.LoadWindow("Purchase", False, 0)
                     frm.Show()
