@@ -189,14 +189,9 @@ Partial Public Class frmMain
     ''' A Boolean field starts as False until code assigns it.
     ''' </summary>
     Dim IL As Boolean
-    ''' <summary>
-    ''' The title before a login appends the company to it; Logoff puts it back.
-    ''' </summary>
-    Dim Title As String
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DataSource = My.Settings.DataSource
-        Title = Text
         mnuMain.Enabled = False
         StatusStrip.Enabled = False
         frmLogin.Show(Me)
@@ -414,7 +409,8 @@ Partial Public Class frmMain
         mnuMain.Enabled = False
         StatusStrip.Enabled = False
         plMenu.Enabled = False
-        Text = Title
+        ' The login appended the company and year to the title; the next login appends them again.
+        Text = Text.Remove(Text.IndexOf(" ["))
         frmLogin.Show(Me)
     End Sub
 

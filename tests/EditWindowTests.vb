@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -181,6 +182,46 @@ Public Class EditWindowTests
         Assert.That(Reason, [Is].EqualTo(CloseReason.ApplicationExitCall))
     End Sub
 
+    <Test>
+    Public Sub GridPrintsPreviewsAndGoesToExcelAndPdf()
+        ' A number short enough for the printed column.
+        Dim InvNo As String = "X" & Tag.Substring(3)
+        Voucher("tblSales", "Sales", InvNo, "2026-05-10")
+        Dim w As frmEditWindow = OpenWindow()
+        Pick(w, "Sales")
+        Dim Xls As String = Path.Combine(Environment.CurrentDirectory, Tag & ".xls"), Pdf As String = Path.ChangeExtension(Xls, ".pdf")
+        SaveAs(w.ExcelToolStrip, "Excel", Xls)
+        Using fs As FileStream = File.OpenRead(Xls)
+            Assert.That(New NPOI.HSSF.UserModel.HSSFWorkbook(fs).GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue, [Is].EqualTo(InvNo))
+        End Using
+        SaveAs(w.PDFToolStrip, "pdf", Pdf)
+        Assert.That(File.ReadAllText(Pdf), Does.StartWith("%PDF").And.Contain("/Count 1"))
+
+        Dim Shown As Boolean
+        Using Watch As New Timer With {.Interval = 100}
+            AddHandler Watch.Tick, Sub()
+                                       For Each f In Application.OpenForms.OfType(Of PrintPreviewDialog).ToList() : Shown = True : f.Close() : Next
+                                   End Sub
+            Watch.Start()
+            Assert.That(Press(w.PrintPreviewToolStripButton), [Is].Empty)
+        End Using
+        Assert.That(Shown, "preview")
+
+        Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Directory.CreateDirectory(Folder)
+        Dim Old As New HashSet(Of String)(Directory.GetFiles(Folder, "*.pdf"))
+        Assert.That(Press(w.PrintToolStripButton), [Is].Empty)
+        Dim Till As Date = Now.AddMinutes(1), Printed As Boolean
+        Do Until Printed OrElse Now > Till
+            Threading.Thread.Sleep(500)
+            For Each f In Directory.GetFiles(Folder, "*.pdf").Where(Function(x) Not Old.Contains(x))
+                Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & f & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Printed = Printed Or p.StandardOutput.ReadToEnd().Contains(InvNo)
+            Next
+        Loop
+        Assert.That(Printed, "printed")
+    End Sub
+
 #Region "Helpers"
     Private Shared Sub Handler(ByVal f As Object, ByVal Name As String, ByVal e As EventArgs)
         f.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, e})
@@ -219,6 +260,23 @@ Public Class EditWindowTests
             Return b.Texts
         End Using
     End Function
+
+    ''' <summary>
+    ''' Presses an export button and answers its Save As dialog with the file name.
+    ''' </summary>
+    Private Shared Sub SaveAs(ByVal Button As ToolStripButton, ByVal Suggested As String, ByVal FileName As String)
+        Using Watch As New Timer With {.Interval = 100}
+            AddHandler Watch.Tick, Sub()
+                                       For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.Text = "Save As").ToList()
+                                           d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = Suggested).Text = FileName
+                                           d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                                       Next
+                                   End Sub
+            Watch.Start()
+            Assert.That(Press(Button), [Is].Empty)
+        End Using
+        Assert.That(File.Exists(FileName), FileName)
+    End Sub
 
     ''' <summary>
     ''' A cash sales bill of one line as the sales form saves it: header, line, stock out and
