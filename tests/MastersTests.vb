@@ -144,4 +144,118 @@ Public Class MastersTests
         Assert.That(a.IsDisposed, [Is].True)
         Assert.That(db.isExist("SELECT [AreaID] FROM [tblArea] WHERE [Area]='NORTH EAST'"), [Is].True)
     End Sub
+    <Test>
+    Public Sub ItemWithManufacturerAndHSNFromItsF3Keys()
+        Forms.frmMain.ItemMasterToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmItem
+        Press(f.cboMnf, Keys.F3)
+        Save(Forms.frmMain.MdiChildren.OfType(Of frmManufacturer).Single().txtMnf, "BRITANNIA")
+        Press(f.cboHSN, Keys.F3)
+        Dim h = Forms.frmMain.MdiChildren.OfType(Of frmHSN).Single()
+        h.txtGST.Text = "18"
+        Save(h.txtHSNCode, "190590")
+        f.cboCategory.Text = "BISCUITS"
+        f.txtItemName.Text = "MARIE GOLD"
+        f.txtPRate.Text = "20" : f.txtSRate.Text = "25" : f.txtMRP.Text = "30"
+        Assert.That(Save(f.txtItemCode, "MG01"), [Is].Empty)
+        Dim Row As DataRow = db.GetDataTable("SELECT [Category],[Mnf],[HSNCode],[IGST],[CGST],[SGST],[PRate],[SRate],[MRP] FROM [tblItemMaster] WHERE [ItemCode]='MG01'").Rows(0)
+        Assert.That(Row.ItemArray, [Is].EqualTo({"BISCUITS", "BRITANNIA", "190590", 18, 9, 9, 20, 25, 30}))
+        f.txtItemName.Text = "MARIE"
+        Assert.That(Save(f.txtItemCode, "MG01"), [Is].EqualTo({"ItemCode already Exist"}))
+        f.txtItemName.Text = ""
+        Assert.That(Save(f.txtItemCode, "MG09"), [Is].EqualTo({"Please Enter Item Name"}))
+        f.Close()
+        Open("Item", "MG01", Function() Forms.frmItem, Sub() Save(Forms.frmItem.txtItemCode, "MG02"))
+        Assert.That(dtIM.Select("[ItemCode]='MG02'"), [Is].Not.Empty)
+        Delete("Item", "MG02")
+        Assert.That(dtIM.Select("[ItemCode]='MG02'"), [Is].Empty)
+    End Sub
+
+    <TestCase("Customer")>
+    <TestCase("Supplier")>
+    Public Sub Party(ByVal Party As String)
+        Dim Code As String = Party.ToUpper & " 1"
+        Forms.frmMain.MastersToolStripMenuItem.DropDownItems(Party & "ToolStripMenuItem").PerformClick()
+        Dim f = Forms.frmParty
+        f.txtName.Text = Party & " One"
+        Assert.That(Save(f.txtCode, Code), [Is].Empty)
+        Assert.That(db.GetValue("SELECT [AccountGroup] FROM [tblLedger] WHERE [LedgerName]='" & Code & "'"), [Is].EqualTo(Party.ToUpper))
+        f.txtName.Text = "Another"
+        Assert.That(Save(f.txtCode, Code), [Is].EqualTo({"Party already Exist"}))
+        f.txtName.Text = ""
+        Assert.That(Save(f.txtCode, "X"), [Is].EqualTo({"You Must Enter Name"}))
+        f.Close()
+        Open(Party, Code, Function() Forms.frmParty, Sub() Save(Forms.frmParty.txtCode, Code & "A"))
+        Delete(Party, Code & "A")
+    End Sub
+
+    <Test>
+    Public Sub PriceListGivesAnItemItsRate()
+        Forms.frmMain.ItemMasterToolStripMenuItem.PerformClick()
+        Forms.frmItem.txtItemName.Text = "PRICED ITEM"
+        Save(Forms.frmItem.txtItemCode, "PL01")
+        Forms.frmItem.Close()
+        Forms.frmMain.PriceListToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmPriceList
+        f.txtPriceList.Text = "WHOLESALE"
+        f.rdoFix.Checked = True
+        f.btnAdd.PerformClick()
+        f.cboPriceList.Text = "WHOLESALE"
+        f.btnShow.PerformClick()
+        Dim r As Integer = Enumerable.Range(1, f.grd.Rows - 1).Single(Function(i) f.grd.Cell(i, frmPriceList.ICo).Text = "PL01")
+        f.grd.Cell(r, frmPriceList.Rat).Text = "18.5"
+        Using Boxes As New MessageBoxes
+            f.btnSave.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Price Updated"}))
+        End Using
+        f.Close()
+        Assert.That(db.GetAmount("SELECT [Rate] FROM [tblPriceListDetail],[tblPriceList] WHERE [tblPriceListDetail].[PriceListId]=[tblPriceList].[PriceListId] AND [PriceList]='WHOLESALE' AND [ItemCode]='PL01'"), [Is].EqualTo(18.5))
+    End Sub
+
+    <Test>
+    Public Sub NewUserLogsIn()
+        Forms.frmMain.UserToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmUser
+        f.txtDisplayName.Text = "Cashier"
+        f.txtPassword.Text = "pw1"
+        f.txtConPassword.Text = "pw2"
+        Assert.That(Save(f.txtUserName, "cashier"), [Is].EqualTo({"Check your Password"}))
+        f.txtConPassword.Text = "pw1"
+        Assert.That(Save(f.txtUserName, "cashier"), [Is].Empty)
+        f.Close()
+        Try
+            Using Boxes As New MessageBoxes
+                Login("cashier", "pw1")
+                Assert.That(Boxes.Texts, [Is].Empty)
+            End Using
+            Assert.That(Forms.frmMain.ToolStripStatusUserName.Text, [Is].EqualTo("Cashier"))
+            Assert.That(UserGroup, [Is].EqualTo("ADMIN"))
+        Finally
+            Login()
+        End Try
+    End Sub
+
+    Public Class Picker
+        Public Picked As String
+        Public Sub LedgerLoad(ByVal LID As Integer, ByVal LName As String)
+            Picked = LID & " " & LName
+        End Sub
+    End Class
+
+    <Test>
+    Public Sub PartySearchListsAndPicksACustomer()
+        Forms.frmMain.CustomerToolStripMenuItem.PerformClick()
+        Forms.frmParty.txtName.Text = "Zeta"
+        Save(Forms.frmParty.txtCode, "ZETA TRADERS")
+        Forms.frmParty.Close()
+        Forms.frmMain.CustomerSearchToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmPartySearch
+        Dim p As New Picker
+        f.Search("Z"c, p)
+        Pump(Function() f.dgv.Rows.Count > 0)
+        Assert.That(f.dgv.Rows(0).Cells("PartyName").Value, [Is].EqualTo("Zeta"))
+        Press(f, Keys.Enter)
+        Assert.That(p.Picked, [Is].EqualTo(Find("Customer", "ZETA TRADERS") & " ZETA TRADERS"))
+        Assert.That(f.IsDisposed, [Is].True)
+    End Sub
 End Class
