@@ -7,12 +7,16 @@ Public Class MastersTests
 
     <OneTimeSetUp>
     Public Sub Start()
-        ' The main window's Load reads the server from the settings and opens its own login window.
-        Trader.My.MySettings.Default.DataSource = DataSource
+        ' The main window's Load opens its own login window.
         Forms.frmMain.Show()
         Forms.frmLogin.Hide()
         Login()
         Pump(Function() dtIM IsNot Nothing)
+    End Sub
+
+    <OneTimeTearDown>
+    Public Sub CloseWindows()
+        Forms.frmMain.CloseAllFormsToolStripMenuItem.PerformClick()
     End Sub
 
     Private Shared Sub Pump(ByVal Done As Func(Of Boolean))
@@ -248,6 +252,7 @@ Public Class MastersTests
         Forms.frmParty.txtName.Text = "Zeta"
         Save(Forms.frmParty.txtCode, "ZETA TRADERS")
         Forms.frmParty.Close()
+        Forms.frmPartySearch.Close()
         Forms.frmMain.CustomerSearchToolStripMenuItem.PerformClick()
         Dim f = Forms.frmPartySearch
         Dim p As New Picker
