@@ -432,7 +432,7 @@ Public Class frmCompany
             LoadComapanyList()
         End If
 
-        If tabMain.SelectedIndex = 3 Then
+        If tabMain.SelectedTab Is tabLock Then
             LoadCompanyListLock()
         End If
     End Sub

@@ -315,6 +315,7 @@ Public Class frmLogin
         End If
     End Sub
     Public Sub SetEOD()
+        EOD = False
         Try
             Dim dt As DataTable
             dt = obj.GetDataTable("SELECT [EID],[Day],[EOD] FROM [tblEOD] WHERE [Day]='" & LoginDate.Date & "'", False)

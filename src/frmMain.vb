@@ -409,6 +409,7 @@ Partial Public Class frmMain
         mnuMain.Enabled = False
         StatusStrip.Enabled = False
         plMenu.Enabled = False
+        frmLogin.Dispose()
         frmLogin.Show(Me)
     End Sub
 

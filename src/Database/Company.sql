@@ -178,6 +178,13 @@ INSERT INTO [tblArea] ([AreaID],[Area],[Description],[Active]) VALUES (1,'<NONE>
 INSERT INTO [tblCategories] ([CategoryID],[Category],[Description],[Active]) VALUES (1,'<NONE>','','True')
 INSERT INTO [tblMnf] ([MnfID],[Mnf],[Description],[Active]) VALUES (1,'<NONE>','','True')
 INSERT INTO [tblHSN] ([HSNId],[HSNCode],[IGSTPer],[CGSTPer],[SGSTPer],[CessPer],[Active]) VALUES (1,'<NONE>',0,0,0,0,'True')
+-- The menu's feature switches, so each company's login sets them (mdlMain's defaults).
+INSERT INTO [tblSettings] ([ID],[KeyName],[KeyValue],[SystemName]) VALUES
+    (1,'DebitCreditNote','False',''),(2,'PurchaseSalesOrder','False',''),(3,'DeliveryReceiptNote','False',''),
+    (4,'JournalContra','False',''),(5,'POS','False',''),(6,'OpeningStock','False',''),(7,'PettySales','False',''),
+    (8,'Quotation','False',''),(9,'LocalPurchase','False',''),(10,'PhysicalStock','False',''),
+    (11,'Production','False',''),(12,'ServiceReceipt','False',''),(13,'PRICELIST','False',''),
+    (14,'LabelPrint','False',''),(15,'TTM','False','')
 GO
 BACKUP DATABASE [TSGTEMP] TO DISK = '$(BAK)'
 GO

@@ -1,0 +1,280 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Companies, settings, day end, year end and registration from the main window's menu, as admin
+''' after the program's start on DEMO. Each test makes its own companies, named for the run.
+''' </summary>
+<TestFixture>
+Public Class CompanyTests
+    Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
+    Private ReadOnly Made As New List(Of String)
+    Private Bak As String
+
+    <OneTimeSetUp>
+    Public Sub StartProgram()
+        Bak = Application.StartupPath & "\Resources\TSGTEMP.BAK"
+        File.Copy(Path.Combine(TestServer.Folder, "TSGTEMP.BAK"), Bak, True)
+        Forms.frmMain.Show()
+        Forms.frmLogin.Hide()
+        Login()
+        Pump(Function() dtLM IsNot Nothing)
+    End Sub
+
+    <OneTimeTearDown>
+    Public Sub CleanUp()
+        File.Delete(Bak)
+        For Each Code In Made
+            If Directory.Exists(Application.StartupPath & "\Resources\" & Code) Then Directory.Delete(Application.StartupPath & "\Resources\" & Code, True)
+        Next
+    End Sub
+
+    <TearDown>
+    Public Sub BackToDemo()
+        Using New MessageBoxes
+            For Each f In Forms.frmMain.MdiChildren : f.Close() : Next
+        End Using
+        If DataBaseName <> "BRARIMEXDEMO" Then Relogin("DEMO")
+    End Sub
+
+    <Test>
+    Public Sub NewCompanyIsListedAtLoginAndOpensWithItsOwnEmptyData()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Assert.That({DataBaseName, GCompanyName}, [Is].EqualTo({"BRARIMEX" & Code, "Shop " & Code}))
+        Dim db As New clsdbConnect("")
+        Assert.That(db.GetCount("SELECT COUNT(*) FROM [tblItemMaster]") + db.GetCount("SELECT COUNT(*) FROM [tblSales]"), [Is].EqualTo(0))
+    End Sub
+
+    <Test>
+    Public Sub ProfileAndFinancialYearAreSavedAndReadAtTheNextLogin()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Dim f As frmCompany = OpenCompany()
+        Assert.That(f.txtCompanyCode1.Text, [Is].EqualTo(Code))
+        f.txtCompanyName1.Text = "Renamed " & Code
+        f.txtAddress1.Text = "Main Road"
+        f.dtpFyStartDate1.Value = #4/1/2026#
+        f.dtpFyEndDate1.Value = #12/31/2026#
+        Using Boxes As New MessageBoxes
+            f.btnSave.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Successfuly Updated"}))
+        End Using
+        Relogin(Code)
+        Assert.That({GCompanyName, GCompanyAddress, FyEndDate.ToString("yyyy-MM-dd HH:mm")}, [Is].EqualTo({"Renamed " & Code, "Main Road", "2026-12-31 23:59"}))
+        Assert.That(New clsdbConnect("TSGSETUP").GetValue("SELECT [CompanyName] FROM [tblCompany] WHERE [CompanyCode]='" & Code & "'"), [Is].EqualTo("Renamed " & Code))
+    End Sub
+
+    <Test>
+    Public Sub LockedCompanyLeavesTheLoginListButCtrlUShowsItUntilUnlocked()
+        Dim Code As String = NewCompany()
+        Dim f As frmCompany = OpenCompany()
+        Handler(f, "frmCompany_KeyDown", New KeyEventArgs(Keys.Control Or Keys.U))
+        f.tabMain.SelectedTab = f.tabLock
+        Lock(f, Code, True)
+        Assert.That({Listed(Code), Listed(Code, True)}, [Is].EqualTo({False, True}))
+        Lock(f, Code, False)
+        Assert.That(Listed(Code), [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub CompanyIsDeletedOnlyAfterTheAdminPassword()
+        Dim Code As String = NewCompany()
+        Dim f As frmCompany = OpenCompany()
+        f.tabMain.SelectedTab = f.tabDelete
+        f.lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Checked = True
+        Assert.That(WithPasswords(AddressOf f.btnDelete.PerformClick, "wrong"), [Is].EqualTo({"Invalid Password"}))
+        Assert.That(Listed(Code), [Is].True)
+        Assert.That(WithPasswords(AddressOf f.btnDelete.PerformClick, "admin"), [Is].EqualTo({"Company Successfully Deleted"}))
+        Assert.That({Listed(Code, True), File.Exists("C:\TSDATA\SQLData\BRARIMEX" & Code & ".mdf")}, [Is].EqualTo({False, False}))
+    End Sub
+
+    <Test>
+    Public Sub SettingShowsItsMenuItemAtOnceAndAtEachLoginToItsCompany()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Forms.frmMain.ApplicatonSettingsToolStripMenuItem.PerformClick()
+        Dim f As frmApplicationSettings = Forms.frmApplicationSettings
+        f.tabMain.SelectedIndex = 2
+        f.chkPOS.Checked = True
+        Using Boxes As New MessageBoxes
+            f.btnSave.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Settings Saved"}))
+        End Using
+        Assert.That({Forms.frmMain.POSToolStripMenuItem.Available, Forms.frmMain.btnPOS.Enabled}, [Is].EqualTo({True, True}))
+        Relogin("DEMO")
+        Assert.That({Forms.frmMain.POSToolStripMenuItem.Available, Forms.frmMain.btnPOS.Enabled}, [Is].EqualTo({False, False}))
+        Relogin(Code)
+        Assert.That({Forms.frmMain.POSToolStripMenuItem.Available, Forms.frmMain.btnPOS.Enabled}, [Is].EqualTo({True, True}))
+    End Sub
+
+    <Test>
+    Public Sub EndOfDayBlocksBillsOfThatDayInItsCompanyOnly()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Forms.frmMain.DayEndToolStripMenuItem.PerformClick()
+        Using Boxes As New MessageBoxes
+            Forms.frmEOD.btnCloseDay.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Updated"}))
+        End Using
+        Relogin(Code)
+        Assert.That(New clsdbConnect("").GetValue("SELECT [EOD] FROM [tblEOD] WHERE [Day]='" & Today & "'"), [Is].EqualTo("True"))
+        Assert.That(SaveEmptyBill(), [Is].EqualTo({"Day end Completed"}))
+        Relogin("DEMO")
+        Assert.That(EOD, [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub EndOfYearOpensTheNextYearWithClosingStockAndBalances()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Dim db As New clsdbConnect("")
+        db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES " &
+                   "(1,'OpeningStock','2026-05-01',0,7,10,0,0,0,8,10,8,12,80),(2,'Sales','2026-06-01',1,7,0,3,0,0,8,10,8,12,-24)", True)
+        db.Execute("INSERT INTO [tblAccounts] ([AccountID],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[AmountD],[AmountC],[VchId]) VALUES " &
+                   "(1,'Sales','2026-06-01',3,'Dr',5,30,0,1),(2,'Sales','2026-06-01',5,'Cr',3,0,30,1)", True)
+        Forms.frmMain.EndOfYearToolStripMenuItem.PerformClick()
+        Dim f As frmEOY = Forms.frmEOY
+        f.dtpFyStartDate.Value = #4/1/2027#
+        f.dtpFyEndDate.Value = #3/31/2028#
+        f.txtNewCompanyCode.Text = Code & "_2027_2028"
+        Made.Add(f.txtNewCompanyCode.Text)
+        Using Boxes As New MessageBoxes
+            f.btnApply.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"End of year completed"}))
+        End Using
+        Relogin(Code & "_2027_2028")
+        Assert.That({FyStartDate, EOFCompanyCode}, [Is].EqualTo({#4/1/2027#, Code}))
+        Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=7 AND [VchDate]='2027-04-01'"), [Is].EqualTo(7))
+        Assert.That({db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=3"),
+                     db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=5")}, [Is].EqualTo({30, -30}))
+    End Sub
+
+    <Test>
+    Public Sub ActivationFailsWithTheFormsMessageAndTheTrialStays()
+        Forms.frmMain.RegisterToolStripMenuItem.PerformClick()
+        Dim f As frmRegister = Forms.frmRegister
+        f.tabMain.SelectedIndex = 1
+        f.Controls.Find("txtPKey", True)(0).Text = "TSG1234"
+        f.Controls.Find("txtSKey", True)(0).Text = "ABCDEF"
+        f.Controls.Find("txtActivation", True)(0).Text = "123456"
+        Using Boxes As New MessageBoxes
+            CType(f.Controls.Find("btnRegister", True)(0), Button).PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Activation Failed"}))
+        End Using
+        Assert.That({IsRegistered, Forms.frmMain.lblTrial.Visible}, [Is].EqualTo({False, True}))
+    End Sub
+
+#Region "Helpers"
+    Private Shared Sub Pump(ByVal Done As Func(Of Boolean))
+        Dim Until As Date = Now.AddSeconds(20)
+        While Not Done() AndAlso Now < Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.That(Done(), "timed out")
+    End Sub
+
+    Private Shared Sub Handler(ByVal f As Form, ByVal Name As String, ByVal e As EventArgs)
+        f.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, e})
+    End Sub
+
+    Private Shared Function OpenCompany() As frmCompany
+        Forms.frmMain.CreateCompanyToolStripMenuItem.PerformClick()
+        Return Forms.frmCompany
+    End Function
+
+    ''' <summary>
+    ''' Makes a company on the New tab of the company window and closes the window.
+    ''' </summary>
+    Private Function NewCompany() As String
+        Dim Code As String = "C" & Tag & Made.Count
+        Made.Add(Code)
+        Forms.frmMain.CreateCompanyToolStripMenuItem.PerformClick()
+        Dim f As frmCompany = Forms.frmCompany
+        f.tabMain.SelectedTab = f.tabNew
+        f.txtCompanyCode.Text = Code
+        f.txtCompanyName.Text = "Shop " & Code
+        Using Boxes As New MessageBoxes
+            f.btnSave.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Successfuly Created"}))
+        End Using
+        f.Close()
+        Return Code
+    End Function
+
+    ''' <summary>
+    ''' Logs off from the menu and logs in again as admin to the company, picked from the login
+    ''' window's list; returns once the main window's first tick has run.
+    ''' </summary>
+    Private Shared Sub Relogin(ByVal Code As String)
+        dtLM = Nothing
+        Forms.frmMain.LogToolStripMenuItem.PerformClick()
+        Dim f As frmLogin = Forms.frmLogin
+        Dim Item = f.cboCompany.Items.Cast(Of ValueDescriptionPair).FirstOrDefault(Function(i) i.Value.ToString = Code)
+        Assert.That(Item, [Is].Not.Null, Code & " is not in the login list")
+        f.cboCompany.SelectedItem = Item
+        f.txtUserName.Text = "admin"
+        f.txtPassword.Text = "admin"
+        f.btnLogin.PerformClick()
+        Pump(Function() dtLM IsNot Nothing)
+    End Sub
+    ''' <summary>
+    ''' Whether a login window, as the program's start shows it, lists the company; with CtrlU after
+    ''' that key has listed the locked ones too.
+    ''' </summary>
+    Private Shared Function Listed(ByVal Code As String, Optional ByVal CtrlU As Boolean = False) As Boolean
+        Dim f As New frmLogin
+        f.Show()
+        If CtrlU Then Handler(f, "frmLogin_KeyDown", New KeyEventArgs(Keys.Control Or Keys.U))
+        Listed = f.cboCompany.Items.Cast(Of ValueDescriptionPair).Any(Function(i) i.Value.ToString = Code)
+        f.Dispose()
+    End Function
+
+    Private Shared Sub Lock(ByVal f As frmCompany, ByVal Code As String, ByVal Locked As Boolean)
+        f.lvLock.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Checked = Locked
+        Using Boxes As New MessageBoxes
+            f.btnLock.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"Company Successfully Lock status changed"}))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action, answering each password window with the next of the passwords and then
+    ''' with Cancel; returns the messages shown.
+    ''' </summary>
+    Private Shared Function WithPasswords(ByVal Action As Action, ByVal ParamArray Tries() As String) As List(Of String)
+        Dim Left As New Queue(Of String)(Tries)
+        Dim Busy As Boolean
+        Using Boxes As New MessageBoxes, Watch As New Timer With {.Interval = 50}
+            AddHandler Watch.Tick,
+                Sub()
+                    Dim p As frmPassword = Application.OpenForms.OfType(Of frmPassword).FirstOrDefault(Function(d) d.Visible)
+                    If Busy Or p Is Nothing Then Exit Sub
+                    Busy = True
+                    If Left.Count = 0 Then
+                        p.btnCancel.PerformClick()
+                    Else
+                        p.txtPassword.Text = Left.Dequeue()
+                        p.btnOK.PerformClick()
+                    End If
+                    Busy = False
+                End Sub
+            Watch.Start()
+            Action()
+            Return Boxes.Texts
+        End Using
+    End Function
+
+    Private Shared Function SaveEmptyBill() As List(Of String)
+        Forms.frmMain.SalesToolStripMenuItem.PerformClick()
+        Dim f As frmSales = Forms.frmMain.MdiChildren.OfType(Of frmSales).Last()
+        Pump(Function() f.cboSalesMan.SelectedItem IsNot Nothing)
+        Using Boxes As New MessageBoxes
+            f.SaveToolStripButton.PerformClick()
+            Return Boxes.Texts
+        End Using
+    End Function
+#End Region
+End Class
