@@ -166,6 +166,33 @@ Public Class CompanyTests
         Assert.That({IsRegistered, Forms.frmMain.lblTrial.Visible}, [Is].EqualTo({False, True}))
     End Sub
 
+    <Test>
+    Public Sub TransferCopiesAChosenSalesVoucherToAnotherCompanyAsTheChosenType()
+        Dim Code As String = NewCompany()
+        Dim db As New clsdbConnect("")
+        Dim Id As Integer = db.GetMaxID("[InvId]", "[tblSales]")
+        db.Execute("INSERT INTO [tblSales] ([InvId],[InvNo],[AN],[InvDate],[VchType],[Cancelled],[TaxMode],[OtherExpense],[Discount],[RoundOff],[BillAmt]) VALUES (" & Id & ",'T" & Id & "'," & Id & ",'" & Today & "','Sales','False','EXCL',0,0,0,100)", True)
+        Try
+            Forms.frmMain.TTMToolStripMenuItem.PerformClick()
+            Dim f As frmTTM = Forms.frmTTM
+            f.cboDestCompany.Text = Code
+            f.cboDVSales.Text = "PettySales"
+            f.dtpFrom.Value = Today
+            f.dtpTo.Value = Today.AddHours(23)
+            f.cboSVSales.Text = "Sales"
+            f.chkSourceVoucher.SetItemChecked(f.chkSourceVoucher.Items.Cast(Of ValueDescriptionPair).ToList().FindIndex(Function(i) i.Value = Id), True)
+            f.btnCopy.PerformClick()
+            Using Boxes As New MessageBoxes
+                f.btnSave.PerformClick()
+                Assert.That(Boxes.Texts, [Is].EqualTo({"Updated"}))
+            End Using
+            Dim Dest As New clsdbConnect("BRARIMEX" & Code)
+            Assert.That(Dest.GetDataTable("SELECT [VchType],[BillAmt] FROM [tblSales]", True).Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & CDbl(r(1))), [Is].EqualTo({"PettySales 100"}))
+        Finally
+            db.Execute("DELETE FROM [tblSales] WHERE [InvId]=" & Id, True)
+        End Try
+    End Sub
+
 #Region "Helpers"
     Private Shared Sub Pump(ByVal Done As Func(Of Boolean))
         Dim Until As Date = Now.AddSeconds(20)
