@@ -30,10 +30,17 @@ Public Class clsdbConnect
         Return cmd
     End Function
 
-    Public Function ExcuteSelectQuery(ByVal Query As String) As DataSet
+    ''' <summary>
+    ''' Values are bound in order to @p0, @p1 ...
+    ''' </summary>
+    Public Function ExcuteSelectQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As DataSet
         Dim ds As New DataSet
         SyncLock Lock
-            Dim da As New SqlDataAdapter(NewCommand(Query))
+            Dim cmd As SqlCommand = NewCommand(Query)
+            For i As Integer = 0 To Values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
+            Dim da As New SqlDataAdapter(cmd)
             da.Fill(ds)
         End SyncLock
         Return ds
