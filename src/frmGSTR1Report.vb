@@ -386,6 +386,7 @@ Public Class frmGSTR1Report
             .Column(5).Alignment = FlexCell.AlignmentEnum.CellRightCenter
         End With
     End Sub
+    Dim Resizing As Boolean
     ''' <summary>
     ''' The form width follows the screen. Above 1024 pixels it is screen width - 130 (1366 gives
     ''' 1236); otherwise it is screen width - 10. The tab control takes all but 260 pixels so the
@@ -393,7 +394,8 @@ Public Class frmGSTR1Report
     ''' changes, so the second pass computes the same values and stops.
     ''' </summary>
     Private Sub frmGSTR1_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
-        If WindowState <> FormWindowState.Minimized Then
+        If WindowState <> FormWindowState.Minimized And Not Resizing Then
+            Resizing = True
             If My.Computer.Screen.Bounds.Width > 1024 Then
                 Me.Size = New Size((My.Computer.Screen.Bounds.Width) - 30 - 100, Me.Height)
             Else
@@ -409,6 +411,7 @@ Public Class frmGSTR1Report
                 Me.Left = frmMain.Size.Width / 2 - Me.Size.Width / 2 - 10
             End If
             Me.Top = frmMain.Size.Height / 2 - Me.Size.Height / 2 - 45
+            Resizing = False
         End If
     End Sub
     Private Sub btnShow_Click(sender As System.Object, e As System.EventArgs) Handles btnShow.Click
