@@ -121,13 +121,13 @@ Public Class frmAccountsReports
 
     Private Sub frmAccountsReports_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FillItemData(cboSalesMan, "SELECT [EmpID],[EmpCode] FROM [tblEmployeeMaster] WHERE [Designation]='SALES MAN'", True)
-        FillItemData(cboSupplier, "SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER'", True)
+        FillItemData(cboSupplier, "SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER'", False)
         ' The <ALL> entry is inserted after filling so it sits first, and it is selected by
         ' default.
         cboSupplier.Items.Insert(0, "<ALL>")
         cboSupplier.SelectedIndex = 0
 
-        FillItemData(cboCustomer, "SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='CUSTOMER'", True)
+        FillItemData(cboCustomer, "SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='CUSTOMER'", False)
         cboCustomer.Items.Insert(0, "<ALL>")
         cboCustomer.SelectedIndex = 0
 
