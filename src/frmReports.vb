@@ -40,34 +40,31 @@ Public Class frmReports
     ''' Stock movement of every category, item or manufacturer (Kind "Category", "Item", "Mnf").
     ''' </summary>
     Public Sub FillRowData(ByVal Kind As String, ByVal strHead As String, ByVal FromDate As Date, ByVal ToDate As Date)
-        Dim Cols As String = GroupColumns(Kind)
-        Dim strSQL As String = StockSQL(Cols, "")
-        ShowTable(obj.ExcuteSelectQuery(strSQL, FromDate, ToDate).Tables(0), strHead, If(Kind = "Item", "1,2", "1"), "", "")
+        ShowTable(obj.ExcuteSelectQuery(StockSQL(Kind, ""), FromDate, ToDate).Tables(0), strHead, If(Kind = "Item", "1,2", "1"), "", "")
     End Sub
 
     ''' <summary>
     ''' Stock movement of each item of one category or manufacturer (Kind "Category" or "Mnf").
     ''' </summary>
     Public Sub FillGroupData(ByVal ID As Object, ByVal Kind As String, ByVal strHead As String, ByVal FromDate As Date, ByVal ToDate As Date)
-        Dim Cols As String = GroupColumns("Item")
-        Dim strSQL As String = StockSQL(Cols, " AND [tblItemMaster].[" & If(Kind = "Mnf", "MnfID", "CategoryID") & "]=@p2")
+        Dim strSQL As String = StockSQL("Item", " AND [tblItemMaster].[" & If(Kind = "Mnf", "MnfID", "CategoryID") & "]=@p2")
         ShowTable(obj.ExcuteSelectQuery(strSQL, FromDate, ToDate, ID).Tables(0), strHead, "1,2", "", "")
     End Sub
-
-    Private Function GroupColumns(ByVal Kind As String) As String
-        If Kind = "Item" Then Return "[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName]"
-        If Kind = "Mnf" Then Return "[tblItemMaster].[Mnf]"
-        Return "[tblItemMaster].[Category]"
-    End Function
 
     ''' <summary>
     ''' Opening is everything before @p0 and the opening vouchers; the other columns are the
     ''' movements from @p0 to @p1, and Balance the stock at @p1.
     ''' </summary>
-    Private Function StockSQL(ByVal Cols As String, ByVal Filter As String) As String
+    Private Function StockSQL(ByVal Kind As String, ByVal Filter As String) As String
+        Dim Cols As String = "[tblItemMaster].[Category]", Heads As String = Cols
+        If Kind = "Mnf" Then
+            Cols = "[tblItemMaster].[Mnf]" : Heads = Cols & " AS [Manufacturer]"
+        ElseIf Kind = "Item" Then
+            Cols = "[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName]" : Heads = "[tblItemMaster].[ItemCode] AS [Item Code],[tblItemMaster].[ItemName] AS [Item Name]"
+        End If
         Const Opening As String = "([tblStockHistory].[VchDate]<@p0 OR [tblStockHistory].[VchType] IN ('OpeningStock','Opening'))"
         Dim Moved = Function(Types As String, Qty As String) "SUM(CASE WHEN NOT " & Opening & If(Types = "", "", " AND [tblStockHistory].[VchType] IN (" & Types & ")") & " THEN " & Qty & " ELSE 0.0 END)"
-        Return "SELECT " & Cols & _
+        Return "SELECT " & Heads & _
             ",SUM(CASE WHEN " & Opening & " THEN [QtyIN]-[QtyOut]+[FreeQtyIn]-[FreeQtyOut] ELSE 0.0 END) AS [Opening]" & _
             "," & Moved("'Purchase','LocalPurchase'", "[QtyIN]") & " AS [Purchase]" & _
             "," & Moved("'Sales','PettySales','POS'", "[QtyOut]") & " AS [Sales]" & _
