@@ -19,7 +19,6 @@ Public Class ReportsTests
     ''' </summary>
     <OneTimeSetUp>
     Public Sub StartAndVouchers()
-        Trader.My.MySettings.Default.DataSource = DataSource
         Forms.frmMain.Show()
         With Forms.frmLogin
             .cboCompany.SelectedItem = .cboCompany.Items.OfType(Of ValueDescriptionPair).First(Function(v) v.Value.ToString = "DEMO")
