@@ -118,6 +118,8 @@ Public Class CompanyTests
             Forms.frmEOD.btnCloseDay.PerformClick()
             Assert.That(Boxes.Texts, [Is].EqualTo({"Updated"}))
         End Using
+        Forms.frmEOD.btnReport.PerformClick()
+        Assert.That(Forms.frmMain.MdiChildren.OfType(Of frmReports).Last().grd.Cell(1, 1).Text, [Is].EqualTo(Today.ToString("dd-MMM-yyyy")))
         Relogin(Code)
         Assert.That(New clsdbConnect("").GetValue("SELECT [EOD] FROM [tblEOD] WHERE [Day]='" & Today & "'"), [Is].EqualTo("True"))
         Assert.That(SaveEmptyBill(), [Is].EqualTo({"Day end Completed"}))
