@@ -247,4 +247,124 @@ Partial Public Class frmStockJournal
         grd.Cell(R, NetAmt).Text = Math.Round(Val(grd.Cell(R, txbl).Text) + Val(grd.Cell(R, TaxAmt).Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat) 'NetAmt=txbl+Tax
         Summation()
     End Sub
+
+    Public Sub Summation()
+        lblQtyIn.Text = 0
+        lblQtyOut.Text = 0
+        lblFreeIn.Text = 0
+        lblFreeOut.Text = 0
+        lblQty.Text = 0
+        lblFree.Text = 0
+        lblGrossAmt.Text = 0
+        lblItemDiscount.Text = 0
+        lblAmount.Text = 0
+        lblTaxableAmt.Text = 0
+        lblNonTaxAmt.Text = 0
+        lblCGSTAmt.Text = 0
+        lblSGSTAmt.Text = 0
+        lblIGSTAmt.Text = 0
+        lblCessAmt.Text = 0
+        lblFloodCessAmt.Text = 0
+        lblTaxAmt.Text = 0
+        lblNetAmt.Text = 0
+        lblTotal.Text = 0
+        ' Row 0 is the header and the last row is the blank entry row, so only rows 1 to Rows-2
+        ' are totalled.
+        For i As Integer = 1 To grd.Rows - 2
+            lblQtyIn.Text = Val(lblQtyIn.Text) + Val(grd.Cell(i, QtyIn).Text)
+            lblQtyOut.Text = Val(lblQtyOut.Text) + Val(grd.Cell(i, QtyOut).Text)
+            lblFreeIn.Text = Val(lblFreeIn.Text) + Val(grd.Cell(i, FreeIn).Text)
+            lblFreeOut.Text = Val(lblFreeOut.Text) + Val(grd.Cell(i, FreeOut).Text)
+            ' lblQty and lblFree are the hidden totals the print layouts read: the quantity of the
+            ' voucher type's own column, free quantity included.
+            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text)
+            lblFree.Text = Val(lblFree.Text) + Val(grd.Cell(i, Free).Text)
+            lblGrossAmt.Text = Val(lblGrossAmt.Text) + Val(grd.Cell(i, GroAmt).Text)
+            lblItemDiscount.Text = Val(lblItemDiscount.Text) + Val(grd.Cell(i, DisAmt).Text)
+            lblAmount.Text = Val(lblAmount.Text) + Val(grd.Cell(i, Amt).Text)
+            lblCGSTAmt.Text = Val(lblCGSTAmt.Text) + Val(grd.Cell(i, CAmt).Text)
+            lblSGSTAmt.Text = Val(lblSGSTAmt.Text) + Val(grd.Cell(i, SAmt).Text)
+            lblIGSTAmt.Text = Val(lblIGSTAmt.Text) + Val(grd.Cell(i, IAmt).Text)
+            lblCessAmt.Text = Val(lblCessAmt.Text) + Val(grd.Cell(i, CSAmt).Text) + Val(grd.Cell(i, CCAmt).Text)
+            lblFloodCessAmt.Text = Val(lblFloodCessAmt.Text) + Val(grd.Cell(i, FCAmt).Text)
+            lblTaxAmt.Text = Val(lblTaxAmt.Text) + Val(grd.Cell(i, TaxAmt).Text)
+            ' Only lines with a tax rate in TPer count as taxable; the others are in Ntxbl.
+            If Val(grd.Cell(i, TPer).Text) <> 0 Then lblTaxableAmt.Text = Val(lblTaxableAmt.Text) + Val(grd.Cell(i, txbl).Text)
+            lblNonTaxAmt.Text = Val(lblNonTaxAmt.Text) + Val(grd.Cell(i, Ntxbl).Text)
+            lblNetAmt.Text = Val(lblNetAmt.Text) + Val(grd.Cell(i, NetAmt).Text)
+        Next
+        lblTotal.Text = Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text)
+        lblTotal.Text = Math.Round(Val(lblTotal.Text), GBillAmtRound, MidpointRounding.AwayFromZero).ToString(FixBFormat)
+        ' Auto round-off replaces any typed round-off and rounds the total to a whole unit.
+        If GAutoRoundoff = True Then
+            lblTotal.Text = Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text)
+            Dim TotAmt As Double = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text), 0, MidpointRounding.AwayFromZero)
+            txtRoundOff.Text = (TotAmt - Val(lblTotal.Text)).ToString("0.00")
+            lblTotal.Text = TotAmt.ToString("0.00")
+        End If
+        lblQtyIn.Text = Math.Round(Val(lblQtyIn.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblQtyOut.Text = Math.Round(Val(lblQtyOut.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblFreeIn.Text = Math.Round(Val(lblFreeIn.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblFreeOut.Text = Math.Round(Val(lblFreeOut.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblQty.Text = Math.Round(Val(lblQty.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblFree.Text = Math.Round(Val(lblFree.Text), GQtyRound, MidpointRounding.AwayFromZero).ToString(FixQFormat)
+        lblGrossAmt.Text = Math.Round(Val(lblGrossAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblItemDiscount.Text = Math.Round(Val(lblItemDiscount.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString("0.00")
+        lblAmount.Text = Math.Round(Val(lblAmount.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblTaxableAmt.Text = Math.Round(Val(lblTaxableAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblNonTaxAmt.Text = Math.Round(Val(lblNonTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblCGSTAmt.Text = Math.Round(Val(lblCGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblSGSTAmt.Text = Math.Round(Val(lblSGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblIGSTAmt.Text = Math.Round(Val(lblIGSTAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblCessAmt.Text = Math.Round(Val(lblCessAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblFloodCessAmt.Text = Math.Round(Val(lblFloodCessAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblTaxAmt.Text = Math.Round(Val(lblTaxAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        lblNetAmt.Text = Math.Round(Val(lblNetAmt.Text), GCurrencyRound, MidpointRounding.AwayFromZero).ToString(FixCFormat)
+        ' BillType reads lblTotal, so it has to run after the total is final.
+        BillType()
+    End Sub
+
+    Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyDown
+        If grd.ActiveCell.Col = 4 Then
+            If e.KeyCode = Keys.F3 Then
+                Dim frm As New frmItem
+                frm.MdiParent = frmMain
+                frm.LoadWindow(False, 0, True, Me)
+                frm.Show()
+                frm.Activate()
+            End If
+        End If
+        If e.KeyCode = Keys.F8 Then
+            ' The header row and the blank entry row cannot be deleted.
+            If grd.ActiveCell.Row > 0 And grd.ActiveCell.Row < grd.Rows - 1 Then
+                grd.Row(grd.ActiveCell.Row).Delete()
+                Summation()
+            End If
+        End If
+    End Sub
+
+    Private Sub grd_KeyUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyUp
+        If e.KeyCode = Keys.Enter Then
+            ' Enter that reaches the taxable column ends the line and goes to the blank entry row.
+            If grd.ActiveCell.Col = txbl Then
+                If BarCode = True Then
+                    grd.Cell(grd.Rows - 1, 2).SetFocus()
+                Else
+                    grd.Cell(grd.Rows - 1, 4).SetFocus()
+                End If
+            End If
+        End If
+        Dim R As Integer = grd.ActiveCell.Row
+        If grd.ActiveCell.Col = Qty Or grd.ActiveCell.Col = Rat Or grd.ActiveCell.Col = DisPer Then
+            Calculation(R)
+        End If
+        If grd.ActiveCell.Col = DisAmt Then
+            CalculateRevDis(R)
+            Calculation(R)
+        End If
+        If grd.ActiveCell.Col = SRP Or grd.ActiveCell.Col = MEP Then AutoPerCal(R)
+        If grd.ActiveCell.Col = Free Then Summation()
+        ' A physical count posts the difference from stock on hand as quantity in or out.
+        If VchType = "PhysicalStock" And grd.ActiveCell.Col = AQt Then StockAdjust(R)
+    End Sub
 End Class

@@ -178,4 +178,73 @@ Partial Public Class frmStockJournal
         End Try
         Savings = False
     End Sub
+
+    Sub NewEntry()
+        ' Setting Rows to 1 drops every line, and setting it to 2 adds back one blank entry row
+        ' under the header.
+        grd.Rows = 1
+        grd.Rows = 2
+        lblQtyIn.Text = Val("0").ToString(FixQFormat)
+        lblQtyOut.Text = Val("0").ToString(FixQFormat)
+        lblFreeIn.Text = Val("0").ToString(FixQFormat)
+        lblFreeOut.Text = Val("0").ToString(FixQFormat)
+        lblQty.Text = Val("0").ToString(FixQFormat)
+        lblFree.Text = Val("0").ToString(FixQFormat)
+        lblGrossAmt.Text = Val("0").ToString(FixCFormat)
+        lblItemDiscount.Text = "0.00"
+        lblAmount.Text = Val("0").ToString(FixCFormat)
+        lblCGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblSGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblIGSTAmt.Text = Val("0").ToString(FixCFormat)
+        lblCessAmt.Text = Val("0").ToString(FixCFormat)
+        lblFloodCessAmt.Text = Val("0").ToString(FixCFormat)
+        lblTaxAmt.Text = Val("0").ToString(FixCFormat)
+        lblTaxableAmt.Text = Val("0").ToString(FixCFormat)
+        lblNonTaxAmt.Text = Val("0").ToString(FixCFormat)
+        lblNetAmt.Text = Val("0").ToString(FixCFormat)
+        lblSOH.Text = Val("0").ToString(FixQFormat)
+
+        txtOtherExpense.Text = "0.00"
+        txtDiscountPer.Text = "0.00"
+        txtDiscount.Text = "0.00"
+        txtInvDisPer.Text = "0.00"
+        txtInvDiscount.Text = "0.00"
+        txtRoundOff.Text = "0.00"
+        lblTotal.Text = Val("0").ToString(FixBFormat)
+        txtNarration.Text = ""
+        txtRInvNo.Text = ""
+
+        ' The voucher number is the next running number of this voucher type.
+        txtInvNo.Text = obj.GetVchID("AN", "tblStockJournal", VchType).ToString()
+
+        dtpDate.Focus()
+        If BarCode Then
+            grd.Cell(grd.Rows - 1, 2).SetFocus()
+        Else
+            If GSetFocusonItem Then grd.Cell(grd.Rows - 1, 4).SetFocus()
+        End If
+
+        lblSupply.Text = "INTRASTATE"
+        txtParty.Text = ""
+        txtParty.Tag = ""
+        txtAddress.Text = ""
+        txtMobileNo.Text = ""
+        txtPartyGSTIN.Text = ""
+        PartyGSTIN = ""
+        lblPrevBalance.Text = "0"
+        lblCurrBalance.Text = "0"
+        cboSalesMan.Tag = "0"
+
+        ' If LoginDate cannot be applied, the error is ignored and the picker keeps its previous
+        ' date.
+        Try
+            dtpDate.Value = LoginDate
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub Save(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+        ' A click while Savings is True does nothing.
+        If Not Savings Then SaveVoucher()
+    End Sub
 End Class

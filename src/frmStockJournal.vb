@@ -122,6 +122,8 @@ Partial Public Class frmStockJournal
     ''' </summary>
     Public Qty, Free, Rat As Integer
     Public TaxInc As Integer
+    ' Lines have no description; a print layout's Description reads the SNo column, which holds no text.
+    Public Const Des As Integer = SNo
     Public VchType As String
     Private EditMode As Boolean
     Private RefID As Integer
