@@ -212,7 +212,6 @@ Partial Public Class frmStockJournal
         txtRoundOff.Text = "0.00"
         lblTotal.Text = Val("0").ToString(FixBFormat)
         txtNarration.Text = ""
-        txtRInvNo.Text = ""
 
         ' The voucher number is the next running number of this voucher type.
         txtInvNo.Text = obj.GetVchID("AN", "tblStockJournal", VchType).ToString()
