@@ -47,26 +47,6 @@ Public Class clsdbConnect
     End Function
 
     ''' <summary>
-    ''' The same with values for @0, @1 ... given in that order.
-    ''' </summary>
-    Public Function ExcuteSelectQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As DataSet
-        Dim ds As New DataSet
-        SyncLock Lock
-            Dim da As New SqlDataAdapter(NewCommand(Query, Values))
-            da.Fill(ds)
-        End SyncLock
-        Return ds
-    End Function
-
-    Private Function NewCommand(ByVal Query As String, ByVal Values() As Object) As SqlCommand
-        Dim cmd As SqlCommand = NewCommand(Query)
-        For i As Integer = 0 To Values.Length - 1
-            cmd.Parameters.AddWithValue("@" & i, Values(i))
-        Next
-        Return cmd
-    End Function
-
-    ''' <summary>
     ''' With RaiseError False a failed query shows its message and returns an empty table.
     ''' </summary>
     Public Function GetDataTable(ByVal Query As String, Optional ByVal RaiseError As Boolean = False) As DataTable
@@ -80,23 +60,17 @@ Public Class clsdbConnect
     End Function
 
     ''' <summary>
-    ''' Rows affected (-1 for statements that affect none); 0 when the query fails.
+    ''' Rows affected (-1 for statements that affect none); 0 when the query fails. Values are
+    ''' bound as in ExcuteSelectQuery.
     ''' </summary>
-    Public Function ExecuteQuery(ByVal Query As String) As Integer
-        Try
-            SyncLock Lock
-                Return NewCommand(Query).ExecuteNonQuery()
-            End SyncLock
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
-            Return 0
-        End Try
-    End Function
-
     Public Function ExecuteQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As Integer
         Try
             SyncLock Lock
-                Return NewCommand(Query, Values).ExecuteNonQuery()
+                Dim cmd As SqlCommand = NewCommand(Query)
+                For i As Integer = 0 To Values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, Values(i))
+                Next
+                Return cmd.ExecuteNonQuery()
             End SyncLock
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)

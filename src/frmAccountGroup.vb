@@ -19,18 +19,18 @@ Public Class frmAccountGroup
                 txtAccountGroup.Focus()
                 Exit Sub
             End If
-            If obj.ExcuteSelectQuery("SELECT [AccountGroupID] FROM [tblAccountGroup] WHERE [AccountGroup]=@0 AND [AccountGroupID]<>@1", txtAccountGroup.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [AccountGroupID] FROM [tblAccountGroup] WHERE [AccountGroup]=@p0 AND [AccountGroupID]<>@p1", txtAccountGroup.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("Account Group already Exist", MsgBoxStyle.OkOnly)
                 txtAccountGroup.Focus()
                 Exit Sub
             End If
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblAccountGroup] SET [AccountGroup]=@0,[BaseGroup]=@1 WHERE [AccountGroupID]=@2", txtAccountGroup.Text.Trim, cboBaseGroup.Text, RefId) = 0 Then Exit Sub
-                obj.ExecuteQuery("UPDATE [tblLedger] SET [AccountGroup]=@0 WHERE [AccountGroupID]=@1", txtAccountGroup.Text.Trim, RefId)
+                If obj.ExecuteQuery("UPDATE [tblAccountGroup] SET [AccountGroup]=@p0,[BaseGroup]=@p1 WHERE [AccountGroupID]=@p2", txtAccountGroup.Text.Trim, cboBaseGroup.Text, RefId) = 0 Then Exit Sub
+                obj.ExecuteQuery("UPDATE [tblLedger] SET [AccountGroup]=@p0 WHERE [AccountGroupID]=@p1", txtAccountGroup.Text.Trim, RefId)
                 Me.Close()
             Else
                 RefId = Math.Max(obj.GetMaxID("[AccountGroupID]", "[tblAccountGroup]"), 101)
-                If obj.ExecuteQuery("INSERT INTO [tblAccountGroup] ([AccountGroupID],[AccountGroup],[BaseGroup]) VALUES (@0,@1,@2)", RefId, txtAccountGroup.Text.Trim, cboBaseGroup.Text) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblAccountGroup] ([AccountGroupID],[AccountGroup],[BaseGroup]) VALUES (@p0,@p1,@p2)", RefId, txtAccountGroup.Text.Trim, cboBaseGroup.Text) = 0 Then Exit Sub
                 RefId = 0
                 txtAccountGroup.Text = ""
                 txtAccountGroup.Focus()
@@ -57,7 +57,7 @@ Public Class frmAccountGroup
         Try
             cboBaseGroup.SelectedIndex = 0
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [AccountGroup],[BaseGroup] FROM [tblAccountGroup] WHERE [AccountGroupID]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [AccountGroup],[BaseGroup] FROM [tblAccountGroup] WHERE [AccountGroupID]=@p0", RefId).Tables(0).Rows
                     txtAccountGroup.Text = dr("AccountGroup").ToString
                     cboBaseGroup.Text = dr("BaseGroup").ToString
                 Next

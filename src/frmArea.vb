@@ -17,17 +17,17 @@ Public Class frmArea
                 txtArea.Focus()
                 Exit Sub
             End If
-            If obj.ExcuteSelectQuery("SELECT [AreaID] FROM [tblArea] WHERE [Area]=@0 AND [AreaID]<>@1", txtArea.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [AreaID] FROM [tblArea] WHERE [Area]=@p0 AND [AreaID]<>@p1", txtArea.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("Area already Exist", MsgBoxStyle.OkOnly)
                 txtArea.Focus()
                 Exit Sub
             End If
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblArea] SET [Area]=@0,[Description]=@1 WHERE [AreaID]=@2", txtArea.Text.Trim, txtDescription.Text, RefId) = 0 Then Exit Sub
-                obj.ExecuteQuery("UPDATE [tblLedger] SET [Area]=@0 WHERE [AreaID]=@1", txtArea.Text.Trim, RefId)
+                If obj.ExecuteQuery("UPDATE [tblArea] SET [Area]=@p0,[Description]=@p1 WHERE [AreaID]=@p2", txtArea.Text.Trim, txtDescription.Text, RefId) = 0 Then Exit Sub
+                obj.ExecuteQuery("UPDATE [tblLedger] SET [Area]=@p0 WHERE [AreaID]=@p1", txtArea.Text.Trim, RefId)
             Else
                 RefId = obj.GetMaxID("[AreaID]", "[tblArea]")
-                If obj.ExecuteQuery("INSERT INTO [tblArea] ([AreaID],[Area],[Description],[Active]) VALUES (@0,@1,@2,'True')", RefId, txtArea.Text.Trim, txtDescription.Text) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblArea] ([AreaID],[Area],[Description],[Active]) VALUES (@p0,@p1,@p2,'True')", RefId, txtArea.Text.Trim, txtDescription.Text) = 0 Then Exit Sub
             End If
             If tp Then
                 ' The party window that pressed F3 gets the new area selected.
@@ -69,7 +69,7 @@ Public Class frmArea
                 txtArea.AutoCompleteCustomSource.Add(dr("Area").ToString)
             Next
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [Area],[Description] FROM [tblArea] WHERE [AreaID]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [Area],[Description] FROM [tblArea] WHERE [AreaID]=@p0", RefId).Tables(0).Rows
                     txtArea.Text = dr("Area").ToString
                     txtDescription.Text = dr("Description").ToString
                 Next

@@ -20,17 +20,17 @@ Public Class frmEmployee
                 Exit Sub
             End If
             If txtName.Text.Trim = "" Then txtName.Text = txtCode.Text
-            If obj.ExcuteSelectQuery("SELECT [EmpID] FROM [tblEmployeeMaster] WHERE [EmpCode]=@0 AND [EmpID]<>@1", txtCode.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [EmpID] FROM [tblEmployeeMaster] WHERE [EmpCode]=@p0 AND [EmpID]<>@p1", txtCode.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("SalesMan Code already Exist", MsgBoxStyle.OkOnly)
                 txtCode.Focus()
                 Exit Sub
             End If
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblEmployeeMaster] SET [EmpCode]=@0,[EmpName]=@1,[Active]=@2 WHERE [EmpID]=@3", txtCode.Text.Trim, txtName.Text.Trim, chkActive.Checked, RefId) = 0 Then Exit Sub
+                If obj.ExecuteQuery("UPDATE [tblEmployeeMaster] SET [EmpCode]=@p0,[EmpName]=@p1,[Active]=@p2 WHERE [EmpID]=@p3", txtCode.Text.Trim, txtName.Text.Trim, chkActive.Checked, RefId) = 0 Then Exit Sub
                 Me.Close()
             Else
                 RefId = obj.GetMaxID("[EmpID]", "[tblEmployeeMaster]")
-                If obj.ExecuteQuery("INSERT INTO [tblEmployeeMaster] ([EmpID],[EmpCode],[EmpName],[Designation],[Active]) VALUES (@0,@1,@2,'SALES MAN',@3)", RefId, txtCode.Text.Trim, txtName.Text.Trim, chkActive.Checked) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblEmployeeMaster] ([EmpID],[EmpCode],[EmpName],[Designation],[Active]) VALUES (@p0,@p1,@p2,'SALES MAN',@p3)", RefId, txtCode.Text.Trim, txtName.Text.Trim, chkActive.Checked) = 0 Then Exit Sub
                 RefId = 0
                 txtCode.Text = ""
                 txtName.Text = ""
@@ -58,7 +58,7 @@ Public Class frmEmployee
     Private Sub frmEmployee_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [EmpCode],[EmpName],[Active] FROM [tblEmployeeMaster] WHERE [EmpID]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [EmpCode],[EmpName],[Active] FROM [tblEmployeeMaster] WHERE [EmpID]=@p0", RefId).Tables(0).Rows
                     txtCode.Text = dr("EmpCode").ToString
                     txtName.Text = dr("EmpName").ToString
                     chkActive.Checked = Not IsDBNull(dr("Active")) AndAlso CBool(dr("Active"))

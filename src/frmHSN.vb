@@ -21,19 +21,19 @@ Public Class frmHSN
                 txtHSNCode.Focus()
                 Exit Sub
             End If
-            If obj.ExcuteSelectQuery("SELECT [HSNId] FROM [tblHSN] WHERE [HSNCode]=@0 AND [HSNId]<>@1", txtHSNCode.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [HSNId] FROM [tblHSN] WHERE [HSNCode]=@p0 AND [HSNId]<>@p1", txtHSNCode.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("HSN Code already Exist", MsgBoxStyle.OkOnly)
                 txtHSNCode.Focus()
                 Exit Sub
             End If
             Dim GST As Double = Val(txtGST.Text)
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblHSN] SET [HSNCode]=@0,[GSTPer]=@1,[IGSTPer]=@1,[CGSTPer]=@2,[SGSTPer]=@2,[CessPer]=@3,[CCessPer]=@4,[Slab]=@5 WHERE [HSNId]=@6", txtHSNCode.Text.Trim, GST, GST / 2, Val(txtCess.Text), Val(txtCCess.Text), chkSlab.Checked, RefId) = 0 Then Exit Sub
-                obj.ExecuteQuery("UPDATE [tblItemMaster] SET [HSNCode]=@0 WHERE [HSNId]=@1", txtHSNCode.Text.Trim, RefId)
-                obj.ExecuteQuery("DELETE FROM [tblHSNDetails] WHERE [HSNId]=@0", RefId)
+                If obj.ExecuteQuery("UPDATE [tblHSN] SET [HSNCode]=@p0,[GSTPer]=@p1,[IGSTPer]=@p1,[CGSTPer]=@p2,[SGSTPer]=@p2,[CessPer]=@p3,[CCessPer]=@p4,[Slab]=@p5 WHERE [HSNId]=@p6", txtHSNCode.Text.Trim, GST, GST / 2, Val(txtCess.Text), Val(txtCCess.Text), chkSlab.Checked, RefId) = 0 Then Exit Sub
+                obj.ExecuteQuery("UPDATE [tblItemMaster] SET [HSNCode]=@p0 WHERE [HSNId]=@p1", txtHSNCode.Text.Trim, RefId)
+                obj.ExecuteQuery("DELETE FROM [tblHSNDetails] WHERE [HSNId]=@p0", RefId)
             Else
                 RefId = obj.GetMaxID("[HSNId]", "[tblHSN]")
-                If obj.ExecuteQuery("INSERT INTO [tblHSN] ([HSNId],[HSNCode],[GSTPer],[IGSTPer],[CGSTPer],[SGSTPer],[CessPer],[CCessPer],[Slab],[Active]) VALUES (@0,@1,@2,@2,@3,@3,@4,@5,@6,'True')", RefId, txtHSNCode.Text.Trim, GST, GST / 2, Val(txtCess.Text), Val(txtCCess.Text), chkSlab.Checked) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblHSN] ([HSNId],[HSNCode],[GSTPer],[IGSTPer],[CGSTPer],[SGSTPer],[CessPer],[CCessPer],[Slab],[Active]) VALUES (@p0,@p1,@p2,@p2,@p3,@p3,@p4,@p5,@p6,'True')", RefId, txtHSNCode.Text.Trim, GST, GST / 2, Val(txtCess.Text), Val(txtCCess.Text), chkSlab.Checked) = 0 Then Exit Sub
             End If
             If chkSlab.Checked Then
                 Dim SlabId As Integer = 0
@@ -41,7 +41,7 @@ Public Class frmHSN
                     If r.IsNewRow Then Continue For
                     SlabId += 1
                     Dim Rate As Double = Val(r.Cells("colGST").Value)
-                    obj.ExecuteQuery("INSERT INTO [tblHSNDetails] ([HSNId],[SlabId],[From],[To],[IGST],[CGST],[SGST]) VALUES (@0,@1,@2,@3,@4,@5,@5)", RefId, SlabId, Val(r.Cells("colFrom").Value), Val(r.Cells("colTo").Value), Rate, Rate / 2)
+                    obj.ExecuteQuery("INSERT INTO [tblHSNDetails] ([HSNId],[SlabId],[From],[To],[IGST],[CGST],[SGST]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p5)", RefId, SlabId, Val(r.Cells("colFrom").Value), Val(r.Cells("colTo").Value), Rate, Rate / 2)
                 Next
             End If
             If tp Then
@@ -87,14 +87,14 @@ Public Class frmHSN
     Private Sub frmHSN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [HSNCode],[GSTPer],[CessPer],[CCessPer],[Slab] FROM [tblHSN] WHERE [HSNId]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [HSNCode],[GSTPer],[CessPer],[CCessPer],[Slab] FROM [tblHSN] WHERE [HSNId]=@p0", RefId).Tables(0).Rows
                     txtHSNCode.Text = dr("HSNCode").ToString
                     txtGST.Text = Val(dr("GSTPer").ToString).ToString
                     txtCess.Text = Val(dr("CessPer").ToString).ToString
                     txtCCess.Text = Val(dr("CCessPer").ToString).ToString
                     chkSlab.Checked = Not IsDBNull(dr("Slab")) AndAlso CBool(dr("Slab"))
                 Next
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [From],[To],[IGST] FROM [tblHSNDetails] WHERE [HSNId]=@0 ORDER BY [SlabId]", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [From],[To],[IGST] FROM [tblHSNDetails] WHERE [HSNId]=@p0 ORDER BY [SlabId]", RefId).Tables(0).Rows
                     dgvSlab.Rows.Add(dr("From"), dr("To"), dr("IGST"))
                 Next
             End If

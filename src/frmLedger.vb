@@ -20,7 +20,7 @@ Public Class frmLedger
                 Exit Sub
             End If
             If txtAliasName.Text.Trim = "" Then txtAliasName.Text = txtLedgerName.Text
-            If obj.ExcuteSelectQuery("SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]=@0 AND [LedgerID]<>@1", txtLedgerName.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]=@p0 AND [LedgerID]<>@p1", txtLedgerName.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("Ledger already Exist", MsgBoxStyle.OkOnly)
                 txtLedgerName.Focus()
                 Exit Sub
@@ -29,19 +29,19 @@ Public Class frmLedger
             Dim TyPe As String = If(rdoCr.Checked, "Cr", "Dr")
             Dim OpBalance As Double = Val(txtOpBalance.Text)
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblLedger] SET [LedgerName]=@0,[AliasName]=@1,[AccountGroupID]=@2,[AccountGroup]=@3,[Type]=@4,[OpBalance]=@5,[Active]=@6 WHERE [LedgerID]=@7", txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text, TyPe, OpBalance, chkActive.Checked, RefId) = 0 Then Exit Sub
-                obj.ExecuteQuery("DELETE FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [VchId]=@0", RefId)
+                If obj.ExecuteQuery("UPDATE [tblLedger] SET [LedgerName]=@p0,[AliasName]=@p1,[AccountGroupID]=@p2,[AccountGroup]=@p3,[Type]=@p4,[OpBalance]=@p5,[Active]=@p6 WHERE [LedgerID]=@p7", txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text, TyPe, OpBalance, chkActive.Checked, RefId) = 0 Then Exit Sub
+                obj.ExecuteQuery("DELETE FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [VchId]=@p0", RefId)
                 LMRowsUpdate(RefId, txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text)
             Else
                 RefId = obj.GetMaxID("[LedgerID]", "[tblLedger]")
-                If obj.ExecuteQuery("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[OpBalance],[Active]) VALUES (@0,@1,@2,@3,@4,@5,@6,@7)", RefId, txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text, TyPe, OpBalance, chkActive.Checked) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[OpBalance],[Active]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7)", RefId, txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text, TyPe, OpBalance, chkActive.Checked) = 0 Then Exit Sub
                 LMRowsAdd(RefId, txtLedgerName.Text.Trim, txtAliasName.Text.Trim, GroupId, cboAccountGroup.Text)
             End If
             If OpBalance > 0 Then
                 ' Two rows as the party master writes them: the ledger's own row (DrLID) carries the
                 ' amount on its Dr or Cr side, the OPENING BALANCE ledger's row the other side.
                 Dim AccountId As Integer = obj.GetMaxID("[AccountID]", "[tblAccounts]")
-                Dim Sql As String = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1],[AmountD],[AmountC],[VchId],[Set],[Particulars2]) VALUES (@0,'','OpeningBalance',@1,@2,@3,@4,@5,@6,@7,@8,0,'Opening Balance')"
+                Dim Sql As String = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1],[AmountD],[AmountC],[VchId],[Set],[Particulars2]) VALUES (@p0,'','OpeningBalance',@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,0,'Opening Balance')"
                 obj.ExecuteQuery(Sql, AccountId, FyStartDate.Date, 1, RefId, "To " & txtLedgerName.Text.Trim, txtLedgerName.Text.Trim, If(rdoCr.Checked, OpBalance, 0), If(rdoCr.Checked, 0, OpBalance), RefId)
                 obj.ExecuteQuery(Sql, AccountId + 1, FyStartDate.Date, RefId, 1, "Opening Balance", txtLedgerName.Text.Trim, If(rdoCr.Checked, 0, OpBalance), If(rdoCr.Checked, OpBalance, 0), RefId)
             End If
@@ -76,7 +76,7 @@ Public Class frmLedger
         Try
             FillItemData(cboAccountGroup, "SELECT [AccountGroupID],[AccountGroup] FROM [tblAccountGroup] ORDER BY [AccountGroup]", True)
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [LedgerName],[AliasName],[AccountGroup],[Type],[OpBalance],[Active] FROM [tblLedger] WHERE [LedgerID]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [LedgerName],[AliasName],[AccountGroup],[Type],[OpBalance],[Active] FROM [tblLedger] WHERE [LedgerID]=@p0", RefId).Tables(0).Rows
                     txtLedgerName.Text = dr("LedgerName").ToString
                     txtAliasName.Text = dr("AliasName").ToString
                     cboAccountGroup.Text = dr("AccountGroup").ToString

@@ -17,17 +17,17 @@ Public Class frmManufacturer
                 txtMnf.Focus()
                 Exit Sub
             End If
-            If obj.ExcuteSelectQuery("SELECT [MnfID] FROM [tblMnf] WHERE [Mnf]=@0 AND [MnfID]<>@1", txtMnf.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
+            If obj.ExcuteSelectQuery("SELECT [MnfID] FROM [tblMnf] WHERE [Mnf]=@p0 AND [MnfID]<>@p1", txtMnf.Text.Trim, RefId).Tables(0).Rows.Count > 0 Then
                 MsgBox("Manufacturer already Exist", MsgBoxStyle.OkOnly)
                 txtMnf.Focus()
                 Exit Sub
             End If
             If EditMode Then
-                If obj.ExecuteQuery("UPDATE [tblMnf] SET [Mnf]=@0,[Description]=@1 WHERE [MnfID]=@2", txtMnf.Text.Trim, txtDescription.Text, RefId) = 0 Then Exit Sub
-                obj.ExecuteQuery("UPDATE [tblItemMaster] SET [Mnf]=@0 WHERE [MnfID]=@1", txtMnf.Text.Trim, RefId)
+                If obj.ExecuteQuery("UPDATE [tblMnf] SET [Mnf]=@p0,[Description]=@p1 WHERE [MnfID]=@p2", txtMnf.Text.Trim, txtDescription.Text, RefId) = 0 Then Exit Sub
+                obj.ExecuteQuery("UPDATE [tblItemMaster] SET [Mnf]=@p0 WHERE [MnfID]=@p1", txtMnf.Text.Trim, RefId)
             Else
                 RefId = obj.GetMaxID("[MnfID]", "[tblMnf]")
-                If obj.ExecuteQuery("INSERT INTO [tblMnf] ([MnfID],[Mnf],[Description],[Active]) VALUES (@0,@1,@2,'True')", RefId, txtMnf.Text.Trim, txtDescription.Text) = 0 Then Exit Sub
+                If obj.ExecuteQuery("INSERT INTO [tblMnf] ([MnfID],[Mnf],[Description],[Active]) VALUES (@p0,@p1,@p2,'True')", RefId, txtMnf.Text.Trim, txtDescription.Text) = 0 Then Exit Sub
             End If
             If tp Then
                 ' The item window that pressed F3 gets the new manufacturer selected.
@@ -70,7 +70,7 @@ Public Class frmManufacturer
                 txtMnf.AutoCompleteCustomSource.Add(dr("Mnf").ToString)
             Next
             If EditMode Then
-                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [Mnf],[Description] FROM [tblMnf] WHERE [MnfID]=@0", RefId).Tables(0).Rows
+                For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [Mnf],[Description] FROM [tblMnf] WHERE [MnfID]=@p0", RefId).Tables(0).Rows
                     txtMnf.Text = dr("Mnf").ToString
                     txtDescription.Text = dr("Description").ToString
                 Next
