@@ -51,7 +51,7 @@ Public Class frmLedger
                 RefId = 0
                 txtLedgerName.Text = ""
                 txtAliasName.Text = ""
-                txtOpBalance.Text = "0.00"
+                txtOpBalance.Text = ""
                 txtLedgerName.Focus()
             End If
         Catch ex As Exception
