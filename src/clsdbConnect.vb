@@ -16,7 +16,10 @@ Public Class clsdbConnect
         Return "Data Source=" & DataSource & ";Initial Catalog=" & Database & ";User ID=sa;Password=;Connect Timeout=5"
     End Function
 
-    Private Function NewCommand(ByVal Query As String) As SqlCommand
+    ''' <summary>
+    ''' Values are bound in order to @p0, @p1 ...
+    ''' </summary>
+    Private Function NewCommand(ByVal Query As String, ByVal ParamArray Values() As Object) As SqlCommand
         Dim Target As String = If(dbName = "", DataBaseName, dbName)
         If cn Is Nothing Then cn = New SqlConnection(ConnectionString(Target))
         If cn.State <> ConnectionState.Open Then
@@ -27,20 +30,16 @@ Public Class clsdbConnect
         Dim cmd As New SqlCommand(Query, cn)
         cmd.CommandTimeout = 0
         If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then cmd.Transaction = Trans
+        For i As Integer = 0 To Values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, Values(i))
+        Next
         Return cmd
     End Function
 
-    ''' <summary>
-    ''' Values are bound in order to @p0, @p1 ...
-    ''' </summary>
     Public Function ExcuteSelectQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As DataSet
         Dim ds As New DataSet
         SyncLock Lock
-            Dim cmd As SqlCommand = NewCommand(Query)
-            For i As Integer = 0 To Values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, Values(i))
-            Next
-            Dim da As New SqlDataAdapter(cmd)
+            Dim da As New SqlDataAdapter(NewCommand(Query, Values))
             da.Fill(ds)
         End SyncLock
         Return ds
@@ -61,16 +60,12 @@ Public Class clsdbConnect
 
     ''' <summary>
     ''' Rows affected (-1 for statements that affect none); 0 when the query fails. Values are
-    ''' bound as in ExcuteSelectQuery.
+    ''' bound as in NewCommand.
     ''' </summary>
     Public Function ExecuteQuery(ByVal Query As String, ByVal ParamArray Values() As Object) As Integer
         Try
             SyncLock Lock
-                Dim cmd As SqlCommand = NewCommand(Query)
-                For i As Integer = 0 To Values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, Values(i))
-                Next
-                Return cmd.ExecuteNonQuery()
+                Return NewCommand(Query, Values).ExecuteNonQuery()
             End SyncLock
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
@@ -143,9 +138,7 @@ Public Class clsdbConnect
     ''' </summary>
     Public Function isBatchExist(ByVal BatchCode As String) As Integer
         SyncLock Lock
-            Dim cmd As SqlCommand = NewCommand("SELECT [BatchId] FROM [tblBatch] WHERE [BatchCode]=@BatchCode")
-            cmd.Parameters.AddWithValue("@BatchCode", BatchCode)
-            Return CInt(Val(Scalar(cmd)))
+            Return CInt(Val(Scalar(NewCommand("SELECT [BatchId] FROM [tblBatch] WHERE [BatchCode]=@p0", BatchCode))))
         End SyncLock
     End Function
 
@@ -186,9 +179,7 @@ Public Class clsdbConnect
 
     Private Function NextNumber(ByVal Column As String, ByVal Table As String, ByVal TypeColumn As String, ByVal TypeValue As String) As Integer
         SyncLock Lock
-            Dim cmd As SqlCommand = NewCommand("SELECT MAX(" & Column & ") FROM " & Table & " WHERE " & TypeColumn & "=@Type")
-            cmd.Parameters.AddWithValue("@Type", TypeValue)
-            Return CInt(Val(Scalar(cmd))) + 1
+            Return CInt(Val(Scalar(NewCommand("SELECT MAX(" & Column & ") FROM " & Table & " WHERE " & TypeColumn & "=@p0", TypeValue)))) + 1
         End SyncLock
     End Function
 
@@ -198,14 +189,8 @@ Public Class clsdbConnect
     Public Sub Log(ByVal LogAction As String, ByVal Details As String)
         Try
             SyncLock Lock
-                Dim cmd As SqlCommand = NewCommand("INSERT INTO [tblLog] ([LogID],[LogDate],[UserName],[Action],[Details],[SystemName]) VALUES (@LogID,@LogDate,@UserName,@Action,@Details,@SystemName)")
-                cmd.Parameters.AddWithValue("@LogID", GetMaxID("[LogID]", "[tblLog]"))
-                cmd.Parameters.AddWithValue("@LogDate", Now)
-                cmd.Parameters.AddWithValue("@UserName", If(UserName, ""))
-                cmd.Parameters.AddWithValue("@Action", LogAction)
-                cmd.Parameters.AddWithValue("@Details", Details)
-                cmd.Parameters.AddWithValue("@SystemName", GetSystemName())
-                cmd.ExecuteNonQuery()
+                NewCommand("INSERT INTO [tblLog] ([LogID],[LogDate],[UserName],[Action],[Details],[SystemName]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5)",
+                           GetMaxID("[LogID]", "[tblLog]"), Now, If(UserName, ""), LogAction, Details, GetSystemName()).ExecuteNonQuery()
             End SyncLock
         Catch ex As Exception
         End Try
