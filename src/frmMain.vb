@@ -411,6 +411,7 @@ Partial Public Class frmMain
         plMenu.Enabled = False
         ' The login appended the company and year to the title; the next login appends them again.
         Text = Text.Remove(Text.IndexOf(" ["))
+        frmLogin.Dispose()
         frmLogin.Show(Me)
     End Sub
 

@@ -157,6 +157,7 @@ Public Class EditWindowTests
         Forms.frmMain.LogToolStripMenuItem.PerformClick()
         Assert.That({Forms.frmMain.MdiChildren.Length, Forms.frmMain.mnuMain.Enabled, Forms.frmMain.plMenu.Enabled, Forms.frmLogin.Visible}, [Is].EqualTo({0, False, False, True}))
         Using b As New MessageBoxes
+            Forms.frmLogin.cboCompany.SelectedItem = Forms.frmLogin.cboCompany.Items.Cast(Of ValueDescriptionPair).First(Function(i) i.Value.ToString = "DEMO")
             Forms.frmLogin.txtUserName.Text = "admin"
             Forms.frmLogin.txtPassword.Text = "admin"
             Forms.frmLogin.btnLogin.PerformClick()
