@@ -33,18 +33,18 @@ Public Class EditWindowTests
         GPOS = True : GLocalPurchase = True : GOpeningStock = True : GServiceReceipt = True : GProduction = True : GPhysicalStock = True
         GPettySales = True : GQuotation = True : GDebitCreditNote = True : GPurchaseSalesOrder = True : GDeliveryReceiptNote = True : GJournalContra = True
         Dim Masters As New Dictionary(Of String, String()) From {
-            {"Category", {"[tblCategories]", "[CategoryID],[Category],[Description]", "''"}},
-            {"Manufacturer", {"[tblMnf]", "[MnfID],[Mnf],[Description]", "''"}},
-            {"Item", {"[tblItemMaster]", "[ItemID],[ItemCode],[ItemName],[HSNCode]", "'',''"}},
-            {"AccountGroup", {"[tblAccountGroup]", "[AccountGroupID],[AccountGroup]", ""}},
-            {"Ledger", {"[tblLedger]", "[LedgerID],[LedgerName]", ""}},
-            {"Customer", {"[tblLedger]", "[LedgerID],[LedgerName],[AccountGroup]", "'CUSTOMER'"}},
-            {"Supplier", {"[tblLedger]", "[LedgerID],[LedgerName],[AccountGroup]", "'SUPPLIER'"}},
-            {"Salesman", {"[tblEmployeeMaster]", "[EmpID],[EmpCode],[Designation]", "'SALES MAN'"}},
-            {"HSNCODE", {"[tblHSN]", "[HSNId],[HSNCode]", ""}},
-            {"Users", {"[tblUser]", "[UserID],[DisplayName],[UserName],[UserGroupID]", "'user',1"}}}
+            {"Category", {"[tblCategories]", "[CategoryID],[Category],[Description],[Active]", "'','True'"}},
+            {"Manufacturer", {"[tblMnf]", "[MnfID],[Mnf],[Description],[Active]", "'','True'"}},
+            {"Item", {"[tblItemMaster]", "[ItemID],[ItemCode],[ItemName],[HSNCode],[Active]", "'Item','','True'"}},
+            {"AccountGroup", {"[tblAccountGroup]", "[AccountGroupID],[AccountGroup],[BaseGroup]", "''"}},
+            {"Ledger", {"[tblLedger]", "[LedgerID],[LedgerName],[Active]", "'True'"}},
+            {"Customer", {"[tblLedger]", "[LedgerID],[LedgerName],[AccountGroup],[Active]", "'CUSTOMER','True'"}},
+            {"Supplier", {"[tblLedger]", "[LedgerID],[LedgerName],[AccountGroup],[Active]", "'SUPPLIER','True'"}},
+            {"Salesman", {"[tblEmployeeMaster]", "[EmpID],[EmpCode],[Designation],[Active]", "'SALES MAN','True'"}},
+            {"HSNCODE", {"[tblHSN]", "[HSNId],[HSNCode],[Active]", "'True'"}},
+            {"Users", {"[tblUser]", "[UserID],[DisplayName],[UserName],[UserGroupID],[Active]", "'" & Tag.ToLower() & "',1,'False'"}}}
         For Each m In Masters
-            Insert(m.Value(0), m.Value(1), "'" & Tag & m.Key & "'" & If(m.Value(2) = "", "", "," & m.Value(2)))
+            Insert(m.Value(0), m.Value(1), "'" & Tag & m.Key & "'," & m.Value(2))
         Next
         Dim Vouchers As New Dictionary(Of String, String) From {
             {"Sales", "tblSales"}, {"PettySales", "tblSales"}, {"POS", "tblSales"}, {"Quotation", "tblSales"}, {"SalesOrder", "tblSales"}, {"DeliveryNote", "tblSales"}, {"ServiceReceipt", "tblSales"},
@@ -101,7 +101,7 @@ Public Class EditWindowTests
 
     <Test>
     Public Sub DeleteRemovesAnUnusedMasterAndAVoucherWithItsStockAndAccounts()
-        Dim CategoryID As Integer = Insert("[tblCategories]", "[CategoryID],[Category],[Description]", "'" & Tag & "DEL',''")
+        Dim CategoryID As Integer = Insert("[tblCategories]", "[CategoryID],[Category],[Description],[Active]", "'" & Tag & "DEL','','True'")
         Dim Id As Integer = Sale(Tag & "DEL")
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Category", Tag & "DEL")
@@ -119,8 +119,8 @@ Public Class EditWindowTests
 
     <Test>
     Public Sub DeleteRefusesAMasterInUseAndADefaultLedger()
-        Dim CategoryID As Integer = Insert("[tblCategories]", "[CategoryID],[Category],[Description]", "'" & Tag & "USED',''")
-        Insert("[tblItemMaster]", "[ItemID],[ItemCode],[ItemName],[CategoryID],[Category],[HSNCode]", "'" & Tag & "USED','Used Item'," & CategoryID & ",'" & Tag & "USED',''")
+        Dim CategoryID As Integer = Insert("[tblCategories]", "[CategoryID],[Category],[Description],[Active]", "'" & Tag & "USED','','True'")
+        Insert("[tblItemMaster]", "[ItemID],[ItemCode],[ItemName],[CategoryID],[Category],[HSNCode],[Active]", "'" & Tag & "USED','Used Item'," & CategoryID & ",'" & Tag & "USED','','True'")
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Category", Tag & "USED")
         Assert.That(Press(w.DeleteToolStripButton), [Is].EqualTo({"Are you sure want to delete", "You Can't Delete this Item,which associated some vouchers"}))
