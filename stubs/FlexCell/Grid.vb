@@ -66,6 +66,7 @@ Partial Public Class Grid
         AddHandler mCanvas.MouseDown, AddressOf Canvas_MouseDown
         AddHandler mCanvas.MouseMove, AddressOf Canvas_MouseMove
         AddHandler mCanvas.MouseUp, Sub(s, e) mResizeCol = -1
+        AddHandler mCanvas.Click, Sub(s, e) OnClick(e)
         AddHandler mCanvas.MouseClick, Sub(s, e) OnMouseClick(e)
         AddHandler mCanvas.MouseDoubleClick, Sub(s, e) OnMouseDoubleClick(e)
         AddHandler mCanvas.MouseWheel, Sub(s, e) ScrollRows(-Math.Sign(e.Delta) * 3)
