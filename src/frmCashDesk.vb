@@ -152,22 +152,22 @@ Public Class frmCashDesk
 
     Private Sub cboPaymentMethod_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPaymentMethod.SelectedIndexChanged
         If cboPaymentMethod.Text = "UPI" Then
+            ' Removes the first item, "Cash", only while all three items remain. From then on only
+            ' Card or UPI can be picked.
+            If cboPaymentMethod.Items.Count > 2 Then cboPaymentMethod.Items.RemoveAt(0)
             txtUPIAmount.Enabled = True
             txtCardAmount.Enabled = False
             txtCardAmount.Text = ""
             cboBank.Enabled = True
             cboPaymentMethod.Enabled = True
-            ' Removes the first item, "Cash", only while all three items remain. From then on only
-            ' Card or UPI can be picked.
-            If cboPaymentMethod.Items.Count > 2 Then cboPaymentMethod.Items.RemoveAt(0)
 
         ElseIf cboPaymentMethod.Text = "Card" Then
+            If cboPaymentMethod.Items.Count > 2 Then cboPaymentMethod.Items.RemoveAt(0)
             txtUPIAmount.Enabled = False
             txtCardAmount.Enabled = True
             txtUPIAmount.Text = ""
             cboBank.Enabled = True
             cboPaymentMethod.Enabled = True
-            If cboPaymentMethod.Items.Count > 2 Then cboPaymentMethod.Items.RemoveAt(0)
 
         Else
             txtUPIAmount.Enabled = False
