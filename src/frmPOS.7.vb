@@ -80,6 +80,11 @@ Partial Public Class frmPOS
             Savings = False
             Exit Sub
         End If
+        If Val(lblTotal.Text) = 0 And Not GAllowZeroBill Then
+            MsgBox("Zero Bill Amount is not allowed", MsgBoxStyle.Information)
+            Savings = False
+            Exit Sub
+        End If
 
         Dim n As Integer
         Dim blnBarCode, blnQty, blnRate As Boolean

@@ -474,7 +474,7 @@ Partial Public Class frmPOS
         txtCal.Text = ""
     End Sub
 
-    Private Sub frm_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtDiscount.MouseClick, txtOtherExpense.MouseClick, txtRoundOff.MouseClick, txtDisPer.MouseClick
+    Private Sub frm_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtDiscount.MouseClick, txtOtherExpense.MouseClick, txtRoundOff.MouseClick, txtDisPer.MouseClick, grd.MouseClick
         ' Ctrl remembers which field or grid btnEnter will write to. The pad is enabled only while
         ' focus is in one of these.
         If Me.ActiveControl.Name = txtOtherExpense.Name Or Me.ActiveControl.Name = txtRoundOff.Name Or Me.ActiveControl.Name = txtDisPer.Name Or Me.ActiveControl.Name = txtDiscount.Name Or Me.ActiveControl.Name = grd.Name Then
