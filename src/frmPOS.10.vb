@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 Partial Public Class frmPOS
     Inherits System.Windows.Forms.Form
 
@@ -11,7 +9,7 @@ Partial Public Class frmPOS
         txtParty.Text = LName
         txtParty.Tag = LID
         If iLoad Then Exit Sub
-        For Each Row As DataRow In Table("SELECT [State],[GSTIN],[DiscountPer],[PriceList],[Address],[MobileNo],[CreditLimit] FROM [tblLedger] WHERE [LedgerID]=@p0", LID).Rows
+        For Each Row As DataRow In obj.ExcuteSelectQuery("SELECT [State],[GSTIN],[DiscountPer],[PriceList],[Address],[MobileNo],[CreditLimit] FROM [tblLedger] WHERE [LedgerID]=@p0", LID).Tables(0).Rows
             PartyGSTIN = Row("GSTIN").ToString
             txtPartyGSTIN.Text = PartyGSTIN
             cboState.Text = Row("State").ToString
@@ -24,7 +22,7 @@ Partial Public Class frmPOS
             txtMobileNo.Text = Row("MobileNo").ToString
             CreditLimit = Val(Row("CreditLimit"))
         Next
-        Dim Balance As Double = Val(Table("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [DrLID]=@p0", LID).Rows(0)(0).ToString)
+        Dim Balance As Double = Val(obj.ExcuteSelectQuery("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [DrLID]=@p0", LID).Tables(0).Rows(0)(0).ToString)
         If Not EditMode Then lblPrevBalance.Text = Balance
         lblLedgerBalance.Text = If(Balance = 0, "", Math.Abs(Balance).ToString("0.00") & If(Balance > 0, " Dr", " Cr"))
         Summation()
@@ -59,7 +57,7 @@ Partial Public Class frmPOS
 
     Private Sub txtMobileNo_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtMobileNo.KeyUp
         If txtMobileNo.Text.Trim.Length < 9 Then Exit Sub
-        For Each dr As DataRow In Table("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [MobileNo]=@p0", txtMobileNo.Text.Trim).Rows
+        For Each dr As DataRow In obj.ExcuteSelectQuery("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [MobileNo]=@p0", txtMobileNo.Text.Trim).Tables(0).Rows
             LedgerLoad(CInt(dr("LedgerID")), dr("LedgerName").ToString)
         Next
     End Sub
@@ -80,8 +78,8 @@ Partial Public Class frmPOS
             If cboPriceList.Text <> "<NONE>" Then
                 If BarCode Then PriceListBatchLoad(i, Val(grd.Cell(i, IId).Text)) Else PriceListLoad(i, Val(grd.Cell(i, IId).Text))
             Else
-                Dim dt As DataTable = If(BarCode, Table("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]=@p0", grd.Cell(i, BCo).Text),
-                                         Table("SELECT [SRate] FROM [tblItemMaster] WHERE [ItemID]=@p0", Val(grd.Cell(i, IId).Text)))
+                Dim dt As DataTable = If(BarCode, obj.ExcuteSelectQuery("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]=@p0", grd.Cell(i, BCo).Text).Tables(0),
+                                         obj.ExcuteSelectQuery("SELECT [SRate] FROM [tblItemMaster] WHERE [ItemID]=@p0", Val(grd.Cell(i, IId).Text)).Tables(0))
                 For Each r As DataRow In dt.Rows
                     grd.Cell(i, Rat).Text = r("SRate").ToString
                 Next
@@ -218,9 +216,9 @@ Partial Public Class frmPOS
         If CheckPermission(VchType, 4) = False Then Exit Sub
         If MsgBox("Are you sure want to Cancel the Invoice", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         Try
-            Exec("UPDATE [tblSales] SET [Cancelled]='True' WHERE [InvId]=@p0", RefId)
-            Exec("DELETE FROM [tblStockHistory] WHERE [VchType]=@p0 AND [RefId]=@p1", VchType, RefId)
-            Exec("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, RefId)
+            obj.ExcuteSelectQuery("UPDATE [tblSales] SET [Cancelled]='True' WHERE [InvId]=@p0", RefId)
+            obj.ExcuteSelectQuery("DELETE FROM [tblStockHistory] WHERE [VchType]=@p0 AND [RefId]=@p1", VchType, RefId)
+            obj.ExcuteSelectQuery("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, RefId)
             obj.Log("CANCEL", VchType & " VchNo: " & txtInvNo.Text)
             Cancelled = True
             MsgBox("Cancelled your sales Invoice")
@@ -228,24 +226,5 @@ Partial Public Class frmPOS
             MsgBox(ex.Message)
         End Try
     End Sub
-
-    Private Function Table(ByVal Query As String, ByVal ParamArray Values() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim da As New SqlDataAdapter(Command(Query, Values))
-        da.Fill(dt)
-        Return dt
-    End Function
-
-    Private Sub Exec(ByVal Query As String, ByVal ParamArray Values() As Object)
-        Command(Query, Values).ExecuteNonQuery()
-    End Sub
-
-    Private Function Command(ByVal Query As String, ByVal Values() As Object) As SqlCommand
-        Dim cmd As New SqlCommand(Query, cn)
-        For i As Integer = 0 To Values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, Values(i))
-        Next
-        Return cmd
-    End Function
 
 End Class

@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -78,6 +79,30 @@ Public Class POSTests
         Dim Id As Integer = db.GetLastID("InvId", "tblSales")
         Assert.That(Fields("SELECT [Party],[IGSTAmt],[Cash],[UPIAmount],[PayMethod] FROM [tblSales] WHERE [InvId]=" & Id), [Is].EqualTo({"C" & Tag & "TN", "20.5", "100", "70.5", "UPI"}))
         Assert.That(db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='POS' AND [DrLID]=4 AND [VchId]=" & Id), [Is].EqualTo(70.5))
+    End Sub
+
+    <Test>
+    Public Sub SavedBillIsPrintedOnTheChosenPrinter()
+        BarCode = False
+        Dim f As frmPOS = Open()
+        TypeItem(f, "B")
+        f.chkAutoPrint.Checked = True : f.cboCopy.Text = "1" : f.cboPrinter.Text = "PDF" : f.cboPrintScheme.Text = "Thermal Print"
+        Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Directory.CreateDirectory(Folder)
+        Dim Old As New HashSet(Of String)(Directory.GetFiles(Folder, "*.pdf"))
+        Assert.That(Save(f), [Is].Empty)
+        Dim Text As String = ""
+        Dim Till As Date = Now.AddMinutes(1)
+        Do While Text = "" And Now < Till
+            Threading.Thread.Sleep(500)
+            For Each File As String In Directory.GetFiles(Folder, "*.pdf").Where(Function(x) Not Old.Contains(x))
+                Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & File & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim Page As String = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                If Page.Contains("Item B" & Tag) Then Text = Page
+            Next
+        Loop
+        Assert.That(Text, Does.Contain("POS").And.Contain("52.50"))
     End Sub
 
     <Test>
@@ -192,7 +217,7 @@ Public Class POSTests
 
     Private Sub Item(ByVal Code As String, ByVal Rate As Double, ByVal GST As Double)
         db.Execute("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Category],[Description],[MRP],[SRate],[PRate],[CRate],[HSNCode],[IGST],[CGST],[SGST],[Cess],[CCess],[ROL],[SIncl],[PIncl],[ItemType],[Unit],[Expiry],[Slab],[Active]) VALUES (" &
-                   db.GetMaxID("[ItemID]", "[tblItemMaster]") & ",'" & Code & Tag & "','Item " & Code & "','<NONE>',''," & Rate & "," & Rate & "," & Rate * 0.8 & "," & Rate * 0.8 & ",'<NONE>'," & GST & "," & GST / 2 & "," & GST / 2 & ",0,0,0,'False','False','STOCK ITEM','PCS','False','False','True')", True)
+                   db.GetMaxID("[ItemID]", "[tblItemMaster]") & ",'" & Code & Tag & "','Item " & Code & Tag & "','<NONE>',''," & Rate & "," & Rate & "," & Rate * 0.8 & "," & Rate * 0.8 & ",'<NONE>'," & GST & "," & GST / 2 & "," & GST / 2 & ",0,0,0,'False','False','STOCK ITEM','PCS','False','False','True')", True)
     End Sub
 
     ''' <summary>
