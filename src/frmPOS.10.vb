@@ -13,14 +13,14 @@ Partial Public Class frmPOS
             PartyGSTIN = Row("GSTIN").ToString
             txtPartyGSTIN.Text = PartyGSTIN
             cboState.Text = Row("State").ToString
-            If Val(Row("DiscountPer")) <> 0 Then
+            If Val(Row("DiscountPer").ToString) <> 0 Then
                 chkPartyDiscount.Checked = True
-                lblPartyDisPer.Text = Val(Row("DiscountPer"))
+                lblPartyDisPer.Text = Val(Row("DiscountPer").ToString)
             End If
             cboPriceList.Text = Row("PriceList").ToString
             txtAddress.Text = Row("Address").ToString
             txtMobileNo.Text = Row("MobileNo").ToString
-            CreditLimit = Val(Row("CreditLimit"))
+            CreditLimit = Val(Row("CreditLimit").ToString)
         Next
         Dim Balance As Double = Val(obj.ExcuteSelectQuery("SELECT SUM([AmountD])-SUM([AmountC]) FROM [tblAccounts] WHERE [DrLID]=@p0", LID).Tables(0).Rows(0)(0).ToString)
         If Not EditMode Then lblPrevBalance.Text = Balance
