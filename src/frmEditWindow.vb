@@ -640,6 +640,14 @@ Public Class frmEditWindow
                     Else
                         MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
                     End If
+                Case "Area"
+                    If Not CheckPermission("Customer", PermissionAction.Delete) Then Exit Sub
+                    If obj.isDuplicate("SELECT COUNT(*) FROM [tblLedger] WHERE [AreaID]=" & RefId) = True Then
+                        MsgBox("You Can't Delete this Item,which associated some vouchers", MsgBoxStyle.Information)
+                    Else
+                        obj.ExecuteQuery("DELETE FROM [tblArea] WHERE [AreaID]=" & RefId)
+                        Success = True
+                    End If
                 Case "Salesman"
                     If Not CheckPermission("Salesman", PermissionAction.Delete) Then Exit Sub
                     Dim Query1 As String = "SELECT COUNT(*) FROM [tblSales] WHERE [SalesManId]=" & RefId

@@ -129,7 +129,7 @@ Public Class MastersTests
     End Sub
 
     <Test>
-    Public Sub AreaFromTheCustomerF3Key()
+    Public Sub AreaFromTheCustomerF3KeyFoundAndDeleted()
         Forms.frmMain.CustomerToolStripMenuItem.PerformClick()
         Press(Forms.frmParty.cboArea, Keys.F3)
         Dim a As frmArea = Forms.frmMain.MdiChildren.OfType(Of frmArea).Single()
@@ -141,12 +141,8 @@ Public Class MastersTests
         Assert.That(Save(a.txtArea, ""), [Is].EqualTo({"You please enter Area"}))
         a.Close()
         Forms.frmParty.Close()
-        a = Forms.frmArea
-        a.LoadWindow(True, db.GetID("SELECT [AreaID] FROM [tblArea] WHERE [Area]='NORTH'"), False, Nothing)
-        a.Show()
-        Assert.That(Save(a.txtArea, "NORTH EAST"), [Is].Empty)
-        Assert.That(a.IsDisposed, [Is].True)
-        Assert.That(db.isExist("SELECT [AreaID] FROM [tblArea] WHERE [Area]='NORTH EAST'"), [Is].True)
+        Open("Area", "NORTH", Function() Forms.frmArea, Sub() Save(Forms.frmArea.txtArea, "NORTH EAST"))
+        Delete("Area", "NORTH EAST")
     End Sub
     <Test>
     Public Sub ItemWithManufacturerAndHSNFromItsF3Keys()
