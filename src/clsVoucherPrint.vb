@@ -241,4 +241,27 @@ Public Class clsVoucherPrint
         End Using
         e.HasMorePages = RowNo < Rows.Count
     End Sub
+
+    Public Sub Print(ByVal PrinterName As String)
+        Try
+            Using Doc As PrintDocument = Document(PrinterName)
+                Doc.Print()
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Public Sub PrintPreview(ByVal PrinterName As String)
+        Try
+            Using Doc As PrintDocument = Document(PrinterName), dlg As New PrintPreviewDialog
+                dlg.Document = Doc
+                dlg.Width = 1000
+                dlg.Height = 700
+                dlg.ShowDialog()
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 ''' <summary>
 ''' A4 laser print of a voucher with its GST split, read from the voucher form given to LoadWindow.
 ''' The window shows the page and prints it.
@@ -18,26 +17,11 @@ Public Class frmLaserPrint
     End Sub
 
     Public Sub Print()
-        Try
-            Using Doc As PrintDocument = Voucher.Document(Printer)
-                Doc.Print()
-            End Using
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        Voucher.Print(Printer)
     End Sub
 
     Public Sub PrintPreview()
-        Try
-            Using Doc As PrintDocument = Voucher.Document(Printer), dlg As New PrintPreviewDialog
-                dlg.Document = Doc
-                dlg.Width = 1000
-                dlg.Height = 700
-                dlg.ShowDialog()
-            End Using
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        Voucher.PrintPreview(Printer)
     End Sub
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click

@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 ''' <summary>
 ''' Thermal roll print of a voucher, read from the voucher form given to LoadWindow. The window
 ''' shows the page and prints it.
@@ -19,26 +18,11 @@ Public Class frmRollPrint
     End Sub
 
     Public Sub Print()
-        Try
-            Using Doc As PrintDocument = Voucher.Document(Printer)
-                Doc.Print()
-            End Using
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        Voucher.Print(Printer)
     End Sub
 
     Public Sub PrintPreview()
-        Try
-            Using Doc As PrintDocument = Voucher.Document(Printer), dlg As New PrintPreviewDialog
-                dlg.Document = Doc
-                dlg.Width = 1000
-                dlg.Height = 700
-                dlg.ShowDialog()
-            End Using
-        Catch ex As Exception
-            MsgBox(ex.Message)
-        End Try
+        Voucher.PrintPreview(Printer)
     End Sub
 
     Private Sub PrintToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripButton.Click
