@@ -409,6 +409,9 @@ Partial Public Class frmMain
         mnuMain.Enabled = False
         StatusStrip.Enabled = False
         plMenu.Enabled = False
+        ' The login appended the company and year to the title; the next login appends them again.
+        Text = Text.Remove(Text.IndexOf(" ["))
+        frmLogin.Dispose()
         frmLogin.Show(Me)
     End Sub
 

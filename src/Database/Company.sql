@@ -119,11 +119,13 @@ CREATE TABLE [tblAccounts] ([AccountID] [int] NULL,[VchId] [int] NULL,[VchNo] [v
     [Narration] [varchar](500) NULL,[Set] [int] NULL)
 CREATE TABLE [tblAccountsVoucher] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[AN] [int] NULL,
     [VchType] [varchar](20) NULL,[VchDate] [datetime] NULL,[Ledger] [varchar](100) NULL,[Amount] [money] NULL,
-    [SalesMan] [varchar](50) NULL,[Narration] [varchar](500) NULL)
-CREATE TABLE [tblAccountsVoucherDetails] ([VchId] [int] NULL)
+    [SalesMan] [varchar](50) NULL,[Narration] [varchar](500) NULL,[LedgerID] [int] NULL,[AccLedgerID] [int] NULL,
+    [SalesManID] [int] NULL)
+CREATE TABLE [tblAccountsVoucherDetails] ([VchId] [int] NULL,[SlNo] [int] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblJournal] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[AN] [int] NULL,[VchType] [varchar](20) NULL,
     [VchDate] [datetime] NULL,[Amount] [money] NULL,[Narration] [varchar](500) NULL)
-CREATE TABLE [tblJournalDetails] ([VchId] [int] NULL)
+CREATE TABLE [tblJournalDetails] ([VchId] [int] NULL,[SlNo] [int] NULL,[LedgerID] [int] NULL,[Ledger] [varchar](100) NULL,
+    [Debit] [money] NULL,[Credit] [money] NULL)
 CREATE TABLE [tblProduction] ([VchId] [int] NULL,[VchNo] [varchar](50) NULL,[VchDate] [datetime] NULL,
     [QtyIN] [float] NULL,[QtyOut] [float] NULL,[SalesMan] [varchar](50) NULL,[Amount] [money] NULL,
     [Narration] [varchar](500) NULL)
@@ -131,7 +133,8 @@ CREATE TABLE [tblSalesItem] ([VchId] [int] NULL,[SlNo] [int] NULL,[BatchId] [int
     [ItemID] [int] NULL,[ItemCode] [nvarchar](50) NULL,[ItemName] [nvarchar](100) NULL,[Qty] [float] NULL,
     [PRate] [float] NULL,[CRate] [float] NULL,[SRate] [float] NULL,[MRP] [float] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblPurchaseItem] ([VchId] [int] NULL,[ItemID] [int] NULL,[ItemCode] [nvarchar](50) NULL,
-    [ItemName] [nvarchar](100) NULL,[BatchCode] [varchar](50) NULL)
+    [ItemName] [nvarchar](100) NULL,[BatchCode] [varchar](50) NULL,[SlNo] [int] NULL,[BatchId] [int] NULL,[Qty] [float] NULL,
+    [PRate] [float] NULL,[Amount] [money] NULL)
 CREATE TABLE [tblService] ([VchId] [int] NULL)
 CREATE TABLE [tblServiceDetails] ([VchId] [int] NULL)
 GO
@@ -175,6 +178,13 @@ INSERT INTO [tblArea] ([AreaID],[Area],[Description],[Active]) VALUES (1,'<NONE>
 INSERT INTO [tblCategories] ([CategoryID],[Category],[Description],[Active]) VALUES (1,'<NONE>','','True')
 INSERT INTO [tblMnf] ([MnfID],[Mnf],[Description],[Active]) VALUES (1,'<NONE>','','True')
 INSERT INTO [tblHSN] ([HSNId],[HSNCode],[IGSTPer],[CGSTPer],[SGSTPer],[CessPer],[Active]) VALUES (1,'<NONE>',0,0,0,0,'True')
+-- The menu's feature switches, so each company's login sets them (mdlMain's defaults).
+INSERT INTO [tblSettings] ([ID],[KeyName],[KeyValue],[SystemName]) VALUES
+    (1,'DebitCreditNote','False',''),(2,'PurchaseSalesOrder','False',''),(3,'DeliveryReceiptNote','False',''),
+    (4,'JournalContra','False',''),(5,'POS','False',''),(6,'OpeningStock','False',''),(7,'PettySales','False',''),
+    (8,'Quotation','False',''),(9,'LocalPurchase','False',''),(10,'PhysicalStock','False',''),
+    (11,'Production','False',''),(12,'ServiceReceipt','False',''),(13,'PRICELIST','False',''),
+    (14,'LabelPrint','False',''),(15,'TTM','False','')
 GO
 BACKUP DATABASE [TSGTEMP] TO DISK = '$(BAK)'
 GO
