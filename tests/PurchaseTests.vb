@@ -12,8 +12,7 @@ Public Class PurchaseTests
 
     <OneTimeSetUp>
     Public Sub Start()
-        ' The main window's first Show reads the server from the settings and opens its own login.
-        Trader.My.MySettings.Default.DataSource = DataSource
+        ' The main window's Load opens its own login window.
         Forms.frmMain.Show()
         Forms.frmLogin.Hide()
         Login()
@@ -25,7 +24,7 @@ Public Class PurchaseTests
     Public Sub Finish()
         BarCode = False
         Using Boxes As New MessageBoxes
-            Forms.frmMain.Close()
+            Forms.frmMain.CloseAllFormsToolStripMenuItem.PerformClick()
         End Using
     End Sub
 
