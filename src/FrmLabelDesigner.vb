@@ -435,6 +435,10 @@ Public Class frmLabelDesigner
             PrintPreviewDialog1.Width = 1000
             PrintPreviewDialog1.Height = 700
             Dim btn As New ToolStripButton()
+            ' Mono's dialog has a ToolBar first instead, whose print button prints nothing.
+            If Not TypeOf PrintPreviewDialog1.Controls(1) Is ToolStrip Then
+                AddHandler CType(PrintPreviewDialog1.Controls(0), ToolBar).ButtonClick, Sub(s, a) If a.Button Is CType(s, ToolBar).Buttons(0) Then Print()
+            Else
             btn.Image = CType(PrintPreviewDialog1.Controls(1), ToolStrip).ImageList.Images(0)
             btn.ToolTipText = "Print"
             btn.DisplayStyle = ToolStripItemDisplayStyle.Image
@@ -444,6 +448,7 @@ Public Class frmLabelDesigner
             ' restarts from the first item whatever pages were previewed.
             CType(PrintPreviewDialog1.Controls(1), ToolStrip).Items.RemoveAt(0)
             CType(PrintPreviewDialog1.Controls(1), ToolStrip).Items.Insert(0, btn)
+            End If
 
             Dim Document As New Printing.PrintDocument()
             Document = PreparePrintDocument()
@@ -483,7 +488,7 @@ Public Class frmLabelDesigner
             ' With no resolver, loading does not fetch external resources such as a referenced
             ' DTD.
             doc.XmlResolver = Nothing
-            doc.Load(filename)
+            doc.LoadXml(System.IO.File.ReadAllText(filename))
             Dim NodeList As Xml.XmlNodeList = doc.DocumentElement.SelectNodes("/LabelPrint/Settings")
             For Each Node As Xml.XmlNode In NodeList
                 Dim ColNode As Xml.XmlNodeList = Node.ChildNodes
@@ -529,7 +534,7 @@ Public Class frmLabelDesigner
         If System.IO.File.Exists(filename) Then
             Dim doc As New Xml.XmlDocument()
             doc.XmlResolver = Nothing
-            doc.Load(filename)
+            doc.LoadXml(System.IO.File.ReadAllText(filename))
             Dim Nodeitem As Xml.XmlNodeList = doc.DocumentElement.SelectNodes("/LabelPrint/Details")
             For Each Node As Xml.XmlNode In Nodeitem
                 Try

@@ -154,7 +154,8 @@ Public Class frmBarcodePrint
     End Sub
 
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
-        AccessControl()
+        ' Mono raises Load before the form records its thread, so InvokeRequired is False here.
+        BeginInvoke(New MethodInvoker(AddressOf AccessControl))
     End Sub
     Private Sub AccessControl()
         If Me.InvokeRequired Then
