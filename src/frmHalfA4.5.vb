@@ -21,8 +21,10 @@ Partial Public Class frmHalfA4
             pdlg.Width = 1000
             pdlg.Height = 700
             'Change the print button on the preview print dialog box to custom one
-            ' Mono's preview dialog has no ToolStrip there; its own print button prints the document.
-            If TypeOf pdlg.Controls(1) Is ToolStrip Then
+            ' Mono's dialog has a ToolBar first instead, whose print button prints nothing.
+            If Not TypeOf pdlg.Controls(1) Is ToolStrip Then
+                AddHandler CType(pdlg.Controls(0), ToolBar).ButtonClick, Sub(s, a) If a.Button Is CType(s, ToolBar).Buttons(0) Then PrintToolStripButton_Click(s, a)
+            Else
             Dim btnPrint As New ToolStripButton()
             ' This assumes the preview dialog's second child control is its ToolStrip and that
             ' item 0 is the built-in print button. Its icon is copied before the button is removed
