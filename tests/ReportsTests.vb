@@ -154,6 +154,14 @@ Public Class ReportsTests
     End Sub
 
     <Test>
+    Public Sub SalesByCategoryStartsWithAllCategories()
+        Forms.frmMain.SalesRepToolStripMenuItem.PerformClick()
+        Pick(Forms.frmSalesReport.cboCustomer, Cust)
+        Dim rpt = Show(Of frmReports)(Forms.frmSalesReport, "DayBookCategory", D2, D2)
+        Assert.That(Row(rpt.grd, 1, "RPT13 CAT")("Net Amount"), [Is].EqualTo("708.00"))
+    End Sub
+
+    <Test>
     Public Sub ReportWithNoRowsShowsAnEmptyGrid()
         Forms.frmMain.SalesRepToolStripMenuItem.PerformClick()
         Pick(Forms.frmSalesReport.cboCustomer, Cust)
