@@ -73,6 +73,16 @@ Public Class clsdbConnect
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs a statement with values bound as in NewCommand, inside mdlMain.Trans while it is open.
+    ''' A failure reaches the caller, so it can roll the transaction back.
+    ''' </summary>
+    Public Sub ExecuteNonQuery(ByVal Query As String, ByVal ParamArray Values() As Object)
+        SyncLock Lock
+            NewCommand(Query, Values).ExecuteNonQuery()
+        End SyncLock
+    End Sub
+
     Public Function Execute(ByVal Query As String, ByVal ShowError As Boolean) As Boolean
         Try
             SyncLock Lock

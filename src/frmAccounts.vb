@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Receipt, Payment, Credit Note and Debit Note. A Receipt or Credit Note debits the account
 ''' (cash, bank, sales return ...) and credits the party; a Payment or Debit Note the other way
@@ -190,12 +188,12 @@ Public Class frmAccounts
             Dim AccId As Integer = obj.GetMaxID("[AccountID]", "[tblAccounts]")
             Trans = cn.BeginTransaction
             If EditMode Then
-                Exec("UPDATE [tblAccountsVoucher] SET [VchDate]=@p0,[LedgerID]=@p1,[Ledger]=@p2,[AccLedgerID]=@p3,[Amount]=@p4,[SalesManID]=@p5,[SalesMan]=@p6,[Narration]=@p7,[PrevBalance]=@p8 WHERE [VchId]=@p9",
+                obj.ExecuteNonQuery("UPDATE [tblAccountsVoucher] SET [VchDate]=@p0,[LedgerID]=@p1,[Ledger]=@p2,[AccLedgerID]=@p3,[Amount]=@p4,[SalesManID]=@p5,[SalesMan]=@p6,[Narration]=@p7,[PrevBalance]=@p8 WHERE [VchId]=@p9",
                      dtpDate.Value.Date, LID, cboLedger.Text, AID, Amount, SalesManID, cboSalesMan.Text, txtNarration.Text, Val(lblBalance.Text), ID)
-                Exec("DELETE FROM [tblAccountsVoucherDetails] WHERE [VchId]=@p0", ID)
-                Exec("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblAccountsVoucherDetails] WHERE [VchId]=@p0", ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, ID)
             Else
-                Exec("INSERT INTO [tblAccountsVoucher] ([VchId],[VchNo],[AN],[VchType],[VchDate],[LedgerID],[Ledger],[AccLedgerID],[Amount],[SalesManID],[SalesMan],[Narration],[PrevBalance]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12)",
+                obj.ExecuteNonQuery("INSERT INTO [tblAccountsVoucher] ([VchId],[VchNo],[AN],[VchType],[VchDate],[LedgerID],[Ledger],[AccLedgerID],[Amount],[SalesManID],[SalesMan],[Narration],[PrevBalance]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12)",
                      ID, txtVchNo.Text, CInt(txtVchNo.Text), VchType, dtpDate.Value.Date, LID, cboLedger.Text, AID, Amount, SalesManID, cboSalesMan.Text, txtNarration.Text, Val(lblBalance.Text))
             End If
             ' Bill-wise lines carry the bill; otherwise one line holds the whole amount.
@@ -204,12 +202,12 @@ Public Class frmAccounts
                 For i As Integer = 1 To grd.Rows - 1
                     If Val(grd.Cell(i, Amt).Text) = 0 Then Continue For
                     SlNo += 1
-                    Exec("INSERT INTO [tblAccountsVoucherDetails] ([VchId],[SlNo],[InvId],[InvNo],[BillAmt],[Amount],[ShortNote]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,'')",
+                    obj.ExecuteNonQuery("INSERT INTO [tblAccountsVoucherDetails] ([VchId],[SlNo],[InvId],[InvNo],[BillAmt],[Amount],[ShortNote]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,'')",
                          ID, SlNo, CInt(Val(grd.Cell(i, BId).Text)), grd.Cell(i, BNo).Text, Val(grd.Cell(i, BAmt).Text), Val(grd.Cell(i, Amt).Text))
                 Next
             End If
             If SlNo = 0 Then
-                Exec("INSERT INTO [tblAccountsVoucherDetails] ([VchId],[SlNo],[InvId],[InvNo],[BillAmt],[Amount],[ShortNote]) VALUES (@p0,1,0,'',0,@p1,'')", ID, Amount)
+                obj.ExecuteNonQuery("INSERT INTO [tblAccountsVoucherDetails] ([VchId],[SlNo],[InvId],[InvNo],[BillAmt],[Amount],[ShortNote]) VALUES (@p0,1,0,'',0,@p1,'')", ID, Amount)
             End If
             Dim DrID As Integer = AID, CrID As Integer = LID
             Dim DrName As String = cboAccount.Text, CrName As String = cboLedger.Text
@@ -218,8 +216,8 @@ Public Class frmAccounts
                 DrName = cboLedger.Text : CrName = cboAccount.Text
             End If
             Const Acc As String = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12,@p13,1,@p3)"
-            Exec(Acc, AccId, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, DrID, "Dr", CrID, CrName, DrName, Amount, 0, SalesManID, txtNarration.Text)
-            Exec(Acc, AccId + 1, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CrID, "Cr", DrID, DrName, CrName, 0, Amount, SalesManID, txtNarration.Text)
+            obj.ExecuteNonQuery(Acc, AccId, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, DrID, "Dr", CrID, CrName, DrName, Amount, 0, SalesManID, txtNarration.Text)
+            obj.ExecuteNonQuery(Acc, AccId + 1, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CrID, "Cr", DrID, DrName, CrName, 0, Amount, SalesManID, txtNarration.Text)
             Trans.Commit()
             obj.Log(If(EditMode, "EDIT", "CREATE"), VchType & " VchNo : " & txtVchNo.Text & ",Date :" & dtpDate.Text & " Amount : " & Amount)
             NewEntry()
@@ -244,22 +242,6 @@ Public Class frmAccounts
     End Sub
 
     Private Function Table(ByVal Query As String, ByVal ParamArray Values() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim da As New SqlDataAdapter(Command(Query, Values))
-        da.Fill(dt)
-        Return dt
-    End Function
-
-    Private Sub Exec(ByVal Query As String, ByVal ParamArray Values() As Object)
-        Command(Query, Values).ExecuteNonQuery()
-    End Sub
-
-    Private Function Command(ByVal Query As String, ByVal Values() As Object) As SqlCommand
-        Dim cmd As New SqlCommand(Query, cn)
-        If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then cmd.Transaction = Trans
-        For i As Integer = 0 To Values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, Values(i))
-        Next
-        Return cmd
+        Return obj.ExcuteSelectQuery(Query, Values).Tables(0)
     End Function
 End Class

@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Journal and Contra: ledger lines with a debit or a credit whose totals agree. A Contra lists
 ''' only cash and bank ledgers. Each debit is posted against the credits it meets in line
@@ -153,16 +151,16 @@ Public Class frmJournal
             Dim AccId As Integer = obj.GetMaxID("[AccountID]", "[tblAccounts]")
             Trans = cn.BeginTransaction
             If EditMode Then
-                Exec("UPDATE [tblJournal] SET [VchDate]=@p0,[Amount]=@p1,[Narration]=@p2 WHERE [VchId]=@p3", dtpDate.Value.Date, Amount, txtNarration.Text, ID)
-                Exec("DELETE FROM [tblJournalDetails] WHERE [VchId]=@p0", ID)
-                Exec("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, ID)
+                obj.ExecuteNonQuery("UPDATE [tblJournal] SET [VchDate]=@p0,[Amount]=@p1,[Narration]=@p2 WHERE [VchId]=@p3", dtpDate.Value.Date, Amount, txtNarration.Text, ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblJournalDetails] WHERE [VchId]=@p0", ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblAccounts] WHERE [TrType]=@p0 AND [VchId]=@p1", VchType, ID)
             Else
-                Exec("INSERT INTO [tblJournal] ([VchId],[VchNo],[AN],[VchType],[VchDate],[Amount],[Narration]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6)",
+                obj.ExecuteNonQuery("INSERT INTO [tblJournal] ([VchId],[VchNo],[AN],[VchType],[VchDate],[Amount],[Narration]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6)",
                      ID, txtVchNo.Text, CInt(txtVchNo.Text), VchType, dtpDate.Value.Date, Amount, txtNarration.Text)
             End If
             For n As Integer = 0 To Lines.Count - 1
                 Dim i As Integer = Lines(n)
-                Exec("INSERT INTO [tblJournalDetails] ([VchId],[SlNo],[LedgerID],[Ledger],[Debit],[Credit]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5)",
+                obj.ExecuteNonQuery("INSERT INTO [tblJournalDetails] ([VchId],[SlNo],[LedgerID],[Ledger],[Debit],[Credit]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5)",
                      ID, n + 1, CInt(grd.Cell(i, LId).Text), grd.Cell(i, Led).Text, Val(grd.Cell(i, Dr).Text), Val(grd.Cell(i, Cr).Text))
             Next
             ' Pairs each debit with the credits still open, in line order.
@@ -183,8 +181,8 @@ Public Class frmJournal
                 End If
                 Dim Part As Double = Math.Min(DLeft, CLeft)
                 Dim DrRow As Integer = Debits(d), CrRow As Integer = Credits(c)
-                Exec(Acc, AccId, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CInt(grd.Cell(DrRow, LId).Text), "Dr", CInt(grd.Cell(CrRow, LId).Text), grd.Cell(CrRow, Led).Text, grd.Cell(DrRow, Led).Text, Part, 0, txtNarration.Text)
-                Exec(Acc, AccId + 1, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CInt(grd.Cell(CrRow, LId).Text), "Cr", CInt(grd.Cell(DrRow, LId).Text), grd.Cell(DrRow, Led).Text, grd.Cell(CrRow, Led).Text, 0, Part, txtNarration.Text)
+                obj.ExecuteNonQuery(Acc, AccId, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CInt(grd.Cell(DrRow, LId).Text), "Dr", CInt(grd.Cell(CrRow, LId).Text), grd.Cell(CrRow, Led).Text, grd.Cell(DrRow, Led).Text, Part, 0, txtNarration.Text)
+                obj.ExecuteNonQuery(Acc, AccId + 1, ID, txtVchNo.Text, VchType, dtpDate.Value.Date, CInt(grd.Cell(CrRow, LId).Text), "Cr", CInt(grd.Cell(DrRow, LId).Text), grd.Cell(DrRow, Led).Text, grd.Cell(CrRow, Led).Text, 0, Part, txtNarration.Text)
                 AccId += 2
                 DLeft -= Part
                 CLeft -= Part
@@ -200,22 +198,6 @@ Public Class frmJournal
     End Sub
 
     Private Function Table(ByVal Query As String, ByVal ParamArray Values() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim da As New SqlDataAdapter(Command(Query, Values))
-        da.Fill(dt)
-        Return dt
-    End Function
-
-    Private Sub Exec(ByVal Query As String, ByVal ParamArray Values() As Object)
-        Command(Query, Values).ExecuteNonQuery()
-    End Sub
-
-    Private Function Command(ByVal Query As String, ByVal Values() As Object) As SqlCommand
-        Dim cmd As New SqlCommand(Query, cn)
-        If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then cmd.Transaction = Trans
-        For i As Integer = 0 To Values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, Values(i))
-        Next
-        Return cmd
+        Return obj.ExcuteSelectQuery(Query, Values).Tables(0)
     End Function
 End Class

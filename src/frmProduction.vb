@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Production: the raw materials go out of stock (lines in tblPurchaseItem) and the finished
 ''' items come in (lines in tblSalesItem, which barcode and label printing read), both under
@@ -182,13 +180,13 @@ Public Class frmProduction
             Dim StkId As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
             Trans = cn.BeginTransaction
             If EditMode Then
-                Exec("UPDATE [tblProduction] SET [VchDate]=@p0,[QtyIN]=@p1,[QtyOut]=@p2,[SalesMan]=@p3,[Amount]=@p4,[Narration]=@p5 WHERE [VchId]=@p6",
+                obj.ExecuteNonQuery("UPDATE [tblProduction] SET [VchDate]=@p0,[QtyIN]=@p1,[QtyOut]=@p2,[SalesMan]=@p3,[Amount]=@p4,[Narration]=@p5 WHERE [VchId]=@p6",
                      dtpDate.Value.Date, Val(lblQtyIn.Text), Val(lblQtyOut.Text), cboSalesMan.Text, Val(lblAmount.Text), txtNarration.Text, ID)
-                Exec("DELETE FROM [tblPurchaseItem] WHERE [VchId]=@p0", ID)
-                Exec("DELETE FROM [tblSalesItem] WHERE [VchId]=@p0", ID)
-                Exec("DELETE FROM [tblStockHistory] WHERE [VchType]='Production' AND [RefId]=@p0", ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblPurchaseItem] WHERE [VchId]=@p0", ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblSalesItem] WHERE [VchId]=@p0", ID)
+                obj.ExecuteNonQuery("DELETE FROM [tblStockHistory] WHERE [VchType]='Production' AND [RefId]=@p0", ID)
             Else
-                Exec("INSERT INTO [tblProduction] ([VchId],[VchNo],[VchDate],[QtyIN],[QtyOut],[SalesMan],[Amount],[Narration]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7)",
+                obj.ExecuteNonQuery("INSERT INTO [tblProduction] ([VchId],[VchNo],[VchDate],[QtyIN],[QtyOut],[SalesMan],[Amount],[Narration]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7)",
                      ID, ID.ToString, dtpDate.Value.Date, Val(lblQtyIn.Text), Val(lblQtyOut.Text), cboSalesMan.Text, Val(lblAmount.Text), txtNarration.Text)
             End If
             For Each grd As FlexCell.Grid In {grdRaw, grdFinished}
@@ -205,13 +203,13 @@ Public Class frmProduction
                         BId = CInt(Batch.Rows(0)("BatchId")) : BCode = Batch.Rows(0)("BatchCode").ToString : BType = Batch.Rows(0)("BatchType").ToString
                     End If
                     If IsIn Then
-                        Exec("INSERT INTO [tblSalesItem] ([VchId],[SlNo],[BatchId],[BatchCode],[BatchType],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12,@p13,'','False')",
+                        obj.ExecuteNonQuery("INSERT INTO [tblSalesItem] ([VchId],[SlNo],[BatchId],[BatchCode],[BatchType],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[ExpDate],[blnExp]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,@p11,@p12,@p13,'','False')",
                              ID, SlNo, BId, BCode, BType, ItemID, It("ItemCode"), It("ItemName"), q, r, It("CRate"), It("SRate"), It("MRP"), q * r)
                     Else
-                        Exec("INSERT INTO [tblPurchaseItem] ([VchId],[SlNo],[BatchId],[BatchCode],[BatchType],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[Amount],[ExpDate],[blnExp]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,'','False')",
+                        obj.ExecuteNonQuery("INSERT INTO [tblPurchaseItem] ([VchId],[SlNo],[BatchId],[BatchCode],[BatchType],[ItemID],[ItemCode],[ItemName],[Qty],[PRate],[Amount],[ExpDate],[blnExp]) VALUES (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10,'','False')",
                              ID, SlNo, BId, BCode, BType, ItemID, It("ItemCode"), It("ItemName"), q, r, q * r)
                     End If
-                    Exec("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES (@p0,'Production',@p1,@p2,@p3,@p4,@p5,@p6,'',@p7,@p8,0,0,@p9,@p10,@p11,@p12,@p13)",
+                    obj.ExecuteNonQuery("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES (@p0,'Production',@p1,@p2,@p3,@p4,@p5,@p6,'',@p7,@p8,0,0,@p9,@p10,@p11,@p12,@p13)",
                          StkId, dtpDate.Value.Date, ID, ItemID, BId, BType, BCode, If(IsIn, q, 0), If(IsIn, 0, q), r, It("SRate"), It("CRate"), It("MRP"), If(IsIn, q, -q) * r)
                     StkId += 1
                 Next
@@ -227,22 +225,6 @@ Public Class frmProduction
     End Sub
 
     Private Function Table(ByVal Query As String, ByVal ParamArray Values() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim da As New SqlDataAdapter(Command(Query, Values))
-        da.Fill(dt)
-        Return dt
-    End Function
-
-    Private Sub Exec(ByVal Query As String, ByVal ParamArray Values() As Object)
-        Command(Query, Values).ExecuteNonQuery()
-    End Sub
-
-    Private Function Command(ByVal Query As String, ByVal Values() As Object) As SqlCommand
-        Dim cmd As New SqlCommand(Query, cn)
-        If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then cmd.Transaction = Trans
-        For i As Integer = 0 To Values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, Values(i))
-        Next
-        Return cmd
+        Return obj.ExcuteSelectQuery(Query, Values).Tables(0)
     End Function
 End Class
