@@ -156,7 +156,7 @@ Public Class frmLogin
                 If r("KeyName").ToString = "DefaultMOPPOS" Then GDefaultMOPPOS = r("KeyValue").ToString
                 If r("KeyName").ToString = "DefaultMOPSales" Then GDefaultMOPSales = r("KeyValue").ToString
                 If r("KeyName").ToString = "DefaultMOPPettySales" Then GDefaultMOPPettySales = r("KeyValue").ToString
-                If r("KeyName").ToString = "GDefaultMOPService" Then GDefaultMOPService = r("KeyValue").ToString
+                If r("KeyName").ToString = "DefaultMOPService" Then GDefaultMOPService = r("KeyValue").ToString
                 If r("KeyName").ToString = "MailAddress" Then GMailAddress = r("KeyValue").ToString
                 If r("KeyName").ToString = "MailPassword" Then GMailPassword = r("KeyValue").ToString
                 If r("KeyName").ToString = "BARCODEENC" Then GBarCodeENC = r("KeyValue").ToString

@@ -194,6 +194,7 @@ Partial Public Class frmMain
         DataSource = My.Settings.DataSource
         mnuMain.Enabled = False
         StatusStrip.Enabled = False
+        bwReg.RunWorkerAsync()
         frmLogin.Show(Me)
     End Sub
 
@@ -392,6 +393,10 @@ Partial Public Class frmMain
         ShowMaster(frmTTM)
     End Sub
 
+    Private Sub DataMigrationMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataMigrationMenuItem.Click
+        ShowMaster(frmTRN)
+    End Sub
+
     Private Sub TestToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestToolStripMenuItem.Click
         ShowMaster(Test)
     End Sub
@@ -410,7 +415,7 @@ Partial Public Class frmMain
         StatusStrip.Enabled = False
         plMenu.Enabled = False
         ' The login appended the company and year to the title; the next login appends them again.
-        Text = Text.Remove(Text.IndexOf(" ["))
+        If Text.Contains(" [") Then Text = Text.Remove(Text.IndexOf(" ["))
         frmLogin.Dispose()
         frmLogin.Show(Me)
     End Sub
@@ -478,6 +483,26 @@ Partial Public Class frmMain
             ascLM.Add(r("LedgerName").ToString)
         Next
         IL = True
+    End Sub
+
+    ''' <summary>
+    ''' Reads the saved registration; its product key is the result only when the saved keys
+    ''' activate again.
+    ''' </summary>
+    Private Sub bwReg_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwReg.DoWork
+        Dim obj As New clsdbConnect("TSGSETUP")
+        e.Result = ""
+        For Each r As DataRow In obj.ExcuteSelectQuery("SELECT * FROM [tblRegister]").Tables(0).Rows
+            If r("IsReg").ToString = "True" AndAlso Key.Register.Activate(r("PKey").ToString, r("SKey").ToString, r("AC").ToString) Then e.Result = r("PKey").ToString
+        Next
+    End Sub
+
+    Private Sub bwReg_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwReg.RunWorkerCompleted
+        If e.Error IsNot Nothing OrElse e.Result = "" Then Exit Sub
+        IsRegistered = True
+        Role = If(e.Result.Contains("TSB"), "BASIC", "STANDARD")
+        lblTrial.Visible = False
+        ToolStripStatusProduct.Text = Role & " " & My.Application.Info.Version.ToString
     End Sub
 
 End Class

@@ -131,8 +131,12 @@ Public Class frmReports
             row("Tax " & Val(dr("TaxPer")) & "%") += Val(dr("Tax"))
             row("Total") += Val(dr("Taxable")) + Val(dr("Tax"))
         Next
-        ShowTable(dt, strHead, TextCols, "", "")
+        Dim SumCols As String = ""
+        For c As Integer = 0 To dt.Columns.Count - 1
+            If dt.Columns(c).DataType Is GetType(Double) Then SumCols &= c & ","
+        Next
         If Mode = "Day" Then grd.Column(1).Visible = False
+        ShowTable(dt, strHead, TextCols, SumCols, "")
     End Sub
 
     Private Sub ShowTable(ByVal dt As DataTable, ByVal strHead As String, ByVal TextCols As String, ByVal SumCols As String, ByVal RateCols As String)

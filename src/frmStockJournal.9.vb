@@ -142,10 +142,10 @@ Partial Public Class frmStockJournal
             lblSOH.Text = Math.Round(obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "'" & _BType), GQtyRound).ToString(FixQFormat)
             grd.Cell(grd.ActiveCell.Row, SOH).Text = lblSOH.Text
 
-            Calculation(grd.ActiveCell.Row)
-
             ' A blank row is always kept at the bottom for the next entry.
             If grd.ActiveCell.Row = grd.Rows - 1 Then grd.Rows = grd.Rows + 1
+
+            Calculation(grd.ActiveCell.Row)
 
             grd.Cell(grd.Rows - 1, 0).SetFocus()
 

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class AccountsTests
     Private ReadOnly obj As New clsdbConnect("")
 
@@ -119,6 +119,7 @@ Public Class AccountsTests
         Dim Cust As Integer = NewLedger("BILLWISE CUSTOMER", 10)
         Dim Inv As Integer = obj.GetMaxID("[InvId]", "[tblSales]")
         obj.ExecuteQuery("INSERT INTO [tblSales] ([InvId],[InvNo],[InvDate],[VchType],[MOP],[LedgerId],[Party],[BillAmt],[Cancelled]) VALUES (" & Inv & ",'BW" & Inv & "','" & LoginDate & "','Sales','Credit'," & Cust & ",'BILLWISE CUSTOMER',1000,'False')")
+        AsSaved("tblSales", Inv)
         BillWise = True
         Try
             Dim f As frmAccounts = Open(Of frmAccounts)(Forms.frmMain.RecieptToolStripMenuItem)

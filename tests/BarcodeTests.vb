@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' Barcodes, labels and the weighing scale, from the main window's menu after a purchase with
 ''' batches. Items, batches and the purchase get names unique to the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class BarcodeTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
@@ -24,7 +24,8 @@ Public Class BarcodeTests
         Item("A", "PCS") : Item("B", "PCS") : Item("W", "KG")
         VchId = db.GetMaxID("[VchID]", "[tblPurchase]")
         db.Execute("INSERT INTO [tblPurchase] ([VchID],[VchNo],[AN],[VchType],[VchDate],[LedgerID],[Party],[Qty],[BillAmount],[Cancelled]) VALUES (" &
-                   VchId & ",'P" & Tag & "'," & VchId & ",'Purchase','2026-04-01',101,'<GENERAL SUPPLIER>',5,0,'False')", True)
+                   VchId & ",'P" & Tag & "'," & VchId & ",'Purchase','" & FyStartDate & "',101,'<GENERAL SUPPLIER>',5,0,'False')", True)
+        AsSaved("tblPurchase", VchId)
         Line(1, "A", "A" & Tag & "1", 2, 40, 50) : Line(2, "B", "B" & Tag & "1", 3, 70, 80)
         Batch("B", "B" & Tag & "X", "Normal", 70, 80)
         Batch("W", "W" & Tag, "WS", 30, 35)
@@ -293,7 +294,7 @@ Public Class BarcodeTests
         db.Execute("INSERT INTO [tblPurchaseDetails] ([VchID],[SlNo],[ItemID],[ItemCode],[ItemName],[HSNCode],[BatchId],[BatchType],[BatchCode],[Qty],[PRate],[CRate],[SRate],[MRP],[Amount],[Free],[ExpDate]) VALUES (" &
                    VchId & "," & SlNo & "," & ItemID(Code) & ",N'" & Code & Tag & "',N'Item " & Code & "','<NONE>'," & BatchId & ",'Normal','" & BatchCode & "'," & Qty & "," & PRate & "," & PRate & "," & SRate & "," & SRate + 10 & "," & Qty * PRate & ",0,'')", True)
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue]) VALUES (" &
-                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'Purchase','2026-04-01'," & VchId & "," & ItemID(Code) & "," & BatchId & ",'Normal','" & BatchCode & "',''," & Qty & ",0," & PRate & "," & PRate & "," & SRate & "," & SRate + 10 & ",''," & Qty * PRate & ")", True)
+                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'Purchase','" & FyStartDate & "'," & VchId & "," & ItemID(Code) & "," & BatchId & ",'Normal','" & BatchCode & "',''," & Qty & ",0," & PRate & "," & PRate & "," & SRate & "," & SRate + 10 & ",''," & Qty * PRate & ")", True)
     End Sub
 #End Region
 End Class

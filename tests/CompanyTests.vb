@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' Companies, settings, day end, year end and registration from the main window's menu, as admin
 ''' after the program's start on DEMO. Each test makes its own companies, named for the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class CompanyTests
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
     Private ReadOnly Made As New List(Of String)
@@ -35,7 +35,7 @@ Public Class CompanyTests
         Using New MessageBoxes
             For Each f In Forms.frmMain.MdiChildren : f.Close() : Next
         End Using
-        If DataBaseName <> "BRARIMEXDEMO" Then Relogin("DEMO")
+        If DataBaseName <> "BRARIMEXDEMO" OrElse Not Forms.frmMain.mnuMain.Enabled Then Relogin("DEMO")
     End Sub
 
     <Test>
@@ -55,14 +55,15 @@ Public Class CompanyTests
         Assert.That(f.txtCompanyCode1.Text, [Is].EqualTo(Code))
         f.txtCompanyName1.Text = "Renamed " & Code
         f.txtAddress1.Text = "Main Road"
-        f.dtpFyStartDate1.Value = #4/1/2026#
-        f.dtpFyEndDate1.Value = #12/31/2026#
+        Dim Dec31 As Date = FyStartDate.AddMonths(9).AddDays(-1)
+        f.dtpFyStartDate1.Value = FyStartDate
+        f.dtpFyEndDate1.Value = Dec31
         Using Boxes As New MessageBoxes
             f.btnSave.PerformClick()
             Assert.That(Boxes.Texts, [Is].EqualTo({"Successfuly Updated"}))
         End Using
         Relogin(Code)
-        Assert.That({GCompanyName, GCompanyAddress, FyEndDate.ToString("yyyy-MM-dd HH:mm")}, [Is].EqualTo({"Renamed " & Code, "Main Road", "2026-12-31 23:59"}))
+        Assert.That({GCompanyName, GCompanyAddress, FyEndDate.ToString("yyyy-MM-dd HH:mm")}, [Is].EqualTo({"Renamed " & Code, "Main Road", Dec31.ToString("yyyy-MM-dd") & " 23:59"}))
         Assert.That(New clsdbConnect("TSGSETUP").GetValue("SELECT [CompanyName] FROM [tblCompany] WHERE [CompanyCode]='" & Code & "'"), [Is].EqualTo("Renamed " & Code))
     End Sub
 
@@ -132,23 +133,25 @@ Public Class CompanyTests
         Dim Code As String = NewCompany()
         Relogin(Code)
         Dim db As New clsdbConnect("")
+        Dim May1 As Date = FyStartDate.AddMonths(1), Jun1 As Date = FyStartDate.AddMonths(2), Next1 As Date = FyStartDate.AddYears(1)
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES " &
-                   "(1,'OpeningStock','2026-05-01',0,7,10,0,0,0,8,10,8,12,80),(2,'Sales','2026-06-01',1,7,0,3,0,0,8,10,8,12,-24)", True)
+                   "(1,'OpeningStock','" & May1 & "',0,7,10,0,0,0,8,10,8,12,80),(2,'Sales','" & Jun1 & "',1,7,0,3,0,0,8,10,8,12,-24)", True)
         db.Execute("INSERT INTO [tblAccounts] ([AccountID],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[AmountD],[AmountC],[VchId]) VALUES " &
-                   "(1,'Sales','2026-06-01',3,'Dr',5,30,0,1),(2,'Sales','2026-06-01',5,'Cr',3,0,30,1)", True)
+                   "(1,'Sales','" & Jun1 & "',3,'Dr',5,30,0,1),(2,'Sales','" & Jun1 & "',5,'Cr',3,0,30,1)", True)
         Forms.frmMain.EndOfYearToolStripMenuItem.PerformClick()
         Dim f As frmEOY = Forms.frmEOY
-        f.dtpFyStartDate.Value = #4/1/2027#
-        f.dtpFyEndDate.Value = #3/31/2028#
-        f.txtNewCompanyCode.Text = Code & "_2027_2028"
+        f.dtpFyStartDate.Value = Next1
+        f.dtpFyEndDate.Value = Next1.AddYears(1).AddDays(-1)
+        Dim NewCode As String = Code & "_" & Next1.Year & "_" & Next1.Year + 1
+        f.txtNewCompanyCode.Text = NewCode
         Made.Add(f.txtNewCompanyCode.Text)
         Using Boxes As New MessageBoxes
             f.btnApply.PerformClick()
             Assert.That(Boxes.Texts, [Is].EqualTo({"End of year completed"}))
         End Using
-        Relogin(Code & "_2027_2028")
-        Assert.That({FyStartDate, EOFCompanyCode}, [Is].EqualTo({#4/1/2027#, Code}))
-        Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=7 AND [VchDate]='2027-04-01'"), [Is].EqualTo(7))
+        Relogin(NewCode)
+        Assert.That({FyStartDate, EOFCompanyCode}, [Is].EqualTo({Next1, Code}))
+        Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=7 AND [VchDate]='" & Next1 & "'"), [Is].EqualTo(7))
         Assert.That({db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=3"),
                      db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=5")}, [Is].EqualTo({30, -30}))
     End Sub
@@ -172,8 +175,7 @@ Public Class CompanyTests
     Public Sub TransferCopiesAChosenSalesVoucherToAnotherCompanyAsTheChosenType()
         Dim Code As String = NewCompany()
         Dim db As New clsdbConnect("")
-        Dim Id As Integer = db.GetMaxID("[InvId]", "[tblSales]")
-        db.Execute("INSERT INTO [tblSales] ([InvId],[InvNo],[AN],[InvDate],[VchType],[Cancelled],[TaxMode],[OtherExpense],[Discount],[RoundOff],[BillAmt]) VALUES (" & Id & ",'T" & Id & "'," & Id & ",'" & Today & "','Sales','False','EXCL',0,0,0,100)", True)
+        Dim Id As Integer = TodaysSale()
         Try
             Forms.frmMain.TTMToolStripMenuItem.PerformClick()
             Dim f As frmTTM = Forms.frmTTM
@@ -195,7 +197,87 @@ Public Class CompanyTests
         End Try
     End Sub
 
+    <Test>
+    Public Sub DataMigrationCopiesTheYearsSalesToAnotherCompany()
+        Dim Code As String = NewCompany()
+        Dim db As New clsdbConnect("")
+        Dim Id As Integer = TodaysSale()
+        Try
+            Forms.frmMain.DataMigrationMenuItem.PerformClick()
+            Dim f As frmTRN = Forms.frmTRN
+            f.cboDestination.SelectedItem = f.cboDestination.Items.Cast(Of ValueDescriptionPair).First(Function(i) i.Value.ToString = Code)
+            f.cboVoucher.Text = "Sales"
+            Using Boxes As New MessageBoxes
+                f.btnTransfer.PerformClick()
+                Assert.That(Boxes.Texts, [Is].Empty)
+            End Using
+            Dim Year As String = " WHERE [InvDate] BETWEEN '" & FyStartDate & "' AND '" & FyEndDate & "'"
+            Assert.That(New clsdbConnect("BRARIMEX" & Code).GetCount("SELECT COUNT(*) FROM [tblSales]"), [Is].EqualTo(db.GetCount("SELECT COUNT(*) FROM [tblSales]" & Year)))
+        Finally
+            db.Execute("DELETE FROM [tblSales] WHERE [InvId]=" & Id, True)
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub ServicePaymentModeSavedInSettingsIsReadAtTheNextLogin()
+        Forms.frmMain.ApplicatonSettingsToolStripMenuItem.PerformClick()
+        Dim f As frmApplicationSettings = Forms.frmApplicationSettings
+        f.tabMain.SelectedIndex = 2
+        f.cboDefaultMOPService.Text = "Credit"
+        Try
+            Using New MessageBoxes
+                f.btnSave.PerformClick()
+            End Using
+            ' As at a new start of the program.
+            GDefaultMOPService = "Cash"
+            Relogin("DEMO")
+            Forms.frmMain.ServiceToolStripMenuItem.PerformClick()
+            Assert.That(Forms.frmMain.MdiChildren.OfType(Of frmSales).Last().cboMOP.Text, [Is].EqualTo("Credit"))
+        Finally
+            SetSettings("DefaultMOPService", "Cash")
+            GDefaultMOPService = "Cash"
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub StartWithASavedRegistrationTheKeysRefuseStaysInTrial()
+        Dim Setup As New clsdbConnect("TSGSETUP")
+        Setup.Execute("UPDATE [tblRegister] SET [IsReg]='True',[PKey]='TSG1234',[SKey]='ABCDEF',[AC]='123456'", True)
+        Dim m As New frmMain
+        Try
+            m.Show()
+            Pump(Function() Not m.bwReg.IsBusy)
+            Assert.That({IsRegistered, m.lblTrial.Visible}, [Is].EqualTo({False, True}))
+        Finally
+            m.Dispose()
+            Setup.Execute("UPDATE [tblRegister] SET [IsReg]='False'", True)
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub LogoffAfterALoginToACompanyWithoutItsRowShowsTheLoginAgain()
+        Dim Code As String = NewCompany()
+        Call New clsdbConnect("BRARIMEX" & Code).Execute("DELETE FROM [tblCompanyMaster]", True)
+        Using New MessageBoxes
+            Relogin(Code)
+        End Using
+        Dim Title As String = Forms.frmMain.Text
+        Forms.frmMain.LogToolStripMenuItem.PerformClick()
+        Assert.That({Forms.frmMain.Text, Forms.frmLogin.Visible}, [Is].EqualTo({Title, True}))
+    End Sub
+
 #Region "Helpers"
+    ''' <summary>
+    ''' A sales bill of 100 dated today in the logged-in company; returns its id.
+    ''' </summary>
+    Private Shared Function TodaysSale() As Integer
+        Dim db As New clsdbConnect("")
+        Dim Id As Integer = db.GetMaxID("[InvId]", "[tblSales]")
+        db.Execute("INSERT INTO [tblSales] ([InvId],[InvNo],[AN],[InvDate],[VchType],[Cancelled],[TaxMode],[OtherExpense],[Discount],[RoundOff],[BillAmt]) VALUES (" & Id & ",'T" & Id & "'," & Id & ",'" & Today & "','Sales','False','EXCL',0,0,0,100)", True)
+        AsSaved("tblSales", Id)
+        Return Id
+    End Function
+
     Private Shared Sub Pump(ByVal Done As Func(Of Boolean))
         Dim Until As Date = Now.AddSeconds(20)
         While Not Done() AndAlso Now < Until
@@ -215,7 +297,8 @@ Public Class CompanyTests
     End Function
 
     ''' <summary>
-    ''' Makes a company on the New tab of the company window and closes the window.
+    ''' Makes a company of the logged-in year on the New tab of the company window and closes the
+    ''' window.
     ''' </summary>
     Private Function NewCompany() As String
         Dim Code As String = "C" & Tag & Made.Count
@@ -225,6 +308,7 @@ Public Class CompanyTests
         f.tabMain.SelectedTab = f.tabNew
         f.txtCompanyCode.Text = Code
         f.txtCompanyName.Text = "Shop " & Code
+        f.dtpFyStartDate.Value = FyStartDate : f.dtpFyEndDate.Value = FyEndDate
         Using Boxes As New MessageBoxes
             f.btnSave.PerformClick()
             Assert.That(Boxes.Texts, [Is].EqualTo({"Successfuly Created"}))

@@ -20,11 +20,13 @@ Public Class DataTests
 
     <Test>
     Public Sub DatesInClientFormatAndTrueBits()
-        obj.ExecuteQuery("INSERT INTO [tblEOD] ([EID],[Day],[EOD]) VALUES (901,'" & #6/15/2026# & "','True')")
-        obj.ExecuteQuery("INSERT INTO [tblEOD] ([EID],[Day],[EOD]) VALUES (902,'" & #7/15/2026# & "','True')")
-        Dim dt As DataTable = obj.GetDataTable("SELECT [EID],[Day],[EOD] FROM [tblEOD] WHERE [Day] BETWEEN '" & #6/1/2026# & "' AND '" & #6/30/2026 11:59:59 PM# & "' AND [EOD]='True'", True)
+        ' Days of the year before the logged-in one, so no day of this year is closed.
+        Dim Jun1 As Date = FyStartDate.AddMonths(-10)
+        obj.ExecuteQuery("INSERT INTO [tblEOD] ([EID],[Day],[EOD]) VALUES (901,'" & Jun1.AddDays(14) & "','True')")
+        obj.ExecuteQuery("INSERT INTO [tblEOD] ([EID],[Day],[EOD]) VALUES (902,'" & Jun1.AddMonths(1).AddDays(14) & "','True')")
+        Dim dt As DataTable = obj.GetDataTable("SELECT [EID],[Day],[EOD] FROM [tblEOD] WHERE [Day] BETWEEN '" & Jun1 & "' AND '" & Jun1.AddMonths(1).AddSeconds(-1) & "' AND [EOD]='True'", True)
         Assert.That(dt.Rows.Count, [Is].EqualTo(1))
-        Assert.That(dt.Rows(0)("Day"), [Is].EqualTo(#6/15/2026#))
+        Assert.That(dt.Rows(0)("Day"), [Is].EqualTo(Jun1.AddDays(14)))
         Assert.That(dt.Rows(0)("EOD"), [Is].True)
     End Sub
 

@@ -7,10 +7,11 @@ Imports System.Windows.Forms
 ''' Logoff and Exit. Masters and vouchers are written through SQL as their forms write them,
 ''' with names unique to the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class EditWindowTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = "EW" & Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
+    Private May10, Jun20 As String
 
     <OneTimeSetUp>
     Public Sub StartProgram()
@@ -19,6 +20,8 @@ Public Class EditWindowTests
         Using New MessageBoxes
             Login()
         End Using
+        May10 = FyStartDate.AddDays(39).ToString("yyyy-MM-dd")
+        Jun20 = FyStartDate.AddDays(80).ToString("yyyy-MM-dd")
     End Sub
 
     <TearDown>
@@ -53,29 +56,29 @@ Public Class EditWindowTests
             {"Receipt", "tblAccountsVoucher"}, {"Payment", "tblAccountsVoucher"}, {"CreditNote", "tblAccountsVoucher"}, {"DebitNote", "tblAccountsVoucher"},
             {"Journal", "tblJournal"}, {"Contra", "tblJournal"}, {"Production", "tblProduction"}}
         For Each v In Vouchers
-            For Each d In {"2026-05-10", "2026-06-20"}
+            For Each d In {May10, Jun20}
                 Voucher(v.Value, If(v.Key = "ServiceReceipt", "Service", v.Key), Tag & v.Key & d, d)
             Next
         Next
 
         Dim w As frmEditWindow = OpenWindow()
-        w.dtpFrom.Value = #5/1/2026# : w.dtpTo.Value = #5/31/2026#
+        w.dtpFrom.Value = FyStartDate.AddMonths(1) : w.dtpTo.Value = FyStartDate.AddMonths(2).AddDays(-1)
         For Each Name In Masters.Keys
             Assert.That(Listed(w, Name), Has.Member(Tag & Name), Name)
         Next
         For Each Name In Vouchers.Keys
-            Assert.That(Listed(w, Name), Has.Member(Tag & Name & "2026-05-10").And.No.Member(Tag & Name & "2026-06-20"), Name)
+            Assert.That(Listed(w, Name), Has.Member(Tag & Name & May10).And.No.Member(Tag & Name & Jun20), Name)
         Next
-        w.dtpTo.Value = #6/30/2026#
+        w.dtpTo.Value = FyStartDate.AddMonths(3).AddDays(-1)
         w.txtItem.Text = Tag & "Production"
         Handler(w, "frmEditWindow_KeyDown", New KeyEventArgs(Keys.F5))
-        Assert.That(Listed(w), [Is].EqualTo({Tag & "Production2026-06-20", Tag & "Production2026-05-10"}))
+        Assert.That(Listed(w).Where(Function(No) No.StartsWith(Tag)), [Is].EqualTo({Tag & "Production" & Jun20, Tag & "Production" & May10}))
     End Sub
 
     <Test>
     Public Sub DoubleClickOrEnterOpensTheRowInItsOwnForm()
         Dim InvNo As String = Tag & "OPEN"
-        Voucher("tblSales", "Sales", InvNo, "2026-05-10")
+        Voucher("tblSales", "Sales", InvNo, May10)
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Sales", InvNo)
         Handler(w, "grd_MouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
@@ -187,7 +190,7 @@ Public Class EditWindowTests
     Public Sub GridPrintsPreviewsAndGoesToExcelAndPdf()
         ' A number short enough for the printed column.
         Dim InvNo As String = "X" & Tag.Substring(3)
-        Voucher("tblSales", "Sales", InvNo, "2026-05-10")
+        Voucher("tblSales", "Sales", InvNo, May10)
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Sales")
         Dim Xls As String = Path.Combine(Environment.CurrentDirectory, Tag & ".xls"), Pdf As String = Path.ChangeExtension(Xls, ".pdf")
@@ -284,11 +287,11 @@ Public Class EditWindowTests
     ''' its accounts rows.
     ''' </summary>
     Private Function Sale(ByVal InvNo As String) As Integer
-        Dim Id As Integer = Voucher("tblSales", "Sales", InvNo, "2026-05-10")
+        Dim Id As Integer = Voucher("tblSales", "Sales", InvNo, May10)
         db.Execute("INSERT INTO [tblSalesDetails] ([InvId],[SlNo],[ItemName],[Qty],[Rate]) VALUES (" & Id & ",1,'Item',1,100)", False)
-        Insert("[tblStockHistory]", "[StockHisId],[VchType],[VchDate],[RefId],[QtyOut]", "'Sales','2026-05-10'," & Id & ",1")
-        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountD]", Id & ",'" & InvNo & "','Sales','2026-05-10',1,100")
-        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountC]", Id & ",'" & InvNo & "','Sales','2026-05-10',2,100")
+        Insert("[tblStockHistory]", "[StockHisId],[VchType],[VchDate],[RefId],[QtyOut]", "'Sales','" & May10 & "'," & Id & ",1")
+        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountD]", Id & ",'" & InvNo & "','Sales','" & May10 & "',1,100")
+        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountC]", Id & ",'" & InvNo & "','Sales','" & May10 & "',2,100")
         Return Id
     End Function
 
@@ -304,11 +307,7 @@ Public Class EditWindowTests
         Else
             Id = Insert("[" & Table & "]", "[VchId],[VchNo],[VchDate],[VchType]", "'" & No & "','" & VchDate & "','" & VchType & "'")
         End If
-        ' Amounts and flags the row left empty are written as the forms write them: 0 and False.
-        For Each c As DataColumn In db.GetDataTable("SELECT * FROM [" & Table & "] WHERE 1=0", True).Columns
-            Dim Value As String = If(c.DataType Is GetType(Boolean), "'False'", If(c.DataType Is GetType(String) OrElse c.DataType Is GetType(Date), "", "0"))
-            If Value <> "" Then db.Execute("UPDATE [" & Table & "] SET [" & c.ColumnName & "]=" & Value & " WHERE [" & c.ColumnName & "] IS NULL AND [" & If(Table = "tblSales", "InvId", "VchId") & "]=" & Id, False)
-        Next
+        AsSaved(Table, Id)
         Return Id
     End Function
 

@@ -7,7 +7,7 @@ Public Class LoginTests
             Assert.That(Boxes.Texts, [Is].Empty)
         End Using
         Assert.That(DataBaseName, [Is].EqualTo("BRARIMEXDEMO"))
-        Assert.That(Forms.frmMain.Text, Does.EndWith("[Demo Company] From [01-Apr-2026] To [31-Mar-2027]"))
+        Assert.That(Forms.frmMain.Text, Does.EndWith("[Demo Company] From [" & TestServer.FyStart.ToString("dd-MMM-yyyy") & "] To [" & TestServer.FyStart.AddYears(1).AddDays(-1).ToString("dd-MMM-yyyy") & "]"))
         Assert.That(Forms.frmMain.ToolStripStatusUserName.Text, [Is].EqualTo("Administrator"))
         Assert.That(Forms.frmMain.ToolStripStatusServerName.Text, [Is].EqualTo(DataSource))
         Assert.That(Forms.frmMain.mnuMain.Enabled, [Is].True)

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class MastersTests
     Private Shared db As New clsdbConnect("")
 

@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' POS bills from the main window's menu, with the program shown and logged in as a user starts
 ''' it. Items, batches and customers get names unique to the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class POSTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
@@ -229,7 +229,7 @@ Public Class POSTests
         db.Execute("INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[CRate],[SRate],[MRP],[ExpDate],[Active]) VALUES (" &
                    BatchId & ",'MNF',0,'" & BatchCode & "'," & r("ItemID").ToString & "," & r("PRate").ToString & "," & r("PRate").ToString & "," & r("SRate").ToString & "," & r("SRate").ToString & ",'','True')", True)
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[ExpDate]) VALUES (" &
-                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'OpeningStock','2026-04-01',0," & r("ItemID").ToString & "," & BatchId & ",'MNF','" & BatchCode & "',10,0,0,0," & r("PRate").ToString & "," & r("SRate").ToString & "," & r("PRate").ToString & "," & r("SRate").ToString & ",'')", True)
+                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'OpeningStock','" & FyStartDate & "',0," & r("ItemID").ToString & "," & BatchId & ",'MNF','" & BatchCode & "',10,0,0,0," & r("PRate").ToString & "," & r("SRate").ToString & "," & r("PRate").ToString & "," & r("SRate").ToString & ",'')", True)
     End Sub
 #End Region
 End Class

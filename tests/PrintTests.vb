@@ -6,7 +6,7 @@ Imports System.Xml
 ''' A sales invoice of two lines printed through the schemes of the sales form on the cups-pdf
 ''' printer "PDF", read back from the PDF it writes.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class PrintTests
     Private Sales As frmSales
     Private InvNo As String

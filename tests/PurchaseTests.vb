@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' Purchase vouchers through frmPurchase, opened from the main window's menu and button. Items
 ''' come into the grid the way the item search hands them back (ThirdParty with the item code).
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class PurchaseTests
     Private obj As clsdbConnect
     Private Key As String

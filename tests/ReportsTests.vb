@@ -6,10 +6,9 @@ Imports System.Windows.Forms
 ''' The report windows over a purchase, two sales, a sales return and a receipt written as the
 ''' voucher forms write them, on days no other fixture uses.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class ReportsTests
-    Shared ReadOnly D1 As Date = New Date(2027, 2, 10)
-    Shared ReadOnly D2 As Date = New Date(2027, 2, 11)
+    Shared D1, D2 As Date
     Shared Cust, Supp, Item As Integer
     Shared db As clsdbConnect
 
@@ -29,6 +28,9 @@ Public Class ReportsTests
         While dtIM Is Nothing
             Application.DoEvents()
         End While
+        ' Days of the year away from today, the day of the other fixtures' vouchers.
+        D1 = If(LoginDate < FyStartDate.AddMonths(6), New Date(FyEndDate.Year, 2, 10), FyStartDate.AddDays(100))
+        D2 = D1.AddDays(1)
         db = New clsdbConnect("")
         Cust = db.GetMaxID("[LedgerID]", "[tblLedger]")
         Supp = Cust + 1
@@ -63,6 +65,7 @@ Public Class ReportsTests
         sql &= Posting("SalesReturn", R, "RR13", 7, Cust, 200) & Posting("SalesReturn", R, "RR13", 22, Cust, 36)
         sql &= Posting("Receipt", 1, "RC13", 3, Cust, 300)
         Assert.That(db.SQLBulkQuery(sql), [Is].True)
+        AsSaved("tblPurchase", P) : AsSaved("tblSales", S) : AsSaved("tblSales", S + 1) : AsSaved("tblStockJournal", R)
     End Sub
 
     Private Function Stock(ByVal VchType As String, ByVal D As Date, ByVal RefId As Integer, ByVal QtyIn As Double, ByVal QtyOut As Double) As String
@@ -114,7 +117,7 @@ Public Class ReportsTests
 
     Private Sub Pick(ByVal cbo As ComboBox, ByVal ID As Integer)
         Dim Until As Date = Now.AddSeconds(10)
-        While cbo.Items.Count < 2 And Now < Until
+        While Not cbo.Items.OfType(Of ValueDescriptionPair).Any(Function(v) CInt(v.Value) = ID) And Now < Until
             Application.DoEvents()
         End While
         cbo.SelectedItem = cbo.Items.OfType(Of ValueDescriptionPair).First(Function(v) CInt(v.Value) = ID)
@@ -148,8 +151,8 @@ Public Class ReportsTests
         Forms.frmMain.SalesRepToolStripMenuItem.PerformClick()
         Pick(Forms.frmSalesReport.cboCustomer, Cust)
         Dim rpt = Show(Of frmReports)(Forms.frmSalesReport, "SummaryCustomer", D2, D2)
-        Assert.That(Row(rpt.grd, 1, "11-Feb-2027")("Bill Amount"), [Is].EqualTo("708.00"))
-        Assert.That(Row(rpt.grd, 1, "11-Feb-2027")("Tax Amount"), [Is].EqualTo("108.00"))
+        Assert.That(Row(rpt.grd, 1, D2.ToString("dd-MMM-yyyy"))("Bill Amount"), [Is].EqualTo("708.00"))
+        Assert.That(Row(rpt.grd, 1, D2.ToString("dd-MMM-yyyy"))("Tax Amount"), [Is].EqualTo("108.00"))
         Assert.That(rpt.grd.Cell(rpt.grd.Rows - 1, 11).Text, [Is].EqualTo("708.00"))
     End Sub
 
@@ -195,6 +198,8 @@ Public Class ReportsTests
         Dim rpt = Show(Of frmReports)(Forms.frmGSTReport, "DaybookTaxSplit", D2, D2)
         Dim r = Row(rpt.grd, 2, "RS13A")
         Assert.That({r("Taxable 18%"), r("Tax 18%"), r("Total")}, [Is].EqualTo({"400.00", "72.00", "472.00"}))
+        r = Row(rpt.grd, 2, "TOTAL")
+        Assert.That({r("Taxable 18%"), r("Tax 18%"), r("Total")}, [Is].EqualTo({"600.00", "108.00", "708.00"}))
         Assert.That(rpt.grd.Column(1).Visible, [Is].False)
     End Sub
 

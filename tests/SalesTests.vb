@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' Sales vouchers from the main window's menu, with the program shown and logged in as a user
 ''' starts it. Items, batches and customers get names unique to the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class SalesTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
@@ -277,7 +277,7 @@ Public Class SalesTests
                        db.GetMaxID("[BatchId]", "[tblBatch]") & ",'MNF',0,'" & Code & Tag & "'," & ItemID & "," & Rate * 0.8 & "," & Rate * 0.8 & "," & Rate & "," & MRP & ",'','True')", True)
         End If
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[ExpDate]) VALUES (" &
-                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'OpeningStock','2026-04-01',0," & ItemID & ",0,'MNF','" & Code & Tag & "',10,0,0,0," & Rate * 0.8 & "," & Rate & "," & Rate * 0.8 & "," & MRP & ",'')", True)
+                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'OpeningStock','" & FyStartDate & "',0," & ItemID & ",0,'MNF','" & Code & Tag & "',10,0,0,0," & Rate * 0.8 & "," & Rate & "," & Rate * 0.8 & "," & MRP & ",'')", True)
     End Sub
 #End Region
 End Class

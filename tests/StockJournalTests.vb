@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' Stock journal vouchers from the main window's menu: sales and purchase returns, opening stock
 ''' and physical stock. Items and parties get names unique to the run.
 ''' </summary>
-<TestFixture>
+<TestFixture, LeavesDemoLoggedIn>
 Public Class StockJournalTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
@@ -24,7 +24,7 @@ Public Class StockJournalTests
                        db.GetMaxID("[ItemID]", "[tblItemMaster]") & ",'" & Code & Tag & "','Item " & Code & "','<NONE>','',120,100,80,80,'<NONE>',18,9,9,0,0,0,'False','False','STOCK ITEM','PCS','False','False','True')", True)
         Next
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[ExpDate]) VALUES (" &
-                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'Purchase','2026-04-01',0," & ItemID("P") & ",0,'MNF','',10,0,0,0,80,100,80,120,'')", True)
+                   db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'Purchase','" & FyStartDate & "',0," & ItemID("P") & ",0,'MNF','',10,0,0,0,80,100,80,120,'')", True)
     End Sub
 
     <SetUp>
@@ -101,6 +101,21 @@ Public Class StockJournalTests
         Assert.That(db.GetAmount("SELECT SUM([QtyOut]) FROM [tblStockHistory] WHERE [VchType]='PhysicalStock' AND [RefId]=" & Id), [Is].EqualTo(3))
         f.btnPrev.PerformClick()
         Assert.That({f.grd.Cell(1, 4).Text, Val(f.grd.Cell(1, frmStockJournal.AQt).Text), Val(f.grd.Cell(1, frmStockJournal.QtyOut).Text)}, [Is].EqualTo({"P" & Tag, 7, 3}))
+    End Sub
+
+    <Test>
+    Public Sub LinesEnteredByBatchCodeAreAllInTheTotal()
+        For Each SRate In {90, 140}
+            db.Execute("INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[CRate],[SRate],[MRP],[ExpDate],[Active]) VALUES (" &
+                       db.GetMaxID("[BatchId]", "[tblBatch]") & ",'Normal',0,'R" & Tag & SRate & "'," & ItemID("R") & ",80,80," & SRate & ",150,'','True')", True)
+        Next
+        Dim f As frmStockJournal = Open("SalesReturnToolStripMenuItem")
+        PickParty(f, "C")
+        For Each SRate In {90, 140}
+            f.grd.Cell(f.grd.Rows - 1, frmStockJournal.BCo).SetFocus()
+            f.grd.Cell(f.grd.Rows - 1, frmStockJournal.BCo).Text = "R" & Tag & SRate
+        Next
+        Assert.That({f.grd.Rows, f.lblGrossAmt.Text}, [Is].EqualTo({4, "230.00"}))
     End Sub
 
     <Test>

@@ -7,11 +7,12 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Starts the SQL Server stand-in once for the run, on a free port with a fresh data folder that
 ''' is also the current folder, creates the program's databases there from src/Database and points
-''' the program at it.
+''' the program at it. Demo Company's financial year is the one (April to March) that holds today.
 ''' </summary>
 <SetUpFixture>
 Public Class TestServer
     Public Shared Folder As String
+    Public Shared ReadOnly FyStart As New Date(If(Today.Month < 4, Today.Year - 1, Today.Year), 4, 1)
     Private Shared Server As Process
 
     <OneTimeSetUp>
@@ -24,7 +25,7 @@ Public Class TestServer
         l.Stop()
         Dim Bin As String = TestContext.CurrentContext.TestDirectory
         Dim Scripts As String = Path.GetFullPath(Path.Combine(Bin, "..", "..", "..", "..", "src", "Database"))
-        Dim Args As String = """" & Path.Combine(Bin, "SqlServer.exe") & """ " & Port & " data -v ""BAK=" & Path.Combine(Folder, "TSGTEMP.BAK") & """"
+        Dim Args As String = """" & Path.Combine(Bin, "SqlServer.exe") & """ " & Port & " data -v ""BAK=" & Path.Combine(Folder, "TSGTEMP.BAK") & """ FyStartDate=" & FyStart.ToString("yyyy-MM-dd") & " FyEndDate=" & FyStart.AddYears(1).AddDays(-1).ToString("yyyy-MM-dd")
         For Each f In {"TSGSETUP.sql", "Company.sql", "Demo.sql"}
             Args &= " -i """ & Path.Combine(Scripts, f) & """"
         Next
@@ -71,7 +72,53 @@ Public Module Session
         f.btnLogin.PerformClick()
         f.Dispose()
     End Sub
+
+    ''' <summary>
+    ''' Writes the amounts and flags that a test's own voucher row left empty as the forms write
+    ''' them, 0 and False, so the forms can open the row.
+    ''' </summary>
+    Public Sub AsSaved(ByVal Table As String, ByVal Id As Integer)
+        Dim db As New clsdbConnect("")
+        For Each c As DataColumn In db.GetDataTable("SELECT * FROM [" & Table & "] WHERE 1=0", True).Columns
+            Dim Value As String = If(c.DataType Is GetType(Boolean), "'False'", If(c.DataType Is GetType(String) OrElse c.DataType Is GetType(Date), "", "0"))
+            If Value <> "" Then db.Execute("UPDATE [" & Table & "] SET [" & c.ColumnName & "]=" & Value & " WHERE [" & c.ColumnName & "] IS NULL AND [" & If(Table = "tblSales", "InvId", "VchId") & "]=" & Id, False)
+        Next
+    End Sub
 End Module
+
+''' <summary>
+''' After its fixture has run, the main window has no child window and is logged in to Demo
+''' Company, whatever the fixture's tests did.
+''' </summary>
+<AttributeUsage(AttributeTargets.Class)>
+Public Class LeavesDemoLoggedInAttribute
+    Inherits Attribute
+    Implements ITestAction
+
+    Public ReadOnly Property Targets As ActionTargets Implements ITestAction.Targets
+        Get
+            Return ActionTargets.Suite
+        End Get
+    End Property
+
+    Public Sub BeforeTest(ByVal test As Interfaces.ITest) Implements ITestAction.BeforeTest
+    End Sub
+
+    Public Sub AfterTest(ByVal test As Interfaces.ITest) Implements ITestAction.AfterTest
+        Using New MessageBoxes
+            For Each f In Forms.frmMain.MdiChildren : f.Close() : Next
+            If DataBaseName = "BRARIMEXDEMO" AndAlso Forms.frmMain.mnuMain.Enabled Then Exit Sub
+            dtLM = Nothing
+            Forms.frmMain.LogToolStripMenuItem.PerformClick()
+            Forms.frmLogin.Hide()
+            Login()
+            Dim Until As Date = Now.AddSeconds(20)
+            While dtLM Is Nothing AndAlso Now < Until
+                Application.DoEvents()
+            End While
+        End Using
+    End Sub
+End Class
 
 ''' <summary>
 ''' Closes every message box shown while it lives and keeps their texts, so a test can run code
