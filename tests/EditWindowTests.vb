@@ -11,7 +11,7 @@ Imports System.Windows.Forms
 Public Class EditWindowTests
     Private ReadOnly db As New clsdbConnect("")
     Private ReadOnly Tag As String = "EW" & Guid.NewGuid().ToString("N").Substring(0, 5).ToUpper()
-    Private May10, Jun20 As String
+    Private May10, Jun20, LoginDay As String
 
     <OneTimeSetUp>
     Public Sub StartProgram()
@@ -22,6 +22,7 @@ Public Class EditWindowTests
         End Using
         May10 = FyStartDate.AddDays(39).ToString("yyyy-MM-dd")
         Jun20 = FyStartDate.AddDays(80).ToString("yyyy-MM-dd")
+        LoginDay = LoginDate.ToString("yyyy-MM-dd")
     End Sub
 
     <TearDown>
@@ -78,7 +79,7 @@ Public Class EditWindowTests
     <Test>
     Public Sub DoubleClickOrEnterOpensTheRowInItsOwnForm()
         Dim InvNo As String = Tag & "OPEN"
-        Voucher("tblSales", "Sales", InvNo, May10)
+        Voucher("tblSales", "Sales", InvNo, LoginDay)
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Sales", InvNo)
         Handler(w, "grd_MouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
@@ -190,7 +191,7 @@ Public Class EditWindowTests
     Public Sub GridPrintsPreviewsAndGoesToExcelAndPdf()
         ' A number short enough for the printed column.
         Dim InvNo As String = "X" & Tag.Substring(3)
-        Voucher("tblSales", "Sales", InvNo, May10)
+        Voucher("tblSales", "Sales", InvNo, LoginDay)
         Dim w As frmEditWindow = OpenWindow()
         Pick(w, "Sales")
         Dim Xls As String = Path.Combine(Environment.CurrentDirectory, Tag & ".xls"), Pdf As String = Path.ChangeExtension(Xls, ".pdf")
@@ -287,11 +288,11 @@ Public Class EditWindowTests
     ''' its accounts rows.
     ''' </summary>
     Private Function Sale(ByVal InvNo As String) As Integer
-        Dim Id As Integer = Voucher("tblSales", "Sales", InvNo, May10)
+        Dim Id As Integer = Voucher("tblSales", "Sales", InvNo, LoginDay)
         db.Execute("INSERT INTO [tblSalesDetails] ([InvId],[SlNo],[ItemName],[Qty],[Rate]) VALUES (" & Id & ",1,'Item',1,100)", False)
-        Insert("[tblStockHistory]", "[StockHisId],[VchType],[VchDate],[RefId],[QtyOut]", "'Sales','" & May10 & "'," & Id & ",1")
-        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountD]", Id & ",'" & InvNo & "','Sales','" & May10 & "',1,100")
-        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountC]", Id & ",'" & InvNo & "','Sales','" & May10 & "',2,100")
+        Insert("[tblStockHistory]", "[StockHisId],[VchType],[VchDate],[RefId],[QtyOut]", "'Sales','" & LoginDay & "'," & Id & ",1")
+        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountD]", Id & ",'" & InvNo & "','Sales','" & LoginDay & "',1,100")
+        Insert("[tblAccounts]", "[AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[AmountC]", Id & ",'" & InvNo & "','Sales','" & LoginDay & "',2,100")
         Return Id
     End Function
 

@@ -37,6 +37,9 @@ Public Class TestServer
         Server.BeginOutputReadLine()
         If Not Ready.WaitOne(60000) Then Throw New Exception("The SQL Server stand-in did not start")
         Environment.CurrentDirectory = Folder
+        ' With no handler, Mono answers a window event's exception outside an interactive session
+        ' with Application.Exit, which closes every window and every later message box at once.
+        AddHandler Application.ThreadException, Sub(s, e) Console.WriteLine(e.Exception)
         DataSource = "127.0.0.1," & Port
         Trader.My.MySettings.Default.DataSource = DataSource
     End Sub
