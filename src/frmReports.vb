@@ -198,6 +198,7 @@ Public Class frmReports
         For c As Integer = 1 To grd.Cols - 1
             If grd.Column(c).Visible AndAlso grd.Cell(Last + 1, c).Text = "" Then
                 grd.Cell(Last + 1, c).Text = "TOTAL"
+                grd.Column(c).Width = Math.Max(grd.Column(c).Width, "TOTAL".Length * 7 + 14)
                 Exit For
             End If
         Next
