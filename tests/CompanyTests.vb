@@ -211,8 +211,8 @@ Public Class CompanyTests
                 f.btnTransfer.PerformClick()
                 Assert.That(Boxes.Texts, [Is].Empty)
             End Using
-            Dim Year As String = " WHERE [InvDate] BETWEEN '" & FyStartDate & "' AND '" & FyEndDate & "'"
-            Assert.That(New clsdbConnect("BRARIMEX" & Code).GetCount("SELECT COUNT(*) FROM [tblSales]"), [Is].EqualTo(db.GetCount("SELECT COUNT(*) FROM [tblSales]" & Year)))
+            Dim InYear As String = " WHERE [InvDate] BETWEEN '" & FyStartDate & "' AND '" & FyEndDate & "'"
+            Assert.That(New clsdbConnect("BRARIMEX" & Code).GetCount("SELECT COUNT(*) FROM [tblSales]"), [Is].EqualTo(db.GetCount("SELECT COUNT(*) FROM [tblSales]" & InYear)))
         Finally
             db.Execute("DELETE FROM [tblSales] WHERE [InvId]=" & Id, True)
         End Try
