@@ -338,11 +338,11 @@ Public Class frmLabelDesigner
                 End If
                 ' Checked before drawing, so the label that would fall past the last row is
                 ' neither drawn nor counted. Qty keeps its value, and the next page starts with
-                ' that label. PageRows is 0 on the first page and 1 after a break. Returning with
+                ' that label. PageRows is 0 at the top of every page. Returning with
                 ' HasMorePages True makes the document raise PrintPage again. Leaving the outer
                 ' loop leaves it False, which ends the job.
                 If PageRows + StartRow - 1 >= Val(txtRows.Text) Then
-                    PageRows = 1
+                    PageRows = 0
                     e.HasMorePages = True
                     CompanyY = CompanyName.Location.Y + Val(txtMarginT.Text)
                     ItemNameY = ItemName.Location.Y + Val(txtMarginT.Text)
@@ -359,57 +359,71 @@ Public Class frmLabelDesigner
                     MRPX = MRP.Location.X + Val(txtMarginL.Text)
                     ' Later pages start from the first row at the top-left margin.
                     StartRow = 1
+                    p.Dispose()
+                    br.Dispose()
                     Exit Sub
                 End If
 
                 Loc = New Point(CompanyX, CompanyY)
                 ft = New Font(CompanyName.Font.Name, CompanyName.Font.Size, FontStyle.Regular)
                 If CompanyName.Font.Bold Then
+                    ft.Dispose()
                     ft = New Font(CompanyName.Font.Name, CompanyName.Font.Size, FontStyle.Bold)
                 End If
                 If chkCompany.Checked Then e.Graphics.DrawString(CompanyName.Text, ft, br, Loc)
+                ft.Dispose()
 
                 Loc = New Point(ItemNameX, ItemNameY)
                 ft = New Font(ItemName.Font.Name, ItemName.Font.Size, FontStyle.Regular)
                 If ItemName.Font.Bold Then
+                    ft.Dispose()
                     ft = New Font(ItemName.Font.Name, ItemName.Font.Size, FontStyle.Bold)
                 End If
                 Company = frmLabelPrint.grd.Cell(ItemRow, 4).Text
                 If chkItemName.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
+                ft.Dispose()
 
                 Loc = New Point(BatchCodeX, BatchCodeY)
                 ft = New Font(BatchCode.Font.Name, BatchCode.Font.Size, FontStyle.Regular)
                 If BatchCode.Font.Bold Then
+                    ft.Dispose()
                     ft = New Font(BatchCode.Font.Name, BatchCode.Font.Size, FontStyle.Bold)
                 End If
                 Company = frmLabelPrint.grd.Cell(ItemRow, 2).Text
                 If chkBatchCode.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
+                ft.Dispose()
 
                 ' Company holds the batch code from column 2 at this point, so the barcode encodes
                 ' the batch code. Moving the batch code block, or reusing Company before this
                 ' line, changes what is encoded. The barcode is drawn whatever the checkboxes say,
                 ' scaled to the designer picture box.
+                Dim OldBarCode As Image = BarCode.Image
                 BarCode.Image = BarcodeLib.Barcode.DoEncode(BarcodeLib.TYPE.CODE39, Company)
+                If OldBarCode IsNot Nothing Then OldBarCode.Dispose()
                 Loc = New Point(BarCodeX, BarCodeY)
                 e.Graphics.DrawImage(BarCode.Image, BarCodeX, BarCodeY, BarCode.Width, BarCode.Height)
 
                 Loc = New Point(RateX, RateY)
                 ft = New Font(Rate.Font.Name, Rate.Font.Size, FontStyle.Regular)
                 If Rate.Font.Bold Then
+                    ft.Dispose()
                     ft = New Font(Rate.Font.Name, Rate.Font.Size, FontStyle.Bold)
                 End If
                 ' Caption plus grid column 11, so "Rate :" and "25.00" give "Rate :25.00". MRP
                 ' below uses column 12 the same way.
                 Company = Rate.Text & frmLabelPrint.grd.Cell(ItemRow, 11).Text
                 If chkRate.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
+                ft.Dispose()
 
                 Loc = New Point(MRPX, MRPY)
                 ft = New Font(MRP.Font.Name, MRP.Font.Size, FontStyle.Regular)
                 If MRP.Font.Bold Then
+                    ft.Dispose()
                     ft = New Font(MRP.Font.Name, MRP.Font.Size, FontStyle.Bold)
                 End If
                 Company = MRP.Text & frmLabelPrint.grd.Cell(ItemRow, 12).Text
                 If chkMRP.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
+                ft.Dispose()
 
                 CompanyX = CompanyX + Val(txtLabelWidth.Text)
                 ItemNameX = ItemNameX + Val(txtLabelWidth.Text)
@@ -422,8 +436,11 @@ Public Class frmLabelDesigner
                 Qty -= 1
                 QtyRow += 1
             End While
+            Qty = 0
             ItemRow += 1
         End While
+        p.Dispose()
+        br.Dispose()
     End Sub
     Private Sub btnPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Call PrintPreview()
@@ -455,6 +472,7 @@ Public Class frmLabelDesigner
             PrintPreviewDialog1.Document = Document
             PrintPreviewDialog1.ShowDialog()
             Document.Dispose()
+            PrintPreviewDialog1.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -689,6 +707,8 @@ Public Class frmLabelDesigner
             txtY.Text = lblCtrl.Location.Y.ToString
             txtWidth.Text = lblCtrl.Width.ToString
             gbControl.Visible = True
+        Else
+            gbControl.Visible = False
         End If
         Me.Ctrl = Ctrl
     End Sub
