@@ -56,10 +56,17 @@ Public Class Test
         Dim ms = New IO.MemoryStream(byteArray)
         Dim sr As New GZipStream(ms, CompressionMode.Decompress)
 
-        byteArray = New Byte(byteArray.Length - 1) {}
-        ' Only one Read call is made, into a buffer the size of the compressed input, so at most
-        ' that many decompressed bytes are returned.
-        Dim msgLength As Integer = sr.Read(byteArray, 0, byteArray.Length)
+        byteArray = New Byte(4095) {}
+        ' Read is called until the stream is exhausted, so the whole decompressed text is returned.
+        Dim outMs As New IO.MemoryStream
+        Dim n As Integer = sr.Read(byteArray, 0, byteArray.Length)
+        While n > 0
+            outMs.Write(byteArray, 0, n)
+            n = sr.Read(byteArray, 0, byteArray.Length)
+        End While
+        byteArray = outMs.ToArray()
+        outMs.Dispose()
+        Dim msgLength As Integer = byteArray.Length
 
         Dim sB = New System.Text.StringBuilder(msgLength)
         For i As Integer = 0 To msgLength - 1
@@ -162,7 +169,7 @@ Public Class Test
                         strSerialValue = " ,'" & dr("SerialNo").ToString.Replace("'", "''") & "' "
                     End If
                     ' ItemID is written to both RefId and ItemID. ExpDate gets an empty string.
-                    strQuery = "INSERT INTO [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerial & "," & Q & "," & FQ & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & MaxID & ",'Opening','01-Apr-2025'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSerialValue & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate")) & "," & Val(dr("SRate")) & "," & Val(dr("CRate")) & "," & Val(dr("MRP")) & ",''," & Val(dr("Value")) & ")"
+                    strQuery = "INSERT INTO [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerial & "," & Q & "," & FQ & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & MaxID & ",'Opening','01-Apr-2025'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSerialValue & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate").ToString) & "," & Val(dr("SRate").ToString) & "," & Val(dr("CRate").ToString) & "," & Val(dr("MRP").ToString) & ",''," & Val(dr("Value").ToString) & ")"
                     clsServer.ExecuteQuery(strQuery)
                     MaxID += 1
                     Application.DoEvents()
@@ -170,8 +177,9 @@ Public Class Test
                 Application.DoEvents()
             Catch ex As Exception
                 ' Only the read and insert loop is covered here. After an error the destination
-                ' batch update still runs, and "Updated" is still shown.
+                ' batch update is skipped, and "Updated" is not shown.
                 MsgBox(ex.Message)
+                Exit Sub
             End Try
             'Update BatchId in SH that is C\Note
             strQuery = "UPDATE SH SET SH.[BatchId]=BC.[BatchId],SH.[BatchType]=BC.[BatchType],SH.[BatchCode]=BC.[BatchCode] FROM [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblStockHistory] SH INNER JOIN [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblBatch] BC ON SH.[ItemID]=BC.[ItemID] WHERE SH.[BatchCode] IS NULL"
@@ -221,7 +229,7 @@ Public Class Test
                 If Qty + FreeQty = 0 Then
                     Continue For
                 End If
-                strQuery = "INSERT INTO [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerial & "," & Q & "," & FQ & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & MaxID & ",'Opening','01-Apr-2025'," & dr("ItemID") & "," & dr("ItemID") & strSerialValue & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & dr("PRate") & "," & dr("SRate") & "," & dr("CRate") & "," & dr("MRP") & "," & dr("Value") & ")"
+                strQuery = "INSERT INTO [" & Me.txtDestDB.Text.Replace("]", "]]") & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerial & "," & Q & "," & FQ & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & MaxID & ",'Opening','01-Apr-2025'," & dr("ItemID") & "," & dr("ItemID") & strSerialValue & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & If(IsDBNull(dr("PRate")), 0, dr("PRate")) & "," & If(IsDBNull(dr("SRate")), 0, dr("SRate")) & "," & If(IsDBNull(dr("CRate")), 0, dr("CRate")) & "," & If(IsDBNull(dr("MRP")), 0, dr("MRP")) & "," & If(IsDBNull(dr("Value")), 0, dr("Value")) & ")"
                 clsServer.ExecuteQuery(strQuery)
                 MaxID += 1
                 Application.DoEvents()
