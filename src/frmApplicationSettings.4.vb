@@ -81,10 +81,12 @@ Partial Public Class frmApplicationSettings
             If cboVchType.Text = "Sales" Or cboVchType.Text = "PettySales" Or cboVchType.Text = "Service" Or cboVchType.Text = "POS" Then
                 Dim StartNo As Integer = 1
                 Try
-                    ' Text that is not a number throws and is caught, so StartNo stays 1.
-                    ' Cancelling the box does not stop the renumbering.
+                    ' Text that is not a number throws and is caught, and nothing is renumbered.
+                    ' Cancelling the box also stops the renumbering.
                     StartNo = InputBox("Enter Starting Invoice No", "Invoice", "1")
                 Catch ex As Exception
+                    Authenticate = False
+                    Exit Sub
                 End Try
                 ' Zero is treated as 1. A negative start is used as entered.
                 If StartNo = 0 Then StartNo = 1
@@ -114,6 +116,8 @@ Partial Public Class frmApplicationSettings
                 Try
                     StartNo = InputBox("Enter Starting Voucher No", "Voucher", "1")
                 Catch ex As Exception
+                    Authenticate = False
+                    Exit Sub
                 End Try
                 If StartNo = 0 Then StartNo = 1
                 Dim dtSales As DataTable = obj.GetDataTable("SELECT [VchId],[VchNo],[AN] FROM [tblStockJournal] WHERE [VchType]='" & cboVchType.Text & "' ORDER BY [VchId]", False)
@@ -132,6 +136,8 @@ Partial Public Class frmApplicationSettings
                 Try
                     StartNo = InputBox("Enter Starting Voucher No", "Voucher", "1")
                 Catch ex As Exception
+                    Authenticate = False
+                    Exit Sub
                 End Try
                 If StartNo = 0 Then StartNo = 1
                 Dim dtPayments As DataTable = obj.GetDataTable("SELECT [VchId],[VchNo],[AN] FROM [tblAccountsVoucher] WHERE [VchType]='" & cboVchType.Text & "' ORDER BY [VchId]", False)
@@ -150,6 +156,8 @@ Partial Public Class frmApplicationSettings
                 Try
                     StartNo = InputBox("Enter Starting Voucher No", "Voucher", "1")
                 Catch ex As Exception
+                    Authenticate = False
+                    Exit Sub
                 End Try
                 If StartNo = 0 Then StartNo = 1
                 Dim dtPayments As DataTable = obj.GetDataTable("SELECT [VchId],[VchNo],[AN] FROM [tblJournal] WHERE [VchType]='" & cboVchType.Text & "' ORDER BY [VchId]", False)
