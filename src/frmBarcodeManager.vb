@@ -151,7 +151,7 @@ Public Class frmBarcodeManager
             obj.ExecuteQuery(SQL)
 
             'Change ItemMaster Batch Code
-            SQL = "UPDATE [tblItemMaster] SET [BatchCode] ='" & txtNewBatchCode.Text.Replace("'", "''") & "' WHERE [ItemID] = " & ItemId
+            SQL = "UPDATE [tblItemMaster] SET [BatchCode] ='" & txtNewBatchCode.Text.Replace("'", "''") & "' WHERE [ItemID] = " & ItemId & " AND [BatchCode] ='" & BatchCode.Replace("'", "''") & "'"
             obj.ExecuteQuery(SQL)
 
             'Change Stock History (Old,New, Adj)
