@@ -155,7 +155,8 @@ Public Class frmBarcodePrint
 
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
         ' Mono raises Load before the form records its thread, so InvokeRequired is False here.
-        BeginInvoke(New MethodInvoker(AddressOf AccessControl))
+        ' EndInvoke waits for the form's thread and passes a failure on to e.Error.
+        EndInvoke(BeginInvoke(New MethodInvoker(AddressOf AccessControl)))
     End Sub
     Private Sub AccessControl()
         If Me.InvokeRequired Then
@@ -182,7 +183,7 @@ Public Class frmBarcodePrint
     End Sub
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
-            Dim val As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Information)
 
         Catch ex As Exception
 
@@ -255,6 +256,7 @@ Public Class frmBarcodePrint
         ' The output file is overwritten on each print and then handed to the printer named in
         ' cboPrinter.
         Dim objW As New StreamWriter("C:\TSDATA\Data\BarcodePrint.txt")
+        Try
         ' Printing reads the saved template file, not txtTemplate, so edits must be saved before
         ' they take effect. Each row writes every template line once.
         If File.Exists(sTempLate) Then
@@ -310,8 +312,9 @@ Public Class frmBarcodePrint
                                     sStr = sStr.Insert(Start, grd.Cell(Row, INa).Text)
                                 End If
                                 If sTag = "<BCODE" Then
-                                    ' <BCODE> and <N> cut to Start without padding, so the value
+                                    ' <BCODE> and <N> pad or cut to exactly Start, so the value
                                     ' follows directly with no trailing space.
+                                    sStr = sStr.PadRight(Start, CType(" ", Char))
                                     sStr = sStr.Substring(0, Start)
                                     sStr = sStr.Insert(Start, grd.Cell(Row, BCo).Text)
                                 End If
@@ -329,6 +332,7 @@ Public Class frmBarcodePrint
                                 ' <N> writes the label count from the Label column, not the stock
                                 ' quantity.
                                 If sTag = "<N" Then
+                                    sStr = sStr.PadRight(Start, CType(" ", Char))
                                     sStr = sStr.Substring(0, Start)
                                     Dim sImNo As String = Val(grd.Cell(Row, lbl).Text).ToString
                                     ' sPlace and iSplit count the <Split> tags already met for
@@ -415,8 +419,10 @@ Public Class frmBarcodePrint
             Next
         End If
 
+        Finally
         '-- End Write Content --'
         objW.Close() : objW.Dispose()
+        End Try
         '-- Barcode Print --'
         Dim clp As New clsLinePrinter
         clp.BillPrint(cboPrinter.Text, "C:\TSDATA\Data\BarcodePrint.txt")
@@ -461,9 +467,13 @@ Public Class frmBarcodePrint
     End Sub
 
     Private Sub btnENCSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnENCSave.Click
-        ' A blank key is refused because every digit needs a letter from it.
+        ' A blank or short key is refused because every digit 0 to 9 needs a letter from it.
         If Me.txtEncryptKey.Text = "" Then
             MsgBox("Encrypt Key should not be blank")
+            Exit Sub
+        End If
+        If Me.txtEncryptKey.Text.Length < 10 Then
+            MsgBox("Encrypt Key should have at least ten characters")
             Exit Sub
         End If
         Dim sName As String = "BARCODEENC"
