@@ -238,7 +238,7 @@ Public Class frmBoardRateUpdate
             End If
             If grd.Rows > 1 Then
                 ' StreamWriter(path) replaces any existing file rather than appending.
-                Dim sw As StreamWriter = New StreamWriter(txtPath.Text)
+                Using sw As StreamWriter = New StreamWriter(txtPath.Text)
                 For i As Integer = 1 To grd.Rows - 1
                     Dim str As String = ""
                     ' The file's Unit field carries a code, not the unit text: "1" for PCS or NOS
@@ -308,6 +308,7 @@ Public Class frmBoardRateUpdate
                     sw.WriteLine(str)
                 Next
                 sw.Close()
+                End Using
             Else
                 MsgBox("No Item found")
             End If
