@@ -149,12 +149,12 @@ Public Class frmEOD
             count = True
         Next
         If count Then
-            strQry = "UPDATE [tblEOD]  SET [EOD] ='True' WHERE [Day] ='" & dtpDate.Value.Date & "'"
+            strQry = "UPDATE [tblEOD]  SET [EOD] ='True',[OCashAmt]=" & Val(lblTotalCashO.Text) & ",[ACashAmt]=" & Val(lblTotalCashA.Text) & ",[DCashAmt]=" & Val(lblTotalCashD.Text) & ",[OBankAmt]=" & Val(lblTotalBankO.Text) & ",[ABankAmt]=" & Val(lblTotalBankA.Text) & ",[DBankAmt]=" & Val(lblTotalBankD.Text) & " WHERE [Day] ='" & dtpDate.Value.Date & "'"
             obj.ExecuteQuery(strQry)
         Else
             Dim EID As Integer = obj.GetMaxID("[EID]", "[tblEOD]")
-            ' Only a first close stores the six totals as shown in the labels. Closing a day that
-            ' already has a row just sets the flag and leaves its stored amounts unchanged.
+            ' A first close inserts the row with the six totals as shown in the labels. Closing a day
+            ' that already has a row sets the flag and rewrites its stored amounts.
             strQry = "INSERT INTO  [tblEOD] ([EID],[Day],[EOD],[OCashAmt],[ACashAmt],[DCashAmt],[OBankAmt],[ABankAmt],[DBankAmt]) VALUES (" & EID & ",'" & dtpDate.Value.Date & "','True'," & Val(lblTotalCashO.Text) & "," & Val(lblTotalCashA.Text) & "," & Val(lblTotalCashD.Text) & "," & Val(lblTotalBankO.Text) & "," & Val(lblTotalBankA.Text) & "," & Val(lblTotalBankD.Text) & ")"
             obj.ExecuteQuery(strQry)
         End If
