@@ -19,7 +19,7 @@ Public Class frmEOY
     Private Sub frmEOY_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' The form has KeyPreview set, so F2 and Escape reach this handler even when a child
         ' control has focus.
-        If e.KeyCode = 113 Then 'Function key 2
+        If e.KeyCode = 113 AndAlso btnApply.Enabled Then 'Function key 2
             Call Apply(sender, e)
         End If
         If e.KeyCode = 27 Then 'Escape key
@@ -45,8 +45,11 @@ Public Class frmEOY
             SourceDB = "BRARIMEX" & GCompanyCode
 
             Me.Cursor = Cursors.WaitCursor
+            btnApply.Enabled = False
             ' If creation fails, nothing is migrated and the company is not registered.
             If CreateNewDB(g_code) = False Then
+                Me.Cursor = Cursors.Arrow
+                btnApply.Enabled = True
                 MsgBox("Database creation Problem", MsgBoxStyle.Information)
                 Exit Sub
             End If
@@ -54,10 +57,14 @@ Public Class frmEOY
 
             UpdateDB(False, g_code, False)
 
-            MigrateData(SourceDB, g_code)
+            If MigrateData(SourceDB, g_code) = False Then
+                bError = True
+            End If
 
-            If chkSplitData.Checked Then
-                SplitData(SourceDB, g_code)
+            If chkSplitData.Checked And bError = False Then
+                If SplitData(SourceDB, g_code) = False Then
+                    bError = True
+                End If
             End If
 
             'Add New Record to Company Record
@@ -88,6 +95,11 @@ Public Class frmEOY
             If bError = False Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("End of year completed")
+                btnApply.Enabled = True
+                btnClose.Enabled = True
+            Else
+                Me.Cursor = Cursors.Arrow
+                MsgBox("End of year not completed", MsgBoxStyle.Information)
                 btnApply.Enabled = True
                 btnClose.Enabled = True
             End If
@@ -342,19 +354,19 @@ Public Class frmEOY
                                 If GSerialNo Then
                                     strSNo = " ,'" & dr("SerialNo").ToString.Replace("'", "''") & "' "
                                 End If
-                                sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate")) & "," & Val(dr("SRate")) & "," & Val(dr("CRate")) & "," & Val(dr("MRP")) & ",'',"
-                                sql = sql & Val(dr("Value")) & ")"
+                                sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate").ToString) & "," & Val(dr("SRate").ToString) & "," & Val(dr("CRate").ToString) & "," & Val(dr("MRP").ToString) & ",'',"
+                                sql = sql & Val(dr("Value").ToString) & ")"
                                 db.ExecuteQuery(sql)
                                 maxStockid = maxStockid + 1
                                 Application.DoEvents()
                             Else
-                                If dr("BatchType") <> "WS" Then
+                                If dr("BatchType").ToString <> "WS" Then
                                     ' The delete matches on BatchCode, so every batch in the new
                                     ' company sharing that code is removed, not only this BatchId.
                                     sql = "DELETE FROM [" & DestDB & "].[dbo].[tblBatch] WHERE [BatchCode]='" & dr("BatchCode").ToString.Replace("'", "''") & "'"
                                     db.ExecuteQuery(sql)
                                 End If
-                                If dr("BatchType") = "MNF" Then
+                                If dr("BatchType").ToString = "MNF" Then
                                     sql = "DELETE FROM [" & DestDB & "].[dbo].[tblItemMaster] WHERE [ItemID]=" & dr("ItemID").ToString
                                     db.ExecuteQuery(sql)
                                 End If
@@ -364,7 +376,7 @@ Public Class frmEOY
                     Next
                     Application.DoEvents()
                 Catch ex As Exception
-                    MsgBox(ex.Message)
+                    Throw
                 End Try
 
                 ' This is the same batch fill as for the source, now run on the new company's
@@ -560,11 +572,12 @@ Public Class frmEOY
             pbar.Value = pbar.Value + 1
             pbar.Visible = False
             '********************************************************************************************************************************
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message)
             pbar.Visible = False
             pb2.Visible = False
-            Return True
+            Return False
         End Try
     End Function
 
@@ -640,6 +653,8 @@ Public Class frmEOY
                 dbRead.ExecuteQuery(sql)
             Next
             pb2.Value = pb2.Value + 1
+            sql = "INSERT INTO [" & DestDB & "].[dbo].[tblJournal] SELECT *  FROM [tblJournal] WHERE [VchDate]>='" & SplitDate & "' ORDER BY [VchId]"
+            dbRead.ExecuteQuery(sql)
             sql = "SELECT [VchID]  FROM [tblJournal] WHERE [VchDate]>='" & SplitDate & "' ORDER BY [VchId]"
             dt = dbRead.GetDataTable(sql, False)
             For Each d In dt.Rows
@@ -654,12 +669,14 @@ Public Class frmEOY
 
             pb2.Visible = False
         Catch ex As Exception
+            MsgBox(ex.Message)
             pb2.Visible = False
-            Return True
+            Return False
         End Try
         pb2.Visible = False
         btnApply.Enabled = True
         btnClose.Enabled = True
+        Return True
     End Function
 
     Private Sub frmEOY_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
