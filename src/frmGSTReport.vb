@@ -16,6 +16,10 @@ Public Class frmGSTReport
         dtTo = dtTo.AddHours(23)
         dtTo = dtTo.AddMinutes(59)
         dtTo = dtTo.AddSeconds(59)
+        ' The dates go into the SQL text in the unseparated yyyyMMdd form, which the database reads
+        ' the same way whatever its date settings.
+        Dim sFrom As String = dtFrom.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Dim sTo As String = dtTo.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
         ' A new frmReports is created on every click, so each Show opens a separate report window.
         Dim rpt As New frmReports
         Try
@@ -58,16 +62,13 @@ Public Class frmGSTReport
                         End If
                         vch = "GST Report - Tax Type [" & cboTaxType.Text & "] From [" & dtpFrom.Text & "] To [" & _
                         dtpTo.Text & "]"
-                        ' The dates go into the SQL text through Visual Basic's default
-                        ' Date-to-String conversion, which follows the current culture. The
-                        ' database must read that text as the same day and month. Only invoices
-                        ' whose LedgerId matches a row in tblLedger are listed, because the two
-                        ' tables are joined in the WHERE clause.
+                        ' Only invoices whose LedgerId matches a row in tblLedger are listed,
+                        ' because the two tables are joined in the WHERE clause.
                         sql = "SELECT [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate] AS [Date],[tblSales].[Party]," & _
                               "[tblLedger].[GSTIN] AS [GSTIN],[tblSales].[BillType] AS [GST Type],[tblSales].[TaxableAmt] AS [Taxable],[tblSales].[NonTaxableAmt] AS [NonTaxable],[tblSales].[IGSTAmt] AS [IGST Amount],[tblSales].[CGSTAmt] AS [CGST Amount],[tblSales].[SGSTAmt] AS [SGST Amount]," & _
                               "[tblSales].[CessAmt] AS [Cess Amount],[tblSales].[OtherExpense],[tblSales].[Discount] AS [Cash Discount],[tblSales].[RoundOff],[tblSales].[BillAmt] AS [Bill Amount] " & _
                               "  FROM [tblSales],[tblLedger] WHERE [tblSales].[LedgerId]=[tblLedger].[LedgerId] AND [tblSales].[InvDate]" & _
-                              " BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              " BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " ORDER BY [tblSales].[InvDate],[tblSales].[InvID]"
                         rpt.grd.Column(1).Visible = False
                         rpt.grd.FrozenCols = 5
@@ -95,8 +96,8 @@ Public Class frmGSTReport
                               "[tblLedger].[GSTIN] as [GSTIN],[tblPurchase].[BillType] AS [GST Type],[tblPurchase].[TaxableAmt] AS [Taxable],[tblPurchase].[NonTaxableAmt] AS [NonTaxable],[tblPurchase].[IGSTAmt] as [IGST Amount],[tblPurchase].[CGSTAmt] as [CGST Amount],[tblPurchase].[SGSTAmt] as [SGST Amount]," & _
                               "[tblPurchase].[CessAmt] AS [Cess Amount],[tblPurchase].[Discount] AS [Cash Discount],[tblPurchase].[RoundOff],[tblPurchase].[BillAmount] as [Bill Amount] " & _
                               " FROM [tblPurchase],[tblLedger] WHERE [tblPurchase].[LedgerID]=[tblLedger].[LedgerID] " & vchTpe & _
-                              " AND [tblPurchase].[VchDate] BETWEEN '" & dtFrom _
-                              & "' AND '" & dtTo & "' " & taxTypCon & billTypCon & " ORDER BY [tblPurchase].[VchDate],[tblPurchase].[VchID]"
+                              " AND [tblPurchase].[VchDate] BETWEEN '" & sFrom _
+                              & "' AND '" & sTo & "' " & taxTypCon & billTypCon & " ORDER BY [tblPurchase].[VchDate],[tblPurchase].[VchID]"
                         vch = "Purchase Tax Report - Tax Type [" & cboTaxType.Text & "] From [" & dtpFrom.Text & "] To [" & _
                         dtpTo.Text & "]"
                         rpt.grd.Column(1).Visible = False
@@ -125,8 +126,8 @@ Public Class frmGSTReport
                         sql = "SELECT [tblStockJournal].[VchID],[tblStockJournal].[VchNo],[tblStockJournal].[VchDate] AS [Date],[tblStockJournal].[Party]," & _
                               "[tblLedger].[GSTIN] as [GSTIN],[tblStockJournal].[BillType] AS [GST Type],[tblStockJournal].[TaxableAmt] AS [Taxable],[tblStockJournal].[NonTaxableAmt] AS [NonTaxable],[tblStockJournal].[IGSTAmt] AS [IGST Amount],[tblStockJournal].[CGSTAmt] AS [CGST Amount],[tblStockJournal].[SGSTAmt] AS [SGST Amount]," & _
                               "[tblStockJournal].[CessAmt] AS [Cess Amount],[tblStockJournal].[OtherExp] AS [Other Expense],[tblStockJournal].[Discount] AS [Cash Discount],[tblStockJournal].[RoundOff],[tblStockJournal].[BillAmount] AS [Bill Amount] " & _
-                              " FROM [tblStockJournal],[tblLedger] WHERE [tblStockJournal].[LedgerId]=[tblLedger].[LedgerId] AND [tblStockJournal].[VchDate] BETWEEN '" & dtFrom & _
-                              "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              " FROM [tblStockJournal],[tblLedger] WHERE [tblStockJournal].[LedgerId]=[tblLedger].[LedgerId] AND [tblStockJournal].[VchDate] BETWEEN '" & sFrom & _
+                              "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " ORDER BY [tblStockJournal].[VchDate],[tblStockJournal].[VchID]"
                         rpt.grd.Column(1).Visible = False
                         rpt.SetWindow("Return", cboVchType.Text)
@@ -267,8 +268,8 @@ Public Class frmGSTReport
                               "SUM([tblSales].[IGSTAmt]) AS [IGST Amount],SUM([tblSales].[CGSTAmt]) AS [CGST Amount],SUM([tblSales].[SGSTAmt]) AS [SGST Amount],SUM([tblSales].[CessAmt]) AS [Cess Amount],SUM([tblSales].[OtherExpense]) AS [Other Expense]," & _
                               "SUM([tblSales].[Discount]) AS [Cash Discount],SUM([tblSales].[Roundoff]) AS [Roundoff],SUM([tblSales].[BillAmt]) AS [Bill Amount]   FROM [tblSales],[tblLedger] WHERE" & _
                               " [tblSales].[LedgerId]=[tblLedger].[LedgerId] AND [tblSales].[InvDate]" & _
-                              " BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
-                              " GROUP BY CONVERT(VARCHAR(10),[tblSales].[InvDate],105) ORDER BY CONVERT(VARCHAR(10),[tblSales].[InvDate],105)"
+                              " BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              " GROUP BY CONVERT(VARCHAR(10),[tblSales].[InvDate],105) ORDER BY MIN([tblSales].[InvDate])"
                     End If
                     If cboVchType.Text = "Purchase" Or cboVchType.Text = "LocalPurchase" Then
                         set31 = True
@@ -293,8 +294,8 @@ Public Class frmGSTReport
                         sql = "SELECT [tblPurchase].[VchDate] AS [Date],SUM([tblPurchase].[TaxableAmt]) AS [Taxable],SUM([tblPurchase].[NonTaxableAmt]) AS [NonTaxable],SUM([tblPurchase].[IGSTAmt]) as [IGST Amount]," & _
                              "SUM([tblPurchase].[CGSTAmt]) as [CGST Amount],SUM([tblPurchase].[SGSTAmt]) as [SGST Amount],SUM([tblPurchase].[CessAmt]) AS [Cess Amount],SUM([tblPurchase].[OtherExp]) AS [Other Expense],SUM([tblPurchase].[Discount]) AS [Cash Discount]," & _
                              "SUM([tblPurchase].[Roundoff]) AS [Roundoff],SUM([tblPurchase].[BillAmount]) AS [Bill Amount]  FROM [tblPurchase],[tblLedger] WHERE [tblPurchase].[LedgerID]=[tblLedger].[LedgerID] " & vchTpe & _
-                             " AND [tblPurchase].[VchDate] BETWEEN '" & dtFrom _
-                             & "' AND '" & dtTo & "' " & taxTypCon & billTypCon & " GROUP BY [tblPurchase].[VchDate] ORDER BY [tblPurchase].[VchDate]"
+                             " AND [tblPurchase].[VchDate] BETWEEN '" & sFrom _
+                             & "' AND '" & sTo & "' " & taxTypCon & billTypCon & " GROUP BY [tblPurchase].[VchDate] ORDER BY [tblPurchase].[VchDate]"
                     End If
                     If cboVchType.Text = "SalesReturn" Or cboVchType.Text = "PurchaseReturn" Then
                         set31 = True
@@ -320,8 +321,8 @@ Public Class frmGSTReport
                               "SUM([tblStockJournal].[NonTaxableAmt]) AS [NonTaxable],SUM([tblStockJournal].[IGSTAmt]) as [IGST Amount]," & _
                               "SUM([tblStockJournal].[CGSTAmt]) AS [CGST Amount],SUM([tblStockJournal].[SGSTAmt]) AS [SGST Amount],SUM([tblStockJournal].[CessAmt]) AS [Cess Amount]," & _
                               "SUM([tblStockJournal].[OtherExp]) AS [Other Expense],SUM([tblStockJournal].[Discount]) AS [Discount],SUM([tblStockJournal].[Roundoff]) AS [Roundoff]," & _
-                              "SUM([tblStockJournal].[BillAmount]) as [Bill Amount]  FROM [tblStockJournal],[tblLedger] WHERE [tblStockJournal].[LedgerId]=[tblLedger].[LedgerId] AND [tblStockJournal].[VchDate] BETWEEN '" & dtFrom & _
-                              "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              "SUM([tblStockJournal].[BillAmount]) as [Bill Amount]  FROM [tblStockJournal],[tblLedger] WHERE [tblStockJournal].[LedgerId]=[tblLedger].[LedgerId] AND [tblStockJournal].[VchDate] BETWEEN '" & sFrom & _
+                              "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " GROUP BY [tblStockJournal].[VchDate] ORDER BY [tblStockJournal].[VchDate]"
                     End If
                     If set31 Then
@@ -447,7 +448,7 @@ Public Class frmGSTReport
                               "SUM([tblSalesDetails].[CGSTAmt]) AS [CGST Amount] ,[tblSalesDetails].[SGSTPer] AS [SGST(%)],SUM([tblSalesDetails].[SGSTAmt]) AS [SGST Amount],[tblSalesDetails].[CessPer] AS [Cess(%)]," & _
                               "SUM([tblSalesDetails].[CessAmt]+[tblSalesDetails].[CCessAmt]) AS [Cess Amount],[tblSalesDetails].[TaxPer] AS [Tax(%)],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount]," & _
                               "SUM([tblSalesDetails].[NetAmt]) AS [Net Amount]FROM [tblSales],[tblSalesDetails],[tblItemMaster] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSalesDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblSales].[InvDate]" & _
-                              " BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              " BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " GROUP BY [tblSalesDetails].[HSNCode],[tblItemMaster].[Unit],[tblSalesDetails].[IGSTPer],[tblSalesDetails].[CGSTPer],[tblSalesDetails].[SGSTPer]," & _
                               "[tblSalesDetails].[CessPer],[tblSalesDetails].[TaxPer] ORDER BY [tblSalesDetails].[HSNCode]"
                     End If
@@ -475,7 +476,7 @@ Public Class frmGSTReport
                               "SUM([tblPurchaseDetails].[NonTaxableAmt]) AS [NonTaxable],[tblPurchaseDetails].[IGSTPer] AS [IGST(%)],SUM([tblPurchaseDetails].[IGSTAmt]) AS [IGST Amount],[tblPurchaseDetails].[CGSTPer] AS [CGST(%)]," & _
                               "SUM([tblPurchaseDetails].[CGSTAmt]) AS [CGST Amount] ,[tblPurchaseDetails].[SGSTPer] AS [SGST(%)],SUM([tblPurchaseDetails].[SGSTAmt]) AS [SGST Amount],[tblPurchaseDetails].[CessPer] AS [Cess(%)]," & _
                               "SUM([tblPurchaseDetails].[CessAmt]+[tblPurchaseDetails].[CCessAmt]) AS [Cess Amount],[tblPurchaseDetails].[TaxPer] AS [Tax(%)],SUM([tblPurchaseDetails].[TaxAmount]) AS [Tax Amount]," & _
-                              "SUM([tblPurchaseDetails].[NetAmt]) AS [Net Amount]FROM [tblPurchase],[tblPurchaseDetails],[tblItemMaster] WHERE [tblPurchase].[VchID]=[tblPurchaseDetails].[VchID] AND [tblPurchaseDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblPurchase].[VchDate] BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              "SUM([tblPurchaseDetails].[NetAmt]) AS [Net Amount]FROM [tblPurchase],[tblPurchaseDetails],[tblItemMaster] WHERE [tblPurchase].[VchID]=[tblPurchaseDetails].[VchID] AND [tblPurchaseDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblPurchase].[VchDate] BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " GROUP BY [tblPurchaseDetails].[HSNCode],[tblItemMaster].[Unit],[tblPurchaseDetails].[IGSTPer],[tblPurchaseDetails].[CGSTPer],[tblPurchaseDetails].[SGSTPer]," & _
                               "[tblPurchaseDetails].[CessPer],[tblPurchaseDetails].[TaxPer] ORDER BY [tblPurchaseDetails].[HSNCode]"
                     End If
@@ -513,8 +514,8 @@ Public Class frmGSTReport
                               "SUM([tblStockJournalDetails].[NonTaxableAmt]) AS [NonTaxable],[tblStockJournalDetails].[IGSTPer] AS [IGST(%)],SUM([tblStockJournalDetails].[IGSTAmt]) AS [IGST Amount],[tblStockJournalDetails].[CGSTPer] AS [CGST(%)]," & _
                               "SUM([tblStockJournalDetails].[CGSTAmt]) AS [CGST Amount] ,[tblStockJournalDetails].[SGSTPer] AS [SGST(%)],SUM([tblStockJournalDetails].[SGSTAmt]) AS [SGST Amount]," & _
                               "SUM([tblStockJournalDetails].[CessAmt]+[tblStockJournalDetails].[CCessAmt]) AS [Cess Amount],[tblStockJournalDetails].[TaxPer] AS [Tax(%)],SUM([tblStockJournalDetails].[TaxAmount]) AS [Tax Amount]," & _
-                              "SUM([tblStockJournalDetails].[NetAmt]) AS [Net Amount]FROM [tblStockJournal],[tblStockJournalDetails],[tblItemMaster] WHERE [tblStockJournal].[VchID]=[tblStockJournalDetails].[VchID] AND [tblStockJournalDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblStockJournal].[VchDate] BETWEEN '" & dtFrom _
-                              & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & " GROUP BY [tblStockJournalDetails].[HSNCode],[tblItemMaster].[Unit],[tblStockJournalDetails].[IGSTPer],[tblStockJournalDetails].[CGSTPer],[tblStockJournalDetails].[SGSTPer]," & _
+                              "SUM([tblStockJournalDetails].[NetAmt]) AS [Net Amount]FROM [tblStockJournal],[tblStockJournalDetails],[tblItemMaster] WHERE [tblStockJournal].[VchID]=[tblStockJournalDetails].[VchID] AND [tblStockJournalDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblStockJournal].[VchDate] BETWEEN '" & sFrom _
+                              & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & " GROUP BY [tblStockJournalDetails].[HSNCode],[tblItemMaster].[Unit],[tblStockJournalDetails].[IGSTPer],[tblStockJournalDetails].[CGSTPer],[tblStockJournalDetails].[SGSTPer]," & _
                               "[tblStockJournalDetails].[CessPer],[tblStockJournalDetails].[TaxPer] ORDER BY [tblStockJournalDetails].[HSNCode]"
                     End If
                     If set31 Then
@@ -558,7 +559,7 @@ Public Class frmGSTReport
                               "SUM([tblSalesDetails].[CGSTAmt]) AS [CGST Amount] ,[tblSalesDetails].[SGSTPer] AS [SGST(%)],SUM([tblSalesDetails].[SGSTAmt]) AS [SGST Amount],[tblSalesDetails].[CessPer] AS [Cess(%)]," & _
                               "SUM([tblSalesDetails].[CessAmt]+[tblSalesDetails].[CCessAmt]) AS [Cess Amount]," & _
                               "SUM([tblSalesDetails].[NetAmt]) AS [Net Amount]FROM [tblSales],[tblSalesDetails],[tblItemMaster] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblItemMaster].[ItemID]=[tblSalesDetails].[ItemID] AND [tblSales].[InvDate]" & _
-                              " BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              " BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " GROUP BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName],[tblSalesDetails].[HSNCode],[tblItemMaster].[Unit],[tblSalesDetails].[IGSTPer],[tblSalesDetails].[CGSTPer],[tblSalesDetails].[SGSTPer]," & _
                               "[tblSalesDetails].[CessPer],[tblSalesDetails].[TaxPer] ORDER BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName],[tblSalesDetails].[HSNCode]"
                         ds = db.ExcuteSelectQuery(sql)
@@ -584,7 +585,7 @@ Public Class frmGSTReport
                               "SUM([tblPurchaseDetails].[NonTaxableAmt]) AS [NonTaxable],[tblPurchaseDetails].[IGSTPer] AS [IGST(%)],SUM([tblPurchaseDetails].[IGSTAmt]) AS [IGST Amount],[tblPurchaseDetails].[CGSTPer] AS [CGST(%)]," & _
                               "SUM([tblPurchaseDetails].[CGSTAmt]) AS [CGST Amount] ,[tblPurchaseDetails].[SGSTPer] AS [SGST(%)],SUM([tblPurchaseDetails].[SGSTAmt]) AS [SGST Amount],[tblPurchaseDetails].[CessPer] AS [Cess(%)]," & _
                               "SUM([tblPurchaseDetails].[CessAmt]+[tblPurchaseDetails].[CCessAmt]) AS [Cess Amount],[tblPurchaseDetails].[TaxPer] AS [Tax(%)],SUM([tblPurchaseDetails].[TaxAmount]) AS [Tax Amount]," & _
-                              "SUM([tblPurchaseDetails].[NetAmt]) AS [Net Amount]FROM [tblPurchase],[tblPurchaseDetails],[tblItemMaster] WHERE [tblPurchase].[VchID]=[tblPurchaseDetails].[VchID] AND [tblItemMaster].[ItemID]=[tblPurchaseDetails].[ItemID] AND [tblPurchase].[VchDate] BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & _
+                              "SUM([tblPurchaseDetails].[NetAmt]) AS [Net Amount]FROM [tblPurchase],[tblPurchaseDetails],[tblItemMaster] WHERE [tblPurchase].[VchID]=[tblPurchaseDetails].[VchID] AND [tblItemMaster].[ItemID]=[tblPurchaseDetails].[ItemID] AND [tblPurchase].[VchDate] BETWEEN '" & sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & _
                               " GROUP BY [tblPurchaseDetails].[ItemCode],[tblPurchaseDetails].[ItemName],[tblPurchaseDetails].[HSNCode],[tblItemMaster].[Unit],[tblPurchaseDetails].[IGSTPer],[tblPurchaseDetails].[CGSTPer],[tblPurchaseDetails].[SGSTPer]," & _
                               "[tblPurchaseDetails].[CessPer],[tblPurchaseDetails].[TaxPer] ORDER BY [tblPurchaseDetails].[ItemCode],[tblPurchaseDetails].[ItemName],[tblPurchaseDetails].[HSNCode]"
                         ds = db.ExcuteSelectQuery(sql)
@@ -622,7 +623,7 @@ Public Class frmGSTReport
                               " AS [CGST(%)],SUM([tblStockJournalDetails].[CGSTAmt]) AS [CGST Amount] ,[tblStockJournalDetails].[SGSTPer] AS [SGST(%)],SUM([tblStockJournalDetails].[SGSTAmt]) AS [SGST Amount]," & _
                               "[tblStockJournalDetails].[CessPer] AS [Cess(%)],SUM([tblStockJournalDetails].[CessAmt]+[tblStockJournalDetails].[CCessAmt]) AS [Cess Amount],[tblStockJournalDetails].[TaxPer] AS [Tax(%)],SUM([tblStockJournalDetails].[TaxAmount]) AS [Tax Amount]," & _
                               "SUM([tblStockJournalDetails].[NetAmt]) AS [Net Amount]FROM [tblStockJournal],[tblStockJournalDetails],[tblItemMaster] WHERE [tblStockJournal].[VchID]=[tblStockJournalDetails].[VchID] AND [tblItemMaster].[ItemID]=[tblStockJournalDetails].[ItemID] AND [tblStockJournal].[VchDate] BETWEEN '" & _
-                              dtFrom & "' AND '" & dtTo & "'" & taxTypCon & vchTpe & billTypCon & " GROUP BY [tblStockJournalDetails].[ItemCode],[tblStockJournalDetails].[ItemName]," & _
+                              sFrom & "' AND '" & sTo & "'" & taxTypCon & vchTpe & billTypCon & " GROUP BY [tblStockJournalDetails].[ItemCode],[tblStockJournalDetails].[ItemName]," & _
                               "[tblStockJournalDetails].[HSNCode],[tblItemMaster].[Unit],[tblStockJournalDetails].[IGSTPer],[tblStockJournalDetails].[CGSTPer],[tblStockJournalDetails].[SGSTPer]," & _
                               "[tblStockJournalDetails].[CessPer],[tblStockJournalDetails].[TaxPer] ORDER BY [tblStockJournalDetails].[ItemCode],[tblStockJournalDetails].[ItemName],[tblStockJournalDetails].[HSNCode]"
                         ds = db.ExcuteSelectQuery(sql)
