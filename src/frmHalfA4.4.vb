@@ -55,11 +55,13 @@ Partial Public Class frmHalfA4
                         ' the layout label is lost in print.
                         font = New Font(obj.Font.Name, obj.Font.Size, FontStyle.Regular)
                         If obj.Font.Bold Then
+                            font.Dispose()
                             font = New Font(obj.Font.Name, obj.Font.Size, FontStyle.Bold)
                         End If
                         ' The label's location on the panel is used unscaled as the page position.
                         ' The layout must therefore be built in print units.
                         e.Graphics.DrawString(obj.Text, font, BrushBlack, point1)
+                        font.Dispose()
                     End If
                 End If
             End If
@@ -590,6 +592,9 @@ Partial Public Class frmHalfA4
                 e.Graphics.DrawLine(Pen, e.MarginBounds.Left, Y, e.MarginBounds.Right, Y)
                 ' Exit Sub leaves the totals and footer out of every page except the last one.
                 e.HasMorePages = True
+                font.Dispose()
+                Pen.Dispose()
+                BrushBlack.Dispose()
                 Exit Sub
             End If
         End While
@@ -609,9 +614,11 @@ Partial Public Class frmHalfA4
         gt = tv.Nodes("Summation").Nodes
         For Each node In gt
             If node.Checked Then
-                ' A node name is a five-character prefix followed by a grid column name. A name
-                ' shorter than five characters throws.
+                ' A node name is a five-character prefix followed by a grid column name, except
+                ' TotalNonTaxableAmt, whose column is NonTaxable. A name shorter than five
+                ' characters throws.
                 Dim Node_Name As String = node.Name.Substring(5)
+                If Node_Name = "NonTaxableAmt" Then Node_Name = "NonTaxable"
                 If dgv.Columns(Node_Name).Visible Then
                     Dim Total As Double = 0
                     RowX = e.MarginBounds.Left
@@ -657,7 +664,7 @@ Partial Public Class frmHalfA4
                                 If Node_Name = "TaxableAmt" Then
                                     TotalText = frm.lblTaxableAmt.Text
                                 End If
-                                If Node_Name = "NonTaxableAmt" Then
+                                If Node_Name = "NonTaxable" Then
                                     TotalText = frm.lblNonTaxAmt.Text
                                 End If
                                 If Node_Name = "CGSTAmt" Then
@@ -724,6 +731,7 @@ Partial Public Class frmHalfA4
         If chkFooterLine.Checked Then
             e.Graphics.DrawLine(Pen, e.MarginBounds.Left, e.MarginBounds.Bottom - Footer, e.MarginBounds.Right, e.MarginBounds.Bottom - Footer)
         End If
+        font.Dispose()
         For Each obj In pl.Controls
             'Code for Printing Labels if the Node is Checked
             If TypeOf obj Is Label Then
@@ -742,9 +750,11 @@ Partial Public Class frmHalfA4
                         Dim point1 As Point = New Point(point.X, point.Y)
                         font = New Font(obj.Font.Name, obj.Font.Size, FontStyle.Regular)
                         If obj.Font.Bold Then
+                            font.Dispose()
                             font = New Font(obj.Font.Name, obj.Font.Size, FontStyle.Bold)
                         End If
                         e.Graphics.DrawString(obj.Text, font, BrushBlack, point1)
+                        font.Dispose()
                     End If
                 End If
             End If
@@ -763,6 +773,8 @@ Partial Public Class frmHalfA4
                 End If
             End If
         Next
+        Pen.Dispose()
+        BrushBlack.Dispose()
 
         Try
 
