@@ -47,6 +47,7 @@ Partial Public Class frmHalfA4
             ' ShowDialog is modal, so the document is disposed only after the preview window has
             ' closed.
             PrintDoc.Dispose()
+            pdlg.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
