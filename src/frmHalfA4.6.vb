@@ -235,6 +235,7 @@ Partial Public Class frmHalfA4
             ' The header row is the font's line height plus 10 pixels of padding. For example, a
             ' 13-pixel font gives 23.
             dgv.ColumnHeadersHeight = fnt.Height + 10
+            fnt.Dispose()
 
         Catch
             ' A non-numeric entry in any of the size boxes reaches the caller as a
@@ -273,7 +274,9 @@ Partial Public Class frmHalfA4
                 ' executable, replacing any earlier logo. Image.FromFile detects the format from
                 ' the file content, so a PNG or GIF saved under this name still loads.
                 FileIO.FileSystem.CopyFile(txtPath.Text, Application.StartupPath & "//" & "Logo" & ".jpg", True)
-                CompanyLogo.BackgroundImage = Image.FromFile(Application.StartupPath & "//" & "Logo" & ".jpg")
+                Using img As Image = Image.FromFile(Application.StartupPath & "//" & "Logo" & ".jpg")
+                    CompanyLogo.BackgroundImage = New Bitmap(img)
+                End Using
             End If
             ' The location is set before width and height. An invalid width or height therefore
             ' still leaves the logo moved.
