@@ -269,11 +269,11 @@ Public Class frmItem
             Dim CMDs As String = ""
             CMDs &= Command & vbNewLine
             If EditMode = True Then
-                ' Opening stock is replaced, not added to. The old Opening rows are deleted right
-                ' away, outside the batched statements, and a new row is written only when the
+                ' Opening stock is replaced, not added to. The old Opening rows are deleted within
+                ' the batched statements, and a new row is written only when the
                 ' entered quantity is above 0.
                 Command = "DELETE FROM [tblStockHistory] WHERE  [VchType]='Opening' AND [RefId]=" & RefId
-                obj.ExecuteQuery(Command)
+                CMDs &= Command & vbNewLine
             End If
             If Val(txtOpStock.Text) > 0 Then
                 Dim maxID As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
@@ -538,7 +538,7 @@ Public Class frmItem
             frmhsn.Show()
             frmhsn.Activate()
         End If
-        If e.KeyCode = Keys.F4 Then
+        If e.KeyCode = Keys.F4 AndAlso cboHSN.SelectedItem IsNot Nothing Then
             Dim frmh As New frmHSN
             frmh.MdiParent = frmMain
             ' F4 opens the selected HSN for editing, so an item must be selected in the list.
@@ -583,7 +583,7 @@ Public Class frmItem
         ItemLoad()
     End Sub
     Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick
-        If IL = False Then bw.RunWorkerAsync()
+        If IL = False AndAlso Not bw.IsBusy Then bw.RunWorkerAsync()
     End Sub
     Private Sub ItemLoad()
         For Each row As DataRow In dtIM.Rows
@@ -616,7 +616,13 @@ Public Class frmItem
 
         If (ofd.ShowDialog(Me) = DialogResult.OK) Then
             txtImagePath.Text = ofd.FileName
-            pbItemImage.BackgroundImage = System.Drawing.Image.FromFile(txtImagePath.Text)
+            Dim oldImage As System.Drawing.Image = pbItemImage.BackgroundImage
+            Using fs As New FileStream(txtImagePath.Text, FileMode.Open, FileAccess.Read)
+                Using img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+                    pbItemImage.BackgroundImage = New Bitmap(img)
+                End Using
+            End Using
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
     End Sub
 
