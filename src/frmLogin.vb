@@ -236,6 +236,7 @@ Public Class frmLogin
         End Try
     End Sub
     Public Function LoginCheck() As Boolean
+        If cboCompany.SelectedItem Is Nothing Then Return False
         Dim Company As String = CType(cboCompany.SelectedItem, ValueDescriptionPair).Value
         obj = New clsdbConnect("BRARIMEX" & Company)
         LoginCheck = obj.isExist("SELECT [UserID] FROM [tblUser] WHERE [UserName]='" & txtUserName.Text.Replace("'", "''") & "' AND [Password]='" & txtPassword.Text.Replace("'", "''") & "' AND [Active]='True'")
