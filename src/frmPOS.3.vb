@@ -156,7 +156,13 @@ Partial Public Class frmPOS
     End Sub
 
     Private Sub btn_Click(sender As Object, e As EventArgs)
+        Dim oldCtls(Me.flpItem.Controls.Count - 1) As Control
+        Me.flpItem.Controls.CopyTo(oldCtls, 0)
         Me.flpItem.Controls.Clear()
+        For Each oldCtl As Control In oldCtls
+            If oldCtl.BackgroundImage IsNot Nothing Then oldCtl.BackgroundImage.Dispose()
+            oldCtl.Dispose()
+        Next
         Dim btn As Button
         btn = sender
 
