@@ -265,7 +265,7 @@ Partial Public Class frmPOS
         Try
             SQL = "SELECT [ItemCode],[ItemName],[HSNCode],[MRP],[SRate],[SIncl],[PRate],[CRate],[Unit],[CGST],[SGST],[IGST],[Cess],[CCess],[Slab],[BatchCode] FROM [tblItemMaster] WHERE [ItemID]=" & ItemID
             dt = obj.GetDataTable(SQL, False)
-            ' An ItemID with no master row adds nothing. Errors are swallowed and the keypad is
+            ' An ItemID with no master row adds nothing. Errors are reported and the keypad is
             ' still hidden.
             For Each r In dt.Rows
                 Found = False
@@ -352,12 +352,17 @@ Partial Public Class frmPOS
                 End If
 
                 ' Runs after Calculation and overwrites the Rate that ItemLoad set. It addresses
-                ' Rows - 2, not the matched line i.
+                ' the matched line i when summarising, otherwise Rows - 2.
                 If GPriceList Then
-                    PriceListLoad(grd.Rows - 2, ItemID)
+                    If Found And GSummarizeInvoice = True Then
+                        PriceListLoad(i, ItemID)
+                    Else
+                        PriceListLoad(grd.Rows - 2, ItemID)
+                    End If
                 End If
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
         plCellNumKb.Visible = False
     End Sub
