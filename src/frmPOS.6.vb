@@ -322,7 +322,7 @@ Partial Public Class frmPOS
         For Each R As DataRow In dt.Rows
             Try
                 ' A balance that fails to convert is skipped and adds nothing.
-                TotCrAmt += Math.Abs(Val(R("Balance")))
+                TotCrAmt += Val(R("Balance"))
             Catch ex As Exception
             End Try
         Next
