@@ -220,6 +220,8 @@ Partial Public Class frmPOS
                 End If
             End If
             Cursor = Cursors.WaitCursor
+            ' The batch is built afresh, so statements queued by a save that stopped are not run.
+            strSql = ""
             Dim Res As Boolean = True
             Dim sSql As String
             Dim InvId As Integer
@@ -356,11 +358,8 @@ Partial Public Class frmPOS
                 End If
 
 
-                ' The deletes run before the new rows are built, and strSql is emptied so the
-                ' final batch holds only the new rows.
-                Res = obj.SQLBulkQuery(strSql)
-                If Not Res Then Savings = False : Cursor = Cursors.Default : Exit Sub
-                strSql = ""
+                ' The deletes stay queued in strSql so they run in the same batch as the new
+                ' rows.
             End If
 
             'Details Save
@@ -426,13 +425,14 @@ Partial Public Class frmPOS
                 ' An AccId of 0 aborts before the batch runs, so no invoice lines or stock rows
                 ' are written either.
                 If AccId = 0 Then Cursor = Cursors.Default : Savings = False : Exit Sub
-                VoucherInsert(InvId, AccId)
+                If VoucherInsert(InvId, AccId) Then Cursor = Cursors.Default : Savings = False : Exit Sub
             End If
 
 
 
-            ' This batch carries the new-bill master row, the lines, any item-rate updates and the
-            ' stock rows. If it fails, the form is not reset and the bill stays on screen.
+            ' This batch carries the edit deletes or the new-bill master row, the lines, any
+            ' item-rate updates and the stock rows. If it fails, the form is not reset and the
+            ' bill stays on screen.
             Res = obj.SQLBulkQuery(strSql)
             If Not Res Then Cursor = Cursors.Default : Savings = False : Exit Sub
 
@@ -482,6 +482,7 @@ Partial Public Class frmPOS
         Catch ex As Exception
             ' Any exception in the save steps ends up here. Whatever ran before it stays in the
             ' database.
+            Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
 
