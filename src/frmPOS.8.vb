@@ -92,6 +92,7 @@ Partial Public Class frmPOS
             Dim InvNoText As String = txtInvNo.Text.Replace("'", "''")
             Dim NarrationText As String = txtNarration.Text.Replace("'", "''")
             Dim PartyText As String = txtParty.Text.Replace("'", "''")
+            Dim TrDate As String = dtpDate.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
             Dim LTypeCash As Int16 = 0, LTypeCustomer As Integer = 0
             If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then LTypeCash = 0 Else LTypeCash = 1
 
@@ -108,13 +109,13 @@ Partial Public Class frmPOS
 
             If _Cash <> 0 Then
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales','" & Particulars2 & "'," & _Cash & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales','" & Particulars2 & "'," & _Cash & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
 
                 strSql &= AmountD & vbCrLf : AccId += 1
 
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales','" & Particulars1 & "'," & _Cash & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales','" & Particulars1 & "'," & _Cash & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
                 strSql &= AmountD & vbCrLf : AccId += 1
@@ -125,13 +126,13 @@ Partial Public Class frmPOS
                     Dim LTypeBank As Integer = 5
                     Dim BankLedgerName As String = lblBankLedger.Text.Replace("'", "''")
                     AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                 "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & BankLedger & ",'Dr'," & LTypeBank & ",'To Sales','" & BankLedgerName & "'," & _Card & "," & _
+                 "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & BankLedger & ",'Dr'," & LTypeBank & ",'To Sales','" & BankLedgerName & "'," & _Card & "," & _
                   DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
                     strSql &= AmountD & vbCrLf : AccId += 1
 
                     AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                      "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeBank & ",'Cr'," & BankLedger & ",'To Sales','Sales'," & _Card & "," & _
+                      "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeBank & ",'Cr'," & BankLedger & ",'To Sales','Sales'," & _Card & "," & _
                        DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
                     strSql &= AmountD & vbCrLf : AccId += 1
@@ -144,12 +145,12 @@ Partial Public Class frmPOS
                     If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
                     LTypeTax = SPer
                     AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeCustomer & ",'Cr'," & LTypeTax & ",'" & Particulars & "','" & Particulars2 & "'," & Val(lblTaxAmt.Text) & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'" & Particulars & "','" & Particulars2 & "'," & Val(lblTaxAmt.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
                     strSql &= AmountD & vbCrLf : AccId += 1
 
                     AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'" & Particulars & "','" & Particulars1 & "'," & Val(lblTaxAmt.Text) & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'" & Particulars & "','" & Particulars1 & "'," & Val(lblTaxAmt.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
                     strSql &= AmountD & vbCrLf : AccId += 1
                 End If
@@ -161,26 +162,26 @@ Partial Public Class frmPOS
                 Particulars1 = "OTHER EXPENSE"
                 If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales,Other Expense','" & Particulars2 & "'," & Val(txtOtherExpense.Text) & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales,Other Expense','" & Particulars2 & "'," & Val(txtOtherExpense.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
 
                 strSql &= AmountD & vbCrLf : AccId += 1
 
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales,Other Expense','" & Particulars1 & "'," & Val(txtOtherExpense.Text) & "," & _
+                    "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales,Other Expense','" & Particulars1 & "'," & Val(txtOtherExpense.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
                 strSql &= AmountD & vbCrLf : AccId += 1
             End If
             If Val(txtQuickReceipt.Text) > 0 And cboMOP.Text = "Credit" Then
 
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeTax & ",'Dr'," & LTypeCustomer & ",'Quick Receipt','" & Particulars2 & "'," & Val(txtQuickReceipt.Text) & "," & _
+                    "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Dr'," & LTypeCustomer & ",'Quick Receipt','" & Particulars2 & "'," & Val(txtQuickReceipt.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "',0,'To Sales')"
 
                 strSql &= AmountD & vbCrLf : AccId += 1
 
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
-                    "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & dtpDate.Value.Date & "'," & LTypeCustomer & ",'Cr'," & LTypeTax & ",'Quick Receipt','" & Particulars1 & "'," & Val(txtQuickReceipt.Text) & "," & _
+                    "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Cr'," & LTypeTax & ",'Quick Receipt','" & Particulars1 & "'," & Val(txtQuickReceipt.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "',1,'To Sales')"
                 strSql &= AmountD & vbCrLf : AccId += 1
             End If
