@@ -160,6 +160,7 @@ Partial Public Class frmPOS
                 grd.Cell(i, SPer).Text = 0
                 grd.Cell(i, IPer).Text = 0
                 grd.Cell(i, CSPer).Text = 0
+                grd.Cell(i, CCPer).Text = 0
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
@@ -353,7 +354,7 @@ Partial Public Class frmPOS
             grd.Cell(grd.Rows - 1, Exp).Text = dr("Expiry").ToString
             grd.Cell(grd.Rows - 1, Slb).Text = dr("Slab").ToString
 
-            grd.Cell(grd.Rows - 1, TPer).Text = dr("IGST").ToString
+            If cboTaxType.Text = "GST" Then grd.Cell(grd.Rows - 1, TPer).Text = dr("IGST").ToString Else grd.Cell(grd.Rows - 1, TPer).Text = 0
             grd.Cell(grd.Rows - 1, 9).Text = dr("Unit").ToString
 
             itmID = Val(dr("ItemID"))
