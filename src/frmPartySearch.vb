@@ -4,6 +4,7 @@ Public Class frmPartySearch
     Dim dt As DataTable
     Dim frm As Object
     Dim Party As String = "Customer"
+    Dim searchPending As Boolean
 
     Private Sub frmPartySearch_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         txtItem.Focus()
@@ -16,11 +17,20 @@ Public Class frmPartySearch
         If pos <> "" Then chkBalance.Checked = CBool(pos)
     End Sub
     Sub PartySearch()
-        Dim searchText As String = txtItem.Text.Replace("'", "''")
+        ' From the worker the controls are read through Invoke. Before the window is shown they
+        ' have no handle, Invoke would throw, and they are read directly.
+        Dim searchText As String, showBalance As Boolean
+        If Me.InvokeRequired Then
+            searchText = CStr(Me.Invoke(New Func(Of String)(Function() txtItem.Text)))
+            showBalance = CBool(Me.Invoke(New Func(Of Boolean)(Function() chkBalance.Checked)))
+        Else
+            searchText = txtItem.Text : showBalance = chkBalance.Checked
+        End If
+        searchText = searchText.Replace("'", "''")
         ' Single quotes are doubled so a name such as O'Neil stays inside the string literal. Rows
         ' with CS='True' are listed whatever the account group is.
         Dim sql As String = "SELECT [LedgerID] AS [PartyId],[LedgerName] AS [PartyCode],[AliasName] AS [PartyName],[CreditLimit],[CreditDays],[MobileNo]  FROM [tblLedger] WHERE ([AccountGroupID]=" + AccGroupId + " OR [CS]='True') AND [Active]='True' AND [LedgerName] LIKE '" + searchText + "%'"
-        If chkBalance.Checked = True Then
+        If showBalance = True Then
             Dim LedgerId As String = "[DrLID]"
             ' Suppliers (group 11) are matched on the credit-side ledger column and all other
             ' parties on the debit side. Balance is SUM(AmountD) - SUM(AmountC): debits of 500 and
@@ -30,7 +40,7 @@ Public Class frmPartySearch
 
         End If
         ' This runs inside bw.DoWork and only fills dt. The grid is bound later, in
-        ' RunWorkerCompleted.
+        ' RunWorkerCompleted or btnSearch_Click.
         dt = obj.GetDataTable(sql, False)
         Dim pos As Boolean = False
         If dt.Rows.Count > 0 Then pos = True
@@ -38,7 +48,7 @@ Public Class frmPartySearch
         ' finds "Kumar Ram" only on this second pass.
         If pos = False Then
             sql = "SELECT [LedgerID] AS [PartyId],[LedgerName] AS [PartyCode],[AliasName] AS [PartyName],[CreditLimit],[CreditDays],[MobileNo]  FROM [tblLedger] WHERE ([AccountGroupID]=" + AccGroupId + " OR [CS]='True') AND [Active]='True' AND [LedgerName] LIKE '%" + searchText + "%'"
-            If chkBalance.Checked = True Then
+            If showBalance = True Then
                 Dim LedgerId As String = "[DrLID]"
                 If AccGroupId = "11" Then LedgerId = "[CrLID]"
                 sql = "SELECT [tblLedger].[LedgerID] AS [PartyId],[tblLedger].[LedgerName] AS [PartyCode],[tblLedger].[AliasName] AS [PartyName],[tblLedger].[CreditLimit],[tblLedger].[CreditDays],[tblLedger].[MobileNo] ,SUM([tblAccounts].[AmountD])- SUM([tblAccounts].[AmountC]) AS Balance FROM [tblLedger] LEFT JOIN [tblAccounts] ON [tblLedger].[LedgerID]=[tblAccounts]." + LedgerId + " WHERE ([tblLedger].[AccountGroupID]=" + AccGroupId + " OR [tblLedger].[CS]='True') AND [Active]='True' AND [tblLedger].[LedgerName] LIKE '%" + searchText + "%' GROUP BY [tblLedger].[LedgerID],[tblLedger].[LedgerName],[tblLedger].[AliasName],[tblLedger].[CreditLimit],[tblLedger].[CreditDays],[tblLedger].[MobileNo]"
@@ -58,6 +68,7 @@ Public Class frmPartySearch
         Try
             bw.RunWorkerAsync()
         Catch ex As Exception
+            searchPending = True
         End Try
     End Sub
     ''' <summary>
@@ -88,6 +99,7 @@ Public Class frmPartySearch
     End Sub
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         PartySearch()
+        dgv.DataSource = dt
     End Sub
     Private Sub txtItem_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtItem.KeyDown
         If e.KeyCode = Keys.Down Then
@@ -157,10 +169,11 @@ Public Class frmPartySearch
         ' Arrow keys move through the grid without reloading it.
         If e.KeyCode = Keys.Down Or e.KeyCode = Keys.Up Then Exit Sub
         Try
-            ' RunWorkerAsync throws while a search is still running, and the exception is dropped,
-            ' so that keystroke starts no new search.
+            ' RunWorkerAsync throws while a search is still running; the search is then run again
+            ' when the current one completes.
             bw.RunWorkerAsync()
         Catch ex As Exception
+            searchPending = True
         End Try
     End Sub
     Sub Submit(ByVal index As Integer)
@@ -186,9 +199,13 @@ Public Class frmPartySearch
             dgv.DataSource = dt
             txtItem.Focus()
             txtItem.SelectionStart = txtItem.Text.Length
-            Dim err As String = e.Error.Message
+            If e.Error IsNot Nothing Then MessageBox.Show(e.Error.Message, Me.Text)
         Catch ex As Exception
         End Try
+        If searchPending AndAlso Not IsDisposed Then
+            searchPending = False
+            bw.RunWorkerAsync()
+        End If
         Activate()
     End Sub
     Private Sub dgv_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgv.KeyUp
