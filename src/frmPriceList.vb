@@ -330,7 +330,7 @@ Public Class frmPriceList
             If grd.ActiveCell.Row > 0 And grd.ActiveCell.Row < grd.Rows - 1 Then grd.Row(grd.ActiveCell.Row).Delete()
         End If
 
-        If e.KeyCode = Keys.ShiftKey And Keys.Down Then
+        If e.Shift AndAlso e.KeyCode = Keys.Down Then
             If grd.ActiveCell.Col = Rat Then
                 If grd.ActiveCell.Row < grd.Rows - 2 Then
                     grd.Cell(grd.ActiveCell.Row + 1, Rat).Text = grd.Cell(grd.ActiveCell.Row, Rat).Text
