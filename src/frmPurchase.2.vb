@@ -114,13 +114,13 @@ Partial Public Class frmPurchase
             ' Tag holds the ID as text, so Val turns it back into a number for RefID.
             RefID = Val(txt.Tag)
             LoadData(txt.Tag)
+            If RowIndex = dtVoucher.Rows.Count - 1 Then
+                NewEntry()
+            End If
         End If
         ' Landing on the placeholder row switches to new-entry mode, so the screen is reset with
         ' NewEntry rather than left showing the loaded voucher.
         EditMode = IIf(RowIndex = dtVoucher.Rows.Count - 1, False, True)
-        If RowIndex = dtVoucher.Rows.Count - 1 Then
-            NewEntry()
-        End If
         SOP = False
     End Sub
 
@@ -156,9 +156,9 @@ Partial Public Class frmPurchase
                 End If
                 i = i + 1
             Next
-            ' An intID of 0 means no voucher number matched, so the current entry is left as it
-            ' is.
-            If intID <> 0 Then
+            ' An intID of 0 means no voucher number matched, and the last row is the unsaved new
+            ' number. In both cases the current entry is left as it is.
+            If intID <> 0 AndAlso i < dtVoucher.Rows.Count - 1 Then
                 RowIndex = i
                 EditMode = True
                 RefID = intID
