@@ -104,6 +104,7 @@ Partial Public Class frmPurchase
                 lblSOH.Text = Math.Round(obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "'"), GQtyRound).ToString(FixQFormat)
             Next drw
         Catch exp As Exception
+            MessageBox.Show(exp.Message)
 
         End Try
     End Sub
@@ -200,9 +201,11 @@ Partial Public Class frmPurchase
                             grd.Cell(grd.ActiveCell.Row, 5).Text = drw("BatchCode").ToString
                         End If
                     End If
-                    ' The expiry cell is only locked here and never unlocked.
+                    ' The expiry cell is locked for items without expiry and unlocked otherwise.
                     If drw("Expiry").ToString = "False" Then
                         grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+                    Else
+                        grd.Cell(grd.ActiveCell.Row, EXD).Locked = False
                     End If
                 End If
                 ' Filling the last row adds another, so the grid always ends with an empty row.
@@ -221,6 +224,7 @@ Partial Public Class frmPurchase
                 grd.Cell(grd.ActiveCell.Row, SOH).Text = lblSOH.Text
             Next drw
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Sub ThirdParty(ByVal DisplayMember As String,Optional ByVal TpEditMode As Boolean = False)
@@ -235,6 +239,7 @@ Partial Public Class frmPurchase
             grd.Cell(grd.ActiveCell.Row, 2).Text = DisplayMember
             ItemLoad(ID,TpEditMode)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Sub Slab(HSNCode As String, Rate As Double, e As Integer)
