@@ -2,11 +2,13 @@ Partial Public Class frmPurchase
     Inherits System.Windows.Forms.Form
 
     Public Sub VoucherInsert(ByVal ID As Integer, ByVal AccID As Integer)
-        Dim DRDate As Date
-        DRDate = dtpDate.Value.Date
-        DRDate = DRDate.AddHours(Now.Hour)
-        DRDate = DRDate.AddMinutes(Now.Minute)
-        DRDate = DRDate.AddSeconds(Now.Second)
+        Dim DRDate As String
+        Dim DRDateValue As Date
+        DRDateValue = dtpDate.Value.Date
+        DRDateValue = DRDateValue.AddHours(Now.Hour)
+        DRDateValue = DRDateValue.AddMinutes(Now.Minute)
+        DRDateValue = DRDateValue.AddSeconds(Now.Second)
+        DRDate = DRDateValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Dim Parti As String = ""
         Dim TrType As String = ""
         Dim Parti1 As String = ""
