@@ -187,6 +187,7 @@ Partial Public Class frmPurchase
         ' The output file is overwritten on each call. If the template is missing, an empty file
         ' is still sent to the barcode printer.
         Dim f As New IO.StreamWriter("C:\TSDATA\Data\BarcodePrint.txt")
+        Try
         If IO.File.Exists(ip) Then
             Dim Lines() As String
             Lines = IO.File.ReadAllLines(ip)
@@ -236,8 +237,9 @@ Partial Public Class frmPurchase
                                     NewText = NewText.Insert(F1, grd.Cell(i, 3).Text)
                                 End If
                                 If PrintText = "<BCODE" Then
-                                    ' This tag is not padded first, so NewText must already hold
-                                    ' at least F1 characters when <BCODE> is reached.
+                                    ' This tag is padded only to F1 characters, so no extra
+                                    ' space is left after the barcode value.
+                                    NewText = NewText.PadRight(F1, " ")
                                     NewText = NewText.Substring(0, F1)
                                     NewText = NewText.Insert(F1, grd.Cell(i, 5).Text)
                                 End If
@@ -329,10 +331,12 @@ Partial Public Class frmPurchase
                 End If
             Next
         End If
-        ' The writer is closed before printing so that the whole label text is on disk when
-        ' BillPrint reads the file.
-        f.Close()
-        f.Dispose()
+        Finally
+            ' The writer is closed before printing so that the whole label text is on disk when
+            ' BillPrint reads the file.
+            f.Close()
+            f.Dispose()
+        End Try
         Dim L As New clsLinePrinter
         L.BillPrint(cboBarcodePrinter.Text, "C:\TSDATA\Data\BarcodePrint.txt")
     End Sub
@@ -376,7 +380,7 @@ Partial Public Class frmPurchase
 
         End Try
         ' This runs after the loop, even when the loop throws.
-        lblTotal.Text = Val(lblNetAmt.Text) - Val(txtDiscount.Text)
+        lblTotal.Text = Val(lblNetAmt.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text)
         ' Other expense and freight are added to the total only when GIncludeExpense is set.
         If GIncludeExpense Then
             lblTotal.Text = Val(lblTotal.Text) + Val(txtOtherExpense.Text) + Val(txtFreightCharge.Text)
@@ -405,9 +409,12 @@ Partial Public Class frmPurchase
             Next
         Catch ex As Exception
         End Try
-        ' Here the total is only net amount less discount. The GIncludeExpense addition made by
-        ' the freight handler is not applied.
-        lblTotal.Text = Val(lblNetAmt.Text) - Val(txtDiscount.Text)
+        ' The total is net amount less discount plus round-off, with other expense and freight
+        ' added when GIncludeExpense is set, as in the other handlers.
+        lblTotal.Text = Val(lblNetAmt.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text)
+        If GIncludeExpense Then
+            lblTotal.Text = Val(lblTotal.Text) + Val(txtOtherExpense.Text) + Val(txtFreightCharge.Text)
+        End If
     End Sub
 
     Private Sub txtFrieghtCharge_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFreightCharge.KeyDown
