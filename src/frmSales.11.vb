@@ -15,6 +15,7 @@ Partial Public Class frmSales
         ' same day keep their entry order. The picker's own time part is dropped. Example: a
         ' picked day saved at 14:07:33 is stored as that day, 14:07:33.
         dTransDate = dTransDate.AddHours(Now.Hour) : dTransDate = dTransDate.AddMinutes(Now.Minute) : dTransDate = dTransDate.AddSeconds(Now.Second)
+        Dim sTransDate As String = dTransDate.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
         Dim IsError As Boolean
         Try
             Dim Cash As Short
@@ -64,11 +65,11 @@ Partial Public Class frmSales
             If BillAmt <> 0 Then
                 ' First row of the sales pair. The same amount is debited to CrLedger here and
                 ' credited to ledger 5 in the next row, with consecutive AccountIDs.
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'To Sales','" & SqlText(PARTIC1) & "'," & BillAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'To Sales','" & SqlText(PARTIC1) & "'," & BillAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'To Sales','" & SqlText(PARTIC) & "'," & BillAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'To Sales','" & SqlText(PARTIC) & "'," & BillAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
@@ -80,11 +81,11 @@ Partial Public Class frmSales
                     Dim BankLedger, BankCr As Integer
                     BankLedger = Val(Me.lblBankLedger.Tag)
                     BankCr = 5
-                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & BankLedger & ",'Dr'," & BankCr & ",'To Sales','" & SqlText(Me.lblBankLedger.Text) & "'," & CardAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
+                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & BankLedger & ",'Dr'," & BankCr & ",'To Sales','" & SqlText(Me.lblBankLedger.Text) & "'," & CardAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
                     strSql = strSql & SET1 & vbCrLf
                     _strAccounts = _strAccounts & SET1 & vbCrLf
                     AccId = AccId + 1
-                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & BankCr & ",'Cr'," & BankLedger & ",'To Sales','Sales'," & CardAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
+                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & BankCr & ",'Cr'," & BankLedger & ",'To Sales','Sales'," & CardAmt & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
                     strSql = strSql & SET1 & vbCrLf
                     _strAccounts = _strAccounts & SET1 & vbCrLf
                     AccId = AccId + 1
@@ -100,12 +101,12 @@ Partial Public Class frmSales
                         PARTIC1 = Me.txtParty.Text
                     End If
                     DrLedger = CPer
-                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & CrLedger & ",'Cr'," & DrLedger & ",'" & SqlText(DEC) & "','" & SqlText(PARTIC1) & "'," & Val(Me.lblTaxAmt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
+                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'" & SqlText(DEC) & "','" & SqlText(PARTIC1) & "'," & Val(Me.lblTaxAmt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
                     strSql = strSql & SET1 & vbCrLf
                     _strAccounts = _strAccounts & SET1 & vbCrLf
                     AccId = AccId + 1
 
-                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'" & SqlText(DEC) & "','" & SqlText(PARTIC) & "'," & Val(Me.lblTaxAmt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
+                    SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'" & SqlText(DEC) & "','" & SqlText(PARTIC) & "'," & Val(Me.lblTaxAmt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
                     strSql = strSql & SET1 & vbCrLf
                     _strAccounts = _strAccounts & SET1 & vbCrLf
                     AccId = AccId + 1
@@ -121,11 +122,11 @@ Partial Public Class frmSales
                 Else
                     PARTIC1 = Me.txtParty.Text
                 End If
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'To Sales,Other Expense','" & SqlText(PARTIC1) & "'," & Val(Me.txtOtherExpense.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'To Sales,Other Expense','" & SqlText(PARTIC1) & "'," & Val(Me.txtOtherExpense.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'To Sales,Other Expense','" & SqlText(PARTIC) & "'," & Val(Me.txtOtherExpense.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & DrLedger & ",'Cr'," & CrLedger & ",'To Sales,Other Expense','" & SqlText(PARTIC) & "'," & Val(Me.txtOtherExpense.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & ",1,'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
@@ -133,11 +134,12 @@ Partial Public Class frmSales
             ' Quick receipts are posted only on Credit bills. Its first row carries Set 0 and its
             ' second Set 1.
             If Val(Me.txtQuickReceipt.Text) > 0 And Me.cboMOP.Text = "Credit" Then
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & AccId & "," & ID & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & DrLedger & ",'Dr'," & CrLedger & ",'Quick Receipt','" & SqlText(PARTIC1) & "'," & Val(Me.txtQuickReceipt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "',0,'To Sales')"
+                DrLedger = 3
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & AccId & "," & ID & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & DrLedger & ",'Dr'," & CrLedger & ",'Quick Receipt','" & SqlText(PARTIC1) & "'," & Val(Me.txtQuickReceipt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "',0,'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
-                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & AccId & "," & ID & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & dTransDate & "'," & CrLedger & ",'Cr'," & DrLedger & ",'Quick Receipt','" & SqlText(PARTIC) & "'," & Val(Me.txtQuickReceipt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "',1,'To Sales')"
+                SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & AccId & "," & ID & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & CrLedger & ",'Cr'," & DrLedger & ",'Quick Receipt','" & SqlText(PARTIC) & "'," & Val(Me.txtQuickReceipt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "',1,'To Sales')"
                 strSql = strSql & SET1 & vbCrLf
                 _strAccounts = _strAccounts & SET1 & vbCrLf
                 AccId = AccId + 1
