@@ -255,6 +255,7 @@ Partial Public Class frmSales
                 grd.Cell(i, SPer).Text = 0
                 grd.Cell(i, IPer).Text = 0
                 grd.Cell(i, CSPer).Text = 0
+                grd.Cell(i, CCPer).Text = 0
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
