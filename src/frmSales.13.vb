@@ -521,6 +521,7 @@ Partial Public Class frmSales
 
         ' The amount is turned into a percent of the gross. For example, 50 on a gross of 1000
         ' gives 5.00, which is written to every row.
+        If Val(lblGrossAmt.Text) = 0 Then Exit Sub
         InvDisPer = Math.Round(Val(txtInvDiscount.Text) * 100 / Val(lblGrossAmt.Text), 2).ToString("0.00")
         txtInvDisPer.Text = InvDisPer
 
