@@ -84,14 +84,12 @@ Partial Public Class frmSales
         dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='CUSTOMER' OR [CS]='True'")
 
         AccessControl()
-
-        For Each sPrinter As String In Printing.PrinterSettings.InstalledPrinters
-            cboPrinter.Items.Add(sPrinter)
-        Next
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
-
+        For Each sPrinter As String In Printing.PrinterSettings.InstalledPrinters
+            cboPrinter.Items.Add(sPrinter)
+        Next
     End Sub
 
     Sub SalesManLoad()
@@ -143,7 +141,7 @@ Partial Public Class frmSales
         ' Loading is retried at ticks 1, 3, 5, 10, 20, 40 and 55. The constants are used here only
         ' for their values.
         If interval = 1 Or interval = 3 Or interval = 5 Or interval = Free Or interval = txbl Or interval = ROL Or interval = 55 Then
-            If dtSalesMan.Rows.Count > 0 Then
+            If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then
                 SalesManLoad()
             End If
         End If
