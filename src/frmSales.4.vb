@@ -242,8 +242,9 @@ Partial Public Class frmSales
                 End If
                 k = k + 1
             Next
-            ' A RefId of 0 means no number matched, and the current position is left unchanged.
-            If RefId <> 0 Then
+            ' A RefId of 0 means no number matched, and the last row is the unsaved new number. In
+            ' both cases the current position is left unchanged.
+            If RefId <> 0 AndAlso k < dtVoucher.Rows.Count - 1 Then
                 RowIndex = k
                 EditMode = True
                 Me.RefId = RefId
