@@ -296,8 +296,8 @@ Partial Public Class frmSales
 
     ''' <summary>
     ''' Fills the active row from the item master, then sets stock on hand, price-list rate and
-    ''' serial choices. Any error is swallowed, so a failed load leaves the row partly filled with
-    ''' no message.
+    ''' serial choices. Any error is shown in a message, and a failed load may leave the row
+    ''' partly filled.
     ''' </summary>
     Public Sub ItemLoad(ByVal ItemID As Integer)
         Try
@@ -372,7 +372,6 @@ Partial Public Class frmSales
                 ' Calculation runs here on the master sale rate. PriceListLoad runs it again after
                 ' it changes the rate.
                 Call Calculation(Index)
-                If GPriceList Then PriceListLoad(Index, ItemID)
 
                 If GSerialNo = True Then
                     Dim pSerialDt As DataSet
@@ -399,8 +398,10 @@ Partial Public Class frmSales
                         If IsDBNull(dtr0("CRate")) = False Then grd.Cell(Index, 8).Text = Math.Round(Val(dtr0("CRate")), GPriceRound).ToString(FixPFormat)
                     Next
                 End If
+                If GPriceList Then PriceListLoad(Index, ItemID)
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
     ''' <summary>
