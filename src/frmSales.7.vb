@@ -50,8 +50,7 @@ Partial Public Class frmSales
         End If
     End Sub
     Public Sub ThirdParty(ByVal DisplayMember As String, Optional ByVal TpEditMode As Boolean = False)
-        ' Any error while looking up or loading the item is swallowed and the row is left as it
-        ' stands.
+        ' Any error while looking up or loading the item is shown to the user.
         Try
             Dim ItemID As Integer
 
@@ -62,6 +61,7 @@ Partial Public Class frmSales
             grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
             ItemLoad(ItemID)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Public Sub BillType()
