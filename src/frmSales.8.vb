@@ -161,7 +161,7 @@ Partial Public Class frmSales
         For Each r As DataRow In rsTemp.Rows
             ' A failed read of the balance leaves BalAmt at 0, so the check then weighs only the
             ' bill total.
-            Try : BalAmt += Math.Abs(Val(r.Item("Balance"))) : Catch : End Try
+            Try : BalAmt += Val(r.Item("Balance")) : Catch : End Try
         Next
 
         ' For example, a balance of 4000 plus a bill of 1500 against a limit of 5000 gives 5500,
