@@ -28,6 +28,10 @@ Public Class frmSalesReport
         dt2 = dt2.AddHours(23)
         dt2 = dt2.AddMinutes(59)
         dt2 = dt2.AddSeconds(59)
+        ' The dates go into the SQL text in the unseparated yyyyMMdd form, which the database reads
+        ' the same way whatever its date settings.
+        Dim s1 As String = dt1.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Dim s2 As String = dt2.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
 
         ' The report form is created before the node is inspected. Branches that exit early on an
         ' empty filter never show it.
@@ -67,7 +71,7 @@ Public Class frmSalesReport
                     ' DATETIME at midnight. For example, 18-Jan 09:15 and 18-Jan 18:40 both sort
                     ' as 18-Jan 00:00, and InvId decides their order.
                     strSQL = "SELECT [InvId],[InvDate],[InvNo],[MOP],[Party] AS [Customer],[Qty],[GrossAmt] AS [Gross Amount],[ItemDiscount] AS [Item Discount],[TaxableAmt] AS [Taxable],[NonTaxableAmt] AS [Non Taxable],[TaxAmt] AS [Tax Amount],[NetAmt] AS [Net Amount],[SalesMan],[Discount],[OtherExpense] AS [Other Expense],[RoundOff],[BillAmt] AS [Bill Amount] " & _
-                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
+                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -98,7 +102,7 @@ Public Class frmSalesReport
                     ' Style 108 gives hh:mm:ss, so the time of the bill is shown as its own column
                     ' next to the full Date.
                     strSQL = "SELECT [InvId],[InvDate] AS [Date],CONVERT(VARCHAR(8),[InvDate],108) AS [Time],[InvNo],[MOP],[Party] AS [Customer],[Qty],[Free],[GrossAmt] AS [Gross Amount],[ItemDiscount] AS [Item Discount],[TaxableAmt] AS [Taxable],[NonTaxableAmt] AS [Non Taxable],[IGSTAmt] AS [IGST Amount],[CGSTAmt] AS [CGST Amount],[SGSTAmt] AS [SGST Amount],[CessAmt] AS [Cess Amount],[NetAmt] AS [Net Amount],[SalesMan],[Discount],[OtherExpense] AS [Other Expense],[RoundOff],[BillAmt] AS [Bill Amount] " & _
-                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
+                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -116,7 +120,7 @@ Public Class frmSalesReport
                         strHead = "Sales Report - Customer Wise Item Detail" + " From [" + dtpFrom.Text + "] To [" + dtpTo.Text + "]"
                     End If
                     If cboMOP.Text <> "<ALL>" Then
-                        strMOP = " AND [MOP]='" + cboMOP.Text + "' "
+                        strMOP = " AND [tblSales].[MOP]='" + cboMOP.Text + "' "
                     End If
                     If cboVchType.Text = "<ALL>" Then
                         strVchType = ""
@@ -127,7 +131,7 @@ Public Class frmSalesReport
                     ' TaxableAmt 1000 with NonTaxable 200 shows 800 under Taxable and 200 under
                     ' NonTaxable.
                     strSQL = "SELECT [tblSales].[InvID],[tblSales].[VchType],[tblSales].[InvNo],[tblSales].[InvDate] AS [Date],[tblSales].[MOP],[tblSales].[Party] AS [Customer],[tblSales].[OtherExpense] AS [Other Expense],[tblSales].[Discount] AS [Cash Discount],[tblSales].[RoundOff],[tblSales].[BillAmt] AS [Bill Amount],[tblSalesDetails].[ItemCode] AS [Item Code],[tblSalesDetails].[ItemName] AS [Item Name],[tblSalesDetails].[Qty],[tblSalesDetails].[Rate],([tblSalesDetails].[TaxableAmt]-[tblSalesDetails].[NonTaxable]) AS [Taxable],[tblSalesDetails].[NonTaxable] AS [NonTaxable],[tblSalesDetails].[TaxPer] AS [Tax(%)],[tblSalesDetails].[CessPer] AS [Cess(%)],[tblSalesDetails].[TaxAmount] AS [Tax Amount],[tblSalesDetails].[NetAmt] AS [Net Amount]" & _
-                             " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "'" + strCustCode + strVchType + " ORDER BY [tblSales].[InvID]"
+                             " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "'" + strMOP + strCustCode + strVchType + " ORDER BY [tblSales].[InvID]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -161,7 +165,7 @@ Public Class frmSalesReport
                     ' are summed into a single row dated at midnight. The same CONVERT expression
                     ' must appear in SELECT, GROUP BY and ORDER BY for SQL Server to accept it.
                     strSQL = "SELECT CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) AS [Date],SUM([GrossAmt]) AS [Gross Amount],SUM([ItemDiscount]) AS [Item Discount],SUM([TaxableAmt]) AS [Taxable],SUM([NonTaxableAmt]) AS [Non Taxable],SUM([TaxAmt])AS [Tax Amount],SUM([NetAmt])AS [Net Amount],SUM([OtherExpense]) AS [Other Expense],SUM([Discount]) AS [Discount],SUM([RoundOff]) AS [RoundOff],SUM([BillAmt]) AS [Bill Amount] " & _
-                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101)"
+                             " FROM  [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101)"
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
                     rptFrm.Show()
@@ -188,7 +192,7 @@ Public Class frmSalesReport
                     End If
 
                     strSQL = "SELECT [InvId],[InvDate],[InvNo],[MOP],[Party] AS [Customer],[Qty],[GrossAmt] AS [Gross Amount],[ItemDiscount] AS [Item Discount],[TaxableAmt] AS [Taxable],[NonTaxableAmt] AS [Non Taxable],[IGSTAmt] AS [IGST Amount],[CGSTAmt] AS [CGST Amount],[SGSTAmt] AS [SGST Amount],[CessAmt] AS [Cess Amount],[NetAmt] AS [Net Amount],[SalesMan],[Discount],[OtherExpense] AS [Other Expense],[RoundOff],[BillAmt] AS [Bill Amount] " & _
-                             " FROM [tblSales] WHERE [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
+                             " FROM [tblSales] WHERE [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -217,7 +221,7 @@ Public Class frmSalesReport
                     End If
                     ' Same daily grouping as the customer summary. The only difference is that the
                     ' optional filter is on SalesManID instead of LedgerID.
-                    strSQL = "SELECT CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) AS [Date],SUM([GrossAmt]) AS [Gross Amount],SUM([ItemDiscount]) AS [Item Discount],SUM([TaxableAmt]) AS [Taxable],SUM([NonTaxableAmt]) AS [Non Taxable],SUM([TaxAmt]) AS [Tax Amount],SUM([NetAmt]) AS [Net Amount],SUM([OtherExpense]) AS [Other Expense],SUM([Discount]) AS [Discount],SUM([RoundOff]) AS [RoundOff],SUM([BillAmt]) AS [Bill Amount] FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101)"
+                    strSQL = "SELECT CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) AS [Date],SUM([GrossAmt]) AS [Gross Amount],SUM([ItemDiscount]) AS [Item Discount],SUM([TaxableAmt]) AS [Taxable],SUM([NonTaxableAmt]) AS [Non Taxable],SUM([TaxAmt]) AS [Tax Amount],SUM([NetAmt]) AS [Net Amount],SUM([OtherExpense]) AS [Other Expense],SUM([Discount]) AS [Discount],SUM([RoundOff]) AS [RoundOff],SUM([BillAmt]) AS [Bill Amount] FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101) ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101)"
                     rptFrm.MdiParent = frmMain
                     rptFrm.Show()
                     rptFrm.Activate()
@@ -246,7 +250,7 @@ Public Class frmSalesReport
                         strVchType = " AND [VchType]='" + cboVchType.Text + "'"
                     End If
                     strSQL = "SELECT [InvId],[InvDate],[InvNo],[MOP],[Party] AS [Customer],[Qty],[GrossAmt] AS [Gross Amount],[ItemDiscount] AS [Item Discount],[TaxableAmt] AS [Taxable],[NonTaxableAmt] AS [Non Taxable],[IGSTAmt] AS [IGST Amount],[CGSTAmt] AS [CGST Amount],[SGSTAmt] AS [SGST Amount],[CessAmt] AS [Cess Amount],[NetAmt] AS [Net Amount],[SalesMan],[Discount],[OtherExpense] AS [Other Expense],[RoundOff],[BillAmt] AS [Bill Amount] " & _
-                             " FROM [tblSales] WHERE [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY  CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
+                             " FROM [tblSales] WHERE [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY  CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -278,7 +282,7 @@ Public Class frmSalesReport
                     ' Cash PAID adds the Cash and Balance columns of the bill. For example, Cash
                     ' 500 and Balance 20 show 520. Card and UPI amounts are shown as stored.
                     strSQL = "SELECT [InvId],[InvDate],[InvNo],[MOP],([Cash]+[Balance]) AS [Cash PAID],[CardAmount] AS [Card PAID],[UPIAmount] AS [UPI PAID],[BillAmt] AS [Bill Amount]" & _
-                             " FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
+                             " FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[InvDate],101),101),[InvId]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -319,7 +323,7 @@ Public Class frmSalesReport
                         ' example, 1 unit at 10 and 9 units at 20 show Rate 15, while Gross Amount
                         ' / Qty would give 19.
                         strSQL = "SELECT [tblSalesDetails].[ItemCode] AS [Item Code],[tblSalesDetails].[ItemName] AS [Item Name]" + strMultiBatch + ",SUM([tblSalesDetails].[Qty]) AS [Qty],[tblItemMaster].[Unit],AVG([tblSalesDetails].[Rate]) AS Rate,SUM([tblSalesDetails].[GrossAmt]) AS [Gross Amount],SUM([tblSalesDetails].[ItemDiscount]) AS [Item Discount],SUM([tblSalesDetails].[TaxableAmt]-[tblSalesDetails].[NonTaxable]) AS [Taxable],SUM([tblSalesDetails].[NonTaxable]) AS [Non Taxable],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount],SUM([tblSalesDetails].[NetAmt]) AS [Net Amount]" & _
-                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSalesDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strItemID & strVchType & _
+                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSalesDetails].[ItemID]=[tblItemMaster].[ItemID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strItemID & strVchType & _
                                  " GROUP BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName]" + strMultiBatch + ",[tblItemMaster].[Unit] ORDER BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName]"
                         rptFrm.MdiParent = frmMain
                         rptFrm.Show()
@@ -347,7 +351,7 @@ Public Class frmSalesReport
                             strCust = " AND [tblSales].[LedgerId]=" & CType(cboCustomer.SelectedItem, ValueDescriptionPair).Value
                         End If
                         strSQL = "SELECT [tblSalesDetails].[ItemCode] AS [Item Code],[tblSalesDetails].[ItemName] AS [Item Name],SUM([tblSalesDetails].[Qty]) AS Qty,AVG([tblSalesDetails].[Rate]) AS Rate,SUM([tblSalesDetails].[GrossAmt]) AS [Gross Amount],SUM([tblSalesDetails].[ItemDiscount]) AS [Item Discount],SUM([tblSalesDetails].[TaxableAmt]-[tblSalesDetails].[NonTaxable]) AS [Taxable],SUM([tblSalesDetails].[NonTaxable]) AS [Non Taxable],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount],SUM([tblSalesDetails].[NetAmt]) AS [Net Amount]" & _
-                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strCust & strVchType & _
+                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strCust & strVchType & _
                                  " GROUP BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName] ORDER BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName]"
                         rptFrm.MdiParent = frmMain
                         rptFrm.Show()
@@ -377,7 +381,7 @@ Public Class frmSalesReport
                         ' 25. The ORDER BY uses SUM(Qty)*AVG(Rate - cost), which leaves out the
                         ' discount, so the row order can differ from the Profit column.
                         strSQL = "SELECT [tblSalesDetails].[ItemID],[tblSalesDetails].[ItemCode] AS [Item Code],[tblSalesDetails].[ItemName] AS [Item Name],SUM([tblSalesDetails].[Qty]) AS [Qty],AVG([tblSalesDetails].[Rate]) AS [Rate],SUM([tblSalesDetails].[Amount]) AS [Amount],SUM([tblSalesDetails].[Qty]*[tblSalesDetails].[Rate])-SUM([tblSalesDetails].[Qty]*[tblSalesDetails].[" + cboRate.Text + "])-SUM([tblSalesDetails].[ItemDiscount]) AS [Profit]" & _
-                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strItemID & strVchType & _
+                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strItemID & strVchType & _
                                  " GROUP BY [tblSalesDetails].[ItemID],[tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName] ORDER BY (SUM([tblSalesDetails].[Qty])*AVG([tblSalesDetails].[Rate]-[tblSalesDetails].[" + cboRate.Text + "])) DESC"
                         rptFrm.grd.Column(1).Visible = False
                         ' This report sets its window as "Item" with no voucher type, unlike the
@@ -411,7 +415,7 @@ Public Class frmSalesReport
                         ' GROUP BY. Adding a bill column to the SELECT means adding it there as
                         ' well.
                         strSQL = "SELECT [tblSales].[InvID],[tblSales].[InvDate],[tblSales].[InvNo],[tblSales].[Party] AS [Customer],SUM([tblSalesDetails].[Qty]) AS Qty,AVG([tblSalesDetails].[Rate]) AS [Rate],SUM([tblSalesDetails].[GrossAmt]) AS [Gross Amount],SUM([tblSalesDetails].[ItemDiscount]) AS [Item Discount],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount],SUM([tblSalesDetails].[NetAmt]) AS [Net Amount],[tblSales].[BillAmt] AS [Bill Amount]" & _
-                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strItemID & strVchType & " GROUP BY [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate],[tblSales].[Party],[tblSales].[BillAmt] ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[tblSales].[InvDate],101),101),[tblSales].[InvID]"
+                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strItemID & strVchType & " GROUP BY [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate],[tblSales].[Party],[tblSales].[BillAmt] ORDER BY CONVERT(DATETIME, CONVERT(VARCHAR(10),[tblSales].[InvDate],101),101),[tblSales].[InvID]"
                         strHead = "Sales Report - Item [" & cboItem.Text & "]" + " From [" + dtpFrom.Text + "] To [" + dtpTo.Text + "]"
                         rptFrm.grd.Column(1).Visible = False
                         rptFrm.SetWindow("Sales", cboVchType.Text)
@@ -453,7 +457,7 @@ Public Class frmSalesReport
                         If cboCategory.Text <> "<ALL>" Then strCat2 = "[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName]"
 
                         strSQL = "SELECT " & strCat & ",SUM([tblSalesDetails].[Qty]) AS Qty,AVG([tblSalesDetails].[Rate]) AS Rate,SUM([tblSalesDetails].[GrossAmt]) AS [Gross Amount],SUM([tblSalesDetails].[ItemDiscount]) AS [Item Discount],SUM([tblSalesDetails].[TaxableAmt]-[tblSalesDetails].[NonTaxable]) AS [Taxable],SUM([tblSalesDetails].[NonTaxable]) AS [Non Taxable],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount],SUM([tblSalesDetails].[NetAmt]) AS [Net Amount] " & _
-                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster],[tblCategories] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] and [tblSalesDetails].[ItemId]=[tblItemMaster].[ItemId] AND [tblItemMaster].[CategoryId] = [tblCategories].[CategoryId] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] between '" & dt1 & "' and '" & dt2 & "' " & strCatID & strVchType & " GROUP BY " & strCat2 & " ORDER BY " & strCat2
+                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster],[tblCategories] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] and [tblSalesDetails].[ItemId]=[tblItemMaster].[ItemId] AND [tblItemMaster].[CategoryId] = [tblCategories].[CategoryId] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] between '" & s1 & "' and '" & s2 & "' " & strCatID & strVchType & " GROUP BY " & strCat2 & " ORDER BY " & strCat2
 
                         rptFrm.MdiParent = frmMain
                         rptFrm.Show()
@@ -496,7 +500,7 @@ Public Class frmSalesReport
                         If cboMnf.Text <> "<ALL>" Then strMnf2 = "[tblItemMaster].[ItemCode],[tblItemMaster].[ItemName]"
 
                         strSQL = "SELECT " & strMnf & ",SUM([tblSalesDetails].[Qty]) AS Qty,AVG([tblSalesDetails].[Rate]) AS Rate,SUM([tblSalesDetails].[GrossAmt]) AS [Gross Amount],SUM([tblSalesDetails].[ItemDiscount]) AS [Item Discount],SUM([tblSalesDetails].[TaxableAmt]-[tblSalesDetails].[NonTaxable]) AS [Taxable],SUM([tblSalesDetails].[NonTaxable]) AS [Non Taxable],SUM([tblSalesDetails].[TaxAmount]) AS [Tax Amount],SUM([tblSalesDetails].[NetAmt]) AS [Net Amount]" & _
-                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster],[tblMnf] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSalesDetails].[ItemId]=[tblItemMaster].[ItemId] and [tblItemMaster].[MnfId]=[tblMnf].[MnfId] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMnfID & strVchType & _
+                                 " FROM [tblSales],[tblSalesDetails],[tblItemMaster],[tblMnf] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSalesDetails].[ItemId]=[tblItemMaster].[ItemId] and [tblItemMaster].[MnfId]=[tblMnf].[MnfId] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMnfID & strVchType & _
                                  " GROUP BY " & strMnf2 & " ORDER BY " & strMnf2
 
                         rptFrm.MdiParent = frmMain
@@ -528,7 +532,7 @@ Public Class frmSalesReport
                     ' 16.95%.
                     strSQL = "SELECT [tblSales].[InvID],[tblSales].[InvDate],[tblSales].[InvNo],[tblSales].[VchType],[tblSales].[BillAmt] AS [Bill Amount],SUM([tblSalesDetails].[Amount]-[tblSalesDetails].[TaxAmount]) - SUM([tblSalesDetails].[" + cboRate.Text + "]*[tblSalesDetails].[Qty])  AS [Gross Profit]" & _
                              " ,CASE WHEN ([tblSales].[BillAmt])<>0 THEN ((SUM([tblSalesDetails].[Amount]-[tblSalesDetails].[TaxAmount]) - SUM([tblSalesDetails].[" + cboRate.Text + "]*[tblSalesDetails].[Qty]))*100)/([tblSales].[BillAmt]) ELSE 0 END  AS [Gross Profit(%)]" & _
-                             " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvId]=[tblSalesDetails].[InvID]  " & strVchType & " AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "'" & _
+                             " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvId]=[tblSalesDetails].[InvID]  " & strVchType & " AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "'" & _
                              "GROUP BY [tblSales].[InvID],[tblSales].[InvNo],[tblSales].[InvDate],[tblSales].[VchType],[tblSales].[BillAmt] ORDER BY [tblSales].[InvDate]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
@@ -549,7 +553,7 @@ Public Class frmSalesReport
                     ' This is the only report here that selects Cancelled='True'. It sorts by the
                     ' full InvDate, time included.
                     strSQL = "SELECT [InvId],[InvDate],[InvNo],[MOP],[Party] AS [Customer],[Qty],[GrossAmt] AS [Gross Amount],[ItemDiscount] AS [Item Discount],[TaxableAmt] AS [Taxable Amount],[NonTaxableAmt] AS [NonTaxable],[TaxAmt] AS [Tax Amount],[NetAmt] AS [Net Amount],[SalesMan],[Discount],[OtherExpense] AS [Other Expense],[RoundOff],[BillAmt] AS [Bill Amount]" & _
-                             " FROM [tblSales] WHERE [Cancelled]='True' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strVchType & " ORDER BY [InvDate]"
+                             " FROM [tblSales] WHERE [Cancelled]='True' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strVchType & " ORDER BY [InvDate]"
                     rptFrm.grd.Column(1).Visible = False
                     rptFrm.SetWindow("Sales", cboVchType.Text)
                     rptFrm.MdiParent = frmMain
@@ -578,7 +582,7 @@ Public Class frmSalesReport
                     End If
                     ' Totals are grouped by the Party text, not LedgerID. Bills whose Party text
                     ' is identical are merged into one row. The largest bill total comes first.
-                    strSQL = "SELECT [Party] AS [Customer],SUM([Qty]) AS [Qty],SUM([BillAmt]) AS [Bill Amount] FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY [Party] ORDER BY SUM([BillAmt]) DESC"
+                    strSQL = "SELECT [Party] AS [Customer],SUM([Qty]) AS [Qty],SUM([BillAmt]) AS [Bill Amount] FROM [tblSales] WHERE [Cancelled]='False' AND [InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strMOP & strCustCode & strVchType & " GROUP BY [Party] ORDER BY SUM([BillAmt]) DESC"
                     rptFrm.MdiParent = frmMain
                     rptFrm.Show()
                     rptFrm.Activate()
@@ -603,7 +607,7 @@ Public Class frmSalesReport
                         End If
                         ' Top items are ranked by total quantity sold, not by amount.
                         strSQL = "SELECT [tblSalesDetails].[ItemCode] AS [Item Code],[tblSalesDetails].[ItemName] AS [Item Name],SUM([tblSalesDetails].[Qty]) AS Qty,AVG([tblSalesDetails].[Rate]) AS Rate,SUM([tblSalesDetails].[Amount]) AS [Amount]" & _
-                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & dt1 & "' AND '" & dt2 & "' " & strItemID & strVchType & _
+                                 " FROM [tblSales],[tblSalesDetails] WHERE [tblSales].[InvID]=[tblSalesDetails].[InvID] AND [tblSales].[Cancelled]='False' AND [tblSales].[InvDate] BETWEEN '" & s1 & "' AND '" & s2 & "' " & strItemID & strVchType & _
                                  " GROUP BY [tblSalesDetails].[ItemCode],[tblSalesDetails].[ItemName] ORDER BY SUM([tblSalesDetails].[Qty]) DESC"
                         rptFrm.MdiParent = frmMain
                         rptFrm.Show()
@@ -860,7 +864,7 @@ Public Class frmSalesReport
                 lblMode.Text = "MOP :"
                 cboTaxType.Visible = False
                 cboCustomer.Visible = False
-                cboSalesMan.Visible = True
+                cboSalesMan.Visible = False
                 cboCategory.Visible = False
                 cboItem.Visible = False
                 cboMnf.Visible = False
@@ -1092,8 +1096,9 @@ Public Class frmSalesReport
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
             ' On success e.Error is Nothing, and reading Message throws into the empty Catch. When
-            ' AccessControl did fail, its message is read into E1 and not shown.
+            ' AccessControl did fail, its message is read into E1 and shown.
             Dim E1 As String = e.Error.Message
+            MsgBox(E1, MsgBoxStyle.Information)
         Catch ex As Exception
 
         End Try
