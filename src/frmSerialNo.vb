@@ -6,6 +6,7 @@ Public Class frmSerialNo
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If txtSerialNo.Text = "" Then
             Me.Close()
+            Exit Sub
         End If
         Dim rowcount As Integer = 0
         index = frm.grd.ActiveCell.Row()
