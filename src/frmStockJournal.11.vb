@@ -180,6 +180,7 @@ Partial Public Class frmStockJournal
     ''' </summary>
     Private Sub txtInvDiscount_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtInvDiscount.KeyUp
         Dim dblIPer As Double
+        If Val(lblGrossAmt.Text) = 0 Then Exit Sub
         dblIPer = Math.Round(Val(txtInvDiscount.Text) * 100 / Val(lblGrossAmt.Text), 2).ToString("0.00")
 
         txtInvDisPer.Text = dblIPer
