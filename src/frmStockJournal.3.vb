@@ -101,7 +101,8 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If Me.RowIndex < Me.dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = Me.RowIndex < Me.dtVoucher.Rows.Count - 1
+        If moved Then
             Me.RowIndex += 1
             Me.txt.Text = Me.dtVoucher.Rows(Me.RowIndex).Item(1).ToString
             Me.txt.Tag = Me.dtVoucher.Rows(Me.RowIndex).Item(0).ToString
@@ -112,7 +113,7 @@ Partial Public Class frmStockJournal
         ' voucher on screen.
         If Me.RowIndex = Me.dtVoucher.Rows.Count - 1 Then
             Me.EditMode = False
-            Me.NewEntry()
+            If moved Then Me.NewEntry()
 
         Else
             Me.EditMode = True
