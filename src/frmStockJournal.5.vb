@@ -202,7 +202,7 @@ Partial Public Class frmStockJournal
                 .Column(DisPer).MaxLength = FreeOut : .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisPer).DecimalLength = 2
                 .Column(DisAmt).MaxLength = FreeOut : .Column(DisAmt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisAmt).DecimalLength = 2
                 .Column(9).MaxLength = FreeOut : .Column(9).Mask = FlexCell.MaskEnum.Numeric2 : .Column(9).DecimalLength = GQtyRound
-                .Column(9).MaxLength = FreeOut : .Column(9).Mask = FlexCell.MaskEnum.Numeric2 : .Column(9).DecimalLength = GQtyRound
+                .Column(FreeOut).MaxLength = FreeOut : .Column(FreeOut).Mask = FlexCell.MaskEnum.Numeric2 : .Column(FreeOut).DecimalLength = GQtyRound
                 .Column(PRate).MaxLength = FreeOut : .Column(PRate).Mask = FlexCell.MaskEnum.Numeric2 : .Column(PRate).DecimalLength = GPriceRound
                 .Column(SRat).MaxLength = FreeOut : .Column(SRat).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRat).DecimalLength = GPriceRound
                 .Column(SRP).MaxLength = FreeOut : .Column(SRP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRP).DecimalLength = 2
