@@ -6,7 +6,7 @@ Partial Public Class frmStockJournal
     'Grid Columns
 #End Region
     Public Sub ItemLoad(ByVal ItemID As Integer) 'Common Item Loading Code to All Items Load
-        ' Any error ends the load silently, and cells already written to the row keep their
+        ' Any error ends the load with a message, and cells already written to the row keep their
         ' values.
         Try
             Dim R As Integer = grd.ActiveCell.Row
@@ -112,6 +112,7 @@ Partial Public Class frmStockJournal
                 End If
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
     Public Sub BillType() 'Gives the Details Bill Type
@@ -177,7 +178,7 @@ Partial Public Class frmStockJournal
     End Sub
     Public Sub CalculateRevDis(ByVal R As Integer)
         ' Example: DisAmt 15 on GroAmt 300 gives 5.00.
-        grd.Cell(R, DisPer).Text = Math.Round(Val(grd.Cell(R, DisAmt).Text) * 100 / Val(grd.Cell(R, GroAmt).Text), GCurrencyRound).ToString("0.00")
+        If Val(grd.Cell(R, GroAmt).Text) <> 0 Then grd.Cell(R, DisPer).Text = Math.Round(Val(grd.Cell(R, DisAmt).Text) * 100 / Val(grd.Cell(R, GroAmt).Text), GCurrencyRound).ToString("0.00")
     End Sub
     Public Sub StockAdjust(ByVal R As Integer)
         ' This local Qty hides the column field, which is why Me.Qty is used below. Example: SOH
