@@ -30,6 +30,8 @@ Partial Public Class frmStockJournal
                 Savings = False
                 Exit Sub
             End If
+        ElseIf cboSalesMan.SelectedItem Is Nothing Then
+            MsgBox("Choose SalesMan Properly from Drop down List", MsgBoxStyle.Information) : Savings = False : Exit Sub
         End If
         Dim blnBar As Boolean = False
         Dim blnQty As Boolean = False
@@ -66,7 +68,7 @@ Partial Public Class frmStockJournal
                 If obj.isExist("SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]='" & Replace(txtParty.Text, "'", "''") & "'") = True Then
                     LID = Val(txtParty.Tag) : LName = txtParty.Text
                 Else
-                    If cboMOP.Text = "Credit" Then MsgBox("Party does not exist;Create new Party Press F3") : Savings = False : Exit Sub
+                    If cboMOP.Text = "Credit" Then MsgBox("Party does not exist;Create new Party Press F3") : Savings = False : Me.Cursor = Cursors.Default : Exit Sub
                     LID = 101 : LName = txtParty.Text
                     If VchType = "SalesReturn" Then LID = 100 : LName = txtParty.Text
                 End If
@@ -132,7 +134,7 @@ Partial Public Class frmStockJournal
 
             If EditMode = True Then
                 Qry = "DELETE FROM [tblStockHistory] WHERE [VchType]='" & VchType & "' AND [RefID]=" & RefID
-                If obj.ExecuteQuery(Qry) = 0 Then Err = True
+                obj.ExecuteNonQuery(Qry)
             End If
             For I = 1 To grd.Rows - 2
                 If grd.Cell(I, ItTp).Text = "STOCK ITEM" Then
@@ -151,7 +153,7 @@ Partial Public Class frmStockJournal
                     Qry = "DELETE FROM [tblAccounts] WHERE [TrType]='" & VchType & "' AND [VchID]=" & RefID
                     If obj.ExecuteQuery(Qry) = 0 Then Err = True
                 End If
-                Err = VoucherInsert(RID)
+                If VoucherInsert(RID) = True Then Err = True
             End If
             If Err = False Then
                 Trans.Commit()
@@ -171,9 +173,12 @@ Partial Public Class frmStockJournal
                 EditMode = False : NewEntry() : Bind()
             Else
                 Trans.Rollback()
+                MsgBox("Voucher could not be saved", MsgBoxStyle.Exclamation)
             End If
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then Trans.Rollback()
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
         Savings = False
