@@ -468,19 +468,19 @@ Partial Public Class frmStockJournal
             Dim ItemOriginalCd As String = grd.Cell(e.Row, 2).Text
             Dim IsBarcode As Boolean
             ' A 12-character code that starts with "222" or "111" is read as a barcode. Index 3 to
-            ' 7 is the item code, and the expiry starts at index 7, so that character is shared.
-            ' Example: "222123456789" gives item "12345" and ExpDt "56.78", while "111123456789"
-            ' gives "12345" and "5678".
+            ' 6 is the batch code and index 7 to 11 the quantity, as in sales and POS.
+            ' Example: "222123401500" gives batch "1234" and ExpDt "01.500", while "111123401500"
+            ' gives "1234" and "01500".
             If Len(ItemCd) = CRat Then
                 If ItemCd.Substring(0, 3) = "222" Then
                     IsBarcode = True
-                    ItemOriginalCd = ItemCd.Substring(3, 5)
-                    ExpDt = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 2)
+                    ItemOriginalCd = ItemCd.Substring(3, 4)
+                    ExpDt = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 3)
                 End If
                 If ItemCd.Substring(0, 3) = "111" Then
                     IsBarcode = True
-                    ItemOriginalCd = ItemCd.Substring(3, 5)
-                    ExpDt = ItemCd.Substring(7, 4)
+                    ItemOriginalCd = ItemCd.Substring(3, 4)
+                    ExpDt = ItemCd.Substring(7, 5)
                 End If
             End If
             If IsBarcode Then ItemCd = ItemOriginalCd

@@ -78,7 +78,9 @@ Partial Public Class frmStockJournal
                 ' A weighing-machine load replaces the default quantity of 1 with the weight and
                 ' writes the scanned code into the batch column.
                 grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(Wt)
+                flgLoad = True
                 grd.Cell(grd.ActiveCell.Row, 2).Text = BatchCode
+                flgLoad = False
             End If
 
             If cboTaxType.Text = "GST" Then
