@@ -163,7 +163,7 @@ Partial Public Class frmStockJournal
 
             flg = True
             ' Items without expiry get their expiry cell locked.
-            If dr("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+            If dr("Expiry").ToString = "False" Then grd.Cell(_index, EXD).Locked = True
 
         Next
 
@@ -425,19 +425,19 @@ Partial Public Class frmStockJournal
             dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
         End If
 
-        For Each PrinterName As String In PrinterSettings.InstalledPrinters
-            cboPrinter.Items.Add(PrinterName)
-        Next
-
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
 
         Try
-            Dim msg As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
         Catch ex As Exception
 
         End Try
+
+        For Each PrinterName As String In PrinterSettings.InstalledPrinters
+            cboPrinter.Items.Add(PrinterName)
+        Next
 
     End Sub
 
