@@ -252,7 +252,7 @@ Public Class frmStockReports
                  & " AND '" & dtTo & "'" _
                  & strGrp & ") AS Balance" _
                  & ",(select SUM(tblStockHistory.QtyIN) From tblStockHistory,tblItemMaster where tblStockHistory.ItemID=tblItemMaster.ItemID " _
-                 & " AND (VchType='OpeningStock' OR VchType='Opening' OR VchDate < '" & dtFrom & "') AND VchDate BETWEEN '" & dtFrom & "' AND '" & dtTo & "' " _
+                 & " AND (VchType='OpeningStock' OR VchType='Opening' OR VchDate < '" & dtFrom & "') " _
                  & strGrp _
                  & ") AS Opening" _
                  & ",(select SUM(tblStockHistory.QtyOut) From tblStockHistory,tblItemMaster where tblStockHistory.ItemID=tblItemMaster.ItemID " _
@@ -633,7 +633,7 @@ Public Class frmStockReports
                     strGrp = " AND tblItemMaster.ItemID= " & DirectCast(cboItem.SelectedItem, KeyValuePair(Of String, String)).Key
                     strHeading = "Stock Report - Non Moving Items From [" & dtpFrom.Text & "] To [" & dtpTo.Text & "]"
                 End If
-                ' There is no condition on QtyOut. Every item with history in the range is listed,
+                ' Only items with history in the range and no QtyOut in it are listed,
                 ' sorted by stock on hand, largest first.
                 strSql = "SELECT DISTINCT [tblItemMaster].[ItemCode] AS [Item Code],[tblItemMaster].[ItemName] AS [Item Name]" _
                       & ",[tblItemMaster].[Mnf] AS [Manufacturer],AVG([tblStockHistory].[SRate]) AS [Rate]" _
@@ -642,6 +642,7 @@ Public Class frmStockReports
                       & strGrp _
                       & " AND [tblStockHistory].[VchDate] BETWEEN '" & dtFrom & "' AND '" & dtTo & "'" _
                       & " GROUP BY [tblItemMaster].[ItemName],[tblItemMaster].[ItemCode],[tblItemMaster].[Mnf]" _
+                      & " HAVING SUM([tblStockHistory].[QtyOut])=0" _
                       & " ORDER BY SUM([tblStockHistory].[QtyIN]-[tblStockHistory].[QtyOut]) DESC"
                 frm.MdiParent = frmMain
                 frm.Show()
