@@ -6,7 +6,7 @@ Public Class frmTRN
             ' The current company and DEMO are excluded, so a company can't be chosen as its own
             ' destination.
             Dim ds As DataSet = cnCompany.ExcuteSelectQuery("SELECT [CompanyID],[CompanyCode],[CompanyName] FROM [tblCompany] WHERE [CompanyCode]<>'DEMO' AND [CompanyCode]<>'" & Replace(GCompanyCode, "'", "''") & "'")
-            lblSource.Text = Me.CompanyName
+            lblSource.Text = GCompanyName
             dtpFrom.Value = FyStartDate
             dtpTo.Value = FyEndDate
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -31,9 +31,8 @@ Public Class frmTRN
             If cboVoucher.Text = "Sales" Then
                 ' Clears every target sales row, not only those in the date range.
                 Dim Query As String = "DELETE FROM [" & destinationDb & "].[dbo].[tblSales]"
-                cn.ExecuteQuery(Query)
                 ' SELECT * needs the same column order in both tables.
-                Query = "INSERT INTO [" & destinationDb & "].[dbo].[tblSales] SELECT * FROM [" & sourceDb & "].[dbo].[tblSales] WHERE [InvDate] BETWEEN '" & fromDate & "' AND '" & toDate & "' ORDER BY [InvId]"
+                Query = "SET XACT_ABORT ON; BEGIN TRAN; " & Query & "; INSERT INTO [" & destinationDb & "].[dbo].[tblSales] SELECT * FROM [" & sourceDb & "].[dbo].[tblSales] WHERE [InvDate] BETWEEN '" & fromDate & "' AND '" & toDate & "' ORDER BY [InvId]; COMMIT TRAN;"
                 cn.ExecuteQuery(Query)
                 Query = "SELECT * FROM [" & destinationDb & "].[dbo].[tblSales] WHERE [InvDate] BETWEEN '" & fromDate & "' AND '" & toDate & "' ORDER BY [InvId]"
             End If
