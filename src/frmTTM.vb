@@ -35,10 +35,11 @@ Public Class frmTTM
         dtpTo.MinDate = FyStartDate
         dtpTo.MaxDate = FyEndDate
         dtpTo.Value = LoginDate
-        ' Before the 16th the previous month is offered, otherwise the current one. For example, a
+        ' Before the 16th the previous month is offered when it lies within the financial year,
+        ' otherwise the current one. For example, a
         ' login on 10 March gives 01 Feb to 28 or 29 Feb, and a login on 20 March gives 01 Mar to
         ' 31 Mar.
-        If (LoginDate.Day < 16) Then
+        If (LoginDate.Day < 16) AndAlso LoginDate.Date.AddDays(1 - LoginDate.Day).AddMonths(-1) >= FyStartDate Then
             Dim PrevMonth As Date = LoginDate.AddMonths(-1)
             dtpFrom.Value = Date.ParseExact("01-" + PrevMonth.Month.ToString("00") + "-" & PrevMonth.Year, "dd-MM-yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dim NoOfday As String = Date.DaysInMonth(PrevMonth.Year, PrevMonth.Month).ToString("00")
@@ -78,7 +79,7 @@ Public Class frmTTM
             Dim dt As DataTable
             ' The unqualified table name reads from the current company through the class-level
             ' connection.
-            Dim sql As String = "SELECT [InvId],[InvNo] FROM [tblSales] WHERE [InvDate] BETWEEN '" & dtpFrom.Value & "' AND '" & dtpTo.Value & "' AND [VchType]='" & cboSVSales.Text & "'"
+            Dim sql As String = "SELECT [InvId],[InvNo] FROM [tblSales] WHERE [InvDate] BETWEEN '" & dtpFrom.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & dtpTo.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND [VchType]='" & cboSVSales.Text & "'"
             dt = obj.GetDataTable(sql, False)
             chkSourceVoucher.Items.Clear()
             For Each dr As DataRow In dt.Rows
@@ -312,7 +313,7 @@ Public Class frmTTM
             chkSourceVoucher.Items.Clear()
         Else
             Dim dt As DataTable
-            Dim sql As String = "SELECT [VchId],[VchNo] FROM [tblPurchase] WHERE [VchDate] BETWEEN '" & dtpFrom.Value & "' AND '" & dtpTo.Value & "' AND [VchType]='" & cboSVPurchase.Text & "'"
+            Dim sql As String = "SELECT [VchId],[VchNo] FROM [tblPurchase] WHERE [VchDate] BETWEEN '" & dtpFrom.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & dtpTo.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND [VchType]='" & cboSVPurchase.Text & "'"
             dt = obj.GetDataTable(sql, False)
             chkSourceVoucher.Items.Clear()
             For Each dr As DataRow In dt.Rows
@@ -362,8 +363,9 @@ Public Class frmTTM
             Else
                 strC = strC & ",[" & dt.Columns(j).ColumnName & "]"
             End If
-            ' Only Decimal, Double and Int32 are written unquoted and a NULL becomes 0. Every
-            ' other type, dates included, is written as quoted text and a NULL becomes ''. NULL is
+            ' Only Decimal, Double and Int32 are written unquoted and a NULL becomes 0. A date is
+            ' written as yyyyMMdd text, which the database reads the same way whatever its date
+            ' settings. Every other type is written as quoted text and a NULL becomes ''. NULL is
             ' therefore never kept.
             If (dt.Columns(j).DataType.ToString = "System.Decimal" Or dt.Columns(j).DataType.ToString = "System.Double" Or dt.Columns(j).DataType.ToString = "System.Int32") Then
                 If (j = 0) Then
@@ -379,6 +381,8 @@ Public Class frmTTM
                         strV = strV & ",0"
                     End If
                 End If
+            ElseIf dt.Columns(j).DataType.ToString = "System.DateTime" AndAlso Not IsDBNull(dt.Rows(index)(j)) Then
+                strV = If(j = 0, "", strV & ",") & "'" & CDate(dt.Rows(index)(j)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
                 If (j = 0) Then
                     If (Not IsDBNull(dt.Rows(index)(j))) Then
