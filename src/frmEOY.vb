@@ -435,7 +435,7 @@ Public Class frmEOY
                         ' The check is on the combined total. Qty 5 with FreeQty -5 sums to 0 and
                         ' is skipped, even though each part is nonzero.
                         If Qty + FreeQty <> 0 Then
-                            sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & dr("PRate") & "," & dr("SRate") & "," & dr("CRate") & "," & dr("MRP") & "," & dr("Value") & ")"
+                            sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & If(IsDBNull(dr("PRate")), 0, dr("PRate")) & "," & If(IsDBNull(dr("SRate")), 0, dr("SRate")) & "," & If(IsDBNull(dr("CRate")), 0, dr("CRate")) & "," & If(IsDBNull(dr("MRP")), 0, dr("MRP")) & "," & If(IsDBNull(dr("Value")), 0, dr("Value")) & ")"
                             db.ExecuteQuery(sql)
                             maxStockid = maxStockid + 1
                             Application.DoEvents()
