@@ -38,6 +38,7 @@ Public Class frmCompany
                 Dim DBName As String = "BRARIMEX" & txtCompanyCode.Text
 
                 If CreateNewDB(DBName) = False Then
+                    Me.Cursor = Cursors.Arrow
                     MsgBox("Database creation Problem", MsgBoxStyle.Information)
                     Exit Sub
                 End If
