@@ -278,6 +278,7 @@ Partial Public Class frmSales
             InvoiceDetails = ""
             StockHistory = ""
             AccountM = ""
+            strSql = ""
             Dim RefIDAN As Integer
             If EditMode Then
                 RefIDAN = RefId
@@ -459,7 +460,11 @@ Partial Public Class frmSales
                         Cursor = Cursors.Default
                         Exit Sub
                     End If
-                    VoucherInsert(RefIDAN, AID, AccountM)
+                    If VoucherInsert(RefIDAN, AID, AccountM) Then
+                        Savings = False
+                        Cursor = Cursors.Default
+                        Exit Sub
+                    End If
                 End If
             End If
             ' Every statement from the invoice header onward goes out in this one call. If it
