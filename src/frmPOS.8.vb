@@ -173,7 +173,7 @@ Partial Public Class frmPOS
                 strSql &= AmountD & vbCrLf : AccId += 1
             End If
             If Val(txtQuickReceipt.Text) > 0 And cboMOP.Text = "Credit" Then
-
+                LTypeTax = 3
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Dr'," & LTypeCustomer & ",'Quick Receipt','" & Particulars2 & "'," & Val(txtQuickReceipt.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "',0,'To Sales')"
