@@ -243,7 +243,8 @@ Partial Public Class frmPOS
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If RowIndex < dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = RowIndex < dtVoucher.Rows.Count - 1
+        If moved Then
             RowIndex = RowIndex + 1
             txt.Text = dtVoucher.Rows(RowIndex)(1).ToString
             txt.Tag = dtVoucher.Rows(RowIndex)(0).ToString
@@ -252,7 +253,7 @@ Partial Public Class frmPOS
         End If
         If RowIndex = dtVoucher.Rows.Count - 1 Then
             EditMode = False
-            NewEntry()
+            If moved Then NewEntry()
         Else
             EditMode = True
         End If

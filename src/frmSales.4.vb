@@ -210,7 +210,8 @@ Partial Public Class frmSales
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If RowIndex < dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = RowIndex < dtVoucher.Rows.Count - 1
+        If moved Then
             RowIndex = RowIndex + 1
             txt.Text = dtVoucher.Rows(RowIndex)(1).ToString
             txt.Tag = dtVoucher.Rows(RowIndex)(0).ToString
@@ -220,7 +221,7 @@ Partial Public Class frmSales
         ' Reaching the placeholder row clears the form instead of keeping the last loaded invoice.
         If RowIndex = dtVoucher.Rows.Count - 1 Then
             EditMode = False
-            NewEntry()
+            If moved Then NewEntry()
         Else
             EditMode = True
         End If
