@@ -161,8 +161,9 @@ Partial Public Class frmStockJournal
                     RowCount += 1
                 End If
             Next
-            ' An ID of 0 means no row matched, so position and mode stay as they were.
-            If ID <> 0 Then
+            ' An ID of 0 means no row matched, and the last row is the unsaved new number. In both
+            ' cases position and mode stay as they were.
+            If ID <> 0 AndAlso RowCount < Me.dtVoucher.Rows.Count - 1 Then
                 Me.RowIndex = RowCount
                 Me.EditMode = True
                 Me.RefID = ID
