@@ -40,6 +40,7 @@ Partial Public Class frmPurchase
             grd.Cell(grd.ActiveCell.Row, PInc).Text = Dr("PIncl").ToString
             grd.Cell(grd.ActiveCell.Row, HSN).Text = Dr("HSNCode").ToString
             grd.Cell(grd.ActiveCell.Row, Exp).Text = Dr("Expiry").ToString
+            If Dr("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True Else grd.Cell(grd.ActiveCell.Row, EXD).Locked = False
             grd.Cell(grd.ActiveCell.Row, Slb).Text = Dr("Slab").ToString
             ' TPer always holds the item's IGST figure as the total rate, whichever split is used
             ' below.

@@ -127,8 +127,9 @@ Partial Public Class frmSales
 
             Flag = True
 
-            ' Rows for items not tracked by expiry get their expiry cell locked.
-            If Row("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+            ' Rows for items not tracked by expiry get their expiry cell locked, and other rows
+            ' unlocked. Cl is the loaded row, as focus may have moved to the blank row.
+            If Row("Expiry").ToString = "False" Then grd.Cell(Cl, EXD).Locked = True Else grd.Cell(Cl, EXD).Locked = False
 
         Next
 

@@ -162,8 +162,8 @@ Partial Public Class frmStockJournal
             End If
 
             flg = True
-            ' Items without expiry get their expiry cell locked.
-            If dr("Expiry").ToString = "False" Then grd.Cell(_index, EXD).Locked = True
+            ' Items without expiry get their expiry cell locked, and other items unlocked.
+            If dr("Expiry").ToString = "False" Then grd.Cell(_index, EXD).Locked = True Else grd.Cell(_index, EXD).Locked = False
 
         Next
 
