@@ -42,9 +42,9 @@ Partial Public Class frmPurchase
             grd.Cell(grd.ActiveCell.Row, Exp).Text = Dr("Expiry").ToString
             If Dr("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True Else grd.Cell(grd.ActiveCell.Row, EXD).Locked = False
             grd.Cell(grd.ActiveCell.Row, Slb).Text = Dr("Slab").ToString
-            ' TPer always holds the item's IGST figure as the total rate, whichever split is used
-            ' below.
-            grd.Cell(grd.ActiveCell.Row, TPer).Text = Dr("IGST").ToString
+            ' Under GST, TPer holds the item's IGST figure as the total rate, whichever split is
+            ' used below.
+            If cboTaxType.Text = "GST" Then grd.Cell(grd.ActiveCell.Row, TPer).Text = Dr("IGST").ToString Else grd.Cell(grd.ActiveCell.Row, TPer).Text = 0
             grd.Cell(grd.ActiveCell.Row, ItTp).Text = Dr("ItemType").ToString
             ' All tax columns are zeroed first, so a reused row keeps no rates from an earlier
             ' item when the tax type is not GST.
