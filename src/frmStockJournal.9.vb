@@ -327,6 +327,7 @@ Partial Public Class frmStockJournal
                 grd.Cell(i, IPer).Text = 0
                 grd.Cell(i, CSPer).Text = 0
                 grd.Cell(i, FCPer).Text = 0
+                grd.Cell(i, CCPer).Text = 0
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
