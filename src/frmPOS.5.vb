@@ -473,8 +473,8 @@ Partial Public Class frmPOS
     End Sub
     Public Sub CalculateRevDis(ByVal index As Integer)
         ' This is the reverse of CalculateDisPer: 20 off a gross of 250 gives 8.00. A zero gross
-        ' gives a Double Infinity or NaN, not an exception. Calculation is not called here.
-        grd.Cell(index, DisPer).Text = Math.Round((Val(grd.Cell(index, DisAmt).Text) * 100 / Val(grd.Cell(index, groAmt).Text)), GCurrencyRound).ToString("0.00")
+        ' leaves the percent as it is. Calculation is not called here.
+        If Val(grd.Cell(index, groAmt).Text) <> 0 Then grd.Cell(index, DisPer).Text = Math.Round((Val(grd.Cell(index, DisAmt).Text) * 100 / Val(grd.Cell(index, groAmt).Text)), GCurrencyRound).ToString("0.00")
     End Sub
 
 End Class

@@ -211,6 +211,7 @@ Partial Public Class frmPurchase
         Dim DiscPer As Double
         ' Converts the amount to a percent of gross. For example, 50 on a gross of 1000 gives
         ' 5.00. That percent is written to every line, and each line is recalculated.
+        If Val(lblGrossAmt.Text) = 0 Then Exit Sub
         DiscPer = CDbl(Round(Val(txtInvDiscount.Text) * 100 / Val(lblGrossAmt.Text), 2).ToString("0.00"))
         txtInvDisPer.Text = DiscPer
         For i As Integer = 1 To grd.Rows - 2

@@ -315,8 +315,8 @@ Partial Public Class frmPurchase
         grd.Cell(e, DisAmt).Text = Math.Round(Val(grd.Cell(e, 16).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound).ToString("0.00")
     End Sub
     Sub CalculateRevDis(ByVal e As Integer)
-        ' A gross of 0 gives Infinity or NaN here as well.
-        grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, 16).Text), GCurrencyRound).ToString("0.00")
+        ' A gross of 0 leaves the percent as it is.
+        If Val(grd.Cell(e, 16).Text) <> 0 Then grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, 16).Text), GCurrencyRound).ToString("0.00")
     End Sub
     Public Sub Calculation(ByVal e As Integer)
         If grd.Cell(e, Slb).Text = "True" Then Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, PRate).Text), e)

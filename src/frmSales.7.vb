@@ -109,7 +109,7 @@ Partial Public Class frmSales
     End Sub
     Public Sub CalculateRevDis(ByVal e As Integer)
         ' Percentage from discount amount. For example, 100 on a gross of 1000 gives 10.00.
-        grd.Cell(e, DisPer).Text = (Math.Round(Val(grd.Cell(e, DisPer + 1).Text) * 100 / Val(grd.Cell(e, groAmt).Text), GCurrencyRound)).ToString("0.00")
+        If Val(grd.Cell(e, groAmt).Text) <> 0 Then grd.Cell(e, DisPer).Text = (Math.Round(Val(grd.Cell(e, DisPer + 1).Text) * 100 / Val(grd.Cell(e, groAmt).Text), GCurrencyRound)).ToString("0.00")
     End Sub
     Public Sub Calculation(ByVal e As Integer)
         ' The slab is picked by the net unit rate after discount, before any amounts are worked
