@@ -187,7 +187,7 @@ Partial Public Class frmPurchase
         interval = interval + 1
         If interval = 1 Or interval = 3 Or interval = 5 Or _
           interval = 10 Or interval = 20 Or interval = 40 Or interval = 55 Then
-            If dtSalesMan.Rows.Count > 0 Then SalesManLoad()
+            If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then SalesManLoad()
         End If
         If interval = 60 Then timer.Stop()
     End Sub
