@@ -129,19 +129,18 @@ Partial Public Class frmPurchase
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
         dtSalesMan = obj.GetDataTable("SELECT [EmpID],[EmpCode] FROM [tblEmployeeMaster] WHERE [Active]='True' AND [Designation]='SALES MAN'")
         dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
-        For Each Printer As String In PrinterSettings.InstalledPrinters
-            cboBarcodePrinter.Items.Add(Printer)
-            cboPrinter.Items.Add(Printer)
-        Next
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
-            Dim Err As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
         Catch ex As Exception
 
         End Try
-
+        For Each Printer As String In PrinterSettings.InstalledPrinters
+            cboBarcodePrinter.Items.Add(Printer)
+            cboPrinter.Items.Add(Printer)
+        Next
     End Sub
 #End Region
 
