@@ -263,7 +263,9 @@ Partial Public Class frmPurchase
         Dim rsTemp As DataTable = obj.GetDataTable(strSql, False)
         Dim BalAmt As Double
         For Each r As DataRow In rsTemp.Rows
-            Try : BalAmt += Math.Abs(Val(r.Item("Balance"))) : Catch : End Try
+            ' Balance is payments less purchases, so what is owed is its negative and an advance
+            ' lowers it.
+            Try : BalAmt -= Val(r.Item("Balance")) : Catch : End Try
         Next
 
         If BalAmt + Val(lblTotal.Text) > CreditLimit Then
