@@ -764,5 +764,6 @@ Public Class frmStockReports
         End If
     End Sub
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Information)
     End Sub
 End Class
