@@ -136,6 +136,7 @@ Friend Class Session
     Public Db As String = "master"
     Public LoginDb As String = "master"
     Public TranCount As Integer
+    Public XactAbort As Boolean
     Public Out As Reply
     Private Conn As SqliteConnection
     Private ConnDb As String
@@ -252,6 +253,8 @@ Friend Class Session
             Case "SET"
                 If t.Count > 2 AndAlso t(1).Text.StartsWith("@") AndAlso t(2).IsOp("=") Then
                     Assign(sc, t(1).Text, Eval(t.GetRange(3, t.Count - 3), sc))
+                ElseIf t.Count > 2 AndAlso t(1).IsWord("XACT_ABORT") Then
+                    XactAbort = t(2).IsWord("ON")
                 End If
             Case "DECLARE"
                 For Each d In SplitCommas(t, 1, t.Count)
@@ -575,6 +578,11 @@ Friend Class Session
             Catalog.Run(C(), "COMMIT")
             Out.Env(9, New Byte() {}, BitConverter.GetBytes(TranIds))
         End If
+    End Sub
+
+    ''' <summary>With SET XACT_ABORT ON, an error rolls back the transaction it leaves open.</summary>
+    Public Sub AbortTransaction()
+        If XactAbort AndAlso TranCount > 0 Then TxRollback()
     End Sub
 
     Public Sub TxRollback()

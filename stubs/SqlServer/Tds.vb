@@ -266,6 +266,7 @@ Friend Class TdsConnection
                             If Sess.TranCount > 0 Then Sess.Out = r : Sess.TxRollback()
                             Sess.EndRequest()
                             Sess.Db = Sess.LoginDb
+                            Sess.XactAbort = False
                             r.Env(18, New Byte() {}, New Byte() {})
                         End If
                         Sess.Out = r
@@ -283,9 +284,11 @@ Friend Class TdsConnection
                         Catch ex As SqlError
                             r.Error(ex.Number, ex.Message, ex.Class)
                             If type = &H3 Then r.Done(-1, &HE0, 2, &HFE)
+                            Sess.AbortTransaction()
                         Catch ex As Exception
                             r.Error(50000, ex.Message)
                             If type = &H3 Then r.Done(-1, &HE0, 2, &HFE)
+                            Sess.AbortTransaction()
                         Finally
                             Sess.EndRequest()
                         End Try
