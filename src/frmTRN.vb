@@ -37,13 +37,10 @@ Public Class frmTRN
                 Query = "SELECT * FROM [" & destinationDb & "].[dbo].[tblSales] WHERE [InvDate] BETWEEN '" & fromDate & "' AND '" & toDate & "' ORDER BY [InvId]"
             End If
             If cboVoucher.Text = "Purchase" Then
-                Dim Query As String = "DELETE FROM [" & destinationDb & "].[dbo].[tblPurchase]"
-                cn.ExecuteQuery(Query)
-                Query = "INSERT INTO [" & destinationDb & "].[dbo].[tblPurchase] SELECT * FROM [" & sourceDb & "].[dbo].[tblPurchase] ORDER BY [VchId]"
-                cn.ExecuteQuery(Query)
-                Query = "DELETE FROM [" & destinationDb & "].[dbo].[tblPurchaseDetails]"
-                cn.ExecuteQuery(Query)
-                Query = "INSERT INTO [" & destinationDb & "].[dbo].[tblPurchaseDetails] SELECT * FROM [" & sourceDb & "].[dbo].[tblPurchaseDetails] ORDER BY [VchId]"
+                Dim Query As String = "SET XACT_ABORT ON; BEGIN TRAN; DELETE FROM [" & destinationDb & "].[dbo].[tblPurchase]; "
+                Query &= "INSERT INTO [" & destinationDb & "].[dbo].[tblPurchase] SELECT * FROM [" & sourceDb & "].[dbo].[tblPurchase] ORDER BY [VchId]; "
+                Query &= "DELETE FROM [" & destinationDb & "].[dbo].[tblPurchaseDetails]; "
+                Query &= "INSERT INTO [" & destinationDb & "].[dbo].[tblPurchaseDetails] SELECT * FROM [" & sourceDb & "].[dbo].[tblPurchaseDetails] ORDER BY [VchId]; COMMIT TRAN;"
                 cn.ExecuteQuery(Query)
             End If
         Catch ex As Exception
