@@ -171,7 +171,7 @@ Public Class frmParty
 
             Dim n As Integer = obj.ExecuteQuery(SQL)
 
-            If EditMode = True Then
+            If EditMode = True And n <> 0 Then
                 SQL = "DELETE FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [VchId]=" & RefId
                 obj.ExecuteQuery(SQL)
                 i = RefId
