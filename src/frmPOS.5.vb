@@ -461,6 +461,7 @@ Partial Public Class frmPOS
             grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
             ItemLoad(ID)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
     End Sub
 

@@ -162,6 +162,7 @@ Partial Public Class frmStockJournal
             grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
             ItemLoad(ValueMember)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
     Public Sub AutoPerCal(ByVal R As Integer)
