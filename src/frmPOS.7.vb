@@ -237,7 +237,7 @@ Partial Public Class frmPOS
 
 
                 sSql = "UPDATE [tblSales] SET " _
-                    & "[InvDate] ='" & InvDt & "'," _
+                    & "[InvDate] ='" & InvDt.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," _
                     & "[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "'," _
                     & "[TaxType] ='" & Replace(cboTaxType.Text, "'", "''") & "'," _
                     & "[State]='" & Replace(cboState.Text, "'", "''") & "'," _
@@ -323,7 +323,7 @@ Partial Public Class frmPOS
                              & "[Amount],[Cancelled],[OtherExpense],[SalesMan],[SalesManId],[TaxableAmt],[NonTaxableAmt],[ReceiptId],[ReceiptAmt],[Narration],[Supply],[Cash],[CardAmount],[Balance]," _
                              & "[BankLedgerId],[BankLedger],[UPIAmount],[PayMethod],[Address],[MobileNo],[DeliveryAddress],[PartyGSTIN],[PrevBalance],[CurrBalance],[QuickReceipt],[InvDisPer],[InvDiscount],[PartyDiscount],[PartyDisPer]" _
                              & ",[UserId],[Date],[Processed]) VALUES " _
-                             & "(" & InvId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & vchID & ",'" & InvDt & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(cboBillType.Text, "'", "''") & "','" & Replace(cboState.Text, "'", "''") _
+                             & "(" & InvId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & vchID & ",'" & InvDt.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(cboBillType.Text, "'", "''") & "','" & Replace(cboState.Text, "'", "''") _
                              & "'," & PartyId & ",'" & Replace(Party, "'", "''") & "'" _
                              & ",0,'None',0,'<NONE>'," & Val(lblQty.Text) & "," & Val(lblFree.Text) & "," & Val(txtDisPer.Text) & "," & Val(txtDiscount.Text) & "," _
                              & "" & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) & "," & Val(lblCessAmt.Text) & "," & Val(lblTaxAmt.Text) & "," _
@@ -334,7 +334,7 @@ Partial Public Class frmPOS
                              & Val(lblBankLedger.Tag) & ",'" & Replace(lblBankLedger.Text, "'", "''") & "'," & Val(lblUPIAmount.Text) & ",'" & Replace(lblPayMethod.Text, "'", "''") & "'" & ",'" & Replace(txtAddress.Text, "'", "''") & "','" & Replace(txtMobileNo.Text, "'", "''") & "','" & "" & "','" & Replace(txtPartyGSTIN.Text, "'", "''") & "'," _
                              & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & "," _
                              & Val(txtQuickReceipt.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) & ",'" & chkPartyDiscount.Checked & "'," & Val(lblPartyDisPer.Text) & "," _
-                             & UserID & ",'" & Date.Now & "','False')"
+                             & UserID & ",'" & Date.Now.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','False')"
 
                 ' The new-bill insert is not run here. It is queued in strSql so that it runs in
                 ' the same batch as the lines, stock and vouchers.
@@ -410,7 +410,7 @@ Partial Public Class frmPOS
                 For iCount As Integer = 1 To grd.Rows - 2
                     sSql = "INSERT INTO [tblStockHistory]" _
                         & "([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyOut],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue])VALUES " _
-                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & InvId & "," & Val(grd.Cell(iCount, 3).Text) & "," _
+                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & InvId & "," & Val(grd.Cell(iCount, 3).Text) & "," _
                         & Val(grd.Cell(iCount, 1).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 2).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 16).Text, "'", "''") & "'," & Val(grd.Cell(iCount, 7).Text) & "," & Val(grd.Cell(iCount, 8).Text) & "," _
                         & Val(grd.Cell(iCount, prt).Text) & "," & Val(grd.Cell(iCount, Rat).Text) & "," & Val(grd.Cell(iCount, CRat).Text) & "," & Val(grd.Cell(iCount, 6).Text) & "," & Val(grd.Cell(iCount, 7).Text) * Val(grd.Cell(iCount, prt).Text) & ")"
                     strSql = strSql & sSql & vbCrLf

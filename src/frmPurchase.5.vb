@@ -268,8 +268,8 @@ Partial Public Class frmPurchase
                 sSql = "UPDATE [tblPurchase] SET" & _
                       " [VchNo] ='" & Replace(txtInvNo.Text, "'", "''") & _
                       "',[VchType] ='" & VchType & _
-                      "',[VchDate] ='" & dtpDate.Value.Date & _
-                      "',[StockDate]='" & dtpDate.Value & _
+                      "',[VchDate] ='" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & _
+                      "',[StockDate]='" & dtpDate.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & _
                       "',[LedgerID] =" & LedID & _
                       ",[Qty]=" & lblQty.Text & _
                       ",[Free]=" & lblFree.Text & _
@@ -334,12 +334,12 @@ Partial Public Class frmPurchase
                 ",[TaxableAmt],[NonTaxableAmt],[ItemDiscount],[NetAmt],[CustomsDuty],[FreightCharge]" & _
                 ",[RoundOff],[InvDisPer],[InvDiscount],[BillAmount],[PaymentId],[PaymentAmt],[Cancelled]" & _
                 ",[UserId],[Date],[Processed]) " & _
-                " VALUES (" & VchId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & AN & ",'" & VchType & "','" & dtpDate.Value.Date & "','" & dtpDate.Value & "'," & LedID & ",'" & Replace(Ledger, "'", "''") & "','" & Replace(cboState.Text, "'", "''") & "','" & Replace(cboBillType.Text, "'", "''") & _
+                " VALUES (" & VchId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & AN & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "','" & dtpDate.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & LedID & ",'" & Replace(Ledger, "'", "''") & "','" & Replace(cboState.Text, "'", "''") & "','" & Replace(cboBillType.Text, "'", "''") & _
                 "',0,'None'," & Val(lblQty.Text) & "," & Val(lblFree.Text) & "," & Val(lblGrossAmt.Text) & "," & Val(txtOtherExpense.Text) & _
                 "," & Val(lblAmount.Text) & ",'" & Replace(cboMOP.Text, "'", "''") & "'," & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) & "," & Val(lblCessAmt.Text) & "," & Val(lblFloodCessAmt.Text) & "," & Val(lblTaxAmt.Text) & ",'" & Replace(cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(txtNarration.Text, "'", "''") & "','" & Replace(lblSupply.Text, "'", "''") & "'," & _
                 DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & "" & ",'" & Replace(cboSalesMan.Text, "'", "''") & "'," & Val(txtDiscountPer.Text) & "," & Val(txtDiscount.Text) & "," & Val(lblTaxableAmt.Text) & "," & Val(lblNonTaxAmt.Text) & "," & Val(lblItemDiscount.Text) & "," & Val(lblNetAmt.Text) & "," & Val(txtCustomsDuty.Text) & "," & Val(txtFreightCharge.Text) & _
                 "," & Val(txtRoundOff.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) & "," & Val(lblTotal.Text) & ",0" & _
-                ",0,'False'," & UserID & ",'" & Date.Now & "','False')"
+                ",0,'False'," & UserID & ",'" & Date.Now.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','False')"
                 strSql = strSql & sSql & vbCrLf
             End If
 
@@ -429,7 +429,7 @@ Partial Public Class frmPurchase
                             ' Other item types are saved in the details only.
                             If grd.Cell(i, ItTp).Text = "STOCK ITEM" Or Trim(grd.Cell(i, ItTp).Text) = "" Then
                                 sSql = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]" & _
-                                                "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
+                                                "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
                                                 "," & Val(grd.Cell(i, 4).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 5).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
                                                 "," & iQty & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 9).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
                                                 Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(sno, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) * iQty & ")"
@@ -440,7 +440,7 @@ Partial Public Class frmPurchase
                     Else
                         If grd.Cell(i, ItTp).Text = "STOCK ITEM" Or Trim(grd.Cell(i, ItTp).Text) = "" Then
                             sSql = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]" & _
-                                            "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
+                                            "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
                                             "," & Val(grd.Cell(i, 4).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 5).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
                                             "," & Val(grd.Cell(i, 7).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 9).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
                                             Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(grd.Cell(i, 6).Text, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) * Val(grd.Cell(i, 7).Text) & ")"

@@ -289,7 +289,7 @@ Partial Public Class frmSales
                 InvDate = InvDate.AddHours(Now.Hour)
                 InvDate = InvDate.AddMinutes(Now.Minute)
                 InvDate = InvDate.AddSeconds(Now.Second)
-                strQry = "UPDATE [tblSales] SET [InvDate] ='" & InvDate & "',[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "',[TaxType] ='" & Replace(cboTaxType.Text, "'", "''") & _
+                strQry = "UPDATE [tblSales] SET [InvDate] ='" & InvDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "',[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "',[TaxType] ='" & Replace(cboTaxType.Text, "'", "''") & _
                 "',[TaxMode]='" & Replace(cboTaxMode.Text, "'", "''") & "',[State]='" & Replace(cboState.Text, "'", "''") & "',[BillType]='" & Replace(cboBillType.Text, "'", "''") & "',[LedgerId] =" & PartyID & _
                 ",[Party] ='" & Replace(PartyName, "'", "''") & "',[PriceListID]=" & PriceListID & ",[PriceList]='" & Replace(PriceListName, "'", "''") & "',[Qty]=" & Val(lblQty.Text) & ",[Free]=" & Val(lblFree.Text) & _
                 ",[DiscountPer]=" & Val(txtDisPer.Text) & ",[Discount] =" & Val(txtDiscount.Text) & ",[CGSTAmt]=" & Val(lblCGSTAmt.Text) & ",[SGSTAmt]=" & Val(lblSGSTAmt.Text) & _
@@ -366,7 +366,7 @@ Partial Public Class frmSales
                     "[PriceList],[Qty],[Free],[DiscountPer],[Discount],[CGSTAmt],[SGSTAmt],[IGSTAmt],[CessAmt],[TaxAmt],[GrossAmt],[ItemDiscount],[NetAmt],[BillAmt],[RoundOff],[Amount],[Address],[MobileNo],[DeliveryAddress]," & _
                     "[PartyGSTIN],[Cancelled],[OtherExpense],[SalesMan],[SalesManId],[TaxableAmt],[NonTaxableAmt],[ReceiptId],[ReceiptAmt],[Narration],[Supply],[Cash],[CardAmount],[Balance],[BankLedgerId],[BankLedger],[UPIAmount],[PayMethod]," & _
                     "[PrevBalance],[CurrBalance],[PlaceOfSupply],[VehicleNo],[QuickReceipt],[InvDisPer],[InvDiscount],[PartyDiscount],[PartyDisPer],[Profit],[UserId],[Date],[Processed]) VALUES (" & RefIDAN & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," _
-                    & VchNo & ",'" & InvDate & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & Replace(cboTaxMode.Text, "'", "''") & "','" & _
+                    & VchNo & ",'" & InvDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & Replace(cboTaxMode.Text, "'", "''") & "','" & _
                     Replace(cboBillType.Text, "'", "''") & "','" & Replace(cboState.Text, "'", "''") & "'," & PartyID & ",'" & Replace(PartyName, "'", "''") & "',0,'None'," & PriceListID & ",'" & Replace(PriceListName, "'", "''") & "'," & _
                     Val(lblQty.Text) & "," & Val(lblFree.Text) & "," & Val(txtDisPer.Text) & "," & Val(txtDiscount.Text) & "," & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) & "," & Val(lblCessAmt.Text) & "," & _
                     Val(lblTaxAmt.Text) & "," & Val(lblGrossAmt.Text) & "," & Val(lblItemDiscount.Text) & "," & Val(lblNetAmt.Text) & "," & Val(lblTotal.Text) & "," & Val(txtRoundOff.Text) & "," & Val(lblAmount.Text) & _
@@ -375,7 +375,7 @@ Partial Public Class frmSales
                     ",0,0,'" & Replace(txtNarration.Text, "'", "''") & "','" & Replace(lblSupply.Text, "'", "''") & "'," & Val(lblCash.Text) & "," & Val(lblCardAmount.Text) & "," & Val(lblBalance.Text) & "," & Val(lblBankLedger.Tag) & _
                     ",'" & Replace(lblBankLedger.Text, "'", "''") & "'," & Val(lblUPIAmount.Text) & ",'" & Replace(lblPayMethod.Text, "'", "''") & "'," & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & _
                     ",'" & Replace(txtPlaceOfSupply.Text, "'", "''") & "','" & Replace(txtVehicleNo.Text, "'", "''") & "'," & Val(txtQuickReceipt.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) & _
-                    ",'" & chkPartyDiscount.Checked & "'," & Val(lblPartyDisPer.Text) & "," & Val(lblProfit.Text) & "," & UserID & ",'" & Date.Now & "','False')"
+                    ",'" & chkPartyDiscount.Checked & "'," & Val(lblPartyDisPer.Text) & "," & Val(lblProfit.Text) & "," & UserID & ",'" & Date.Now.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','False')"
                 strSql = strSql & strQry & vbCrLf
             End If
             ' On edit, the old detail, stock and account rows are deleted earlier in the same
@@ -439,7 +439,7 @@ Partial Public Class frmSales
                         If grd.Cell(i, ItTp).Text = "STOCK ITEM" Then
                             strQry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]," & _
                                         "[QtyOut],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[SerialNo],[PValue])VALUES (" & _
-                                        StkHisID & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & RefIDAN & "," & Val(grd.Cell(i, 3).Text) & _
+                                        StkHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RefIDAN & "," & Val(grd.Cell(i, 3).Text) & _
                                         "," & Val(grd.Cell(i, 1).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 2).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) & _
                                         "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, prt).Text) & "," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 7).Text) & ",'" & Replace(grd.Cell(i, 6).Text, "'", "''") & "'," & Val(grd.Cell(i, prt).Text) * Val(grd.Cell(i, 9).Text) & ")"
                             strSql = strSql & strQry & vbCrLf

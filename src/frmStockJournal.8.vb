@@ -291,7 +291,7 @@ Partial Public Class frmStockJournal
             ' Free text is quoted by doubling single quotes so it fits inside the SQL literal.
             Dim strQ As String = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                 "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                     & Val(lblTotal.Text) - Val(lblTaxAmt.Text) - Val(txtOtherExpense.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
@@ -306,7 +306,7 @@ Partial Public Class frmStockJournal
             ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
             strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                     & Val(lblTotal.Text) - Val(lblTaxAmt.Text) - Val(txtOtherExpense.Text) & "," & _
                                                 DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
@@ -358,7 +358,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                                                & Val(lblTaxAmt.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -367,7 +367,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                                & Val(lblTaxAmt.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -415,7 +415,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                                                & Val(txtOtherExpense.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -424,7 +424,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                                & Val(txtOtherExpense.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
