@@ -27,12 +27,12 @@ Public Class SalesTests
 
     <SetUp>
     Public Sub KeepFlags()
-        Flags = {AdvancedSearch, BarCode, MultiBatchRate, GAutoRoundoff, IsRegistered}
+        Flags = {AdvancedSearch, BarCode, MultiBatchRate, GAutoRoundoff, IsRegistered, GLimitCredit}
     End Sub
 
     <TearDown>
     Public Sub CloseVouchers()
-        AdvancedSearch = Flags(0) : BarCode = Flags(1) : MultiBatchRate = Flags(2) : GAutoRoundoff = Flags(3) : IsRegistered = Flags(4)
+        AdvancedSearch = Flags(0) : BarCode = Flags(1) : MultiBatchRate = Flags(2) : GAutoRoundoff = Flags(3) : IsRegistered = Flags(4) : GLimitCredit = Flags(5)
         Using New MessageBoxes
             For Each f In Forms.frmMain.MdiChildren : f.Close() : Next
         End Using
@@ -157,6 +157,47 @@ Public Class SalesTests
         End Try
     End Sub
 
+    <Test>
+    Public Sub QuickReceiptOnACreditBillIsPostedToCash()
+        AdvancedSearch = False
+        Dim f As frmSales = Open("SalesToolStripMenuItem")
+        PickCustomer(f, "IN")
+        TypeItem(f, "A", 1)
+        f.cboMOP.Text = "Credit"
+        f.txtQuickReceipt.Text = "100"
+        Assert.That(Save(f), [Is].Empty)
+
+        Dim Id As Integer = db.GetLastID("InvId", "tblSales")
+        Assert.That(db.GetID("SELECT [DrLID] FROM [tblAccounts] WHERE [TrType]='Sales' AND [Particulars]='Quick Receipt' AND [AmountD]>0 AND [VchId]=" & Id), [Is].EqualTo(CInt(LI.Cash)))
+        Assert.That(db.GetCount("SELECT COUNT(*) FROM [tblAccounts] WHERE [TrType]='Sales' AND [Particulars]='To Sales,GST Collected' AND [DrCr]='Dr' AND [AmountD]>0 AND [VchId]=" & Id), [Is].EqualTo(1))
+    End Sub
+
+    <Test>
+    Public Sub AdvanceFromTheCustomerLeavesRoomUnderTheCreditLimit()
+        AdvancedSearch = False : GLimitCredit = True
+        Customer("ADV", "Kerala - 32", 1000)
+        Forms.frmMain.RecieptToolStripMenuItem.PerformClick()
+        Dim r As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
+        r.cboLedger.Text = "C" & Tag & "ADV"
+        r.txtAmount.Text = "5000"
+        r.SaveToolStripButton.PerformClick()
+        Dim f As frmSales = Open("SalesToolStripMenuItem")
+        PickCustomer(f, "ADV")
+        TypeItem(f, "A", 2)
+        f.cboMOP.Text = "Credit"
+        Assert.That(Save(f), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub NextOnTheNewBillKeepsWhatIsTyped()
+        AdvancedSearch = False
+        Dim f As frmSales = Open("SalesToolStripMenuItem")
+        TypeItem(f, "A", 1)
+        Dim Rows As Integer = f.grd.Rows, Total As String = f.lblTotal.Text
+        f.btnNext.PerformClick()
+        Assert.That({f.grd.Rows, f.grd.Cell(1, 4).Text, f.lblTotal.Text}, [Is].EqualTo({Rows, "A" & Tag, Total}))
+    End Sub
+
 #Region "Helpers"
     Private Shared Sub Pump(ByVal Done As Func(Of Boolean))
         Dim Until As Date = Now.AddSeconds(20)
@@ -257,9 +298,9 @@ Public Class SalesTests
         End Using
     End Function
 
-    Private Sub Customer(ByVal Name As String, ByVal State As String)
+    Private Sub Customer(ByVal Name As String, ByVal State As String, Optional ByVal CreditLimit As Double = 0)
         db.Execute("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[OpBalance],[State],[CreditLimit],[DiscountPer],[GSTIN],[Address],[MobileNo],[PriceListID],[PriceList],[CS],[Active]) VALUES (" &
-                   db.GetMaxID("[LedgerID]", "[tblLedger]") & ",'C" & Tag & Name & "','Customer " & Name & "',10,'CUSTOMER','Dr',0,'" & State & "',0,0,'','','',0,'<NONE>','False','True')", True)
+                   db.GetMaxID("[LedgerID]", "[tblLedger]") & ",'C" & Tag & Name & "','Customer " & Name & "',10,'CUSTOMER','Dr',0,'" & State & "'," & CreditLimit & ",0,'','','',0,'<NONE>','False','True')", True)
     End Sub
 
     Private Sub Item(ByVal Code As String, ByVal Rate As Double, ByVal MRP As Double, ByVal GST As Double, ByVal ItemType As String)
