@@ -19,9 +19,9 @@ Public Class StockJournalTests
         Pump(Function() dtLM IsNot Nothing)
         Party("C", 10, "CUSTOMER", "Dr")
         Party("S", 11, "SUPPLIER", "Cr")
-        For Each Code In {"R", "O", "P"}
+        For Each Code In {"R", "O", "P", "V"}
             db.Execute("INSERT INTO [tblItemMaster] ([ItemID],[ItemCode],[ItemName],[Category],[Description],[MRP],[SRate],[PRate],[CRate],[HSNCode],[IGST],[CGST],[SGST],[Cess],[CCess],[ROL],[SIncl],[PIncl],[ItemType],[Unit],[Expiry],[Slab],[Active]) VALUES (" &
-                       db.GetMaxID("[ItemID]", "[tblItemMaster]") & ",'" & Code & Tag & "','Item " & Code & "','<NONE>','',120,100,80,80,'<NONE>',18,9,9,0,0,0,'False','False','STOCK ITEM','PCS','False','False','True')", True)
+                       db.GetMaxID("[ItemID]", "[tblItemMaster]") & ",'" & Code & Tag & "','Item " & Code & "','<NONE>','',120,100,80,80,'<NONE>',18,9,9,0,0,0,'False','False','" & If(Code = "V", "SERVICE", "STOCK ITEM") & "','PCS','False','False','True')", True)
         Next
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[ExpDate]) VALUES (" &
                    db.GetMaxID("[StockHisId]", "[tblStockHistory]") & ",'Purchase','" & FyStartDate & "',0," & ItemID("P") & ",0,'MNF','',10,0,0,0,80,100,80,120,'')", True)
@@ -116,6 +116,35 @@ Public Class StockJournalTests
             f.grd.Cell(f.grd.Rows - 1, frmStockJournal.BCo).Text = "R" & Tag & SRate
         Next
         Assert.That({f.grd.Rows, f.lblGrossAmt.Text}, [Is].EqualTo({4, "230.00"}))
+    End Sub
+
+    <Test>
+    Public Sub WeighedLabelScannedIntoTheBatchColumnLoadsTheBatchWithItsWeight()
+        Dim Code As String = "W" & Tag.Substring(0, 3)
+        db.Execute("INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[CRate],[SRate],[MRP],[ExpDate],[Active]) VALUES (" &
+                   db.GetMaxID("[BatchId]", "[tblBatch]") & ",'WS',0,'" & Code & "'," & ItemID("R") & ",80,80,100,120,'','True')", True)
+        BarCode = True
+        Dim f As frmStockJournal = Open("SalesReturnToolStripMenuItem")
+        f.grd.Cell(1, frmStockJournal.BCo).SetFocus()
+        f.grd.Cell(1, frmStockJournal.BCo).Text = "222" & Code & "01500"
+        Assert.That({f.grd.Rows, f.grd.Cell(1, frmStockJournal.BCo).Text, Val(f.grd.Cell(1, f.Qty).Text), f.lblGrossAmt.Text}, [Is].EqualTo({3, Code, 1.5, "150.00"}))
+        Dim Id As Integer = Save(f)
+
+        Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='SalesReturn' AND [BatchCode]='" & Code & "' AND [RefId]=" & Id), [Is].EqualTo(1.5))
+    End Sub
+
+    <Test>
+    Public Sub EditedReturnOfServiceItemsIsSaved()
+        Dim f As frmStockJournal = Open("SalesReturnToolStripMenuItem")
+        TypeItem(f, "V", 1)
+        Dim Id As Integer = Save(f)
+        f.btnPrev.PerformClick()
+        f.grd.Cell(1, f.Qty).SetFocus()
+        f.grd.Cell(1, f.Qty).Text = "2"
+        Handler(f, "grd_KeyUp", New KeyEventArgs(Keys.Enter))
+        Save(f)
+
+        Assert.That(db.GetAmount("SELECT [BillAmount] FROM [tblStockJournal] WHERE [VchType]='SalesReturn' AND [VchId]=" & Id), [Is].EqualTo(236))
     End Sub
 
     <Test>
