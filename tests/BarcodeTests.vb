@@ -105,6 +105,38 @@ Public Class BarcodeTests
     End Sub
 
     <Test>
+    Public Sub BarcodePrintPutsTheBatchCodeAfterAPriceShorterThanItsTag()
+        Dim f As frmBarcodePrint = Open(Of frmBarcodePrint)(Forms.frmMain.BarcodePrintToolStripMenuItem)
+        Pump(Function() f.cboItemCode.Items.Count > 1)
+        f.cboVchType.Text = "Purchase"
+        Choose(f.cboInvNo, "P" & Tag)
+        f.txtTemplate.Text = "Rs <PRICE> <BCODE>"
+        Dim Template As String = Application.StartupPath & "\Resources\BarcodeTemplate.ini"
+        Try
+            Assert.That(Click(f.btnSaveTemplate), [Is].EqualTo({"Template Saved"}))
+            f.cboPrinter.Text = "PDF"
+            Dim Text As String = System.Text.RegularExpressions.Regex.Replace(Run("pdftotext", "-layout """ & Printed(Sub() Click(f.btnPrint)) & """ -"), "\s+", " ")
+            Dim Codes = Batches()
+            Assert.That(Text, Does.Contain("Rs 50.00 " & Codes(0) & " Rs 80.00 " & Codes(1)))
+        Finally
+            File.Delete(Template)
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub LabelSheetOfTwoRowsFillsEveryPageAndPrintsTheRowsAfterAFractionalCount()
+        Dim d As frmLabelDesigner = OpenDesigner()
+        d.Controls.Find("txtRows", True)(0).Text = "2"
+        Dim PerPage As Integer = 2 * Val(d.Controls.Find("txtCols", True)(0).Text)
+        ' 1.5 labels print as two; the second line fills the rest of two pages.
+        Forms.frmLabelPrint.grd.Cell(1, frmLabelPrint.lbl).Text = "1.5"
+        Forms.frmLabelPrint.grd.Cell(2, frmLabelPrint.lbl).Text = (2 * PerPage - 2).ToString
+        Dim Text As String = Run("pdftotext", """" & Printed(Sub() d.PrintToolStripButton.PerformClick()) & """ -")
+        Assert.That(Text, Does.Contain(Batches()(1)))
+        Assert.That(Text.Split(ChrW(12)).Length - 1, [Is].EqualTo(2), "pages")
+    End Sub
+
+    <Test>
     Public Sub LabelDesignerMovesTheBarcodeAndTheNextPrintPutsItThere()
         Dim d As frmLabelDesigner = OpenDesigner()
         Dim Layout As String = Application.StartupPath & "\Resources\" & GCompanyCode & "\LabelPrint.xml"

@@ -117,6 +117,29 @@ Public Class PrintTests
             File.Delete(FileName)
         End Try
     End Sub
+
+    <Test>
+    Public Sub HalfA4PrintsTheNonTaxableTotal()
+        Sales.cboPrintScheme.Text = "Half A4 Print"
+        Sales.tabFooter.SelectedTab = Sales.tabSettings
+        Using Boxes As New MessageBoxes
+            Sales.btnPrintDesign.PerformClick()
+            Dim Tree As TreeView = Forms.frmHalfA4.Controls.Find("tv", True)(0)
+            Tree.Nodes("Detail").Nodes("NonTaxable").Checked = True
+            Tree.Nodes("Summation").Nodes("TotalNonTaxableAmt").Checked = True
+            Forms.frmHalfA4.SaveToolStripButton.PerformClick()
+            Assert.That(Boxes.Texts, [Is].EqualTo({"The template has been Saved"}))
+        End Using
+        Forms.frmHalfA4.Close()
+        ' Crystal Sugar is the bill's non-taxable line: its rate and amount show its amount, and so
+        ' does the non-taxable total.
+        Sales.lblNonTaxAmt.Text = Sales.grd.Cell(2, frmSales.NetAmt).Text
+        Try
+            Assert.That(Printed(Sub() Sales.Print()).Split().Count(Function(w) w = Sales.lblNonTaxAmt.Text), [Is].EqualTo(3))
+        Finally
+            File.Delete(Application.StartupPath & "\Resources\" & GCompanyCode & "\Sales_HalfA4Print.xml")
+        End Try
+    End Sub
     <Test>
     Public Sub PrintManagerCopiesTemplateToAnotherVoucherType()
         Dim Folder As String = Application.StartupPath & "\Resources\" & GCompanyCode
