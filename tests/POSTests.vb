@@ -25,13 +25,13 @@ Public Class POSTests
 
     <SetUp>
     Public Sub KeepFlags()
-        Flags = {BarCode, GCashDesk, GAllowZeroBill, GAutoRoundoff}
+        Flags = {BarCode, GCashDesk, GAllowZeroBill, GAutoRoundoff, GLimitCredit}
         GAutoRoundoff = False
     End Sub
 
     <TearDown>
     Public Sub CloseBills()
-        BarCode = Flags(0) : GCashDesk = Flags(1) : GAllowZeroBill = Flags(2) : GAutoRoundoff = Flags(3)
+        BarCode = Flags(0) : GCashDesk = Flags(1) : GAllowZeroBill = Flags(2) : GAutoRoundoff = Flags(3) : GLimitCredit = Flags(4)
         Using New MessageBoxes
             For Each f In Forms.frmMain.MdiChildren : f.Close() : Next
         End Using
@@ -117,6 +117,39 @@ Public Class POSTests
         GAllowZeroBill = True
         Assert.That(Save(f), [Is].Empty)
         Assert.That(db.GetCount("SELECT COUNT(*) FROM [tblSales] WHERE [VchType]='POS'"), [Is].EqualTo(Before + 1))
+    End Sub
+
+    <Test>
+    Public Sub AdvanceFromTheCustomerLeavesRoomUnderTheCreditLimit()
+        BarCode = False : GLimitCredit = True
+        Customer("ADV", "Kerala - 32", 1000)
+        Forms.frmMain.RecieptToolStripMenuItem.PerformClick()
+        Dim r As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
+        r.cboLedger.Text = "C" & Tag & "ADV"
+        r.txtAmount.Text = "5000"
+        r.SaveToolStripButton.PerformClick()
+        Dim f As frmPOS = Open()
+        Handler(f, "txtParty_KeyPress", New KeyPressEventArgs("C"c))
+        Dim s As frmPartySearch = Forms.frmPartySearch
+        Pump(Function() s.dgv.Rows.Cast(Of DataGridViewRow).Any(Function(x) x.Cells("PartyCode").Value.ToString = "C" & Tag & "ADV"))
+        s.Submit(Row(s.dgv, "PartyCode", "C" & Tag & "ADV"))
+        TypeItem(f, "A")
+        f.cboMOP.Text = "Credit"
+        Assert.That(Save(f), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub ScannedBatchOnABillWithoutTaxIsNotTaxable()
+        BarCode = True
+        Dim f As frmPOS = Open()
+        f.cboTaxType.Text = "<NONE>"
+        Try
+            Scan(f, "P" & Tag)
+            Assert.That({f.lblTaxableAmt.Text, f.lblNonTaxAmt.Text, f.lblTotal.Text}, [Is].EqualTo({"0.00", "100.00", "100.00"}))
+        Finally
+            ' The window keeps its tax type for the next time it opens.
+            f.cboTaxType.Text = "GST"
+        End Try
     End Sub
 
 #Region "Helpers"
@@ -210,9 +243,9 @@ Public Class POSTests
         End Using
     End Function
 
-    Private Sub Customer(ByVal Name As String, ByVal State As String)
+    Private Sub Customer(ByVal Name As String, ByVal State As String, Optional ByVal CreditLimit As Double = 0)
         db.Execute("INSERT INTO [tblLedger] ([LedgerID],[LedgerName],[AliasName],[AccountGroupID],[AccountGroup],[Type],[OpBalance],[State],[CreditLimit],[DiscountPer],[GSTIN],[Address],[MobileNo],[PriceListID],[PriceList],[CS],[Active]) VALUES (" &
-                   db.GetMaxID("[LedgerID]", "[tblLedger]") & ",'C" & Tag & Name & "','Customer " & Name & "',10,'CUSTOMER','Dr',0,'" & State & "',0,0,'','','',0,'<NONE>','False','True')", True)
+                   db.GetMaxID("[LedgerID]", "[tblLedger]") & ",'C" & Tag & Name & "','Customer " & Name & "',10,'CUSTOMER','Dr',0,'" & State & "'," & CreditLimit & ",0,'','','',0,'<NONE>','False','True')", True)
     End Sub
 
     Private Sub Item(ByVal Code As String, ByVal Rate As Double, ByVal GST As Double)

@@ -184,6 +184,32 @@ Public Class PurchaseTests
         Assert.That(obj.GetAmount("SELECT SUM([PRate]) FROM [tblBatch] WHERE [BatchCode]='M" & G & "'"), [Is].EqualTo(40))
     End Sub
 
+    <Test>
+    Public Sub AdvancePaidToTheSupplierLeavesRoomUnderTheCreditLimit()
+        Dim Supplier As String = "Advance Traders " & Key
+        Dim SupplierID As Integer = NewSupplier(Supplier, 1000)
+        Dim J As String = NewItem("J", "Normal", 12, False, 100)
+        Forms.frmMain.PaymentToolStripMenuItem.PerformClick()
+        Dim p As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
+        p.cboLedger.Text = Supplier
+        p.txtAmount.Text = "5000"
+        p.SaveToolStripButton.PerformClick()
+        Dim f As frmPurchase = Open(Forms.frmMain.btnPurchase)
+        f.LedgerLoad(SupplierID, Supplier)
+        f.cboMOP.Text = "Credit"
+        f.txtInvNo.Text = "V" & Key
+        AddItem(f, J, "1")
+        GLimitCredit = True
+        Try
+            Using Boxes As New MessageBoxes
+                f.SaveToolStripButton.PerformClick()
+                Assert.That(Boxes.Texts, [Is].Empty)
+            End Using
+        Finally
+            GLimitCredit = False
+        End Try
+    End Sub
+
     ''' <summary>Clicks the menu item or button the way a user does and returns the new window.</summary>
     Private Function Open(ByVal Item As Object) As frmPurchase
         Item.PerformClick()
