@@ -129,17 +129,36 @@ Public Class CompanyTests
     End Sub
 
     <Test>
-    Public Sub EndOfYearOpensTheNextYearWithClosingStockAndBalances()
+    Public Sub ClosingADayOpenedBeforeStoresTheTotalsShown()
+        Forms.frmMain.DayEndToolStripMenuItem.PerformClick()
+        Dim f As frmEOD = Forms.frmEOD
+        ' A day no other test closes; it is opened again at the end.
+        Dim Day As Date = FyStartDate.AddDays(20)
+        f.dtpDate.Value = Day
+        Using New MessageBoxes
+            f.btnOpenDay.PerformClick()
+            f.btnCloseDay.PerformClick()
+            f.btnOpenDay.PerformClick()
+        End Using
+        Dim Shown = {f.lblTotalCashO, f.lblTotalCashA, f.lblTotalCashD, f.lblTotalBankO, f.lblTotalBankA, f.lblTotalBankD}.Select(Function(l) Val(l.Text)).ToArray()
+        Assert.That(New clsdbConnect("").GetDataTable("SELECT [OCashAmt],[ACashAmt],[DCashAmt],[OBankAmt],[ABankAmt],[DBankAmt] FROM [tblEOD] WHERE [Day]='" & Day & "'", True).Rows(0).ItemArray, [Is].EqualTo(Shown))
+    End Sub
+
+    <Test>
+    Public Sub EndOfYearOpensTheNextYearWithClosingStockAndBalancesAndTheJournalsFromTheSplitDate()
         Dim Code As String = NewCompany()
         Relogin(Code)
         Dim db As New clsdbConnect("")
-        Dim May1 As Date = FyStartDate.AddMonths(1), Jun1 As Date = FyStartDate.AddMonths(2), Next1 As Date = FyStartDate.AddYears(1)
+        Dim May1 As Date = FyStartDate.AddMonths(1), Jun1 As Date = FyStartDate.AddMonths(2), Jul1 As Date = FyStartDate.AddMonths(3), Next1 As Date = FyStartDate.AddYears(1)
         db.Execute("INSERT INTO [tblStockHistory] ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[QtyIN],[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES " &
                    "(1,'OpeningStock','" & May1 & "',0,7,10,0,0,0,8,10,8,12,80),(2,'Sales','" & Jun1 & "',1,7,0,3,0,0,8,10,8,12,-24)", True)
         db.Execute("INSERT INTO [tblAccounts] ([AccountID],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[AmountD],[AmountC],[VchId]) VALUES " &
                    "(1,'Sales','" & Jun1 & "',3,'Dr',5,30,0,1),(2,'Sales','" & Jun1 & "',5,'Cr',3,0,30,1)", True)
+        db.Execute("INSERT INTO [tblJournal] ([VchId],[VchNo],[AN],[VchType],[VchDate],[Amount]) VALUES (1,'J1',1,'Journal','" & Jul1 & "',50)", True)
         Forms.frmMain.EndOfYearToolStripMenuItem.PerformClick()
         Dim f As frmEOY = Forms.frmEOY
+        f.chkSplitData.Checked = True
+        f.dtpSplitDate.Value = Jul1
         f.dtpFyStartDate.Value = Next1
         f.dtpFyEndDate.Value = Next1.AddYears(1).AddDays(-1)
         Dim NewCode As String = Code & "_" & Next1.Year & "_" & Next1.Year + 1
@@ -154,6 +173,7 @@ Public Class CompanyTests
         Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=7 AND [VchDate]='" & Next1 & "'"), [Is].EqualTo(7))
         Assert.That({db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=3"),
                      db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=5")}, [Is].EqualTo({30, -30}))
+        Assert.That(db.GetCount("SELECT COUNT(*) FROM [tblJournal] WHERE [VchNo]='J1'"), [Is].EqualTo(1))
     End Sub
 
     <Test>
@@ -198,6 +218,18 @@ Public Class CompanyTests
     End Sub
 
     <Test>
+    Public Sub TransferWindowOpenedEarlyInTheYearsFirstMonthOffersThatMonth()
+        Dim Was As Date = LoginDate
+        LoginDate = FyStartDate.AddDays(2)
+        Try
+            Forms.frmMain.TTMToolStripMenuItem.PerformClick()
+            Assert.That({Forms.frmTTM.dtpFrom.Value, Forms.frmTTM.dtpTo.Value}, [Is].EqualTo({FyStartDate, FyStartDate.AddMonths(1).AddDays(-1)}))
+        Finally
+            LoginDate = Was
+        End Try
+    End Sub
+
+    <Test>
     Public Sub DataMigrationCopiesTheYearsSalesToAnotherCompany()
         Dim Code As String = NewCompany()
         Dim db As New clsdbConnect("")
@@ -205,6 +237,7 @@ Public Class CompanyTests
         Try
             Forms.frmMain.DataMigrationMenuItem.PerformClick()
             Dim f As frmTRN = Forms.frmTRN
+            Assert.That(f.lblSource.Text, [Is].EqualTo(GCompanyName))
             f.cboDestination.SelectedItem = f.cboDestination.Items.Cast(Of ValueDescriptionPair).First(Function(i) i.Value.ToString = Code)
             f.cboVoucher.Text = "Sales"
             Using Boxes As New MessageBoxes
@@ -236,6 +269,27 @@ Public Class CompanyTests
         Finally
             SetSettings("DefaultMOPService", "Cash")
             GDefaultMOPService = "Cash"
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub ReindexCancelledAtTheStartNumberRenumbersNothing()
+        Dim db As New clsdbConnect("")
+        Dim Id As Integer = TodaysSale()
+        Try
+            Forms.frmMain.ApplicatonSettingsToolStripMenuItem.PerformClick()
+            Dim f As frmApplicationSettings = Forms.frmApplicationSettings
+            f.tabMain.SelectedTab = f.tabCtrlPanel
+            f.cboVchType.Text = "Sales"
+            ' The start number box is a plain Form; it is answered with its Cancel button.
+            Using Watch As New Timer With {.Interval = 50}
+                AddHandler Watch.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.GetType() Is GetType(Form) AndAlso d.Visible)?.CancelButton.PerformClick()
+                Watch.Start()
+                Assert.That(WithPasswords(AddressOf f.btnReindex.PerformClick, "admin"), [Is].Empty)
+            End Using
+            Assert.That(db.GetValue("SELECT [InvNo] FROM [tblSales] WHERE [InvId]=" & Id), [Is].EqualTo("T" & Id))
+        Finally
+            db.Execute("DELETE FROM [tblSales] WHERE [InvId]=" & Id, True)
         End Try
     End Sub
 
