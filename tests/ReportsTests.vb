@@ -3,8 +3,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The report windows over a purchase, two sales, a sales return and a receipt written as the
-''' voucher forms write them, on days no other fixture uses.
+''' The report windows over a purchase, two sales, a cancelled sale, a sales return and a receipt
+''' written as the voucher forms write them, on days no other fixture uses.
 ''' </summary>
 <TestFixture, LeavesDemoLoggedIn>
 Public Class ReportsTests
@@ -49,13 +49,17 @@ Public Class ReportsTests
         sql &= "INSERT INTO [tblPurchase] ([VchID],[VchNo],[VchType],[VchDate],[LedgerID],[Party],[BillType],[TaxType],[Qty],[GrossAmt],[TaxableAmt],[NonTaxableAmt],[CGSTAmt],[SGSTAmt],[IGSTAmt],[CessAmt],[TaxAmt],[OtherExp],[Discount],[RoundOff],[BillAmount],[Cancelled]) VALUES (" & P & ",'RP13','Purchase','" & D1 & "'," & Supp & ",'RPT13 SUPPLIER','GSTR1 B2B','GST',10,1000,1000,0,90,90,0,0,180,0,0,0,1180,'False')" & vbCrLf
         sql &= "INSERT INTO [tblPurchaseDetails] ([VchID],[SlNo],[ItemID],[ItemCode],[ItemName],[HSNCode],[Qty],[PRate],[CGSTPer],[CGSTAmt],[SGSTPer],[SGSTAmt],[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessAmt],[TaxPer],[TaxAmount],[GrossAmt],[TaxableAmt],[NonTaxableAmt],[NetAmt]) VALUES (" & P & ",1," & Item & ",'RPT13','RPT13 ITEM','998877',10,100,9,90,9,90,0,0,0,0,0,18,180,1000,1000,0,1180)" & vbCrLf
         sql &= Stock("Purchase", D1, P, 10, 0)
-        ' Sale A is a B2B invoice of 2 at 200, sale B a B2CS invoice of 1, both at 18%.
-        For Each v In {New Object() {S, "RS13A", "GSTR1 B2B", 2}, New Object() {S + 1, "RS13B", "GSTR1 B2CS", 1}}
+        ' Sale A is a B2B invoice of 2 at 200, sale B a B2CS invoice of 1, both at 18% on credit. Sale
+        ' C, a cash bill of 1 on the day of the purchase, was cancelled, which deletes its stock and
+        ' account rows.
+        For Each v In {New Object() {S, "RS13A", "GSTR1 B2B", 2, D2, "Credit", False}, New Object() {S + 1, "RS13B", "GSTR1 B2CS", 1, D2, "Credit", False},
+                       New Object() {S + 2, "RS13C", "GSTR1 B2CS", 1, D1, "Cash", True}}
             Dim Taxable As Double = 200 * v(3), Tax As Double = 36 * v(3)
             sql &= "INSERT INTO [tblSales] ([InvId],[InvNo],[AN],[InvDate],[VchType],[MOP],[TaxType],[BillType],[State],[LedgerId],[Party],[PartyGSTIN],[Qty],[Free],[GrossAmt],[ItemDiscount],[TaxableAmt],[NonTaxableAmt],[CGSTAmt],[SGSTAmt],[IGSTAmt],[CessAmt],[TaxAmt],[NetAmt],[Discount],[OtherExpense],[RoundOff],[BillAmt],[Cancelled],[SalesMan],[SalesManId],[UserId],[Cash],[Balance],[CardAmount],[UPIAmount]) VALUES (" &
-                v(0) & ",'" & v(1) & "'," & v(0) & ",'" & D2 & "','Sales','Credit','GST','" & v(2) & "','Kerala - 32'," & Cust & ",'RPT13 CUSTOMER','32ABCDE1234F1Z5'," & v(3) & ",0," & Taxable & ",0," & Taxable & ",0," & Tax / 2 & "," & Tax / 2 & ",0,0," & Tax & "," & Taxable + Tax & ",0,0,0," & Taxable + Tax & ",'False','<DEFAULT>',1,1,0,0,0,0)" & vbCrLf
+                v(0) & ",'" & v(1) & "'," & v(0) & ",'" & v(4) & "','Sales','" & v(5) & "','GST','" & v(2) & "','Kerala - 32'," & Cust & ",'RPT13 CUSTOMER','32ABCDE1234F1Z5'," & v(3) & ",0," & Taxable & ",0," & Taxable & ",0," & Tax / 2 & "," & Tax / 2 & ",0,0," & Tax & "," & Taxable + Tax & ",0,0,0," & Taxable + Tax & ",'" & v(6) & "','<DEFAULT>',1,1,0,0,0,0)" & vbCrLf
             sql &= "INSERT INTO [tblSalesDetails] ([InvId],[SlNo],[ItemId],[ItemCode],[ItemName],[HSNCode],[Unit],[Qty],[Free],[Rate],[PRate],[CRate],[MRP],[GrossAmt],[ItemDiscount],[CGSTPer],[CGSTAmt],[SGSTPer],[SGSTAmt],[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessAmt],[TaxPer],[TaxAmount],[NetAmt],[Amount],[TaxableAmt],[NonTaxable]) VALUES (" &
                 v(0) & ",1," & Item & ",'RPT13','RPT13 ITEM','998877','NOS'," & v(3) & ",0,200,100,100,250," & Taxable & ",0,9," & Tax / 2 & ",9," & Tax / 2 & ",0,0,0,0,0,18," & Tax & "," & Taxable + Tax & "," & Taxable + Tax & "," & Taxable & ",0)" & vbCrLf
+            If v(6) Then Continue For
             sql &= Stock("Sales", D2, v(0), 0, v(3)) & Posting("Sales", v(0), v(1), Cust, 5, Taxable) & Posting("Sales", v(0), v(1), Cust, 22, Tax)
         Next
         sql &= "INSERT INTO [tblStockJournal] ([VchID],[VchNo],[VchType],[VchDate],[LedgerID],[Party],[BillType],[TaxType],[QtyIN],[TaxableAmt],[NonTaxableAmt],[CGSTAmt],[SGSTAmt],[IGSTAmt],[CessAmt],[TaxAmt],[OtherExp],[Discount],[RoundOff],[BillAmount],[Cancelled]) VALUES (" & R & ",'RR13','SalesReturn','" & D2 & "'," & Cust & ",'RPT13 CUSTOMER','GSTR1 B2B','GST',1,200,0,18,18,0,0,36,0,0,0,236,'False')" & vbCrLf
@@ -65,7 +69,16 @@ Public Class ReportsTests
         sql &= Posting("SalesReturn", R, "RR13", 7, Cust, 200) & Posting("SalesReturn", R, "RR13", 22, Cust, 36)
         sql &= Posting("Receipt", 1, "RC13", 3, Cust, 300)
         Assert.That(db.SQLBulkQuery(sql), [Is].True)
-        AsSaved("tblPurchase", P) : AsSaved("tblSales", S) : AsSaved("tblSales", S + 1) : AsSaved("tblStockJournal", R)
+        AsSaved("tblPurchase", P) : AsSaved("tblSales", S) : AsSaved("tblSales", S + 1) : AsSaved("tblSales", S + 2) : AsSaved("tblStockJournal", R)
+        ' The item lists of the report windows are read at login.
+        Using New MessageBoxes
+            Forms.frmMain.LogToolStripMenuItem.PerformClick()
+            Forms.frmLogin.Hide()
+            Login()
+        End Using
+        While dtIM.Select("[ItemID]=" & Item).Length = 0
+            Application.DoEvents()
+        End While
     End Sub
 
     Private Function Stock(ByVal VchType As String, ByVal D As Date, ByVal RefId As Integer, ByVal QtyIn As Double, ByVal QtyOut As Double) As String
@@ -171,6 +184,49 @@ Public Class ReportsTests
         Dim rpt = Show(Of frmReports)(Forms.frmSalesReport, "DayBookCustomer", D1, D1)
         Assert.That(rpt.grd.Rows, [Is].EqualTo(1))
         Assert.That(rpt.grd.Cell(0, 3).Text, [Is].EqualTo("InvNo"))
+    End Sub
+
+    <Test>
+    Public Sub SalesItemDetailKeepsToTheModeAndLeavesOutCancelledBills()
+        Forms.frmMain.SalesRepToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmSalesReport
+        Pick(f.cboCustomer, Cust)
+        f.cboMOP.SelectedItem = "Cash"
+        Dim rpt = Show(Of frmReports)(f, "DaybookCustomerItem", D1, D2)
+        ' The other tests share the window and expect every mode.
+        f.cboMOP.SelectedItem = "<ALL>"
+        Assert.That(rpt.grd.Rows, [Is].EqualTo(1))
+        For Each Node In {"DaybookCustomerItem", "DayBookItemBill"}
+            Dim grd = Show(Of frmReports)(f, Node, D1, D2).grd
+            Assert.That(Enumerable.Range(1, grd.Rows - 2).Select(Function(r) grd.Cell(r, 3).Text).ToArray(), [Is].EqualTo({"RS13A", "RS13B"}), Node)
+        Next
+    End Sub
+
+    <Test>
+    Public Sub StockOfOneItemOpensWithWhatCameInBeforeFrom()
+        Forms.frmMain.StockReportsToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmStockReports
+        While f.cboItem.Items.Count = 0
+            Application.DoEvents()
+        End While
+        f.cboItem.SelectedValue = CStr(Item)
+        Dim rpt = Show(Of frmReports)(f, "StockItem", D2, D2)
+        ' The other tests share the window and expect every item.
+        f.cboItem.SelectedIndex = 0
+        Dim r = Row(rpt.grd, 1, "RPT13 ITEM")
+        Assert.That({r("Opening"), r("Sales"), r("Sales Return")}, [Is].EqualTo({"10.00", "3.00", "1.00"}))
+    End Sub
+
+    <Test>
+    Public Sub NonMovingItemsLeaveOutAnItemSoldInThePeriod()
+        Forms.frmMain.StockReportsToolStripMenuItem.PerformClick()
+        Dim f = Forms.frmStockReports
+        While f.cboItem.Items.Count = 0
+            Application.DoEvents()
+        End While
+        ' On D1 the item only came in, on D2 it was also sold.
+        Assert.That(Row(Show(Of frmReports)(f, "NonMovingItems", D1, D1).grd, 1, "RPT13")("SOH"), [Is].EqualTo("10.00"))
+        Assert.That(Show(Of frmReports)(f, "NonMovingItems", D2, D2).grd.Rows, [Is].EqualTo(1))
     End Sub
 
     <Test>
