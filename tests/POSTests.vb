@@ -123,11 +123,7 @@ Public Class POSTests
     Public Sub AdvanceFromTheCustomerLeavesRoomUnderTheCreditLimit()
         BarCode = False : GLimitCredit = True
         Customer("ADV", "Kerala - 32", 1000)
-        Forms.frmMain.RecieptToolStripMenuItem.PerformClick()
-        Dim r As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
-        r.cboLedger.Text = "C" & Tag & "ADV"
-        r.txtAmount.Text = "5000"
-        r.SaveToolStripButton.PerformClick()
+        PostVoucher(Forms.frmMain.RecieptToolStripMenuItem, "C" & Tag & "ADV", "5000")
         Dim f As frmPOS = Open()
         Handler(f, "txtParty_KeyPress", New KeyPressEventArgs("C"c))
         Dim s As frmPartySearch = Forms.frmPartySearch

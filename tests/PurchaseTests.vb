@@ -189,11 +189,7 @@ Public Class PurchaseTests
         Dim Supplier As String = "Advance Traders " & Key
         Dim SupplierID As Integer = NewSupplier(Supplier, 1000)
         Dim J As String = NewItem("J", "Normal", 12, False, 100)
-        Forms.frmMain.PaymentToolStripMenuItem.PerformClick()
-        Dim p As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
-        p.cboLedger.Text = Supplier
-        p.txtAmount.Text = "5000"
-        p.SaveToolStripButton.PerformClick()
+        PostVoucher(Forms.frmMain.PaymentToolStripMenuItem, Supplier, "5000")
         Dim f As frmPurchase = Open(Forms.frmMain.btnPurchase)
         f.LedgerLoad(SupplierID, Supplier)
         f.cboMOP.Text = "Credit"

@@ -176,11 +176,7 @@ Public Class SalesTests
     Public Sub AdvanceFromTheCustomerLeavesRoomUnderTheCreditLimit()
         AdvancedSearch = False : GLimitCredit = True
         Customer("ADV", "Kerala - 32", 1000)
-        Forms.frmMain.RecieptToolStripMenuItem.PerformClick()
-        Dim r As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
-        r.cboLedger.Text = "C" & Tag & "ADV"
-        r.txtAmount.Text = "5000"
-        r.SaveToolStripButton.PerformClick()
+        PostVoucher(Forms.frmMain.RecieptToolStripMenuItem, "C" & Tag & "ADV", "5000")
         Dim f As frmSales = Open("SalesToolStripMenuItem")
         PickCustomer(f, "ADV")
         TypeItem(f, "A", 2)

@@ -77,6 +77,17 @@ Public Module Session
     End Sub
 
     ''' <summary>
+    ''' Pays or receives an amount for a party through the Payment or Receipt window, as a user does.
+    ''' </summary>
+    Public Sub PostVoucher(ByVal Menu As ToolStripMenuItem, ByVal Ledger As String, ByVal Amount As String)
+        Menu.PerformClick()
+        Dim f As frmAccounts = Forms.frmMain.MdiChildren.OfType(Of frmAccounts).Last()
+        f.cboLedger.Text = Ledger
+        f.txtAmount.Text = Amount
+        f.SaveToolStripButton.PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' Writes the amounts and flags that a test's own voucher row left empty as the forms write
     ''' them, 0 and False, so the forms can open the row.
     ''' </summary>
