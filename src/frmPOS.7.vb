@@ -220,6 +220,8 @@ Partial Public Class frmPOS
                 End If
             End If
             Cursor = Cursors.WaitCursor
+            ' The batch is built afresh, so statements queued by a save that stopped are not run.
+            strSql = ""
             Dim Res As Boolean = True
             Dim sSql As String
             Dim InvId As Integer
@@ -235,7 +237,7 @@ Partial Public Class frmPOS
 
 
                 sSql = "UPDATE [tblSales] SET " _
-                    & "[InvDate] ='" & InvDt & "'," _
+                    & "[InvDate] ='" & InvDt.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," _
                     & "[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "'," _
                     & "[TaxType] ='" & Replace(cboTaxType.Text, "'", "''") & "'," _
                     & "[State]='" & Replace(cboState.Text, "'", "''") & "'," _
@@ -321,7 +323,7 @@ Partial Public Class frmPOS
                              & "[Amount],[Cancelled],[OtherExpense],[SalesMan],[SalesManId],[TaxableAmt],[NonTaxableAmt],[ReceiptId],[ReceiptAmt],[Narration],[Supply],[Cash],[CardAmount],[Balance]," _
                              & "[BankLedgerId],[BankLedger],[UPIAmount],[PayMethod],[Address],[MobileNo],[DeliveryAddress],[PartyGSTIN],[PrevBalance],[CurrBalance],[QuickReceipt],[InvDisPer],[InvDiscount],[PartyDiscount],[PartyDisPer]" _
                              & ",[UserId],[Date],[Processed]) VALUES " _
-                             & "(" & InvId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & vchID & ",'" & InvDt & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(cboBillType.Text, "'", "''") & "','" & Replace(cboState.Text, "'", "''") _
+                             & "(" & InvId & ",'" & Replace(txtInvNo.Text, "'", "''") & "'," & vchID & ",'" & InvDt.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','" & VchType & "','" & Replace(cboMOP.Text, "'", "''") & "','" & Replace(cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(cboBillType.Text, "'", "''") & "','" & Replace(cboState.Text, "'", "''") _
                              & "'," & PartyId & ",'" & Replace(Party, "'", "''") & "'" _
                              & ",0,'None',0,'<NONE>'," & Val(lblQty.Text) & "," & Val(lblFree.Text) & "," & Val(txtDisPer.Text) & "," & Val(txtDiscount.Text) & "," _
                              & "" & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) & "," & Val(lblCessAmt.Text) & "," & Val(lblTaxAmt.Text) & "," _
@@ -332,7 +334,7 @@ Partial Public Class frmPOS
                              & Val(lblBankLedger.Tag) & ",'" & Replace(lblBankLedger.Text, "'", "''") & "'," & Val(lblUPIAmount.Text) & ",'" & Replace(lblPayMethod.Text, "'", "''") & "'" & ",'" & Replace(txtAddress.Text, "'", "''") & "','" & Replace(txtMobileNo.Text, "'", "''") & "','" & "" & "','" & Replace(txtPartyGSTIN.Text, "'", "''") & "'," _
                              & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & "," _
                              & Val(txtQuickReceipt.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) & ",'" & chkPartyDiscount.Checked & "'," & Val(lblPartyDisPer.Text) & "," _
-                             & UserID & ",'" & Date.Now & "','False')"
+                             & UserID & ",'" & Date.Now.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','False')"
 
                 ' The new-bill insert is not run here. It is queued in strSql so that it runs in
                 ' the same batch as the lines, stock and vouchers.
@@ -356,11 +358,8 @@ Partial Public Class frmPOS
                 End If
 
 
-                ' The deletes run before the new rows are built, and strSql is emptied so the
-                ' final batch holds only the new rows.
-                Res = obj.SQLBulkQuery(strSql)
-                If Not Res Then Savings = False : Cursor = Cursors.Default : Exit Sub
-                strSql = ""
+                ' The deletes stay queued in strSql so they run in the same batch as the new
+                ' rows.
             End If
 
             'Details Save
@@ -411,7 +410,7 @@ Partial Public Class frmPOS
                 For iCount As Integer = 1 To grd.Rows - 2
                     sSql = "INSERT INTO [tblStockHistory]" _
                         & "([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyOut],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue])VALUES " _
-                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & InvId & "," & Val(grd.Cell(iCount, 3).Text) & "," _
+                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & InvId & "," & Val(grd.Cell(iCount, 3).Text) & "," _
                         & Val(grd.Cell(iCount, 1).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 2).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 16).Text, "'", "''") & "'," & Val(grd.Cell(iCount, 7).Text) & "," & Val(grd.Cell(iCount, 8).Text) & "," _
                         & Val(grd.Cell(iCount, prt).Text) & "," & Val(grd.Cell(iCount, Rat).Text) & "," & Val(grd.Cell(iCount, CRat).Text) & "," & Val(grd.Cell(iCount, 6).Text) & "," & Val(grd.Cell(iCount, 7).Text) * Val(grd.Cell(iCount, prt).Text) & ")"
                     strSql = strSql & sSql & vbCrLf
@@ -426,13 +425,14 @@ Partial Public Class frmPOS
                 ' An AccId of 0 aborts before the batch runs, so no invoice lines or stock rows
                 ' are written either.
                 If AccId = 0 Then Cursor = Cursors.Default : Savings = False : Exit Sub
-                VoucherInsert(InvId, AccId)
+                If VoucherInsert(InvId, AccId) Then Cursor = Cursors.Default : Savings = False : Exit Sub
             End If
 
 
 
-            ' This batch carries the new-bill master row, the lines, any item-rate updates and the
-            ' stock rows. If it fails, the form is not reset and the bill stays on screen.
+            ' This batch carries the edit deletes or the new-bill master row, the lines, any
+            ' item-rate updates and the stock rows. If it fails, the form is not reset and the
+            ' bill stays on screen.
             Res = obj.SQLBulkQuery(strSql)
             If Not Res Then Cursor = Cursors.Default : Savings = False : Exit Sub
 
@@ -482,6 +482,7 @@ Partial Public Class frmPOS
         Catch ex As Exception
             ' Any exception in the save steps ends up here. Whatever ran before it stays in the
             ' database.
+            Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
 

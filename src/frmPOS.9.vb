@@ -160,6 +160,7 @@ Partial Public Class frmPOS
                 grd.Cell(i, SPer).Text = 0
                 grd.Cell(i, IPer).Text = 0
                 grd.Cell(i, CSPer).Text = 0
+                grd.Cell(i, CCPer).Text = 0
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
@@ -242,7 +243,8 @@ Partial Public Class frmPOS
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If RowIndex < dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = RowIndex < dtVoucher.Rows.Count - 1
+        If moved Then
             RowIndex = RowIndex + 1
             txt.Text = dtVoucher.Rows(RowIndex)(1).ToString
             txt.Tag = dtVoucher.Rows(RowIndex)(0).ToString
@@ -251,7 +253,7 @@ Partial Public Class frmPOS
         End If
         If RowIndex = dtVoucher.Rows.Count - 1 Then
             EditMode = False
-            NewEntry()
+            If moved Then NewEntry()
         Else
             EditMode = True
         End If
@@ -353,7 +355,7 @@ Partial Public Class frmPOS
             grd.Cell(grd.Rows - 1, Exp).Text = dr("Expiry").ToString
             grd.Cell(grd.Rows - 1, Slb).Text = dr("Slab").ToString
 
-            grd.Cell(grd.Rows - 1, TPer).Text = dr("IGST").ToString
+            If cboTaxType.Text = "GST" Then grd.Cell(grd.Rows - 1, TPer).Text = dr("IGST").ToString Else grd.Cell(grd.Rows - 1, TPer).Text = 0
             grd.Cell(grd.Rows - 1, 9).Text = dr("Unit").ToString
 
             itmID = Val(dr("ItemID"))

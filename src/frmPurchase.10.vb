@@ -40,10 +40,11 @@ Partial Public Class frmPurchase
             grd.Cell(grd.ActiveCell.Row, PInc).Text = Dr("PIncl").ToString
             grd.Cell(grd.ActiveCell.Row, HSN).Text = Dr("HSNCode").ToString
             grd.Cell(grd.ActiveCell.Row, Exp).Text = Dr("Expiry").ToString
+            If Dr("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True Else grd.Cell(grd.ActiveCell.Row, EXD).Locked = False
             grd.Cell(grd.ActiveCell.Row, Slb).Text = Dr("Slab").ToString
-            ' TPer always holds the item's IGST figure as the total rate, whichever split is used
-            ' below.
-            grd.Cell(grd.ActiveCell.Row, TPer).Text = Dr("IGST").ToString
+            ' Under GST, TPer holds the item's IGST figure as the total rate, whichever split is
+            ' used below.
+            If cboTaxType.Text = "GST" Then grd.Cell(grd.ActiveCell.Row, TPer).Text = Dr("IGST").ToString Else grd.Cell(grd.ActiveCell.Row, TPer).Text = 0
             grd.Cell(grd.ActiveCell.Row, ItTp).Text = Dr("ItemType").ToString
             ' All tax columns are zeroed first, so a reused row keeps no rates from an earlier
             ' item when the tax type is not GST.
@@ -128,19 +129,18 @@ Partial Public Class frmPurchase
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
         dtSalesMan = obj.GetDataTable("SELECT [EmpID],[EmpCode] FROM [tblEmployeeMaster] WHERE [Active]='True' AND [Designation]='SALES MAN'")
         dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
-        For Each Printer As String In PrinterSettings.InstalledPrinters
-            cboBarcodePrinter.Items.Add(Printer)
-            cboPrinter.Items.Add(Printer)
-        Next
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
         Try
-            Dim Err As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
         Catch ex As Exception
 
         End Try
-
+        For Each Printer As String In PrinterSettings.InstalledPrinters
+            cboBarcodePrinter.Items.Add(Printer)
+            cboPrinter.Items.Add(Printer)
+        Next
     End Sub
 #End Region
 
@@ -186,7 +186,7 @@ Partial Public Class frmPurchase
         interval = interval + 1
         If interval = 1 Or interval = 3 Or interval = 5 Or _
           interval = 10 Or interval = 20 Or interval = 40 Or interval = 55 Then
-            If dtSalesMan.Rows.Count > 0 Then SalesManLoad()
+            If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then SalesManLoad()
         End If
         If interval = 60 Then timer.Stop()
     End Sub
@@ -210,6 +210,7 @@ Partial Public Class frmPurchase
         Dim DiscPer As Double
         ' Converts the amount to a percent of gross. For example, 50 on a gross of 1000 gives
         ' 5.00. That percent is written to every line, and each line is recalculated.
+        If Val(lblGrossAmt.Text) = 0 Then Exit Sub
         DiscPer = CDbl(Round(Val(txtInvDiscount.Text) * 100 / Val(lblGrossAmt.Text), 2).ToString("0.00"))
         txtInvDisPer.Text = DiscPer
         For i As Integer = 1 To grd.Rows - 2

@@ -127,8 +127,9 @@ Partial Public Class frmSales
 
             Flag = True
 
-            ' Rows for items not tracked by expiry get their expiry cell locked.
-            If Row("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+            ' Rows for items not tracked by expiry get their expiry cell locked, and other rows
+            ' unlocked. Cl is the loaded row, as focus may have moved to the blank row.
+            If Row("Expiry").ToString = "False" Then grd.Cell(Cl, EXD).Locked = True Else grd.Cell(Cl, EXD).Locked = False
 
         Next
 
@@ -521,6 +522,7 @@ Partial Public Class frmSales
 
         ' The amount is turned into a percent of the gross. For example, 50 on a gross of 1000
         ' gives 5.00, which is written to every row.
+        If Val(lblGrossAmt.Text) = 0 Then Exit Sub
         InvDisPer = Math.Round(Val(txtInvDiscount.Text) * 100 / Val(lblGrossAmt.Text), 2).ToString("0.00")
         txtInvDisPer.Text = InvDisPer
 

@@ -210,7 +210,8 @@ Partial Public Class frmSales
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If RowIndex < dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = RowIndex < dtVoucher.Rows.Count - 1
+        If moved Then
             RowIndex = RowIndex + 1
             txt.Text = dtVoucher.Rows(RowIndex)(1).ToString
             txt.Tag = dtVoucher.Rows(RowIndex)(0).ToString
@@ -220,7 +221,7 @@ Partial Public Class frmSales
         ' Reaching the placeholder row clears the form instead of keeping the last loaded invoice.
         If RowIndex = dtVoucher.Rows.Count - 1 Then
             EditMode = False
-            NewEntry()
+            If moved Then NewEntry()
         Else
             EditMode = True
         End If
@@ -242,8 +243,9 @@ Partial Public Class frmSales
                 End If
                 k = k + 1
             Next
-            ' A RefId of 0 means no number matched, and the current position is left unchanged.
-            If RefId <> 0 Then
+            ' A RefId of 0 means no number matched, and the last row is the unsaved new number. In
+            ' both cases the current position is left unchanged.
+            If RefId <> 0 AndAlso k < dtVoucher.Rows.Count - 1 Then
                 RowIndex = k
                 EditMode = True
                 Me.RefId = RefId

@@ -50,8 +50,7 @@ Partial Public Class frmSales
         End If
     End Sub
     Public Sub ThirdParty(ByVal DisplayMember As String, Optional ByVal TpEditMode As Boolean = False)
-        ' Any error while looking up or loading the item is swallowed and the row is left as it
-        ' stands.
+        ' Any error while looking up or loading the item is shown to the user.
         Try
             Dim ItemID As Integer
 
@@ -62,6 +61,7 @@ Partial Public Class frmSales
             grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
             ItemLoad(ItemID)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Public Sub BillType()
@@ -109,7 +109,7 @@ Partial Public Class frmSales
     End Sub
     Public Sub CalculateRevDis(ByVal e As Integer)
         ' Percentage from discount amount. For example, 100 on a gross of 1000 gives 10.00.
-        grd.Cell(e, DisPer).Text = (Math.Round(Val(grd.Cell(e, DisPer + 1).Text) * 100 / Val(grd.Cell(e, groAmt).Text), GCurrencyRound)).ToString("0.00")
+        If Val(grd.Cell(e, groAmt).Text) <> 0 Then grd.Cell(e, DisPer).Text = (Math.Round(Val(grd.Cell(e, DisPer + 1).Text) * 100 / Val(grd.Cell(e, groAmt).Text), GCurrencyRound)).ToString("0.00")
     End Sub
     Public Sub Calculation(ByVal e As Integer)
         ' The slab is picked by the net unit rate after discount, before any amounts are worked

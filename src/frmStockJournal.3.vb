@@ -101,7 +101,8 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        If Me.RowIndex < Me.dtVoucher.Rows.Count - 1 Then
+        Dim moved As Boolean = Me.RowIndex < Me.dtVoucher.Rows.Count - 1
+        If moved Then
             Me.RowIndex += 1
             Me.txt.Text = Me.dtVoucher.Rows(Me.RowIndex).Item(1).ToString
             Me.txt.Tag = Me.dtVoucher.Rows(Me.RowIndex).Item(0).ToString
@@ -112,7 +113,7 @@ Partial Public Class frmStockJournal
         ' voucher on screen.
         If Me.RowIndex = Me.dtVoucher.Rows.Count - 1 Then
             Me.EditMode = False
-            Me.NewEntry()
+            If moved Then Me.NewEntry()
 
         Else
             Me.EditMode = True
@@ -160,8 +161,9 @@ Partial Public Class frmStockJournal
                     RowCount += 1
                 End If
             Next
-            ' An ID of 0 means no row matched, so position and mode stay as they were.
-            If ID <> 0 Then
+            ' An ID of 0 means no row matched, and the last row is the unsaved new number. In both
+            ' cases position and mode stay as they were.
+            If ID <> 0 AndAlso RowCount < Me.dtVoucher.Rows.Count - 1 Then
                 Me.RowIndex = RowCount
                 Me.EditMode = True
                 Me.RefID = ID

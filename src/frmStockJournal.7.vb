@@ -30,6 +30,8 @@ Partial Public Class frmStockJournal
                 Savings = False
                 Exit Sub
             End If
+        ElseIf cboSalesMan.SelectedItem Is Nothing Then
+            MsgBox("Choose SalesMan Properly from Drop down List", MsgBoxStyle.Information) : Savings = False : Exit Sub
         End If
         Dim blnBar As Boolean = False
         Dim blnQty As Boolean = False
@@ -66,7 +68,7 @@ Partial Public Class frmStockJournal
                 If obj.isExist("SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]='" & Replace(txtParty.Text, "'", "''") & "'") = True Then
                     LID = Val(txtParty.Tag) : LName = txtParty.Text
                 Else
-                    If cboMOP.Text = "Credit" Then MsgBox("Party does not exist;Create new Party Press F3") : Savings = False : Exit Sub
+                    If cboMOP.Text = "Credit" Then MsgBox("Party does not exist;Create new Party Press F3") : Savings = False : Me.Cursor = Cursors.Default : Exit Sub
                     LID = 101 : LName = txtParty.Text
                     If VchType = "SalesReturn" Then LID = 100 : LName = txtParty.Text
                 End If
@@ -76,7 +78,7 @@ Partial Public Class frmStockJournal
             Dim RID As Integer, DID As Integer
             If EditMode = True Then
                 RID = RefID
-                Qry = "UPDATE [tblStockJournal] SET [VchNo] ='" & Replace(txtInvNo.Text, "'", "''") & "',[VchDate] ='" & dtpDate.Value.Date & "',[StockDate]='" & dtpDate.Value.Date & "',[LedgerID] =" & LID & ",[Party] ='" & Replace(LName, "'", "''") & "',[State]='" & Replace(Me.cboState.Text, "'", "''") & "',[BillType]='" & Replace(cboBillType.Text, "'", "''") & "',[QtyIN]=" & Val(lblQtyIn.Text) & ",[QtyOut]=" & Val(lblQtyOut.Text) & ",[FreeIN]=" & Val(lblFreeIn.Text) & ",[FreeOut]=" & Val(lblFreeOut.Text) & ",[GrossAmt]=" & Val(lblGrossAmt.Text) & ",[OtherExp] =" & Val(txtOtherExpense.Text) & ",[Amount] =" & Val(lblAmount.Text) & ",[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "',[CGSTAmt]=" & Val(lblCGSTAmt.Text) & ",[SGSTAmt]=" & Val(lblSGSTAmt.Text) & ",[IGSTAmt]=" & Val(lblIGSTAmt.Text) & ",[CessAmt]=" & Val(lblCessAmt.Text) & ",[FloodCessAmt]=" & Val(lblFloodCessAmt.Text) & ",[TaxAmt] =" & Val(lblTaxAmt.Text) & ",[TaxType] = '" & Replace(Me.cboTaxType.Text, "'", "''") & "',[TaxMode]='<NA>',[Narration] ='" & Replace(Me.txtNarration.Text, "'", "''") & "',[Supply]='" & Replace(lblSupply.Text, "'", "''") & "',[SalesManID] =" & Val(cboSalesMan.Tag) & ",[SalesMan] ='" & Replace(cboSalesMan.Text, "'", "''") & "',[DiscountPer]=" & Val(txtDiscountPer.Text) & ",[Discount] =" & Val(txtDiscount.Text) & ",[TaxableAmt] =" & Val(lblTaxableAmt.Text) & ",[NonTaxableAmt]=" & Val(lblNonTaxAmt.Text) & ",[ItemDiscount]=" & lblItemDiscount.Text & ",[NetAmt]=" & Val(lblNetAmt.Text) & ",[RoundOff] =" & Val(txtRoundOff.Text) & ",[InvDisPer]=" & Val(txtInvDisPer.Text) & ",[InvDiscount]=" & Val(txtInvDiscount.Text) & ",[BillAmount] =" & Val(lblTotal.Text) & ",[Address]='" & Replace(txtAddress.Text, "'", "''") & "',[MobileNo]='" & Replace(txtMobileNo.Text, "'", "''") & "',[PartyGSTIN]='" & Replace(txtPartyGSTIN.Text, "'", "''") & "' WHERE [VchID] =" & RID
+                Qry = "UPDATE [tblStockJournal] SET [VchNo] ='" & Replace(txtInvNo.Text, "'", "''") & "',[VchDate] ='" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "',[StockDate]='" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "',[LedgerID] =" & LID & ",[Party] ='" & Replace(LName, "'", "''") & "',[State]='" & Replace(Me.cboState.Text, "'", "''") & "',[BillType]='" & Replace(cboBillType.Text, "'", "''") & "',[QtyIN]=" & Val(lblQtyIn.Text) & ",[QtyOut]=" & Val(lblQtyOut.Text) & ",[FreeIN]=" & Val(lblFreeIn.Text) & ",[FreeOut]=" & Val(lblFreeOut.Text) & ",[GrossAmt]=" & Val(lblGrossAmt.Text) & ",[OtherExp] =" & Val(txtOtherExpense.Text) & ",[Amount] =" & Val(lblAmount.Text) & ",[MOP] ='" & Replace(cboMOP.Text, "'", "''") & "',[CGSTAmt]=" & Val(lblCGSTAmt.Text) & ",[SGSTAmt]=" & Val(lblSGSTAmt.Text) & ",[IGSTAmt]=" & Val(lblIGSTAmt.Text) & ",[CessAmt]=" & Val(lblCessAmt.Text) & ",[FloodCessAmt]=" & Val(lblFloodCessAmt.Text) & ",[TaxAmt] =" & Val(lblTaxAmt.Text) & ",[TaxType] = '" & Replace(Me.cboTaxType.Text, "'", "''") & "',[TaxMode]='<NA>',[Narration] ='" & Replace(Me.txtNarration.Text, "'", "''") & "',[Supply]='" & Replace(lblSupply.Text, "'", "''") & "',[SalesManID] =" & Val(cboSalesMan.Tag) & ",[SalesMan] ='" & Replace(cboSalesMan.Text, "'", "''") & "',[DiscountPer]=" & Val(txtDiscountPer.Text) & ",[Discount] =" & Val(txtDiscount.Text) & ",[TaxableAmt] =" & Val(lblTaxableAmt.Text) & ",[NonTaxableAmt]=" & Val(lblNonTaxAmt.Text) & ",[ItemDiscount]=" & lblItemDiscount.Text & ",[NetAmt]=" & Val(lblNetAmt.Text) & ",[RoundOff] =" & Val(txtRoundOff.Text) & ",[InvDisPer]=" & Val(txtInvDisPer.Text) & ",[InvDiscount]=" & Val(txtInvDiscount.Text) & ",[BillAmount] =" & Val(lblTotal.Text) & ",[Address]='" & Replace(txtAddress.Text, "'", "''") & "',[MobileNo]='" & Replace(txtMobileNo.Text, "'", "''") & "',[PartyGSTIN]='" & Replace(txtPartyGSTIN.Text, "'", "''") & "' WHERE [VchID] =" & RID
             Else
                 RID = obj.GetMaxID("VchID", "tblStockJournal")
                 If RID = Nothing Then Savings = False : Trans.Rollback() : Me.Cursor = Cursors.Default : Exit Sub
@@ -88,7 +90,7 @@ Partial Public Class frmStockJournal
                 & "[Discount],[TaxableAmt],[NonTaxableAmt],[ItemDiscount],[NetAmt],[RoundOff],[InvDisPer],[InvDiscount],[BillAmount]," _
                 & "[Cancelled],[Address],[MobileNo],[PartyGSTIN],[UserId],[Date],[Processed],[PrevBalance],[CurrBalance]) " _
                 & " VALUES (" & RID & ",'" & Replace(txtInvNo.Text, "'", "''") _
-                & "'," & DID & ",'" & VchType & "','" & dtpDate.Value.Date & "','" & dtpDate.Value.Date & "'," & LID & ",'" & Replace(LName, "'", "''") & "','" & Replace(Me.cboState.Text, "'", "''") & "','" & Replace(cboBillType.Text, "'", "''") & "'," _
+                & "'," & DID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & LID & ",'" & Replace(LName, "'", "''") & "','" & Replace(Me.cboState.Text, "'", "''") & "','" & Replace(cboBillType.Text, "'", "''") & "'," _
                 & "" & Val(lblQtyIn.Text) & "," & Val(lblQtyOut.Text) & "," & Val(lblFreeIn.Text) & "," & Val(lblFreeOut.Text) & "," & Val(lblGrossAmt.Text) & "," & Val(txtOtherExpense.Text) _
                 & "," & Val(lblAmount.Text) & ",'" & Replace(cboMOP.Text, "'", "''") & "'," & Val(lblCGSTAmt.Text) & "," & Val(lblSGSTAmt.Text) & "," & Val(lblIGSTAmt.Text) _
                 & "," & Val(lblCessAmt.Text) & "," & Val(lblFloodCessAmt.Text) & "," & Val(lblTaxAmt.Text) & ",'" & Replace(Me.cboTaxType.Text, "'", "''") & "','" & "<NA>" & "','" & Replace(Me.txtNarration.Text, "'", "''") _
@@ -97,7 +99,7 @@ Partial Public Class frmStockJournal
                 & "," & Val(lblTaxableAmt.Text) _
                 & "," & Val(lblNonTaxAmt.Text) & "," & Val(lblItemDiscount.Text) & "," & Val(lblNetAmt.Text) _
                 & "," & Val(txtRoundOff.Text) & "," & Val(txtInvDisPer.Text) & "," & Val(txtInvDiscount.Text) _
-                & "," & Val(lblTotal.Text) & ",'False','" & Replace(txtAddress.Text, "'", "''") & "','" & Replace(txtMobileNo.Text, "'", "''") & "','" & Replace(txtPartyGSTIN.Text, "'", "''") & "'," & UserID & ",'" & Date.Now & "','False'," & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & ")"
+                & "," & Val(lblTotal.Text) & ",'False','" & Replace(txtAddress.Text, "'", "''") & "','" & Replace(txtMobileNo.Text, "'", "''") & "','" & Replace(txtPartyGSTIN.Text, "'", "''") & "'," & UserID & ",'" & Date.Now.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','False'," & Val(lblPrevBalance.Text) & "," & Val(lblCurrBalance.Text) & ")"
             End If
             If obj.ExecuteQuery(Qry) = 0 Then Err = True
             Dim VDate As Date, I As Integer
@@ -132,14 +134,14 @@ Partial Public Class frmStockJournal
 
             If EditMode = True Then
                 Qry = "DELETE FROM [tblStockHistory] WHERE [VchType]='" & VchType & "' AND [RefID]=" & RefID
-                If obj.ExecuteQuery(Qry) = 0 Then Err = True
+                obj.ExecuteNonQuery(Qry)
             End If
             For I = 1 To grd.Rows - 2
                 If grd.Cell(I, ItTp).Text = "STOCK ITEM" Then
                     Dim SLID As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
                     Qry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN]" _
                                  & ",[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[SerialNo],[PValue])  " _
-                                 & "VALUES (" & SLID & ",'" & VchType & "','" & dtpDate.Value.Date & "'," & RID & "," & Val(grd.Cell(I, 3).Text) & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "','" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "'" _
+                                 & "VALUES (" & SLID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RID & "," & Val(grd.Cell(I, 3).Text) & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "','" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "'" _
                                  & "," & Val(grd.Cell(I, 7).Text) & "," & Val(grd.Cell(I, 8).Text) & "" _
                                  & "," & Val(grd.Cell(I, 9).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) _
                                  & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, CRat).Text) & "," & Val(grd.Cell(I, 16).Text) & ",'" & Replace(grd.Cell(I, 6).Text, "'", "''") & "'," & (Val(grd.Cell(I, 7).Text) - Val(grd.Cell(I, 8).Text)) * Val(grd.Cell(I, PRate).Text) & ")"
@@ -151,7 +153,7 @@ Partial Public Class frmStockJournal
                     Qry = "DELETE FROM [tblAccounts] WHERE [TrType]='" & VchType & "' AND [VchID]=" & RefID
                     If obj.ExecuteQuery(Qry) = 0 Then Err = True
                 End If
-                Err = VoucherInsert(RID)
+                If VoucherInsert(RID) = True Then Err = True
             End If
             If Err = False Then
                 Trans.Commit()
@@ -171,9 +173,12 @@ Partial Public Class frmStockJournal
                 EditMode = False : NewEntry() : Bind()
             Else
                 Trans.Rollback()
+                MsgBox("Voucher could not be saved", MsgBoxStyle.Exclamation)
             End If
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If Trans IsNot Nothing AndAlso Trans.Connection IsNot Nothing Then Trans.Rollback()
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
         Savings = False

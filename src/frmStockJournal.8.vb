@@ -291,7 +291,7 @@ Partial Public Class frmStockJournal
             ' Free text is quoted by doubling single quotes so it fits inside the SQL literal.
             Dim strQ As String = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                 "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                     & Val(lblTotal.Text) - Val(lblTaxAmt.Text) - Val(txtOtherExpense.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
@@ -306,7 +306,7 @@ Partial Public Class frmStockJournal
             ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
             strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                     & Val(lblTotal.Text) - Val(lblTaxAmt.Text) - Val(txtOtherExpense.Text) & "," & _
                                                 DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
@@ -358,7 +358,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                                                & Val(lblTaxAmt.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -367,7 +367,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                                & Val(lblTaxAmt.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -415,7 +415,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & DrLID & ",'Dr'," & CrLID & ",'" & strParticulars & "','" & strParticulars1 & "'," _
                                                & Val(txtOtherExpense.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "',1,'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -424,7 +424,7 @@ Partial Public Class frmStockJournal
                 ID1 = obj.GetMaxID("[AccountID]", "[tblAccounts]")
                 strQ = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1]," & _
                                           "[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES(" & ID1 & "," & ID & ",'" & Replace(txtInvNo.Text, "'", "''") & "','" & _
-                                           VchType & "','" & DtTime & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
+                                           VchType & "','" & DtTime.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'," & CrLID & ",'Cr'," & DrLID & ",'" & strParticulars & "','" & Replace(strParticulars02, "'", "''") & "'," _
                                                & Val(txtOtherExpense.Text) & "," & DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & Replace(txtNarration.Text, "'", "''") & "'," & Cashorcredit & ",'" & strParticulars3 & "')"
 
                 If obj.ExecuteQuery(strQ) = 0 Then
@@ -468,19 +468,19 @@ Partial Public Class frmStockJournal
             Dim ItemOriginalCd As String = grd.Cell(e.Row, 2).Text
             Dim IsBarcode As Boolean
             ' A 12-character code that starts with "222" or "111" is read as a barcode. Index 3 to
-            ' 7 is the item code, and the expiry starts at index 7, so that character is shared.
-            ' Example: "222123456789" gives item "12345" and ExpDt "56.78", while "111123456789"
-            ' gives "12345" and "5678".
+            ' 6 is the batch code and index 7 to 11 the quantity, as in sales and POS.
+            ' Example: "222123401500" gives batch "1234" and ExpDt "01.500", while "111123401500"
+            ' gives "1234" and "01500".
             If Len(ItemCd) = CRat Then
                 If ItemCd.Substring(0, 3) = "222" Then
                     IsBarcode = True
-                    ItemOriginalCd = ItemCd.Substring(3, 5)
-                    ExpDt = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 2)
+                    ItemOriginalCd = ItemCd.Substring(3, 4)
+                    ExpDt = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 3)
                 End If
                 If ItemCd.Substring(0, 3) = "111" Then
                     IsBarcode = True
-                    ItemOriginalCd = ItemCd.Substring(3, 5)
-                    ExpDt = ItemCd.Substring(7, 4)
+                    ItemOriginalCd = ItemCd.Substring(3, 4)
+                    ExpDt = ItemCd.Substring(7, 5)
                 End If
             End If
             If IsBarcode Then ItemCd = ItemOriginalCd

@@ -78,7 +78,9 @@ Partial Public Class frmStockJournal
                 ' A weighing-machine load replaces the default quantity of 1 with the weight and
                 ' writes the scanned code into the batch column.
                 grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(Wt)
+                flgLoad = True
                 grd.Cell(grd.ActiveCell.Row, 2).Text = BatchCode
+                flgLoad = False
             End If
 
             If cboTaxType.Text = "GST" Then
@@ -160,8 +162,8 @@ Partial Public Class frmStockJournal
             End If
 
             flg = True
-            ' Items without expiry get their expiry cell locked.
-            If dr("Expiry").ToString = "False" Then grd.Cell(grd.ActiveCell.Row, EXD).Locked = True
+            ' Items without expiry get their expiry cell locked, and other items unlocked.
+            If dr("Expiry").ToString = "False" Then grd.Cell(_index, EXD).Locked = True Else grd.Cell(_index, EXD).Locked = False
 
         Next
 
@@ -325,6 +327,7 @@ Partial Public Class frmStockJournal
                 grd.Cell(i, IPer).Text = 0
                 grd.Cell(i, CSPer).Text = 0
                 grd.Cell(i, FCPer).Text = 0
+                grd.Cell(i, CCPer).Text = 0
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
@@ -423,19 +426,19 @@ Partial Public Class frmStockJournal
             dtLedger = obj.GetDataTable("SELECT [LedgerID],[LedgerName] FROM [tblLedger] WHERE [AccountGroup]='SUPPLIER' OR [CS]='True'")
         End If
 
-        For Each PrinterName As String In PrinterSettings.InstalledPrinters
-            cboPrinter.Items.Add(PrinterName)
-        Next
-
     End Sub
 
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
 
         Try
-            Dim msg As String = e.Error.Message
+            If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
         Catch ex As Exception
 
         End Try
+
+        For Each PrinterName As String In PrinterSettings.InstalledPrinters
+            cboPrinter.Items.Add(PrinterName)
+        Next
 
     End Sub
 
@@ -492,7 +495,7 @@ Partial Public Class frmStockJournal
         ' The salesman list is tried on a fixed set of tick counts because dtSalesMan is filled by
         ' the background worker. The timer stops at tick 60.
         If interval = 1 Or interval = 3 Or interval = 5 Or interval = FreeOut Or interval = EXD Or interval = CCPer Or interval = 55 Then
-            If dtSalesMan.Rows.Count > 0 Then SalesManLoad()
+            If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then SalesManLoad()
         End If
         If interval = 60 Then timer.Stop()
 
