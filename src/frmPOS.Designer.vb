@@ -177,18 +177,18 @@ Partial Class frmPOS
         Me.grd.Cols = 38
         Me.grd.ContextMenuStrip = Me.grdMenu
         Me.grd.DefaultFont = New System.Drawing.Font("Tahoma", 9.0!)
-        Me.grd.DefaultRowHeight = CAmt
+        Me.grd.DefaultRowHeight = 21
         Me.grd.DisplayRowArrow = True
         Me.grd.DisplayRowNumber = True
         Me.grd.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.grd.GridColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
-        Me.grd.Location = New System.Drawing.Point(prt, 216)
+        Me.grd.Location = New System.Drawing.Point(10, 216)
         Me.grd.MultiSelect = False
         Me.grd.Name = "grd"
         Me.grd.NullText = ""
         Me.grd.Rows = 2
         Me.grd.Size = New System.Drawing.Size(531, 225)
-        Me.grd.TabIndex = Rat
+        Me.grd.TabIndex = 12
         Me.ToolTip.SetToolTip(Me.grd, "NEW ITEM [F3],ROW DELETE [F8]")
         Me.grd.UncheckedImage = CType(resources.GetObject("grd.UncheckedImage"), System.Drawing.Bitmap)
         '
@@ -196,12 +196,12 @@ Partial Class frmPOS
         '
         Me.grdMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ResetMenuItem})
         Me.grdMenu.Name = "grdMenu"
-        Me.grdMenu.Size = New System.Drawing.Size(103, CSPer)
+        Me.grdMenu.Size = New System.Drawing.Size(103, 26)
         '
         'ResetMenuItem
         '
         Me.ResetMenuItem.Name = "ResetMenuItem"
-        Me.ResetMenuItem.Size = New System.Drawing.Size(102, SPer)
+        Me.ResetMenuItem.Size = New System.Drawing.Size(102, 22)
         Me.ResetMenuItem.Text = "Reset"
         '
         'dtpDate
@@ -210,17 +210,17 @@ Partial Class frmPOS
         Me.dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpDate.Location = New System.Drawing.Point(116, 46)
         Me.dtpDate.Name = "dtpDate"
-        Me.dtpDate.Size = New System.Drawing.Size(100, CPer)
+        Me.dtpDate.Size = New System.Drawing.Size(100, 20)
         Me.dtpDate.TabIndex = 3
         Me.ToolTip.SetToolTip(Me.dtpDate, "Invoice Date [Bill Date]")
-        Me.dtpDate.Value = New Date(2009, Rat, SPer, 0, 0, 0, 0)
+        Me.dtpDate.Value = New Date(2009, 12, 22, 0, 0, 0, 0)
         '
         'txtInvNo
         '
-        Me.txtInvNo.Location = New System.Drawing.Point(prt, 46)
+        Me.txtInvNo.Location = New System.Drawing.Point(10, 46)
         Me.txtInvNo.Name = "txtInvNo"
         Me.txtInvNo.ReadOnly = True
-        Me.txtInvNo.Size = New System.Drawing.Size(100, CPer)
+        Me.txtInvNo.Size = New System.Drawing.Size(100, 20)
         Me.txtInvNo.TabIndex = 1
         '
         'cboMOP
@@ -231,7 +231,7 @@ Partial Class frmPOS
         Me.cboMOP.Items.AddRange(New Object() {"Cash", "Credit", "Mixed"})
         Me.cboMOP.Location = New System.Drawing.Point(223, 45)
         Me.cboMOP.Name = "cboMOP"
-        Me.cboMOP.Size = New System.Drawing.Size(100, CAmt)
+        Me.cboMOP.Size = New System.Drawing.Size(100, 21)
         Me.cboMOP.TabIndex = 5
         Me.ToolTip.SetToolTip(Me.cboMOP, "Mode of Payment [Cash/Credit]")
         '
@@ -243,128 +243,128 @@ Partial Class frmPOS
         Me.cboTaxType.Items.AddRange(New Object() {"<NONE>", "GST"})
         Me.cboTaxType.Location = New System.Drawing.Point(331, 45)
         Me.cboTaxType.Name = "cboTaxType"
-        Me.cboTaxType.Size = New System.Drawing.Size(100, CAmt)
+        Me.cboTaxType.Size = New System.Drawing.Size(100, 21)
         Me.cboTaxType.TabIndex = 7
         '
         'Label1
         '
         Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(prt, BCT)
+        Me.Label1.Location = New System.Drawing.Point(10, 31)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(42, groAmt)
+        Me.Label1.Size = New System.Drawing.Size(42, 13)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "InvNo :"
         '
         'Label2
         '
         Me.Label2.AutoSize = True
-        Me.Label2.Location = New System.Drawing.Point(114, BCT)
+        Me.Label2.Location = New System.Drawing.Point(114, 31)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(Slb, groAmt)
+        Me.Label2.Size = New System.Drawing.Size(36, 13)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Date :"
         '
         'Label3
         '
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(329, NetAmt)
+        Me.Label3.Location = New System.Drawing.Point(329, 29)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(61, groAmt)
+        Me.Label3.Size = New System.Drawing.Size(61, 13)
         Me.Label3.TabIndex = 6
         Me.Label3.Text = "Tax Type : "
         '
         'Label4
         '
         Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(224, taxInc)
+        Me.Label4.Location = New System.Drawing.Point(224, 30)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(TPer, groAmt)
+        Me.Label4.Size = New System.Drawing.Size(37, 13)
         Me.Label4.TabIndex = 4
         Me.Label4.Text = "MOP :"
         '
         'lblCustomer
         '
         Me.lblCustomer.AutoSize = True
-        Me.lblCustomer.Location = New System.Drawing.Point(560, taxInc)
+        Me.lblCustomer.Location = New System.Drawing.Point(560, 30)
         Me.lblCustomer.Name = "lblCustomer"
-        Me.lblCustomer.Size = New System.Drawing.Size(57, groAmt)
-        Me.lblCustomer.TabIndex = prt
+        Me.lblCustomer.Size = New System.Drawing.Size(57, 13)
+        Me.lblCustomer.TabIndex = 10
         Me.lblCustomer.Text = "Customer :"
         '
         'lblTaxAmt
         '
         Me.lblTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxAmt.Location = New System.Drawing.Point(SPer, 171)
+        Me.lblTaxAmt.Location = New System.Drawing.Point(22, 171)
         Me.lblTaxAmt.Name = "lblTaxAmt"
-        Me.lblTaxAmt.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblTaxAmt.TabIndex = DisPer
+        Me.lblTaxAmt.Size = New System.Drawing.Size(150, 25)
+        Me.lblTaxAmt.TabIndex = 14
         Me.lblTaxAmt.Text = "0.00"
         Me.lblTaxAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblQty
         '
         Me.lblQty.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblQty.Location = New System.Drawing.Point(SPer, CSPer)
+        Me.lblQty.Location = New System.Drawing.Point(22, 26)
         Me.lblQty.Name = "lblQty"
-        Me.lblQty.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblQty.TabIndex = CSPer
+        Me.lblQty.Size = New System.Drawing.Size(150, 25)
+        Me.lblQty.TabIndex = 26
         Me.lblQty.Text = "0.00"
         Me.lblQty.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblTaxableAmt
         '
         Me.lblTaxableAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxableAmt.Location = New System.Drawing.Point(SPer, 142)
+        Me.lblTaxableAmt.Location = New System.Drawing.Point(22, 142)
         Me.lblTaxableAmt.Name = "lblTaxableAmt"
-        Me.lblTaxableAmt.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblTaxableAmt.TabIndex = txbl
+        Me.lblTaxableAmt.Size = New System.Drawing.Size(150, 25)
+        Me.lblTaxableAmt.TabIndex = 18
         Me.lblTaxableAmt.Text = "0.00"
         Me.lblTaxableAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblNonTaxAmt
         '
         Me.lblNonTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNonTaxAmt.Location = New System.Drawing.Point(SPer, 113)
+        Me.lblNonTaxAmt.Location = New System.Drawing.Point(22, 113)
         Me.lblNonTaxAmt.Name = "lblNonTaxAmt"
-        Me.lblNonTaxAmt.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblNonTaxAmt.TabIndex = CPer
+        Me.lblNonTaxAmt.Size = New System.Drawing.Size(150, 25)
+        Me.lblNonTaxAmt.TabIndex = 20
         Me.lblNonTaxAmt.Text = "0.00"
         Me.lblNonTaxAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblItemDiscount
         '
         Me.lblItemDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblItemDiscount.Location = New System.Drawing.Point(SPer, 84)
+        Me.lblItemDiscount.Location = New System.Drawing.Point(22, 84)
         Me.lblItemDiscount.Name = "lblItemDiscount"
-        Me.lblItemDiscount.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblItemDiscount.TabIndex = SPer
+        Me.lblItemDiscount.Size = New System.Drawing.Size(150, 25)
+        Me.lblItemDiscount.TabIndex = 22
         Me.lblItemDiscount.Text = "0.00"
         Me.lblItemDiscount.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblGrossAmt
         '
         Me.lblGrossAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblGrossAmt.Location = New System.Drawing.Point(SPer, 84)
+        Me.lblGrossAmt.Location = New System.Drawing.Point(22, 84)
         Me.lblGrossAmt.Name = "lblGrossAmt"
-        Me.lblGrossAmt.Size = New System.Drawing.Size(120, IAmt)
-        Me.lblGrossAmt.TabIndex = IPer
+        Me.lblGrossAmt.Size = New System.Drawing.Size(120, 25)
+        Me.lblGrossAmt.TabIndex = 24
         Me.lblGrossAmt.Text = "0.00"
         Me.lblGrossAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'cboSalesMan
         '
         Me.cboSalesMan.FormattingEnabled = True
-        Me.cboSalesMan.Location = New System.Drawing.Point(prt, 555)
+        Me.cboSalesMan.Location = New System.Drawing.Point(10, 555)
         Me.cboSalesMan.Name = "cboSalesMan"
-        Me.cboSalesMan.Size = New System.Drawing.Size(131, CAmt)
-        Me.cboSalesMan.TabIndex = taxInc
+        Me.cboSalesMan.Size = New System.Drawing.Size(131, 21)
+        Me.cboSalesMan.TabIndex = 30
         '
         'txtNarration
         '
-        Me.txtNarration.Location = New System.Drawing.Point(prt, 593)
+        Me.txtNarration.Location = New System.Drawing.Point(10, 593)
         Me.txtNarration.MaxLength = 150
         Me.txtNarration.Name = "txtNarration"
-        Me.txtNarration.Size = New System.Drawing.Size(531, CPer)
+        Me.txtNarration.Size = New System.Drawing.Size(531, 20)
         Me.txtNarration.TabIndex = 38
         '
         'lblNarration
@@ -372,7 +372,7 @@ Partial Class frmPOS
         Me.lblNarration.AutoSize = True
         Me.lblNarration.Location = New System.Drawing.Point(243, 577)
         Me.lblNarration.Name = "lblNarration"
-        Me.lblNarration.Size = New System.Drawing.Size(80, groAmt)
+        Me.lblNarration.Size = New System.Drawing.Size(80, 13)
         Me.lblNarration.TabIndex = 39
         Me.lblNarration.Text = "<< Narration >>"
         '
@@ -381,8 +381,8 @@ Partial Class frmPOS
         Me.lblSalesMan.AutoSize = True
         Me.lblSalesMan.Location = New System.Drawing.Point(9, 539)
         Me.lblSalesMan.Name = "lblSalesMan"
-        Me.lblSalesMan.Size = New System.Drawing.Size(60, groAmt)
-        Me.lblSalesMan.TabIndex = NetAmt
+        Me.lblSalesMan.Size = New System.Drawing.Size(60, 13)
+        Me.lblSalesMan.TabIndex = 29
         Me.lblSalesMan.Text = "SalesMan :"
         '
         'txtDiscount
@@ -392,8 +392,8 @@ Partial Class frmPOS
         Me.txtDiscount.Location = New System.Drawing.Point(312, 337)
         Me.txtDiscount.MaxLength = 9
         Me.txtDiscount.Name = "txtDiscount"
-        Me.txtDiscount.Size = New System.Drawing.Size(96, SPer)
-        Me.txtDiscount.TabIndex = Exp
+        Me.txtDiscount.Size = New System.Drawing.Size(96, 22)
+        Me.txtDiscount.TabIndex = 35
         Me.txtDiscount.Text = "0.00"
         Me.txtDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -402,8 +402,8 @@ Partial Class frmPOS
         Me.lblDiscount.AutoSize = True
         Me.lblDiscount.Location = New System.Drawing.Point(205, 341)
         Me.lblDiscount.Name = "lblDiscount"
-        Me.lblDiscount.Size = New System.Drawing.Size(55, groAmt)
-        Me.lblDiscount.TabIndex = CCPer
+        Me.lblDiscount.Size = New System.Drawing.Size(55, 13)
+        Me.lblDiscount.TabIndex = 33
         Me.lblDiscount.Text = "Discount :"
         '
         'txtOtherExpense
@@ -413,8 +413,8 @@ Partial Class frmPOS
         Me.txtOtherExpense.Location = New System.Drawing.Point(264, 313)
         Me.txtOtherExpense.MaxLength = 9
         Me.txtOtherExpense.Name = "txtOtherExpense"
-        Me.txtOtherExpense.Size = New System.Drawing.Size(144, SPer)
-        Me.txtOtherExpense.TabIndex = HSN
+        Me.txtOtherExpense.Size = New System.Drawing.Size(144, 22)
+        Me.txtOtherExpense.TabIndex = 32
         Me.txtOtherExpense.Text = "0.00"
         Me.txtOtherExpense.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -423,44 +423,44 @@ Partial Class frmPOS
         Me.lblOtherExpense.AutoSize = True
         Me.lblOtherExpense.Location = New System.Drawing.Point(177, 317)
         Me.lblOtherExpense.Name = "lblOtherExpense"
-        Me.lblOtherExpense.Size = New System.Drawing.Size(83, groAmt)
-        Me.lblOtherExpense.TabIndex = BCT
+        Me.lblOtherExpense.Size = New System.Drawing.Size(83, 13)
+        Me.lblOtherExpense.TabIndex = 31
         Me.lblOtherExpense.Text = "Other Expense :"
         '
         'lblFree1
         '
         Me.lblFree1.AutoSize = True
-        Me.lblFree1.Location = New System.Drawing.Point(CSPer, 61)
+        Me.lblFree1.Location = New System.Drawing.Point(26, 61)
         Me.lblFree1.Name = "lblFree1"
-        Me.lblFree1.Size = New System.Drawing.Size(CCAmt, groAmt)
-        Me.lblFree1.TabIndex = DisAmt
+        Me.lblFree1.Size = New System.Drawing.Size(34, 13)
+        Me.lblFree1.TabIndex = 15
         Me.lblFree1.Text = "Free :"
         '
         'lblNonTaxAmt1
         '
         Me.lblNonTaxAmt1.AutoSize = True
-        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(CSPer, 119)
+        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(26, 119)
         Me.lblNonTaxAmt1.Name = "lblNonTaxAmt1"
-        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(74, groAmt)
-        Me.lblNonTaxAmt1.TabIndex = Ntxbl
+        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(74, 13)
+        Me.lblNonTaxAmt1.TabIndex = 19
         Me.lblNonTaxAmt1.Text = "Non Taxable :"
         '
         'lblTaxableAmt1
         '
         Me.lblTaxableAmt1.AutoSize = True
-        Me.lblTaxableAmt1.Location = New System.Drawing.Point(CSPer, 148)
+        Me.lblTaxableAmt1.Location = New System.Drawing.Point(26, 148)
         Me.lblTaxableAmt1.Name = "lblTaxableAmt1"
-        Me.lblTaxableAmt1.Size = New System.Drawing.Size(51, groAmt)
-        Me.lblTaxableAmt1.TabIndex = Amt
+        Me.lblTaxableAmt1.Size = New System.Drawing.Size(51, 13)
+        Me.lblTaxableAmt1.TabIndex = 17
         Me.lblTaxableAmt1.Text = "Taxable :"
         '
         'lblItemDiscount1
         '
         Me.lblItemDiscount1.AutoSize = True
-        Me.lblItemDiscount1.Location = New System.Drawing.Point(CSPer, 90)
+        Me.lblItemDiscount1.Location = New System.Drawing.Point(26, 90)
         Me.lblItemDiscount1.Name = "lblItemDiscount1"
-        Me.lblItemDiscount1.Size = New System.Drawing.Size(78, groAmt)
-        Me.lblItemDiscount1.TabIndex = CAmt
+        Me.lblItemDiscount1.Size = New System.Drawing.Size(78, 13)
+        Me.lblItemDiscount1.TabIndex = 21
         Me.lblItemDiscount1.Text = "Item Discount :"
         '
         'lblGrossAmt1
@@ -468,45 +468,45 @@ Partial Class frmPOS
         Me.lblGrossAmt1.AutoSize = True
         Me.lblGrossAmt1.Location = New System.Drawing.Point(45, 90)
         Me.lblGrossAmt1.Name = "lblGrossAmt1"
-        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, groAmt)
-        Me.lblGrossAmt1.TabIndex = SAmt
+        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, 13)
+        Me.lblGrossAmt1.TabIndex = 23
         Me.lblGrossAmt1.Text = "Gross Amount"
         '
         'lblTaxAmt1
         '
         Me.lblTaxAmt1.AutoSize = True
-        Me.lblTaxAmt1.Location = New System.Drawing.Point(CSPer, 177)
+        Me.lblTaxAmt1.Location = New System.Drawing.Point(26, 177)
         Me.lblTaxAmt1.Name = "lblTaxAmt1"
-        Me.lblTaxAmt1.Size = New System.Drawing.Size(70, groAmt)
-        Me.lblTaxAmt1.TabIndex = groAmt
+        Me.lblTaxAmt1.Size = New System.Drawing.Size(70, 13)
+        Me.lblTaxAmt1.TabIndex = 13
         Me.lblTaxAmt1.Text = "Tax Amount :"
         '
         'lblQty1
         '
         Me.lblQty1.AutoSize = True
-        Me.lblQty1.Location = New System.Drawing.Point(CSPer, HSN)
+        Me.lblQty1.Location = New System.Drawing.Point(26, 32)
         Me.lblQty1.Name = "lblQty1"
-        Me.lblQty1.Size = New System.Drawing.Size(52, groAmt)
-        Me.lblQty1.TabIndex = IAmt
+        Me.lblQty1.Size = New System.Drawing.Size(52, 13)
+        Me.lblQty1.TabIndex = 25
         Me.lblQty1.Text = "Quantity :"
         '
         'lblNetAmt
         '
         Me.lblNetAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNetAmt.Location = New System.Drawing.Point(SPer, 200)
+        Me.lblNetAmt.Location = New System.Drawing.Point(22, 200)
         Me.lblNetAmt.Name = "lblNetAmt"
-        Me.lblNetAmt.Size = New System.Drawing.Size(150, IAmt)
-        Me.lblNetAmt.TabIndex = TaxAmt
+        Me.lblNetAmt.Size = New System.Drawing.Size(150, 25)
+        Me.lblNetAmt.TabIndex = 28
         Me.lblNetAmt.Text = "0.00"
         Me.lblNetAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'lblNetAmt1
         '
         Me.lblNetAmt1.AutoSize = True
-        Me.lblNetAmt1.Location = New System.Drawing.Point(CSPer, 206)
+        Me.lblNetAmt1.Location = New System.Drawing.Point(26, 206)
         Me.lblNetAmt1.Name = "lblNetAmt1"
-        Me.lblNetAmt1.Size = New System.Drawing.Size(69, groAmt)
-        Me.lblNetAmt1.TabIndex = CSAmt
+        Me.lblNetAmt1.Size = New System.Drawing.Size(69, 13)
+        Me.lblNetAmt1.TabIndex = 27
         Me.lblNetAmt1.Text = "Net Amount :"
         '
         'txtRoundOff
@@ -516,8 +516,8 @@ Partial Class frmPOS
         Me.txtRoundOff.Location = New System.Drawing.Point(264, 361)
         Me.txtRoundOff.MaxLength = 9
         Me.txtRoundOff.Name = "txtRoundOff"
-        Me.txtRoundOff.Size = New System.Drawing.Size(144, SPer)
-        Me.txtRoundOff.TabIndex = TPer
+        Me.txtRoundOff.Size = New System.Drawing.Size(144, 22)
+        Me.txtRoundOff.TabIndex = 37
         Me.txtRoundOff.Text = "0.00"
         Me.txtRoundOff.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -526,8 +526,8 @@ Partial Class frmPOS
         Me.lblRoundOff.AutoSize = True
         Me.lblRoundOff.Location = New System.Drawing.Point(198, 366)
         Me.lblRoundOff.Name = "lblRoundOff"
-        Me.lblRoundOff.Size = New System.Drawing.Size(62, groAmt)
-        Me.lblRoundOff.TabIndex = Slb
+        Me.lblRoundOff.Size = New System.Drawing.Size(62, 13)
+        Me.lblRoundOff.TabIndex = 36
         Me.lblRoundOff.Text = "Round Off :"
         '
         'txtDisPer
@@ -537,8 +537,8 @@ Partial Class frmPOS
         Me.txtDisPer.Location = New System.Drawing.Point(264, 337)
         Me.txtDisPer.MaxLength = 5
         Me.txtDisPer.Name = "txtDisPer"
-        Me.txtDisPer.Size = New System.Drawing.Size(47, SPer)
-        Me.txtDisPer.TabIndex = CCAmt
+        Me.txtDisPer.Size = New System.Drawing.Size(47, 22)
+        Me.txtDisPer.TabIndex = 34
         Me.txtDisPer.Text = "0.00"
         Me.txtDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -558,7 +558,7 @@ Partial Class frmPOS
         Me.lblTotal.ForeColor = System.Drawing.Color.White
         Me.lblTotal.Location = New System.Drawing.Point(160, 487)
         Me.lblTotal.Name = "lblTotal"
-        Me.lblTotal.Size = New System.Drawing.Size(260, BCT)
+        Me.lblTotal.Size = New System.Drawing.Size(260, 31)
         Me.lblTotal.TabIndex = 96
         Me.lblTotal.Text = "0.00"
         Me.lblTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -568,8 +568,8 @@ Partial Class frmPOS
         '
         Me.txtParty.Location = New System.Drawing.Point(563, 46)
         Me.txtParty.Name = "txtParty"
-        Me.txtParty.Size = New System.Drawing.Size(297, CPer)
-        Me.txtParty.TabIndex = CRat
+        Me.txtParty.Size = New System.Drawing.Size(297, 20)
+        Me.txtParty.TabIndex = 11
         Me.ToolTip.SetToolTip(Me.txtParty, "NEW [F3], EDIT [F4], SEARCH [F7] PARTY")
         '
         'ToolStrip
@@ -577,7 +577,7 @@ Partial Class frmPOS
         Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripButton, Me.SaveToolStripButton, Me.ToolStripSeparator1, Me.PrintToolStripButton, Me.PrintPreviewToolStripButton, Me.ToolStripSeparator2, Me.CancelToolStripButton, Me.ToolStripSeparator3, Me.HelpToolStripButton})
         Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip.Name = "ToolStrip"
-        Me.ToolStrip.Size = New System.Drawing.Size(1002, IAmt)
+        Me.ToolStrip.Size = New System.Drawing.Size(1002, 25)
         Me.ToolStrip.TabIndex = 40
         Me.ToolStrip.Text = "ToolStrip"
         '
@@ -587,7 +587,7 @@ Partial Class frmPOS
         Me.NewToolStripButton.Image = CType(resources.GetObject("NewToolStripButton.Image"), System.Drawing.Image)
         Me.NewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.NewToolStripButton.Name = "NewToolStripButton"
-        Me.NewToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.NewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.NewToolStripButton.Text = "New"
         '
         'SaveToolStripButton
@@ -596,14 +596,14 @@ Partial Class frmPOS
         Me.SaveToolStripButton.Image = CType(resources.GetObject("SaveToolStripButton.Image"), System.Drawing.Image)
         Me.SaveToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.SaveToolStripButton.Name = "SaveToolStripButton"
-        Me.SaveToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.SaveToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.SaveToolStripButton.Text = "Save"
         Me.SaveToolStripButton.ToolTipText = "Save [F2]"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
-        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, IAmt)
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, 25)
         '
         'PrintToolStripButton
         '
@@ -611,7 +611,7 @@ Partial Class frmPOS
         Me.PrintToolStripButton.Image = CType(resources.GetObject("PrintToolStripButton.Image"), System.Drawing.Image)
         Me.PrintToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintToolStripButton.Name = "PrintToolStripButton"
-        Me.PrintToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.PrintToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintToolStripButton.Text = "Print"
         '
         'PrintPreviewToolStripButton
@@ -620,13 +620,13 @@ Partial Class frmPOS
         Me.PrintPreviewToolStripButton.Image = CType(resources.GetObject("PrintPreviewToolStripButton.Image"), System.Drawing.Image)
         Me.PrintPreviewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
-        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintPreviewToolStripButton.Text = "Print Preview"
         '
         'ToolStripSeparator2
         '
         Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
-        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, IAmt)
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, 25)
         '
         'CancelToolStripButton
         '
@@ -634,13 +634,13 @@ Partial Class frmPOS
         Me.CancelToolStripButton.Image = My.Resources.Resources.Cancel
         Me.CancelToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.CancelToolStripButton.Name = "CancelToolStripButton"
-        Me.CancelToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.CancelToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.CancelToolStripButton.Text = "ToolStripButton1"
         '
         'ToolStripSeparator3
         '
         Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
-        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, IAmt)
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, 25)
         '
         'HelpToolStripButton
         '
@@ -648,7 +648,7 @@ Partial Class frmPOS
         Me.HelpToolStripButton.Image = CType(resources.GetObject("HelpToolStripButton.Image"), System.Drawing.Image)
         Me.HelpToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.HelpToolStripButton.Name = "HelpToolStripButton"
-        Me.HelpToolStripButton.Size = New System.Drawing.Size(SAmt, SPer)
+        Me.HelpToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.HelpToolStripButton.Text = "Help"
         '
         'chkAutoPrint
@@ -658,7 +658,7 @@ Partial Class frmPOS
         Me.chkAutoPrint.CheckState = System.Windows.Forms.CheckState.Checked
         Me.chkAutoPrint.Location = New System.Drawing.Point(100, 39)
         Me.chkAutoPrint.Name = "chkAutoPrint"
-        Me.chkAutoPrint.Size = New System.Drawing.Size(72, Amt)
+        Me.chkAutoPrint.Size = New System.Drawing.Size(72, 17)
         Me.chkAutoPrint.TabIndex = 2
         Me.chkAutoPrint.Text = "Auto Print"
         Me.chkAutoPrint.UseVisualStyleBackColor = True
@@ -668,7 +668,7 @@ Partial Class frmPOS
         Me.chkPrintPreview.AutoSize = True
         Me.chkPrintPreview.Location = New System.Drawing.Point(100, 16)
         Me.chkPrintPreview.Name = "chkPrintPreview"
-        Me.chkPrintPreview.Size = New System.Drawing.Size(88, Amt)
+        Me.chkPrintPreview.Size = New System.Drawing.Size(88, 17)
         Me.chkPrintPreview.TabIndex = 1
         Me.chkPrintPreview.Text = "Print Preview"
         Me.chkPrintPreview.UseVisualStyleBackColor = True
@@ -683,7 +683,7 @@ Partial Class frmPOS
         Me.GroupBox1.Controls.Add(Me.cboPrintScheme)
         Me.GroupBox1.Controls.Add(Me.chkPrintPreview)
         Me.GroupBox1.Controls.Add(Me.btnPrintDesign)
-        Me.GroupBox1.Location = New System.Drawing.Point(Amt, TaxAmt)
+        Me.GroupBox1.Location = New System.Drawing.Point(17, 28)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Size = New System.Drawing.Size(278, 165)
         Me.GroupBox1.TabIndex = 41
@@ -695,8 +695,8 @@ Partial Class frmPOS
         Me.Label13.AutoSize = True
         Me.Label13.Location = New System.Drawing.Point(135, 134)
         Me.Label13.Name = "Label13"
-        Me.Label13.Size = New System.Drawing.Size(TPer, groAmt)
-        Me.Label13.TabIndex = CCAmt
+        Me.Label13.Size = New System.Drawing.Size(37, 13)
+        Me.Label13.TabIndex = 34
         Me.Label13.Text = "Copy :"
         '
         'cboCopy
@@ -706,16 +706,16 @@ Partial Class frmPOS
         Me.cboCopy.Items.AddRange(New Object() {"1", "2", "3", "4", "5"})
         Me.cboCopy.Location = New System.Drawing.Point(176, 130)
         Me.cboCopy.Name = "cboCopy"
-        Me.cboCopy.Size = New System.Drawing.Size(70, CAmt)
-        Me.cboCopy.TabIndex = CCPer
+        Me.cboCopy.Size = New System.Drawing.Size(70, 21)
+        Me.cboCopy.TabIndex = 33
         '
         'lblPrinter
         '
         Me.lblPrinter.AutoSize = True
         Me.lblPrinter.Location = New System.Drawing.Point(49, 104)
         Me.lblPrinter.Name = "lblPrinter"
-        Me.lblPrinter.Size = New System.Drawing.Size(43, groAmt)
-        Me.lblPrinter.TabIndex = taxInc
+        Me.lblPrinter.Size = New System.Drawing.Size(43, 13)
+        Me.lblPrinter.TabIndex = 30
         Me.lblPrinter.Text = "Printer :"
         '
         'cboPrinter
@@ -723,7 +723,7 @@ Partial Class frmPOS
         Me.cboPrinter.FormattingEnabled = True
         Me.cboPrinter.Location = New System.Drawing.Point(100, 100)
         Me.cboPrinter.Name = "cboPrinter"
-        Me.cboPrinter.Size = New System.Drawing.Size(146, CAmt)
+        Me.cboPrinter.Size = New System.Drawing.Size(146, 21)
         Me.cboPrinter.TabIndex = 2
         '
         'cboPrintScheme
@@ -733,14 +733,14 @@ Partial Class frmPOS
         Me.cboPrintScheme.Items.AddRange(New Object() {"Thermal Print", "STANDARD", "WHOLESALE"})
         Me.cboPrintScheme.Location = New System.Drawing.Point(100, 67)
         Me.cboPrintScheme.Name = "cboPrintScheme"
-        Me.cboPrintScheme.Size = New System.Drawing.Size(146, CAmt)
+        Me.cboPrintScheme.Size = New System.Drawing.Size(146, 21)
         Me.cboPrintScheme.TabIndex = 1
         '
         'btnPrintDesign
         '
-        Me.btnPrintDesign.Location = New System.Drawing.Point(groAmt, 67)
+        Me.btnPrintDesign.Location = New System.Drawing.Point(13, 67)
         Me.btnPrintDesign.Name = "btnPrintDesign"
-        Me.btnPrintDesign.Size = New System.Drawing.Size(81, SAmt)
+        Me.btnPrintDesign.Size = New System.Drawing.Size(81, 23)
         Me.btnPrintDesign.TabIndex = 0
         Me.btnPrintDesign.Text = "Print Design"
         Me.btnPrintDesign.UseVisualStyleBackColor = True
@@ -748,9 +748,9 @@ Partial Class frmPOS
         'lblFree
         '
         Me.lblFree.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFree.Location = New System.Drawing.Point(SPer, 55)
+        Me.lblFree.Location = New System.Drawing.Point(22, 55)
         Me.lblFree.Name = "lblFree"
-        Me.lblFree.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblFree.Size = New System.Drawing.Size(150, 25)
         Me.lblFree.TabIndex = 16
         Me.lblFree.Text = "0.00"
         Me.lblFree.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -758,9 +758,9 @@ Partial Class frmPOS
         'lblAmount
         '
         Me.lblAmount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblAmount.Location = New System.Drawing.Point(SPer, 113)
+        Me.lblAmount.Location = New System.Drawing.Point(22, 113)
         Me.lblAmount.Name = "lblAmount"
-        Me.lblAmount.Size = New System.Drawing.Size(120, IAmt)
+        Me.lblAmount.Size = New System.Drawing.Size(120, 25)
         Me.lblAmount.TabIndex = 43
         Me.lblAmount.Text = "0.00"
         Me.lblAmount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -770,7 +770,7 @@ Partial Class frmPOS
         Me.lblAmount1.AutoSize = True
         Me.lblAmount1.Location = New System.Drawing.Point(60, 118)
         Me.lblAmount1.Name = "lblAmount1"
-        Me.lblAmount1.Size = New System.Drawing.Size(43, groAmt)
+        Me.lblAmount1.Size = New System.Drawing.Size(43, 13)
         Me.lblAmount1.TabIndex = 44
         Me.lblAmount1.Text = "Amount"
         '
@@ -780,9 +780,9 @@ Partial Class frmPOS
         Me.lblSOH.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblSOH.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblSOH.ForeColor = System.Drawing.Color.White
-        Me.lblSOH.Location = New System.Drawing.Point(SPer, 229)
+        Me.lblSOH.Location = New System.Drawing.Point(22, 229)
         Me.lblSOH.Name = "lblSOH"
-        Me.lblSOH.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblSOH.Size = New System.Drawing.Size(150, 25)
         Me.lblSOH.TabIndex = 83
         Me.lblSOH.Text = "0.00"
         Me.lblSOH.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -793,9 +793,9 @@ Partial Class frmPOS
         Me.lblSOH1.BackColor = System.Drawing.Color.Black
         Me.lblSOH1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblSOH1.ForeColor = System.Drawing.Color.White
-        Me.lblSOH1.Location = New System.Drawing.Point(CSPer, 235)
+        Me.lblSOH1.Location = New System.Drawing.Point(26, 235)
         Me.lblSOH1.Name = "lblSOH1"
-        Me.lblSOH1.Size = New System.Drawing.Size(41, DisPer)
+        Me.lblSOH1.Size = New System.Drawing.Size(41, 14)
         Me.lblSOH1.TabIndex = 84
         Me.lblSOH1.Text = "SOH :"
         '
@@ -804,7 +804,7 @@ Partial Class frmPOS
         Me.txtEVchID.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.txtEVchID.Location = New System.Drawing.Point(209, 5)
         Me.txtEVchID.Name = "txtEVchID"
-        Me.txtEVchID.Size = New System.Drawing.Size(50, CPer)
+        Me.txtEVchID.Size = New System.Drawing.Size(50, 20)
         Me.txtEVchID.TabIndex = 86
         '
         'btnNext
@@ -816,7 +816,7 @@ Partial Class frmPOS
         Me.btnNext.ForeColor = System.Drawing.Color.DimGray
         Me.btnNext.Location = New System.Drawing.Point(259, 3)
         Me.btnNext.Name = "btnNext"
-        Me.btnNext.Size = New System.Drawing.Size(taxInc, CPer)
+        Me.btnNext.Size = New System.Drawing.Size(30, 20)
         Me.btnNext.TabIndex = 87
         Me.btnNext.TabStop = False
         Me.btnNext.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -831,7 +831,7 @@ Partial Class frmPOS
         Me.btnPrev.ForeColor = System.Drawing.Color.DimGray
         Me.btnPrev.Location = New System.Drawing.Point(177, 3)
         Me.btnPrev.Name = "btnPrev"
-        Me.btnPrev.Size = New System.Drawing.Size(taxInc, CPer)
+        Me.btnPrev.Size = New System.Drawing.Size(30, 20)
         Me.btnPrev.TabIndex = 88
         Me.btnPrev.TabStop = False
         Me.btnPrev.TextAlign = System.Drawing.ContentAlignment.TopLeft
@@ -841,7 +841,7 @@ Partial Class frmPOS
         '
         Me.txt.Location = New System.Drawing.Point(208, 3)
         Me.txt.Name = "txt"
-        Me.txt.Size = New System.Drawing.Size(50, CPer)
+        Me.txt.Size = New System.Drawing.Size(50, 20)
         Me.txt.TabIndex = 89
         Me.txt.TabStop = False
         Me.txt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -860,7 +860,7 @@ Partial Class frmPOS
         'tabMenu
         '
         Me.tabMenu.Controls.Add(Me.flpItem)
-        Me.tabMenu.Location = New System.Drawing.Point(4, SPer)
+        Me.tabMenu.Location = New System.Drawing.Point(4, 22)
         Me.tabMenu.Name = "tabMenu"
         Me.tabMenu.Padding = New System.Windows.Forms.Padding(3)
         Me.tabMenu.Size = New System.Drawing.Size(426, 402)
@@ -918,7 +918,7 @@ Partial Class frmPOS
         Me.tabGeneral.Controls.Add(Me.lblGrossAmt1)
         Me.tabGeneral.Controls.Add(Me.Label11)
         Me.tabGeneral.Controls.Add(Me.lblCessAmt)
-        Me.tabGeneral.Location = New System.Drawing.Point(4, SPer)
+        Me.tabGeneral.Location = New System.Drawing.Point(4, 22)
         Me.tabGeneral.Name = "tabGeneral"
         Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
         Me.tabGeneral.Size = New System.Drawing.Size(426, 402)
@@ -933,7 +933,7 @@ Partial Class frmPOS
         Me.txtInvDiscount.Location = New System.Drawing.Point(312, 337)
         Me.txtInvDiscount.MaxLength = 9
         Me.txtInvDiscount.Name = "txtInvDiscount"
-        Me.txtInvDiscount.Size = New System.Drawing.Size(96, SPer)
+        Me.txtInvDiscount.Size = New System.Drawing.Size(96, 22)
         Me.txtInvDiscount.TabIndex = 109
         Me.txtInvDiscount.Text = "0.00"
         Me.txtInvDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -946,7 +946,7 @@ Partial Class frmPOS
         Me.txtInvDisPer.Location = New System.Drawing.Point(264, 337)
         Me.txtInvDisPer.MaxLength = 5
         Me.txtInvDisPer.Name = "txtInvDisPer"
-        Me.txtInvDisPer.Size = New System.Drawing.Size(47, SPer)
+        Me.txtInvDisPer.Size = New System.Drawing.Size(47, 22)
         Me.txtInvDisPer.TabIndex = 108
         Me.txtInvDisPer.Text = "0.00"
         Me.txtInvDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -955,36 +955,36 @@ Partial Class frmPOS
         'Label10
         '
         Me.Label10.AutoSize = True
-        Me.Label10.Location = New System.Drawing.Point(CSPer, 336)
+        Me.Label10.Location = New System.Drawing.Point(26, 336)
         Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(77, groAmt)
+        Me.Label10.Size = New System.Drawing.Size(77, 13)
         Me.Label10.TabIndex = 103
         Me.Label10.Text = "IGST Amount :"
         '
         'Label8
         '
         Me.Label8.AutoSize = True
-        Me.Label8.Location = New System.Drawing.Point(CSPer, 278)
+        Me.Label8.Location = New System.Drawing.Point(26, 278)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(81, groAmt)
+        Me.Label8.Size = New System.Drawing.Size(81, 13)
         Me.Label8.TabIndex = 100
         Me.Label8.Text = "SGST Amount :"
         '
         'Label5
         '
         Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(CSPer, 307)
+        Me.Label5.Location = New System.Drawing.Point(26, 307)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(81, groAmt)
+        Me.Label5.Size = New System.Drawing.Size(81, 13)
         Me.Label5.TabIndex = 98
         Me.Label5.Text = "CGST Amount :"
         '
         'lblCGSTAmt
         '
         Me.lblCGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCGSTAmt.Location = New System.Drawing.Point(SPer, 301)
+        Me.lblCGSTAmt.Location = New System.Drawing.Point(22, 301)
         Me.lblCGSTAmt.Name = "lblCGSTAmt"
-        Me.lblCGSTAmt.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblCGSTAmt.Size = New System.Drawing.Size(150, 25)
         Me.lblCGSTAmt.TabIndex = 99
         Me.lblCGSTAmt.Text = "0.00"
         Me.lblCGSTAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -992,9 +992,9 @@ Partial Class frmPOS
         'lblSGSTAmt
         '
         Me.lblSGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblSGSTAmt.Location = New System.Drawing.Point(SPer, 272)
+        Me.lblSGSTAmt.Location = New System.Drawing.Point(22, 272)
         Me.lblSGSTAmt.Name = "lblSGSTAmt"
-        Me.lblSGSTAmt.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblSGSTAmt.Size = New System.Drawing.Size(150, 25)
         Me.lblSGSTAmt.TabIndex = 101
         Me.lblSGSTAmt.Text = "0.00"
         Me.lblSGSTAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -1002,9 +1002,9 @@ Partial Class frmPOS
         'lblIGSTAmt
         '
         Me.lblIGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblIGSTAmt.Location = New System.Drawing.Point(SPer, 330)
+        Me.lblIGSTAmt.Location = New System.Drawing.Point(22, 330)
         Me.lblIGSTAmt.Name = "lblIGSTAmt"
-        Me.lblIGSTAmt.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblIGSTAmt.Size = New System.Drawing.Size(150, 25)
         Me.lblIGSTAmt.TabIndex = 102
         Me.lblIGSTAmt.Text = "0.00"
         Me.lblIGSTAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -1028,7 +1028,7 @@ Partial Class frmPOS
         Me.plNumKb.Controls.Add(Me.btn2)
         Me.plNumKb.Controls.Add(Me.btn1)
         Me.plNumKb.Enabled = False
-        Me.plNumKb.Location = New System.Drawing.Point(197, TaxAmt)
+        Me.plNumKb.Location = New System.Drawing.Point(197, 28)
         Me.plNumKb.Name = "plNumKb"
         Me.plNumKb.Size = New System.Drawing.Size(211, 228)
         Me.plNumKb.TabIndex = 86
@@ -1038,8 +1038,8 @@ Partial Class frmPOS
         Me.btnCClose.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnCClose.Location = New System.Drawing.Point(138, 187)
         Me.btnCClose.Name = "btnCClose"
-        Me.btnCClose.Size = New System.Drawing.Size(63, taxInc)
-        Me.btnCClose.TabIndex = NetAmt
+        Me.btnCClose.Size = New System.Drawing.Size(63, 30)
+        Me.btnCClose.TabIndex = 29
         Me.btnCClose.Text = "Close"
         Me.btnCClose.UseVisualStyleBackColor = True
         '
@@ -1048,8 +1048,8 @@ Partial Class frmPOS
         Me.btnClear.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnClear.Location = New System.Drawing.Point(6, 153)
         Me.btnClear.Name = "btnClear"
-        Me.btnClear.Size = New System.Drawing.Size(63, taxInc)
-        Me.btnClear.TabIndex = TaxAmt
+        Me.btnClear.Size = New System.Drawing.Size(63, 30)
+        Me.btnClear.TabIndex = 28
         Me.btnClear.Text = "Clear"
         Me.btnClear.UseVisualStyleBackColor = True
         '
@@ -1058,8 +1058,8 @@ Partial Class frmPOS
         Me.btnEnter.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btnEnter.Location = New System.Drawing.Point(6, 187)
         Me.btnEnter.Name = "btnEnter"
-        Me.btnEnter.Size = New System.Drawing.Size(129, taxInc)
-        Me.btnEnter.TabIndex = CSAmt
+        Me.btnEnter.Size = New System.Drawing.Size(129, 30)
+        Me.btnEnter.TabIndex = 27
         Me.btnEnter.Text = "Enter"
         Me.btnEnter.UseVisualStyleBackColor = True
         '
@@ -1067,11 +1067,11 @@ Partial Class frmPOS
         '
         Me.txtCal.BackColor = System.Drawing.Color.White
         Me.txtCal.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.txtCal.Location = New System.Drawing.Point(6, CPer)
+        Me.txtCal.Location = New System.Drawing.Point(6, 20)
         Me.txtCal.Name = "txtCal"
         Me.txtCal.ReadOnly = True
-        Me.txtCal.Size = New System.Drawing.Size(195, CPer)
-        Me.txtCal.TabIndex = CSPer
+        Me.txtCal.Size = New System.Drawing.Size(195, 20)
+        Me.txtCal.TabIndex = 26
         Me.txtCal.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'btndot
@@ -1079,8 +1079,8 @@ Partial Class frmPOS
         Me.btndot.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btndot.Location = New System.Drawing.Point(138, 153)
         Me.btndot.Name = "btndot"
-        Me.btndot.Size = New System.Drawing.Size(63, taxInc)
-        Me.btndot.TabIndex = IAmt
+        Me.btndot.Size = New System.Drawing.Size(63, 30)
+        Me.btndot.TabIndex = 25
         Me.btndot.Text = "."
         Me.btndot.UseVisualStyleBackColor = True
         '
@@ -1089,8 +1089,8 @@ Partial Class frmPOS
         Me.btn0.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn0.Location = New System.Drawing.Point(72, 153)
         Me.btn0.Name = "btn0"
-        Me.btn0.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn0.TabIndex = IPer
+        Me.btn0.Size = New System.Drawing.Size(63, 30)
+        Me.btn0.TabIndex = 24
         Me.btn0.Text = "0"
         Me.btn0.UseVisualStyleBackColor = True
         '
@@ -1099,8 +1099,8 @@ Partial Class frmPOS
         Me.btn9.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn9.Location = New System.Drawing.Point(138, 120)
         Me.btn9.Name = "btn9"
-        Me.btn9.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn9.TabIndex = SAmt
+        Me.btn9.Size = New System.Drawing.Size(63, 30)
+        Me.btn9.TabIndex = 23
         Me.btn9.Text = "9"
         Me.btn9.UseVisualStyleBackColor = True
         '
@@ -1109,8 +1109,8 @@ Partial Class frmPOS
         Me.btn8.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn8.Location = New System.Drawing.Point(72, 120)
         Me.btn8.Name = "btn8"
-        Me.btn8.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn8.TabIndex = SPer
+        Me.btn8.Size = New System.Drawing.Size(63, 30)
+        Me.btn8.TabIndex = 22
         Me.btn8.Text = "8"
         Me.btn8.UseVisualStyleBackColor = True
         '
@@ -1119,8 +1119,8 @@ Partial Class frmPOS
         Me.btn7.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn7.Location = New System.Drawing.Point(6, 120)
         Me.btn7.Name = "btn7"
-        Me.btn7.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn7.TabIndex = CAmt
+        Me.btn7.Size = New System.Drawing.Size(63, 30)
+        Me.btn7.TabIndex = 21
         Me.btn7.Text = "7"
         Me.btn7.UseVisualStyleBackColor = True
         '
@@ -1129,8 +1129,8 @@ Partial Class frmPOS
         Me.btn6.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn6.Location = New System.Drawing.Point(138, 87)
         Me.btn6.Name = "btn6"
-        Me.btn6.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn6.TabIndex = CPer
+        Me.btn6.Size = New System.Drawing.Size(63, 30)
+        Me.btn6.TabIndex = 20
         Me.btn6.Text = "6"
         Me.btn6.UseVisualStyleBackColor = True
         '
@@ -1139,8 +1139,8 @@ Partial Class frmPOS
         Me.btn5.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn5.Location = New System.Drawing.Point(72, 87)
         Me.btn5.Name = "btn5"
-        Me.btn5.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn5.TabIndex = Ntxbl
+        Me.btn5.Size = New System.Drawing.Size(63, 30)
+        Me.btn5.TabIndex = 19
         Me.btn5.Text = "5"
         Me.btn5.UseVisualStyleBackColor = True
         '
@@ -1149,8 +1149,8 @@ Partial Class frmPOS
         Me.btn4.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn4.Location = New System.Drawing.Point(6, 87)
         Me.btn4.Name = "btn4"
-        Me.btn4.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn4.TabIndex = txbl
+        Me.btn4.Size = New System.Drawing.Size(63, 30)
+        Me.btn4.TabIndex = 18
         Me.btn4.Text = "4"
         Me.btn4.UseVisualStyleBackColor = True
         '
@@ -1159,8 +1159,8 @@ Partial Class frmPOS
         Me.btn3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn3.Location = New System.Drawing.Point(138, 54)
         Me.btn3.Name = "btn3"
-        Me.btn3.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn3.TabIndex = Amt
+        Me.btn3.Size = New System.Drawing.Size(63, 30)
+        Me.btn3.TabIndex = 17
         Me.btn3.Text = "3"
         Me.btn3.UseVisualStyleBackColor = True
         '
@@ -1169,7 +1169,7 @@ Partial Class frmPOS
         Me.btn2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn2.Location = New System.Drawing.Point(72, 54)
         Me.btn2.Name = "btn2"
-        Me.btn2.Size = New System.Drawing.Size(63, taxInc)
+        Me.btn2.Size = New System.Drawing.Size(63, 30)
         Me.btn2.TabIndex = 16
         Me.btn2.Text = "2"
         Me.btn2.UseVisualStyleBackColor = True
@@ -1179,26 +1179,26 @@ Partial Class frmPOS
         Me.btn1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.btn1.Location = New System.Drawing.Point(6, 54)
         Me.btn1.Name = "btn1"
-        Me.btn1.Size = New System.Drawing.Size(63, taxInc)
-        Me.btn1.TabIndex = DisAmt
+        Me.btn1.Size = New System.Drawing.Size(63, 30)
+        Me.btn1.TabIndex = 15
         Me.btn1.Text = "1"
         Me.btn1.UseVisualStyleBackColor = True
         '
         'Label11
         '
         Me.Label11.AutoSize = True
-        Me.Label11.Location = New System.Drawing.Point(CSPer, 366)
+        Me.Label11.Location = New System.Drawing.Point(26, 366)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(75, groAmt)
+        Me.Label11.Size = New System.Drawing.Size(75, 13)
         Me.Label11.TabIndex = 105
         Me.Label11.Text = "Cess Amount :"
         '
         'lblCessAmt
         '
         Me.lblCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCessAmt.Location = New System.Drawing.Point(SPer, 360)
+        Me.lblCessAmt.Location = New System.Drawing.Point(22, 360)
         Me.lblCessAmt.Name = "lblCessAmt"
-        Me.lblCessAmt.Size = New System.Drawing.Size(150, IAmt)
+        Me.lblCessAmt.Size = New System.Drawing.Size(150, 25)
         Me.lblCessAmt.TabIndex = 104
         Me.lblCessAmt.Text = "0.00"
         Me.lblCessAmt.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -1220,7 +1220,7 @@ Partial Class frmPOS
         Me.tabSettings.Controls.Add(Me.lblCardAmount)
         Me.tabSettings.Controls.Add(Me.lblBankLedger)
         Me.tabSettings.Controls.Add(Me.GroupBox1)
-        Me.tabSettings.Location = New System.Drawing.Point(4, SPer)
+        Me.tabSettings.Location = New System.Drawing.Point(4, 22)
         Me.tabSettings.Name = "tabSettings"
         Me.tabSettings.Padding = New System.Windows.Forms.Padding(3)
         Me.tabSettings.Size = New System.Drawing.Size(426, 402)
@@ -1233,7 +1233,7 @@ Partial Class frmPOS
         Me.chkPartyDiscount.AutoSize = True
         Me.chkPartyDiscount.Location = New System.Drawing.Point(85, 354)
         Me.chkPartyDiscount.Name = "chkPartyDiscount"
-        Me.chkPartyDiscount.Size = New System.Drawing.Size(DisAmt, DisPer)
+        Me.chkPartyDiscount.Size = New System.Drawing.Size(15, 14)
         Me.chkPartyDiscount.TabIndex = 124
         Me.chkPartyDiscount.UseVisualStyleBackColor = True
         Me.chkPartyDiscount.Visible = False
@@ -1243,7 +1243,7 @@ Partial Class frmPOS
         Me.lblPartyDisPer.AutoSize = True
         Me.lblPartyDisPer.Location = New System.Drawing.Point(46, 354)
         Me.lblPartyDisPer.Name = "lblPartyDisPer"
-        Me.lblPartyDisPer.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblPartyDisPer.Size = New System.Drawing.Size(28, 13)
         Me.lblPartyDisPer.TabIndex = 123
         Me.lblPartyDisPer.Tag = "4"
         Me.lblPartyDisPer.Text = "0.00"
@@ -1254,7 +1254,7 @@ Partial Class frmPOS
         Me.lblPayMethod.AutoSize = True
         Me.lblPayMethod.Location = New System.Drawing.Point(243, 331)
         Me.lblPayMethod.Name = "lblPayMethod"
-        Me.lblPayMethod.Size = New System.Drawing.Size(BCT, groAmt)
+        Me.lblPayMethod.Size = New System.Drawing.Size(31, 13)
         Me.lblPayMethod.TabIndex = 122
         Me.lblPayMethod.Text = "Cash"
         Me.lblPayMethod.Visible = False
@@ -1264,7 +1264,7 @@ Partial Class frmPOS
         Me.lblUPIAmount.AutoSize = True
         Me.lblUPIAmount.Location = New System.Drawing.Point(208, 331)
         Me.lblUPIAmount.Name = "lblUPIAmount"
-        Me.lblUPIAmount.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblUPIAmount.Size = New System.Drawing.Size(28, 13)
         Me.lblUPIAmount.TabIndex = 121
         Me.lblUPIAmount.Text = "0.00"
         Me.lblUPIAmount.Visible = False
@@ -1273,7 +1273,7 @@ Partial Class frmPOS
         '
         Me.txtPartyGSTIN.Location = New System.Drawing.Point(95, 298)
         Me.txtPartyGSTIN.Name = "txtPartyGSTIN"
-        Me.txtPartyGSTIN.Size = New System.Drawing.Size(200, CPer)
+        Me.txtPartyGSTIN.Size = New System.Drawing.Size(200, 20)
         Me.txtPartyGSTIN.TabIndex = 120
         Me.txtPartyGSTIN.Visible = False
         '
@@ -1282,7 +1282,7 @@ Partial Class frmPOS
         Me.lblCurrBalance.AutoSize = True
         Me.lblCurrBalance.Location = New System.Drawing.Point(323, 331)
         Me.lblCurrBalance.Name = "lblCurrBalance"
-        Me.lblCurrBalance.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblCurrBalance.Size = New System.Drawing.Size(28, 13)
         Me.lblCurrBalance.TabIndex = 119
         Me.lblCurrBalance.Text = "0.00"
         Me.lblCurrBalance.Visible = False
@@ -1292,7 +1292,7 @@ Partial Class frmPOS
         Me.lblPrevBalance.AutoSize = True
         Me.lblPrevBalance.Location = New System.Drawing.Point(280, 331)
         Me.lblPrevBalance.Name = "lblPrevBalance"
-        Me.lblPrevBalance.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblPrevBalance.Size = New System.Drawing.Size(28, 13)
         Me.lblPrevBalance.TabIndex = 118
         Me.lblPrevBalance.Text = "0.00"
         Me.lblPrevBalance.Visible = False
@@ -1311,7 +1311,7 @@ Partial Class frmPOS
         Me.lblSupply.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblSupply.Location = New System.Drawing.Point(117, 217)
         Me.lblSupply.Name = "lblSupply"
-        Me.lblSupply.Size = New System.Drawing.Size(150, CPer)
+        Me.lblSupply.Size = New System.Drawing.Size(150, 20)
         Me.lblSupply.TabIndex = 116
         Me.lblSupply.Text = "INTRASTATE"
         Me.lblSupply.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1322,7 +1322,7 @@ Partial Class frmPOS
         Me.Label14.AutoSize = True
         Me.Label14.Location = New System.Drawing.Point(68, 221)
         Me.Label14.Name = "Label14"
-        Me.Label14.Size = New System.Drawing.Size(45, groAmt)
+        Me.Label14.Size = New System.Drawing.Size(45, 13)
         Me.Label14.TabIndex = 115
         Me.Label14.Text = "Supply :"
         Me.Label14.Visible = False
@@ -1332,7 +1332,7 @@ Partial Class frmPOS
         Me.lblBalance.AutoSize = True
         Me.lblBalance.Location = New System.Drawing.Point(124, 331)
         Me.lblBalance.Name = "lblBalance"
-        Me.lblBalance.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblBalance.Size = New System.Drawing.Size(28, 13)
         Me.lblBalance.TabIndex = 114
         Me.lblBalance.Text = "0.00"
         Me.lblBalance.Visible = False
@@ -1342,7 +1342,7 @@ Partial Class frmPOS
         Me.lblCash.AutoSize = True
         Me.lblCash.Location = New System.Drawing.Point(46, 331)
         Me.lblCash.Name = "lblCash"
-        Me.lblCash.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblCash.Size = New System.Drawing.Size(28, 13)
         Me.lblCash.TabIndex = 113
         Me.lblCash.Text = "0.00"
         Me.lblCash.Visible = False
@@ -1352,7 +1352,7 @@ Partial Class frmPOS
         Me.lblCardAmount.AutoSize = True
         Me.lblCardAmount.Location = New System.Drawing.Point(80, 331)
         Me.lblCardAmount.Name = "lblCardAmount"
-        Me.lblCardAmount.Size = New System.Drawing.Size(TaxAmt, groAmt)
+        Me.lblCardAmount.Size = New System.Drawing.Size(28, 13)
         Me.lblCardAmount.TabIndex = 112
         Me.lblCardAmount.Text = "0.00"
         Me.lblCardAmount.Visible = False
@@ -1362,7 +1362,7 @@ Partial Class frmPOS
         Me.lblBankLedger.AutoSize = True
         Me.lblBankLedger.Location = New System.Drawing.Point(163, 331)
         Me.lblBankLedger.Name = "lblBankLedger"
-        Me.lblBankLedger.Size = New System.Drawing.Size(Slb, groAmt)
+        Me.lblBankLedger.Size = New System.Drawing.Size(36, 13)
         Me.lblBankLedger.TabIndex = 109
         Me.lblBankLedger.Tag = "4"
         Me.lblBankLedger.Text = "BANK"
@@ -1373,7 +1373,7 @@ Partial Class frmPOS
         Me.flpCategory.AutoScroll = True
         Me.flpCategory.BackColor = System.Drawing.Color.WhiteSmoke
         Me.flpCategory.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.flpCategory.Location = New System.Drawing.Point(prt, 75)
+        Me.flpCategory.Location = New System.Drawing.Point(10, 75)
         Me.flpCategory.Margin = New System.Windows.Forms.Padding(0)
         Me.flpCategory.Name = "flpCategory"
         Me.flpCategory.Size = New System.Drawing.Size(979, 102)
@@ -1386,14 +1386,14 @@ Partial Class frmPOS
         Me.lblTotal1.ForeColor = System.Drawing.Color.White
         Me.lblTotal1.Location = New System.Drawing.Point(157, 484)
         Me.lblTotal1.Name = "lblTotal1"
-        Me.lblTotal1.Size = New System.Drawing.Size(266, TPer)
+        Me.lblTotal1.Size = New System.Drawing.Size(266, 37)
         Me.lblTotal1.TabIndex = 86
         '
         'txtItemCode
         '
-        Me.txtItemCode.Location = New System.Drawing.Point(prt, 447)
+        Me.txtItemCode.Location = New System.Drawing.Point(10, 447)
         Me.txtItemCode.Name = "txtItemCode"
-        Me.txtItemCode.Size = New System.Drawing.Size(531, CPer)
+        Me.txtItemCode.Size = New System.Drawing.Size(531, 20)
         Me.txtItemCode.TabIndex = 91
         Me.txtItemCode.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1419,7 +1419,7 @@ Partial Class frmPOS
         Me.btnPLUS.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnPLUS.Location = New System.Drawing.Point(131, 182)
         Me.btnPLUS.Name = "btnPLUS"
-        Me.btnPLUS.Size = New System.Drawing.Size(85, taxInc)
+        Me.btnPLUS.Size = New System.Drawing.Size(85, 30)
         Me.btnPLUS.TabIndex = 100
         Me.btnPLUS.UseVisualStyleBackColor = True
         '
@@ -1432,7 +1432,7 @@ Partial Class frmPOS
         Me.btnMinus.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnMinus.Location = New System.Drawing.Point(222, 182)
         Me.btnMinus.Name = "btnMinus"
-        Me.btnMinus.Size = New System.Drawing.Size(85, taxInc)
+        Me.btnMinus.Size = New System.Drawing.Size(85, 30)
         Me.btnMinus.TabIndex = 94
         Me.btnMinus.UseVisualStyleBackColor = True
         '
@@ -1445,15 +1445,15 @@ Partial Class frmPOS
         Me.btnRemove.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnRemove.Location = New System.Drawing.Point(313, 182)
         Me.btnRemove.Name = "btnRemove"
-        Me.btnRemove.Size = New System.Drawing.Size(85, taxInc)
+        Me.btnRemove.Size = New System.Drawing.Size(85, 30)
         Me.btnRemove.TabIndex = 95
         Me.btnRemove.UseVisualStyleBackColor = True
         '
         'txtBatchCode
         '
-        Me.txtBatchCode.Location = New System.Drawing.Point(prt, 447)
+        Me.txtBatchCode.Location = New System.Drawing.Point(10, 447)
         Me.txtBatchCode.Name = "txtBatchCode"
-        Me.txtBatchCode.Size = New System.Drawing.Size(531, CPer)
+        Me.txtBatchCode.Size = New System.Drawing.Size(531, 20)
         Me.txtBatchCode.TabIndex = 97
         Me.txtBatchCode.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1465,7 +1465,7 @@ Partial Class frmPOS
         Me.cboState.Items.AddRange(New Object() {"Jammu and Kashmir - 1", "Himachal Pradesh - 2", "Punjab - 3", "Chandigarh - 4", "Uttarakhand - 5", "Haryana - 6", "Delhi - 7", "Rajasthan - 8", "Uttar Pradesh - 9", "Bihar - 10", "Sikkim - 11", "Arunachal Pradesh - 12", "Nagaland - 13", "Manipur - 14", "Mizoram - 15", "Tripura - 16", "Meghalaya - 17", "Assam - 18", "West Bengal - 19", "Jharkhand - 20", "Odisha - 21", "Chattisgarh - 22", "Madhya Pradesh - 23", "Gujarat - 24", "Daman and diu - 25", "Dadra and nagar haveli - 26", "Maharashtra - 27", "Andhra pradesh(before division) - 28", "Karnataka" & Global.Microsoft.VisualBasic.ChrW(9) & "- 29", "Goa - 30", "Lakshwadeep - 31", "Kerala - 32", "Tamil nadu - 33", "Puducherry - 34", "Andaman and nicobar islands - 35", "Telangana - 36", "Andhra pradesh (new) - 37"})
         Me.cboState.Location = New System.Drawing.Point(395, 0)
         Me.cboState.Name = "cboState"
-        Me.cboState.Size = New System.Drawing.Size(100, SPer)
+        Me.cboState.Size = New System.Drawing.Size(100, 22)
         Me.cboState.TabIndex = 102
         Me.cboState.Visible = False
         '
@@ -1478,15 +1478,15 @@ Partial Class frmPOS
         Me.cboBillType.Items.AddRange(New Object() {"NONE", "GSTR1 B2B", "GSTR1 B2CL", "GSTR1 B2CS"})
         Me.cboBillType.Location = New System.Drawing.Point(440, 45)
         Me.cboBillType.Name = "cboBillType"
-        Me.cboBillType.Size = New System.Drawing.Size(110, CAmt)
+        Me.cboBillType.Size = New System.Drawing.Size(110, 21)
         Me.cboBillType.TabIndex = 103
         '
         'lblBillType
         '
         Me.lblBillType.AutoSize = True
-        Me.lblBillType.Location = New System.Drawing.Point(438, NetAmt)
+        Me.lblBillType.Location = New System.Drawing.Point(438, 29)
         Me.lblBillType.Name = "lblBillType"
-        Me.lblBillType.Size = New System.Drawing.Size(56, groAmt)
+        Me.lblBillType.Size = New System.Drawing.Size(56, 13)
         Me.lblBillType.TabIndex = 104
         Me.lblBillType.Text = "Bill Type : "
         '
@@ -1494,15 +1494,15 @@ Partial Class frmPOS
         '
         Me.txtMobileNo.Location = New System.Drawing.Point(864, 46)
         Me.txtMobileNo.Name = "txtMobileNo"
-        Me.txtMobileNo.Size = New System.Drawing.Size(125, CPer)
+        Me.txtMobileNo.Size = New System.Drawing.Size(125, 20)
         Me.txtMobileNo.TabIndex = 118
         '
         'lblMobileNo
         '
         Me.lblMobileNo.AutoSize = True
-        Me.lblMobileNo.Location = New System.Drawing.Point(862, taxInc)
+        Me.lblMobileNo.Location = New System.Drawing.Point(862, 30)
         Me.lblMobileNo.Name = "lblMobileNo"
-        Me.lblMobileNo.Size = New System.Drawing.Size(61, groAmt)
+        Me.lblMobileNo.Size = New System.Drawing.Size(61, 13)
         Me.lblMobileNo.TabIndex = 119
         Me.lblMobileNo.Text = "Mobile No :"
         '
@@ -1513,15 +1513,15 @@ Partial Class frmPOS
         Me.cboPriceList.FormattingEnabled = True
         Me.cboPriceList.Location = New System.Drawing.Point(440, 45)
         Me.cboPriceList.Name = "cboPriceList"
-        Me.cboPriceList.Size = New System.Drawing.Size(110, CAmt)
+        Me.cboPriceList.Size = New System.Drawing.Size(110, 21)
         Me.cboPriceList.TabIndex = 120
         '
         'lblPriceList
         '
         Me.lblPriceList.AutoSize = True
-        Me.lblPriceList.Location = New System.Drawing.Point(439, NetAmt)
+        Me.lblPriceList.Location = New System.Drawing.Point(439, 29)
         Me.lblPriceList.Name = "lblPriceList"
-        Me.lblPriceList.Size = New System.Drawing.Size(59, groAmt)
+        Me.lblPriceList.Size = New System.Drawing.Size(59, 13)
         Me.lblPriceList.TabIndex = 121
         Me.lblPriceList.Text = "Price List : "
         '
@@ -1530,7 +1530,7 @@ Partial Class frmPOS
         Me.lblQuickReceipt.AutoSize = True
         Me.lblQuickReceipt.Location = New System.Drawing.Point(144, 539)
         Me.lblQuickReceipt.Name = "lblQuickReceipt"
-        Me.lblQuickReceipt.Size = New System.Drawing.Size(81, groAmt)
+        Me.lblQuickReceipt.Size = New System.Drawing.Size(81, 13)
         Me.lblQuickReceipt.TabIndex = 123
         Me.lblQuickReceipt.Text = "Quick Receipt :"
         Me.lblQuickReceipt.Visible = False
@@ -1541,7 +1541,7 @@ Partial Class frmPOS
         Me.txtQuickReceipt.Location = New System.Drawing.Point(145, 555)
         Me.txtQuickReceipt.MaxLength = 9
         Me.txtQuickReceipt.Name = "txtQuickReceipt"
-        Me.txtQuickReceipt.Size = New System.Drawing.Size(100, CPer)
+        Me.txtQuickReceipt.Size = New System.Drawing.Size(100, 20)
         Me.txtQuickReceipt.TabIndex = 122
         Me.txtQuickReceipt.Text = "0.00"
         Me.txtQuickReceipt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -1549,9 +1549,9 @@ Partial Class frmPOS
         '
         'lblLedgerBalance
         '
-        Me.lblLedgerBalance.Location = New System.Drawing.Point(702, BCT)
+        Me.lblLedgerBalance.Location = New System.Drawing.Point(702, 31)
         Me.lblLedgerBalance.Name = "lblLedgerBalance"
-        Me.lblLedgerBalance.Size = New System.Drawing.Size(153, groAmt)
+        Me.lblLedgerBalance.Size = New System.Drawing.Size(153, 13)
         Me.lblLedgerBalance.TabIndex = 142
         Me.lblLedgerBalance.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -1572,7 +1572,7 @@ Partial Class frmPOS
         Me.plCellNumKb.Controls.Add(Me.b3)
         Me.plCellNumKb.Controls.Add(Me.b2)
         Me.plCellNumKb.Controls.Add(Me.b1)
-        Me.plCellNumKb.Location = New System.Drawing.Point(Amt, 259)
+        Me.plCellNumKb.Location = New System.Drawing.Point(17, 259)
         Me.plCellNumKb.Name = "plCellNumKb"
         Me.plCellNumKb.Size = New System.Drawing.Size(211, 200)
         Me.plCellNumKb.TabIndex = 143
@@ -1584,8 +1584,8 @@ Partial Class frmPOS
         Me.btnC.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnC.Location = New System.Drawing.Point(3, 160)
         Me.btnC.Name = "btnC"
-        Me.btnC.Size = New System.Drawing.Size(134, Exp)
-        Me.btnC.TabIndex = taxInc
+        Me.btnC.Size = New System.Drawing.Size(134, 35)
+        Me.btnC.TabIndex = 30
         Me.btnC.Text = "C"
         Me.btnC.UseVisualStyleBackColor = True
         '
@@ -1596,7 +1596,7 @@ Partial Class frmPOS
         Me.bClose.Location = New System.Drawing.Point(139, 121)
         Me.bClose.Name = "bClose"
         Me.bClose.Size = New System.Drawing.Size(65, 74)
-        Me.bClose.TabIndex = NetAmt
+        Me.bClose.TabIndex = 29
         Me.bClose.Text = "Close"
         Me.bClose.UseVisualStyleBackColor = True
         '
@@ -1605,8 +1605,8 @@ Partial Class frmPOS
         Me.bClear.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.bClear.Location = New System.Drawing.Point(138, 126)
         Me.bClear.Name = "bClear"
-        Me.bClear.Size = New System.Drawing.Size(63, CSAmt)
-        Me.bClear.TabIndex = TaxAmt
+        Me.bClear.Size = New System.Drawing.Size(63, 27)
+        Me.bClear.TabIndex = 28
         Me.bClear.Text = "Clear"
         Me.bClear.UseVisualStyleBackColor = True
         '
@@ -1616,8 +1616,8 @@ Partial Class frmPOS
         Me.bDot.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.bDot.Location = New System.Drawing.Point(3, 121)
         Me.bDot.Name = "bDot"
-        Me.bDot.Size = New System.Drawing.Size(65, Exp)
-        Me.bDot.TabIndex = IAmt
+        Me.bDot.Size = New System.Drawing.Size(65, 35)
+        Me.bDot.TabIndex = 25
         Me.bDot.Text = "."
         Me.bDot.UseVisualStyleBackColor = True
         '
@@ -1627,8 +1627,8 @@ Partial Class frmPOS
         Me.b0.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b0.Location = New System.Drawing.Point(71, 121)
         Me.b0.Name = "b0"
-        Me.b0.Size = New System.Drawing.Size(65, Exp)
-        Me.b0.TabIndex = IPer
+        Me.b0.Size = New System.Drawing.Size(65, 35)
+        Me.b0.TabIndex = 24
         Me.b0.Text = "0"
         Me.b0.UseVisualStyleBackColor = True
         '
@@ -1638,8 +1638,8 @@ Partial Class frmPOS
         Me.b9.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b9.Location = New System.Drawing.Point(139, 82)
         Me.b9.Name = "b9"
-        Me.b9.Size = New System.Drawing.Size(65, Exp)
-        Me.b9.TabIndex = SAmt
+        Me.b9.Size = New System.Drawing.Size(65, 35)
+        Me.b9.TabIndex = 23
         Me.b9.Text = "9"
         Me.b9.UseVisualStyleBackColor = True
         '
@@ -1649,8 +1649,8 @@ Partial Class frmPOS
         Me.b8.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b8.Location = New System.Drawing.Point(71, 82)
         Me.b8.Name = "b8"
-        Me.b8.Size = New System.Drawing.Size(65, Exp)
-        Me.b8.TabIndex = SPer
+        Me.b8.Size = New System.Drawing.Size(65, 35)
+        Me.b8.TabIndex = 22
         Me.b8.Text = "8"
         Me.b8.UseVisualStyleBackColor = True
         '
@@ -1660,8 +1660,8 @@ Partial Class frmPOS
         Me.b7.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b7.Location = New System.Drawing.Point(3, 82)
         Me.b7.Name = "b7"
-        Me.b7.Size = New System.Drawing.Size(65, Exp)
-        Me.b7.TabIndex = CAmt
+        Me.b7.Size = New System.Drawing.Size(65, 35)
+        Me.b7.TabIndex = 21
         Me.b7.Text = "7"
         Me.b7.UseVisualStyleBackColor = True
         '
@@ -1671,8 +1671,8 @@ Partial Class frmPOS
         Me.b6.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b6.Location = New System.Drawing.Point(139, 43)
         Me.b6.Name = "b6"
-        Me.b6.Size = New System.Drawing.Size(65, Exp)
-        Me.b6.TabIndex = CPer
+        Me.b6.Size = New System.Drawing.Size(65, 35)
+        Me.b6.TabIndex = 20
         Me.b6.Text = "6"
         Me.b6.UseVisualStyleBackColor = True
         '
@@ -1682,8 +1682,8 @@ Partial Class frmPOS
         Me.b5.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b5.Location = New System.Drawing.Point(71, 43)
         Me.b5.Name = "b5"
-        Me.b5.Size = New System.Drawing.Size(65, Exp)
-        Me.b5.TabIndex = Ntxbl
+        Me.b5.Size = New System.Drawing.Size(65, 35)
+        Me.b5.TabIndex = 19
         Me.b5.Text = "5"
         Me.b5.UseVisualStyleBackColor = True
         '
@@ -1693,8 +1693,8 @@ Partial Class frmPOS
         Me.b4.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b4.Location = New System.Drawing.Point(3, 43)
         Me.b4.Name = "b4"
-        Me.b4.Size = New System.Drawing.Size(65, Exp)
-        Me.b4.TabIndex = txbl
+        Me.b4.Size = New System.Drawing.Size(65, 35)
+        Me.b4.TabIndex = 18
         Me.b4.Text = "4"
         Me.b4.UseVisualStyleBackColor = True
         '
@@ -1704,8 +1704,8 @@ Partial Class frmPOS
         Me.b3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b3.Location = New System.Drawing.Point(139, 4)
         Me.b3.Name = "b3"
-        Me.b3.Size = New System.Drawing.Size(65, Exp)
-        Me.b3.TabIndex = Amt
+        Me.b3.Size = New System.Drawing.Size(65, 35)
+        Me.b3.TabIndex = 17
         Me.b3.Text = "3"
         Me.b3.UseVisualStyleBackColor = True
         '
@@ -1715,7 +1715,7 @@ Partial Class frmPOS
         Me.b2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b2.Location = New System.Drawing.Point(71, 4)
         Me.b2.Name = "b2"
-        Me.b2.Size = New System.Drawing.Size(65, Exp)
+        Me.b2.Size = New System.Drawing.Size(65, 35)
         Me.b2.TabIndex = 16
         Me.b2.Text = "2"
         Me.b2.UseVisualStyleBackColor = True
@@ -1726,8 +1726,8 @@ Partial Class frmPOS
         Me.b1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.b1.Location = New System.Drawing.Point(3, 4)
         Me.b1.Name = "b1"
-        Me.b1.Size = New System.Drawing.Size(65, Exp)
-        Me.b1.TabIndex = DisAmt
+        Me.b1.Size = New System.Drawing.Size(65, 35)
+        Me.b1.TabIndex = 15
         Me.b1.Text = "1"
         Me.b1.UseVisualStyleBackColor = True
         '

@@ -129,8 +129,8 @@ Partial Class frmPurchase
         Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripButton, Me.SaveToolStripButton, Me.ToolStripSeparator1, Me.PrintToolStripButton, Me.PrintPreviewToolStripButton, Me.ToolStripSeparator2, Me.ExcelToolStripButton, Me.PDFToolStripButton, Me.ToolStripSeparator3, Me.HelpToolStripButton})
         Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip.Name = "ToolStrip"
-        Me.ToolStrip.Size = New System.Drawing.Size(1002, SPer)
-        Me.ToolStrip.TabIndex = NBc
+        Me.ToolStrip.Size = New System.Drawing.Size(1002, 25)
+        Me.ToolStrip.TabIndex = 37
         Me.ToolStrip.Text = "ToolStrip"
         '
         'NewToolStripButton
@@ -139,7 +139,7 @@ Partial Class frmPurchase
         Me.NewToolStripButton.Image = CType(resources.GetObject("NewToolStripButton.Image"),System.Drawing.Image)
         Me.NewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.NewToolStripButton.Name = "NewToolStripButton"
-        Me.NewToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.NewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.NewToolStripButton.Text = "New"
         '
         'SaveToolStripButton
@@ -148,14 +148,14 @@ Partial Class frmPurchase
         Me.SaveToolStripButton.Image = CType(resources.GetObject("SaveToolStripButton.Image"),System.Drawing.Image)
         Me.SaveToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.SaveToolStripButton.Name = "SaveToolStripButton"
-        Me.SaveToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.SaveToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.SaveToolStripButton.Text = "Save"
         Me.SaveToolStripButton.ToolTipText = "Save[F2]"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
-        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, SPer)
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, 25)
         '
         'PrintToolStripButton
         '
@@ -163,7 +163,7 @@ Partial Class frmPurchase
         Me.PrintToolStripButton.Image = CType(resources.GetObject("PrintToolStripButton.Image"),System.Drawing.Image)
         Me.PrintToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintToolStripButton.Name = "PrintToolStripButton"
-        Me.PrintToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PrintToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintToolStripButton.Text = "Print"
         '
         'PrintPreviewToolStripButton
@@ -172,13 +172,13 @@ Partial Class frmPurchase
         Me.PrintPreviewToolStripButton.Image = CType(resources.GetObject("PrintPreviewToolStripButton.Image"),System.Drawing.Image)
         Me.PrintPreviewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
-        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintPreviewToolStripButton.Text = "Print Preview"
         '
         'ToolStripSeparator2
         '
         Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
-        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, SPer)
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, 25)
         '
         'PDFToolStripButton
         '
@@ -186,7 +186,7 @@ Partial Class frmPurchase
         Me.PDFToolStripButton.Image = My.Resources.Resources.PDF
         Me.PDFToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.PDFToolStripButton.Name = "PDFToolStripButton"
-        Me.PDFToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.PDFToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PDFToolStripButton.Text = "PDF"
         '
         'HelpToolStripButton
@@ -195,7 +195,7 @@ Partial Class frmPurchase
         Me.HelpToolStripButton.Image = CType(resources.GetObject("HelpToolStripButton.Image"),System.Drawing.Image)
         Me.HelpToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.HelpToolStripButton.Name = "HelpToolStripButton"
-        Me.HelpToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.HelpToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.HelpToolStripButton.Text = "Help"
         '
         'lblRoundOff
@@ -203,8 +203,8 @@ Partial Class frmPurchase
         Me.lblRoundOff.AutoSize = true
         Me.lblRoundOff.Location = New System.Drawing.Point(764, 91)
         Me.lblRoundOff.Name = "lblRoundOff"
-        Me.lblRoundOff.Size = New System.Drawing.Size(62, MEP)
-        Me.lblRoundOff.TabIndex = NetAmt
+        Me.lblRoundOff.Size = New System.Drawing.Size(62, 13)
+        Me.lblRoundOff.TabIndex = 34
         Me.lblRoundOff.Text = "Round Off :"
         '
         'txtRoundOff
@@ -213,8 +213,8 @@ Partial Class frmPurchase
         Me.txtRoundOff.Location = New System.Drawing.Point(829, 88)
         Me.txtRoundOff.MaxLength = 9
         Me.txtRoundOff.Name = "txtRoundOff"
-        Me.txtRoundOff.Size = New System.Drawing.Size(153, Amt)
-        Me.txtRoundOff.TabIndex = PInc
+        Me.txtRoundOff.Size = New System.Drawing.Size(153, 20)
+        Me.txtRoundOff.TabIndex = 35
         Me.txtRoundOff.Text = "0.00"
         Me.txtRoundOff.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -226,8 +226,8 @@ Partial Class frmPurchase
         Me.lblTotal.ForeColor = System.Drawing.Color.White
         Me.lblTotal.Location = New System.Drawing.Point(335, 53)
         Me.lblTotal.Name = "lblTotal"
-        Me.lblTotal.Size = New System.Drawing.Size(321, FCAmt)
-        Me.lblTotal.TabIndex = CAmt
+        Me.lblTotal.Size = New System.Drawing.Size(321, 32)
+        Me.lblTotal.TabIndex = 24
         Me.lblTotal.Text = "0.00"
         Me.lblTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
@@ -236,27 +236,27 @@ Partial Class frmPurchase
         Me.lblAmount1.AutoSize = true
         Me.lblAmount1.Location = New System.Drawing.Point(380, 7)
         Me.lblAmount1.Name = "lblAmount1"
-        Me.lblAmount1.Size = New System.Drawing.Size(TPer, MEP)
-        Me.lblAmount1.TabIndex = txbl
+        Me.lblAmount1.Size = New System.Drawing.Size(43, 13)
+        Me.lblAmount1.TabIndex = 21
         Me.lblAmount1.Text = "Amount"
         '
         'lblAmount
         '
         Me.lblAmount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblAmount.Location = New System.Drawing.Point(344, MEP)
+        Me.lblAmount.Location = New System.Drawing.Point(344, 13)
         Me.lblAmount.Name = "lblAmount"
-        Me.lblAmount.Size = New System.Drawing.Size(120, SPer)
-        Me.lblAmount.TabIndex = Ntxbl
+        Me.lblAmount.Size = New System.Drawing.Size(120, 25)
+        Me.lblAmount.TabIndex = 22
         Me.lblAmount.Text = "0.00"
         Me.lblAmount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblQty1
         '
         Me.lblQty1.AutoSize = true
-        Me.lblQty1.Location = New System.Drawing.Point(PInc, 7)
+        Me.lblQty1.Location = New System.Drawing.Point(35, 7)
         Me.lblQty1.Name = "lblQty1"
-        Me.lblQty1.Size = New System.Drawing.Size(46, MEP)
-        Me.lblQty1.TabIndex = EXD
+        Me.lblQty1.Size = New System.Drawing.Size(46, 13)
+        Me.lblQty1.TabIndex = 19
         Me.lblQty1.Text = "Quantity"
         '
         'lblItemDiscount1
@@ -264,8 +264,8 @@ Partial Class frmPurchase
         Me.lblItemDiscount1.AutoSize = true
         Me.lblItemDiscount1.Location = New System.Drawing.Point(247, 7)
         Me.lblItemDiscount1.Name = "lblItemDiscount1"
-        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, MEP)
-        Me.lblItemDiscount1.TabIndex = DisPer
+        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, 13)
+        Me.lblItemDiscount1.TabIndex = 17
         Me.lblItemDiscount1.Text = "Item Discount"
         '
         'lblTaxableAmt1
@@ -273,8 +273,8 @@ Partial Class frmPurchase
         Me.lblTaxableAmt1.AutoSize = true
         Me.lblTaxableAmt1.Location = New System.Drawing.Point(504, 7)
         Me.lblTaxableAmt1.Name = "lblTaxableAmt1"
-        Me.lblTaxableAmt1.Size = New System.Drawing.Size(ItTp, MEP)
-        Me.lblTaxableAmt1.TabIndex = MEP
+        Me.lblTaxableAmt1.Size = New System.Drawing.Size(45, 13)
+        Me.lblTaxableAmt1.TabIndex = 13
         Me.lblTaxableAmt1.Text = "Taxable"
         '
         'lblTaxAmt1
@@ -282,8 +282,8 @@ Partial Class frmPurchase
         Me.lblTaxAmt1.AutoSize = true
         Me.lblTaxAmt1.Location = New System.Drawing.Point(613, 7)
         Me.lblTaxAmt1.Name = "lblTaxAmt1"
-        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, MEP)
-        Me.lblTaxAmt1.TabIndex = SMP
+        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, 13)
+        Me.lblTaxAmt1.TabIndex = 15
         Me.lblTaxAmt1.Text = "Tax Amount"
         '
         'lblOtherExpense
@@ -291,18 +291,18 @@ Partial Class frmPurchase
         Me.lblOtherExpense.AutoSize = true
         Me.lblOtherExpense.Location = New System.Drawing.Point(743, 47)
         Me.lblOtherExpense.Name = "lblOtherExpense"
-        Me.lblOtherExpense.Size = New System.Drawing.Size(83, MEP)
-        Me.lblOtherExpense.TabIndex = CSPer
+        Me.lblOtherExpense.Size = New System.Drawing.Size(83, 13)
+        Me.lblOtherExpense.TabIndex = 29
         Me.lblOtherExpense.Text = "Other Expense :"
         '
         'txtOtherExpense
         '
         Me.txtOtherExpense.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.txtOtherExpense.Location = New System.Drawing.Point(829, SOH)
+        Me.txtOtherExpense.Location = New System.Drawing.Point(829, 44)
         Me.txtOtherExpense.MaxLength = 9
         Me.txtOtherExpense.Name = "txtOtherExpense"
-        Me.txtOtherExpense.Size = New System.Drawing.Size(153, Amt)
-        Me.txtOtherExpense.TabIndex = CSAmt
+        Me.txtOtherExpense.Size = New System.Drawing.Size(153, 20)
+        Me.txtOtherExpense.TabIndex = 30
         Me.txtOtherExpense.Text = "0.00"
         Me.txtOtherExpense.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -311,8 +311,8 @@ Partial Class frmPurchase
         Me.lblDiscount.AutoSize = true
         Me.lblDiscount.Location = New System.Drawing.Point(771, 69)
         Me.lblDiscount.Name = "lblDiscount"
-        Me.lblDiscount.Size = New System.Drawing.Size(55, MEP)
-        Me.lblDiscount.TabIndex = FCPer
+        Me.lblDiscount.Size = New System.Drawing.Size(55, 13)
+        Me.lblDiscount.TabIndex = 31
         Me.lblDiscount.Text = "Discount :"
         '
         'txtDiscount
@@ -321,8 +321,8 @@ Partial Class frmPurchase
         Me.txtDiscount.Location = New System.Drawing.Point(882, 66)
         Me.txtDiscount.MaxLength = 9
         Me.txtDiscount.Name = "txtDiscount"
-        Me.txtDiscount.Size = New System.Drawing.Size(100, Amt)
-        Me.txtDiscount.TabIndex = TaxAmt
+        Me.txtDiscount.Size = New System.Drawing.Size(100, 20)
+        Me.txtDiscount.TabIndex = 33
         Me.txtDiscount.Text = "0.00"
         Me.txtDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -331,8 +331,8 @@ Partial Class frmPurchase
         Me.lblSalesMan.AutoSize = true
         Me.lblSalesMan.Location = New System.Drawing.Point(-1, 49)
         Me.lblSalesMan.Name = "lblSalesMan"
-        Me.lblSalesMan.Size = New System.Drawing.Size(60, MEP)
-        Me.lblSalesMan.TabIndex = SPer
+        Me.lblSalesMan.Size = New System.Drawing.Size(60, 13)
+        Me.lblSalesMan.TabIndex = 25
         Me.lblSalesMan.Text = "SalesMan :"
         '
         'lblNarration
@@ -340,7 +340,7 @@ Partial Class frmPurchase
         Me.lblNarration.AutoSize = True
         Me.lblNarration.Location = New System.Drawing.Point(461, 577)
         Me.lblNarration.Name = "lblNarration"
-        Me.lblNarration.Size = New System.Drawing.Size(80, MEP)
+        Me.lblNarration.Size = New System.Drawing.Size(80, 13)
         Me.lblNarration.TabIndex = 68
         Me.lblNarration.Text = "<< Narration >>"
         '
@@ -349,16 +349,16 @@ Partial Class frmPurchase
         Me.txtNarration.Location = New System.Drawing.Point(7, 594)
         Me.txtNarration.MaxLength = 150
         Me.txtNarration.Name = "txtNarration"
-        Me.txtNarration.Size = New System.Drawing.Size(985, Amt)
-        Me.txtNarration.TabIndex = BCT
+        Me.txtNarration.Size = New System.Drawing.Size(985, 20)
+        Me.txtNarration.TabIndex = 36
         Me.txtNarration.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'cboSalesMan
         '
         Me.cboSalesMan.Location = New System.Drawing.Point(1, 65)
         Me.cboSalesMan.Name = "cboSalesMan"
-        Me.cboSalesMan.Size = New System.Drawing.Size(131, txbl)
-        Me.cboSalesMan.TabIndex = SAmt
+        Me.cboSalesMan.Size = New System.Drawing.Size(131, 21)
+        Me.cboSalesMan.TabIndex = 26
         '
         'lblTotal1
         '
@@ -367,25 +367,25 @@ Partial Class frmPurchase
         Me.lblTotal1.ForeColor = System.Drawing.Color.White
         Me.lblTotal1.Location = New System.Drawing.Point(332, 49)
         Me.lblTotal1.Name = "lblTotal1"
-        Me.lblTotal1.Size = New System.Drawing.Size(327, HSN)
-        Me.lblTotal1.TabIndex = CPer
+        Me.lblTotal1.Size = New System.Drawing.Size(327, 38)
+        Me.lblTotal1.TabIndex = 23
         '
         'lblItemDiscount
         '
         Me.lblItemDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblItemDiscount.Location = New System.Drawing.Point(223, MEP)
+        Me.lblItemDiscount.Location = New System.Drawing.Point(223, 13)
         Me.lblItemDiscount.Name = "lblItemDiscount"
-        Me.lblItemDiscount.Size = New System.Drawing.Size(120, SPer)
-        Me.lblItemDiscount.TabIndex = DisAmt
+        Me.lblItemDiscount.Size = New System.Drawing.Size(120, 25)
+        Me.lblItemDiscount.TabIndex = 18
         Me.lblItemDiscount.Text = "0.00"
         Me.lblItemDiscount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblTaxAmt
         '
         Me.lblTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxAmt.Location = New System.Drawing.Point(586, MEP)
+        Me.lblTaxAmt.Location = New System.Drawing.Point(586, 13)
         Me.lblTaxAmt.Name = "lblTaxAmt"
-        Me.lblTaxAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblTaxAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblTaxAmt.TabIndex = 16
         Me.lblTaxAmt.Text = "0.00"
         Me.lblTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -393,65 +393,65 @@ Partial Class frmPurchase
         'lblTaxableAmt
         '
         Me.lblTaxableAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxableAmt.Location = New System.Drawing.Point(465, MEP)
+        Me.lblTaxableAmt.Location = New System.Drawing.Point(465, 13)
         Me.lblTaxableAmt.Name = "lblTaxableAmt"
-        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, SPer)
-        Me.lblTaxableAmt.TabIndex = MRP
+        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, 25)
+        Me.lblTaxableAmt.TabIndex = 14
         Me.lblTaxableAmt.Text = "0.00"
         Me.lblTaxableAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblQty
         '
         Me.lblQty.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblQty.Location = New System.Drawing.Point(1, MEP)
+        Me.lblQty.Location = New System.Drawing.Point(1, 13)
         Me.lblQty.Name = "lblQty"
-        Me.lblQty.Size = New System.Drawing.Size(110, SPer)
-        Me.lblQty.TabIndex = Amt
+        Me.lblQty.Size = New System.Drawing.Size(110, 25)
+        Me.lblQty.TabIndex = 20
         Me.lblQty.Text = "0.00"
         Me.lblQty.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblParty
         '
         Me.lblParty.AutoSize = true
-        Me.lblParty.Location = New System.Drawing.Point(527, CSAmt)
+        Me.lblParty.Location = New System.Drawing.Point(527, 30)
         Me.lblParty.Name = "lblParty"
-        Me.lblParty.Size = New System.Drawing.Size(51, MEP)
-        Me.lblParty.TabIndex = CRat
+        Me.lblParty.Size = New System.Drawing.Size(51, 13)
+        Me.lblParty.TabIndex = 10
         Me.lblParty.Text = "Supplier :"
         '
         'Label4
         '
         Me.Label4.AutoSize = true
-        Me.Label4.Location = New System.Drawing.Point(210, FCPer)
+        Me.Label4.Location = New System.Drawing.Point(210, 31)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(NBc, MEP)
+        Me.Label4.Size = New System.Drawing.Size(37, 13)
         Me.Label4.TabIndex = 4
         Me.Label4.Text = "MOP :"
         '
         'Label3
         '
         Me.Label3.AutoSize = true
-        Me.Label3.Location = New System.Drawing.Point(315, FCPer)
+        Me.Label3.Location = New System.Drawing.Point(315, 31)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(58, MEP)
+        Me.Label3.Size = New System.Drawing.Size(58, 13)
         Me.Label3.TabIndex = 6
         Me.Label3.Text = "Tax Type :"
         '
         'Label2
         '
         Me.Label2.AutoSize = true
-        Me.Label2.Location = New System.Drawing.Point(112, FCPer)
+        Me.Label2.Location = New System.Drawing.Point(112, 31)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(BCT, MEP)
+        Me.Label2.Size = New System.Drawing.Size(36, 13)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Date :"
         '
         'Label1
         '
         Me.Label1.AutoSize = true
-        Me.Label1.Location = New System.Drawing.Point(5, FCPer)
+        Me.Label1.Location = New System.Drawing.Point(5, 31)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(Slb, MEP)
+        Me.Label1.Size = New System.Drawing.Size(42, 13)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "InvNo :"
         '
@@ -462,7 +462,7 @@ Partial Class frmPurchase
         Me.cboTaxType.Items.AddRange(New Object() {"<NONE>", "GST"})
         Me.cboTaxType.Location = New System.Drawing.Point(318, 46)
         Me.cboTaxType.Name = "cboTaxType"
-        Me.cboTaxType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboTaxType.Size = New System.Drawing.Size(100, 21)
         Me.cboTaxType.TabIndex = 7
         '
         'cboMOP
@@ -472,14 +472,14 @@ Partial Class frmPurchase
         Me.cboMOP.Items.AddRange(New Object() {"Cash", "Credit"})
         Me.cboMOP.Location = New System.Drawing.Point(212, 46)
         Me.cboMOP.Name = "cboMOP"
-        Me.cboMOP.Size = New System.Drawing.Size(100, txbl)
+        Me.cboMOP.Size = New System.Drawing.Size(100, 21)
         Me.cboMOP.TabIndex = 5
         '
         'txtInvNo
         '
         Me.txtInvNo.Location = New System.Drawing.Point(8, 47)
         Me.txtInvNo.Name = "txtInvNo"
-        Me.txtInvNo.Size = New System.Drawing.Size(100, Amt)
+        Me.txtInvNo.Size = New System.Drawing.Size(100, 20)
         Me.txtInvNo.TabIndex = 1
         '
         'dtpDate
@@ -488,9 +488,9 @@ Partial Class frmPurchase
         Me.dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpDate.Location = New System.Drawing.Point(114, 46)
         Me.dtpDate.Name = "dtpDate"
-        Me.dtpDate.Size = New System.Drawing.Size(92, Amt)
+        Me.dtpDate.Size = New System.Drawing.Size(92, 20)
         Me.dtpDate.TabIndex = 3
-        Me.dtpDate.Value = New Date(2009, Rat, Ntxbl, 0, 0, 0, 0)
+        Me.dtpDate.Value = New Date(2009, 12, 22, 0, 0, 0, 0)
         '
         'grd
         '
@@ -500,7 +500,7 @@ Partial Class frmPurchase
         Me.grd.Cols = 46
         Me.grd.ContextMenuStrip = Me.grdMenu
         Me.grd.DefaultFont = New System.Drawing.Font("Tahoma", 9!)
-        Me.grd.DefaultRowHeight = CType(txbl,Short)
+        Me.grd.DefaultRowHeight = CType(21,Short)
         Me.grd.DisplayRowNumber = true
         Me.grd.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.grd.GridColor = System.Drawing.Color.FromArgb(CType(CType(192,Byte),Integer), CType(CType(192,Byte),Integer), CType(CType(192,Byte),Integer))
@@ -510,7 +510,7 @@ Partial Class frmPurchase
         Me.grd.NullText = ""
         Me.grd.Rows = 2
         Me.grd.Size = New System.Drawing.Size(986, 361)
-        Me.grd.TabIndex = Rat
+        Me.grd.TabIndex = 12
         Me.ToolTip1.SetToolTip(Me.grd,"NEW [F3], EDIT [F4], DELETE [F8]")
         Me.grd.UncheckedImage = CType(resources.GetObject("grd.UncheckedImage"),System.Drawing.Bitmap)
         '
@@ -518,12 +518,12 @@ Partial Class frmPurchase
         '
         Me.grdMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ResetMenuItem})
         Me.grdMenu.Name = "grdMenu"
-        Me.grdMenu.Size = New System.Drawing.Size(103, SAmt)
+        Me.grdMenu.Size = New System.Drawing.Size(103, 26)
         '
         'ResetMenuItem
         '
         Me.ResetMenuItem.Name = "ResetMenuItem"
-        Me.ResetMenuItem.Size = New System.Drawing.Size(102, Ntxbl)
+        Me.ResetMenuItem.Size = New System.Drawing.Size(102, 22)
         Me.ResetMenuItem.Text = "Reset"
         '
         'txtDiscountPer
@@ -532,8 +532,8 @@ Partial Class frmPurchase
         Me.txtDiscountPer.Location = New System.Drawing.Point(829, 66)
         Me.txtDiscountPer.MaxLength = 5
         Me.txtDiscountPer.Name = "txtDiscountPer"
-        Me.txtDiscountPer.Size = New System.Drawing.Size(50, Amt)
-        Me.txtDiscountPer.TabIndex = FCAmt
+        Me.txtDiscountPer.Size = New System.Drawing.Size(50, 20)
+        Me.txtDiscountPer.TabIndex = 32
         Me.txtDiscountPer.Text = "0.00"
         Me.txtDiscountPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -542,16 +542,16 @@ Partial Class frmPurchase
         Me.lblGrossAmt1.AutoSize = true
         Me.lblGrossAmt1.Location = New System.Drawing.Point(247, 7)
         Me.lblGrossAmt1.Name = "lblGrossAmt1"
-        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, MEP)
+        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, 13)
         Me.lblGrossAmt1.TabIndex = 69
         Me.lblGrossAmt1.Text = "Gross Amount"
         '
         'lblGrossAmt
         '
         Me.lblGrossAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblGrossAmt.Location = New System.Drawing.Point(223, MEP)
+        Me.lblGrossAmt.Location = New System.Drawing.Point(223, 13)
         Me.lblGrossAmt.Name = "lblGrossAmt"
-        Me.lblGrossAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblGrossAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblGrossAmt.TabIndex = 70
         Me.lblGrossAmt.Text = "0.00"
         Me.lblGrossAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -561,16 +561,16 @@ Partial Class frmPurchase
         Me.lblNonTaxAmt1.AutoSize = true
         Me.lblNonTaxAmt1.Location = New System.Drawing.Point(370, 6)
         Me.lblNonTaxAmt1.Name = "lblNonTaxAmt1"
-        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, MEP)
+        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, 13)
         Me.lblNonTaxAmt1.TabIndex = 71
         Me.lblNonTaxAmt1.Text = "Non Taxable"
         '
         'lblNonTaxAmt
         '
         Me.lblNonTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNonTaxAmt.Location = New System.Drawing.Point(344, MEP)
+        Me.lblNonTaxAmt.Location = New System.Drawing.Point(344, 13)
         Me.lblNonTaxAmt.Name = "lblNonTaxAmt"
-        Me.lblNonTaxAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblNonTaxAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblNonTaxAmt.TabIndex = 72
         Me.lblNonTaxAmt.Text = "0.00"
         Me.lblNonTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -580,16 +580,16 @@ Partial Class frmPurchase
         Me.lblNetAmt1.AutoSize = true
         Me.lblNetAmt1.Location = New System.Drawing.Point(736, 6)
         Me.lblNetAmt1.Name = "lblNetAmt1"
-        Me.lblNetAmt1.Size = New System.Drawing.Size(63, MEP)
+        Me.lblNetAmt1.Size = New System.Drawing.Size(63, 13)
         Me.lblNetAmt1.TabIndex = 73
         Me.lblNetAmt1.Text = "Net Amount"
         '
         'lblNetAmt
         '
         Me.lblNetAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNetAmt.Location = New System.Drawing.Point(707, MEP)
+        Me.lblNetAmt.Location = New System.Drawing.Point(707, 13)
         Me.lblNetAmt.Name = "lblNetAmt"
-        Me.lblNetAmt.Size = New System.Drawing.Size(120, SPer)
+        Me.lblNetAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblNetAmt.TabIndex = 74
         Me.lblNetAmt.Text = "0.00"
         Me.lblNetAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -599,16 +599,16 @@ Partial Class frmPurchase
         Me.lblFree1.AutoSize = true
         Me.lblFree1.Location = New System.Drawing.Point(152, 7)
         Me.lblFree1.Name = "lblFree1"
-        Me.lblFree1.Size = New System.Drawing.Size(IAmt, MEP)
+        Me.lblFree1.Size = New System.Drawing.Size(28, 13)
         Me.lblFree1.TabIndex = 75
         Me.lblFree1.Text = "Free"
         '
         'lblFree
         '
         Me.lblFree.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFree.Location = New System.Drawing.Point(112, MEP)
+        Me.lblFree.Location = New System.Drawing.Point(112, 13)
         Me.lblFree.Name = "lblFree"
-        Me.lblFree.Size = New System.Drawing.Size(110, SPer)
+        Me.lblFree.Size = New System.Drawing.Size(110, 25)
         Me.lblFree.TabIndex = 76
         Me.lblFree.Text = "0.00"
         Me.lblFree.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -619,9 +619,9 @@ Partial Class frmPurchase
         Me.lblSOH1.BackColor = System.Drawing.Color.Black
         Me.lblSOH1.Font = New System.Drawing.Font("Tahoma", 9!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.lblSOH1.ForeColor = System.Drawing.Color.White
-        Me.lblSOH1.Location = New System.Drawing.Point(834, DisAmt)
+        Me.lblSOH1.Location = New System.Drawing.Point(834, 18)
         Me.lblSOH1.Name = "lblSOH1"
-        Me.lblSOH1.Size = New System.Drawing.Size(Exp, MRP)
+        Me.lblSOH1.Size = New System.Drawing.Size(41, 14)
         Me.lblSOH1.TabIndex = 86
         Me.lblSOH1.Text = "SOH :"
         '
@@ -631,9 +631,9 @@ Partial Class frmPurchase
         Me.lblSOH.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblSOH.Font = New System.Drawing.Font("Tahoma", 9!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.lblSOH.ForeColor = System.Drawing.Color.White
-        Me.lblSOH.Location = New System.Drawing.Point(829, MEP)
+        Me.lblSOH.Location = New System.Drawing.Point(829, 13)
         Me.lblSOH.Name = "lblSOH"
-        Me.lblSOH.Size = New System.Drawing.Size(150, SPer)
+        Me.lblSOH.Size = New System.Drawing.Size(150, 25)
         Me.lblSOH.TabIndex = 85
         Me.lblSOH.Text = "0.00"
         Me.lblSOH.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -644,7 +644,7 @@ Partial Class frmPurchase
         Me.txtCustomsDuty.Location = New System.Drawing.Point(141, 65)
         Me.txtCustomsDuty.MaxLength = 9
         Me.txtCustomsDuty.Name = "txtCustomsDuty"
-        Me.txtCustomsDuty.Size = New System.Drawing.Size(100, Amt)
+        Me.txtCustomsDuty.Size = New System.Drawing.Size(100, 20)
         Me.txtCustomsDuty.TabIndex = 91
         Me.txtCustomsDuty.Text = "0.00"
         Me.txtCustomsDuty.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -655,7 +655,7 @@ Partial Class frmPurchase
         Me.txtFreightCharge.Location = New System.Drawing.Point(141, 65)
         Me.txtFreightCharge.MaxLength = 9
         Me.txtFreightCharge.Name = "txtFreightCharge"
-        Me.txtFreightCharge.Size = New System.Drawing.Size(100, Amt)
+        Me.txtFreightCharge.Size = New System.Drawing.Size(100, 20)
         Me.txtFreightCharge.TabIndex = 92
         Me.txtFreightCharge.Text = "0.00"
         Me.txtFreightCharge.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -665,7 +665,7 @@ Partial Class frmPurchase
         Me.Label6.AutoSize = true
         Me.Label6.Location = New System.Drawing.Point(139, 49)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(82, MEP)
+        Me.Label6.Size = New System.Drawing.Size(82, 13)
         Me.Label6.TabIndex = 93
         Me.Label6.Text = "Freight Charge :"
         '
@@ -673,7 +673,7 @@ Partial Class frmPurchase
         '
         Me.txt.Location = New System.Drawing.Point(223, 2)
         Me.txt.Name = "txt"
-        Me.txt.Size = New System.Drawing.Size(50, Amt)
+        Me.txt.Size = New System.Drawing.Size(50, 20)
         Me.txt.TabIndex = 96
         Me.txt.TabStop = false
         Me.txt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -686,7 +686,7 @@ Partial Class frmPurchase
         Me.btnPrev.Image = My.Resources.Resources.GotoFirstRow
         Me.btnPrev.Location = New System.Drawing.Point(192, 2)
         Me.btnPrev.Name = "btnPrev"
-        Me.btnPrev.Size = New System.Drawing.Size(CSAmt, Amt)
+        Me.btnPrev.Size = New System.Drawing.Size(30, 20)
         Me.btnPrev.TabIndex = 95
         Me.btnPrev.TabStop = false
         Me.btnPrev.TextAlign = System.Drawing.ContentAlignment.TopLeft
@@ -700,7 +700,7 @@ Partial Class frmPurchase
         Me.btnNext.Image = My.Resources.Resources.GotoLastRow
         Me.btnNext.Location = New System.Drawing.Point(274, 2)
         Me.btnNext.Name = "btnNext"
-        Me.btnNext.Size = New System.Drawing.Size(CSAmt, Amt)
+        Me.btnNext.Size = New System.Drawing.Size(30, 20)
         Me.btnNext.TabIndex = 94
         Me.btnNext.TabStop = false
         Me.btnNext.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -711,7 +711,7 @@ Partial Class frmPurchase
         Me.Label9.AutoSize = true
         Me.Label9.Location = New System.Drawing.Point(141, 69)
         Me.Label9.Name = "Label9"
-        Me.Label9.Size = New System.Drawing.Size(78, MEP)
+        Me.Label9.Size = New System.Drawing.Size(78, 13)
         Me.Label9.TabIndex = 97
         Me.Label9.Text = "Customs Duty :"
         '
@@ -723,25 +723,25 @@ Partial Class frmPurchase
         '
         Me.txtParty.Location = New System.Drawing.Point(528, 46)
         Me.txtParty.Name = "txtParty"
-        Me.txtParty.Size = New System.Drawing.Size(465, Amt)
-        Me.txtParty.TabIndex = SRP
+        Me.txtParty.Size = New System.Drawing.Size(465, 20)
+        Me.txtParty.TabIndex = 11
         Me.ToolTip1.SetToolTip(Me.txtParty,"NEW [F3], EDIT [F4] PARTY")
         '
         'Label11
         '
         Me.Label11.AutoSize = true
-        Me.Label11.Location = New System.Drawing.Point(375, Rat)
+        Me.Label11.Location = New System.Drawing.Point(375, 12)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(51, MEP)
+        Me.Label11.Size = New System.Drawing.Size(51, 13)
         Me.Label11.TabIndex = 105
         Me.Label11.Text = "Cess Amt"
         '
         'lblCessAmt
         '
         Me.lblCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCessAmt.Location = New System.Drawing.Point(349, DisAmt)
+        Me.lblCessAmt.Location = New System.Drawing.Point(349, 18)
         Me.lblCessAmt.Name = "lblCessAmt"
-        Me.lblCessAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblCessAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblCessAmt.TabIndex = 104
         Me.lblCessAmt.Text = "0.00"
         Me.lblCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -749,18 +749,18 @@ Partial Class frmPurchase
         'Label10
         '
         Me.Label10.AutoSize = true
-        Me.Label10.Location = New System.Drawing.Point(269, MEP)
+        Me.Label10.Location = New System.Drawing.Point(269, 13)
         Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(53, MEP)
+        Me.Label10.Size = New System.Drawing.Size(53, 13)
         Me.Label10.TabIndex = 103
         Me.Label10.Text = "IGST Amt"
         '
         'lblIGSTAmt
         '
         Me.lblIGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblIGSTAmt.Location = New System.Drawing.Point(237, DisAmt)
+        Me.lblIGSTAmt.Location = New System.Drawing.Point(237, 18)
         Me.lblIGSTAmt.Name = "lblIGSTAmt"
-        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblIGSTAmt.TabIndex = 102
         Me.lblIGSTAmt.Text = "0.00"
         Me.lblIGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -768,18 +768,18 @@ Partial Class frmPurchase
         'Label8
         '
         Me.Label8.AutoSize = true
-        Me.Label8.Location = New System.Drawing.Point(155, SRP)
+        Me.Label8.Location = New System.Drawing.Point(155, 11)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(57, MEP)
+        Me.Label8.Size = New System.Drawing.Size(57, 13)
         Me.Label8.TabIndex = 100
         Me.Label8.Text = "SGST Amt"
         '
         'lblSGSTAmt
         '
         Me.lblSGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblSGSTAmt.Location = New System.Drawing.Point(125, DisAmt)
+        Me.lblSGSTAmt.Location = New System.Drawing.Point(125, 18)
         Me.lblSGSTAmt.Name = "lblSGSTAmt"
-        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblSGSTAmt.TabIndex = 101
         Me.lblSGSTAmt.Text = "0.00"
         Me.lblSGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -787,18 +787,18 @@ Partial Class frmPurchase
         'Label7
         '
         Me.Label7.AutoSize = true
-        Me.Label7.Location = New System.Drawing.Point(TPer, SRP)
+        Me.Label7.Location = New System.Drawing.Point(43, 11)
         Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(57, MEP)
+        Me.Label7.Size = New System.Drawing.Size(57, 13)
         Me.Label7.TabIndex = 98
         Me.Label7.Text = "CGST Amt"
         '
         'lblCGSTAmt
         '
         Me.lblCGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCGSTAmt.Location = New System.Drawing.Point(MEP, DisAmt)
+        Me.lblCGSTAmt.Location = New System.Drawing.Point(13, 18)
         Me.lblCGSTAmt.Name = "lblCGSTAmt"
-        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblCGSTAmt.TabIndex = 99
         Me.lblCGSTAmt.Text = "0.00"
         Me.lblCGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -811,16 +811,16 @@ Partial Class frmPurchase
         Me.cboState.Items.AddRange(New Object() {"Jammu and Kashmir - 1", "Himachal Pradesh - 2", "Punjab - 3", "Chandigarh - 4", "Uttarakhand - 5", "Haryana - 6", "Delhi - 7", "Rajasthan - 8", "Uttar Pradesh - 9", "Bihar - 10", "Sikkim - 11", "Arunachal Pradesh - 12", "Nagaland - 13", "Manipur - 14", "Mizoram - 15", "Tripura - 16", "Meghalaya - 17", "Assam - 18", "West Bengal - 19", "Jharkhand - 20", "Odisha - 21", "Chattisgarh - 22", "Madhya Pradesh - 23", "Gujarat - 24", "Daman and diu - 25", "Dadra and nagar haveli - 26", "Maharashtra - 27", "Andhra pradesh(before division) - 28", "Karnataka" & vbTab & "- 29", "Goa - 30", "Lakshwadeep - 31", "Kerala - 32", "Tamil nadu - 33", "Puducherry - 34", "Andaman and nicobar islands - 35", "Telangana - 36", "Andhra pradesh (new) - 37"})
         Me.cboState.Location = New System.Drawing.Point(329, 3)
         Me.cboState.Name = "cboState"
-        Me.cboState.Size = New System.Drawing.Size(100, Ntxbl)
+        Me.cboState.Size = New System.Drawing.Size(100, 22)
         Me.cboState.TabIndex = 106
         Me.cboState.Visible = false
         '
         'Label5
         '
         Me.Label5.AutoSize = true
-        Me.Label5.Location = New System.Drawing.Point(421, CSAmt)
+        Me.Label5.Location = New System.Drawing.Point(421, 30)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(56, MEP)
+        Me.Label5.Size = New System.Drawing.Size(56, 13)
         Me.Label5.TabIndex = 108
         Me.Label5.Text = "Bill Type : "
         '
@@ -833,7 +833,7 @@ Partial Class frmPurchase
         Me.cboBillType.Items.AddRange(New Object() {"NONE", "GSTR1 B2B", "GSTR1 B2CL", "GSTR1 B2CS"})
         Me.cboBillType.Location = New System.Drawing.Point(422, 46)
         Me.cboBillType.Name = "cboBillType"
-        Me.cboBillType.Size = New System.Drawing.Size(100, Ntxbl)
+        Me.cboBillType.Size = New System.Drawing.Size(100, 22)
         Me.cboBillType.TabIndex = 107
         '
         'tabFooter
@@ -887,7 +887,7 @@ Partial Class frmPurchase
         Me.tabGeneral.Controls.Add(Me.txtInvDiscount)
         Me.tabGeneral.Controls.Add(Me.txtInvDisPer)
         Me.tabGeneral.Controls.Add(Me.txtDiscountPer)
-        Me.tabGeneral.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabGeneral.Location = New System.Drawing.Point(4, 22)
         Me.tabGeneral.Name = "tabGeneral"
         Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
         Me.tabGeneral.Size = New System.Drawing.Size(987, 110)
@@ -901,7 +901,7 @@ Partial Class frmPurchase
         Me.txtInvDiscount.Location = New System.Drawing.Point(882, 66)
         Me.txtInvDiscount.MaxLength = 9
         Me.txtInvDiscount.Name = "txtInvDiscount"
-        Me.txtInvDiscount.Size = New System.Drawing.Size(100, Amt)
+        Me.txtInvDiscount.Size = New System.Drawing.Size(100, 20)
         Me.txtInvDiscount.TabIndex = 98
         Me.txtInvDiscount.Text = "0.00"
         Me.txtInvDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -912,7 +912,7 @@ Partial Class frmPurchase
         Me.txtInvDisPer.Location = New System.Drawing.Point(829, 66)
         Me.txtInvDisPer.MaxLength = 5
         Me.txtInvDisPer.Name = "txtInvDisPer"
-        Me.txtInvDisPer.Size = New System.Drawing.Size(50, Amt)
+        Me.txtInvDisPer.Size = New System.Drawing.Size(50, 20)
         Me.txtInvDisPer.TabIndex = 99
         Me.txtInvDisPer.Text = "0.00"
         Me.txtInvDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -929,7 +929,7 @@ Partial Class frmPurchase
         Me.tabDetails.Controls.Add(Me.Label11)
         Me.tabDetails.Controls.Add(Me.lblIGSTAmt)
         Me.tabDetails.Controls.Add(Me.lblCessAmt)
-        Me.tabDetails.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabDetails.Location = New System.Drawing.Point(4, 22)
         Me.tabDetails.Name = "tabDetails"
         Me.tabDetails.Padding = New System.Windows.Forms.Padding(3)
         Me.tabDetails.Size = New System.Drawing.Size(987, 110)
@@ -940,9 +940,9 @@ Partial Class frmPurchase
         'Label13
         '
         Me.Label13.AutoSize = true
-        Me.Label13.Location = New System.Drawing.Point(475, SRP)
+        Me.Label13.Location = New System.Drawing.Point(475, 11)
         Me.Label13.Name = "Label13"
-        Me.Label13.Size = New System.Drawing.Size(77, MEP)
+        Me.Label13.Size = New System.Drawing.Size(77, 13)
         Me.Label13.TabIndex = 107
         Me.Label13.Text = "Flood CessAmt"
         Me.Label13.Visible = false
@@ -950,9 +950,9 @@ Partial Class frmPurchase
         'lblFloodCessAmt
         '
         Me.lblFloodCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFloodCessAmt.Location = New System.Drawing.Point(461, DisAmt)
+        Me.lblFloodCessAmt.Location = New System.Drawing.Point(461, 18)
         Me.lblFloodCessAmt.Name = "lblFloodCessAmt"
-        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, SPer)
+        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblFloodCessAmt.TabIndex = 106
         Me.lblFloodCessAmt.Text = "0.00"
         Me.lblFloodCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -962,7 +962,7 @@ Partial Class frmPurchase
         '
         Me.tabAdvanced.Controls.Add(Me.cboPurchaseOrder)
         Me.tabAdvanced.Controls.Add(Me.Label12)
-        Me.tabAdvanced.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabAdvanced.Location = New System.Drawing.Point(4, 22)
         Me.tabAdvanced.Name = "tabAdvanced"
         Me.tabAdvanced.Padding = New System.Windows.Forms.Padding(3)
         Me.tabAdvanced.Size = New System.Drawing.Size(987, 110)
@@ -977,15 +977,15 @@ Partial Class frmPurchase
         Me.cboPurchaseOrder.Items.AddRange(New Object() {"<NONE>"})
         Me.cboPurchaseOrder.Location = New System.Drawing.Point(126, 49)
         Me.cboPurchaseOrder.Name = "cboPurchaseOrder"
-        Me.cboPurchaseOrder.Size = New System.Drawing.Size(200, txbl)
+        Me.cboPurchaseOrder.Size = New System.Drawing.Size(200, 21)
         Me.cboPurchaseOrder.TabIndex = 5
         '
         'Label12
         '
         Me.Label12.AutoSize = true
-        Me.Label12.Location = New System.Drawing.Point(PInc, 52)
+        Me.Label12.Location = New System.Drawing.Point(35, 52)
         Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(87, MEP)
+        Me.Label12.Size = New System.Drawing.Size(87, 13)
         Me.Label12.TabIndex = 4
         Me.Label12.Text = "Purchase Order :"
         '
@@ -996,7 +996,7 @@ Partial Class frmPurchase
         Me.tabSettings.Controls.Add(Me.chkRatePerCal)
         Me.tabSettings.Controls.Add(Me.lblSupply)
         Me.tabSettings.Controls.Add(Me.Label14)
-        Me.tabSettings.Location = New System.Drawing.Point(4, Ntxbl)
+        Me.tabSettings.Location = New System.Drawing.Point(4, 22)
         Me.tabSettings.Name = "tabSettings"
         Me.tabSettings.Padding = New System.Windows.Forms.Padding(3)
         Me.tabSettings.Size = New System.Drawing.Size(987, 110)
@@ -1010,7 +1010,7 @@ Partial Class frmPurchase
         Me.GroupBox1.Controls.Add(Me.Label15)
         Me.GroupBox1.Controls.Add(Me.cboBarcodePrinter)
         Me.GroupBox1.Controls.Add(Me.chkBarcodeAutoPrint)
-        Me.GroupBox1.Location = New System.Drawing.Point(MEP, 6)
+        Me.GroupBox1.Location = New System.Drawing.Point(13, 6)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Size = New System.Drawing.Size(249, 98)
         Me.GroupBox1.TabIndex = 124
@@ -1021,7 +1021,7 @@ Partial Class frmPurchase
         '
         Me.btnBCodePrint.Location = New System.Drawing.Point(123, 63)
         Me.btnBCodePrint.Name = "btnBCodePrint"
-        Me.btnBCodePrint.Size = New System.Drawing.Size(77, CPer)
+        Me.btnBCodePrint.Size = New System.Drawing.Size(77, 23)
         Me.btnBCodePrint.TabIndex = 90
         Me.btnBCodePrint.Text = "Print"
         Me.btnBCodePrint.UseVisualStyleBackColor = true
@@ -1029,18 +1029,18 @@ Partial Class frmPurchase
         'Label15
         '
         Me.Label15.AutoSize = true
-        Me.Label15.Location = New System.Drawing.Point(47, Amt)
+        Me.Label15.Location = New System.Drawing.Point(47, 20)
         Me.Label15.Name = "Label15"
-        Me.Label15.Size = New System.Drawing.Size(86, MEP)
-        Me.Label15.TabIndex = FCPer
+        Me.Label15.Size = New System.Drawing.Size(86, 13)
+        Me.Label15.TabIndex = 31
         Me.Label15.Text = "Barcode Printer :"
         '
         'cboBarcodePrinter
         '
         Me.cboBarcodePrinter.FormattingEnabled = true
-        Me.cboBarcodePrinter.Location = New System.Drawing.Point(50, BCT)
+        Me.cboBarcodePrinter.Location = New System.Drawing.Point(50, 36)
         Me.cboBarcodePrinter.Name = "cboBarcodePrinter"
-        Me.cboBarcodePrinter.Size = New System.Drawing.Size(150, txbl)
+        Me.cboBarcodePrinter.Size = New System.Drawing.Size(150, 21)
         Me.cboBarcodePrinter.TabIndex = 3
         '
         'chkBarcodeAutoPrint
@@ -1048,7 +1048,7 @@ Partial Class frmPurchase
         Me.chkBarcodeAutoPrint.AutoSize = true
         Me.chkBarcodeAutoPrint.Location = New System.Drawing.Point(50, 66)
         Me.chkBarcodeAutoPrint.Name = "chkBarcodeAutoPrint"
-        Me.chkBarcodeAutoPrint.Size = New System.Drawing.Size(72, DisPer)
+        Me.chkBarcodeAutoPrint.Size = New System.Drawing.Size(72, 17)
         Me.chkBarcodeAutoPrint.TabIndex = 91
         Me.chkBarcodeAutoPrint.Text = "Auto Print"
         Me.chkBarcodeAutoPrint.UseVisualStyleBackColor = true
@@ -1072,7 +1072,7 @@ Partial Class frmPurchase
         Me.chkPrintPreview.AutoSize = true
         Me.chkPrintPreview.Location = New System.Drawing.Point(106, 16)
         Me.chkPrintPreview.Name = "chkPrintPreview"
-        Me.chkPrintPreview.Size = New System.Drawing.Size(64, DisPer)
+        Me.chkPrintPreview.Size = New System.Drawing.Size(64, 17)
         Me.chkPrintPreview.TabIndex = 1
         Me.chkPrintPreview.Text = "Preview"
         Me.chkPrintPreview.UseVisualStyleBackColor = true
@@ -1082,7 +1082,7 @@ Partial Class frmPurchase
         Me.chkAutoPrint.AutoSize = true
         Me.chkAutoPrint.Location = New System.Drawing.Point(179, 16)
         Me.chkAutoPrint.Name = "chkAutoPrint"
-        Me.chkAutoPrint.Size = New System.Drawing.Size(47, DisPer)
+        Me.chkAutoPrint.Size = New System.Drawing.Size(47, 17)
         Me.chkAutoPrint.TabIndex = 2
         Me.chkAutoPrint.Text = "Print"
         Me.chkAutoPrint.UseVisualStyleBackColor = true
@@ -1092,8 +1092,8 @@ Partial Class frmPurchase
         Me.Label17.AutoSize = true
         Me.Label17.Location = New System.Drawing.Point(53, 70)
         Me.Label17.Name = "Label17"
-        Me.Label17.Size = New System.Drawing.Size(TPer, MEP)
-        Me.Label17.TabIndex = CSAmt
+        Me.Label17.Size = New System.Drawing.Size(43, 13)
+        Me.Label17.TabIndex = 30
         Me.Label17.Text = "Printer :"
         '
         'cboPrinter
@@ -1101,7 +1101,7 @@ Partial Class frmPurchase
         Me.cboPrinter.FormattingEnabled = true
         Me.cboPrinter.Location = New System.Drawing.Point(104, 66)
         Me.cboPrinter.Name = "cboPrinter"
-        Me.cboPrinter.Size = New System.Drawing.Size(146, txbl)
+        Me.cboPrinter.Size = New System.Drawing.Size(146, 21)
         Me.cboPrinter.TabIndex = 2
         '
         'cboPrintScheme
@@ -1109,16 +1109,16 @@ Partial Class frmPurchase
         Me.cboPrintScheme.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboPrintScheme.FormattingEnabled = true
         Me.cboPrintScheme.Items.AddRange(New Object() {"STANDARD", "Thermal Print", "Line Print"})
-        Me.cboPrintScheme.Location = New System.Drawing.Point(104, NBc)
+        Me.cboPrintScheme.Location = New System.Drawing.Point(104, 37)
         Me.cboPrintScheme.Name = "cboPrintScheme"
-        Me.cboPrintScheme.Size = New System.Drawing.Size(146, txbl)
+        Me.cboPrintScheme.Size = New System.Drawing.Size(146, 21)
         Me.cboPrintScheme.TabIndex = 1
         '
         'btnPrintDesign
         '
-        Me.btnPrintDesign.Location = New System.Drawing.Point(DisAmt, BCT)
+        Me.btnPrintDesign.Location = New System.Drawing.Point(18, 36)
         Me.btnPrintDesign.Name = "btnPrintDesign"
-        Me.btnPrintDesign.Size = New System.Drawing.Size(81, CPer)
+        Me.btnPrintDesign.Size = New System.Drawing.Size(81, 23)
         Me.btnPrintDesign.TabIndex = 0
         Me.btnPrintDesign.Text = "Print Design"
         Me.btnPrintDesign.UseVisualStyleBackColor = true
@@ -1128,7 +1128,7 @@ Partial Class frmPurchase
         Me.chkRatePerCal.AutoSize = true
         Me.chkRatePerCal.Location = New System.Drawing.Point(580, 46)
         Me.chkRatePerCal.Name = "chkRatePerCal"
-        Me.chkRatePerCal.Size = New System.Drawing.Size(100, DisPer)
+        Me.chkRatePerCal.Size = New System.Drawing.Size(100, 17)
         Me.chkRatePerCal.TabIndex = 95
         Me.chkRatePerCal.Text = "Price Calculator"
         Me.chkRatePerCal.UseVisualStyleBackColor = true
@@ -1138,7 +1138,7 @@ Partial Class frmPurchase
         Me.lblSupply.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblSupply.Location = New System.Drawing.Point(795, 71)
         Me.lblSupply.Name = "lblSupply"
-        Me.lblSupply.Size = New System.Drawing.Size(150, Amt)
+        Me.lblSupply.Size = New System.Drawing.Size(150, 20)
         Me.lblSupply.TabIndex = 93
         Me.lblSupply.Text = "INTRASTATE"
         Me.lblSupply.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1149,16 +1149,16 @@ Partial Class frmPurchase
         Me.Label14.AutoSize = true
         Me.Label14.Location = New System.Drawing.Point(747, 74)
         Me.Label14.Name = "Label14"
-        Me.Label14.Size = New System.Drawing.Size(ItTp, MEP)
+        Me.Label14.Size = New System.Drawing.Size(45, 13)
         Me.Label14.TabIndex = 92
         Me.Label14.Text = "Supply :"
         Me.Label14.Visible = false
         '
         'lblLedgerBalance
         '
-        Me.lblLedgerBalance.Location = New System.Drawing.Point(837, FCPer)
+        Me.lblLedgerBalance.Location = New System.Drawing.Point(837, 31)
         Me.lblLedgerBalance.Name = "lblLedgerBalance"
-        Me.lblLedgerBalance.Size = New System.Drawing.Size(153, MEP)
+        Me.lblLedgerBalance.Size = New System.Drawing.Size(153, 13)
         Me.lblLedgerBalance.TabIndex = 116
         Me.lblLedgerBalance.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -1168,13 +1168,13 @@ Partial Class frmPurchase
         Me.ExcelToolStripButton.Image = My.Resources.Resources.Excel
         Me.ExcelToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ExcelToolStripButton.Name = "ExcelToolStripButton"
-        Me.ExcelToolStripButton.Size = New System.Drawing.Size(CPer, Ntxbl)
+        Me.ExcelToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.ExcelToolStripButton.Text = "Excel"
         '
         'ToolStripSeparator3
         '
         Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
-        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, SPer)
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, 25)
         '
         'frmPurchase
         '

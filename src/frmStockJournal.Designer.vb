@@ -130,8 +130,8 @@ Partial Class frmStockJournal
         Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripButton, Me.SaveToolStripButton, Me.ToolStripSeparator1, Me.PrintToolStripButton, Me.PrintPreviewToolStripButton, Me.ToolStripSeparator2, Me.ExcelToolStripButton, Me.PDFToolStripButton, Me.ToolStripSeparator3, Me.HelpToolStripButton})
         Me.ToolStrip.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip.Name = "ToolStrip"
-        Me.ToolStrip.Size = New System.Drawing.Size(1002, CAmt)
-        Me.ToolStrip.TabIndex = SInc
+        Me.ToolStrip.Size = New System.Drawing.Size(1002, 25)
+        Me.ToolStrip.TabIndex = 37
         Me.ToolStrip.Text = "ToolStrip"
         '
         'NewToolStripButton
@@ -140,7 +140,7 @@ Partial Class frmStockJournal
         Me.NewToolStripButton.Image = CType(resources.GetObject("NewToolStripButton.Image"), System.Drawing.Image)
         Me.NewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.NewToolStripButton.Name = "NewToolStripButton"
-        Me.NewToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.NewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.NewToolStripButton.Text = "New"
         '
         'SaveToolStripButton
@@ -149,14 +149,14 @@ Partial Class frmStockJournal
         Me.SaveToolStripButton.Image = CType(resources.GetObject("SaveToolStripButton.Image"), System.Drawing.Image)
         Me.SaveToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.SaveToolStripButton.Name = "SaveToolStripButton"
-        Me.SaveToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.SaveToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.SaveToolStripButton.Text = "Save"
         Me.SaveToolStripButton.ToolTipText = "Save[F2]"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
-        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, CAmt)
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, 25)
         '
         'PrintToolStripButton
         '
@@ -164,7 +164,7 @@ Partial Class frmStockJournal
         Me.PrintToolStripButton.Image = CType(resources.GetObject("PrintToolStripButton.Image"), System.Drawing.Image)
         Me.PrintToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintToolStripButton.Name = "PrintToolStripButton"
-        Me.PrintToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PrintToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintToolStripButton.Text = "Print"
         '
         'PrintPreviewToolStripButton
@@ -173,13 +173,13 @@ Partial Class frmStockJournal
         Me.PrintPreviewToolStripButton.Image = CType(resources.GetObject("PrintPreviewToolStripButton.Image"), System.Drawing.Image)
         Me.PrintPreviewToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.PrintPreviewToolStripButton.Name = "PrintPreviewToolStripButton"
-        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PrintPreviewToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PrintPreviewToolStripButton.Text = "Print Preview"
         '
         'ToolStripSeparator2
         '
         Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
-        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, CAmt)
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, 25)
         '
         'PDFToolStripButton
         '
@@ -187,7 +187,7 @@ Partial Class frmStockJournal
         Me.PDFToolStripButton.Image = My.Resources.Resources.PDF
         Me.PDFToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.PDFToolStripButton.Name = "PDFToolStripButton"
-        Me.PDFToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.PDFToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.PDFToolStripButton.Text = "PDF"
         '
         'HelpToolStripButton
@@ -196,7 +196,7 @@ Partial Class frmStockJournal
         Me.HelpToolStripButton.Image = CType(resources.GetObject("HelpToolStripButton.Image"), System.Drawing.Image)
         Me.HelpToolStripButton.ImageTransparentColor = System.Drawing.Color.Black
         Me.HelpToolStripButton.Name = "HelpToolStripButton"
-        Me.HelpToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.HelpToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.HelpToolStripButton.Text = "Help"
         '
         'lblRoundOff
@@ -204,8 +204,8 @@ Partial Class frmStockJournal
         Me.lblRoundOff.AutoSize = True
         Me.lblRoundOff.Location = New System.Drawing.Point(766, 90)
         Me.lblRoundOff.Name = "lblRoundOff"
-        Me.lblRoundOff.Size = New System.Drawing.Size(62, SRP)
-        Me.lblRoundOff.TabIndex = TaxAmt
+        Me.lblRoundOff.Size = New System.Drawing.Size(62, 13)
+        Me.lblRoundOff.TabIndex = 34
         Me.lblRoundOff.Text = "Round Off :"
         '
         'txtRoundOff
@@ -214,8 +214,8 @@ Partial Class frmStockJournal
         Me.txtRoundOff.Location = New System.Drawing.Point(831, 87)
         Me.txtRoundOff.MaxLength = 9
         Me.txtRoundOff.Name = "txtRoundOff"
-        Me.txtRoundOff.Size = New System.Drawing.Size(153, EXD)
-        Me.txtRoundOff.TabIndex = NetAmt
+        Me.txtRoundOff.Size = New System.Drawing.Size(153, 20)
+        Me.txtRoundOff.TabIndex = 35
         Me.txtRoundOff.Text = "0.00"
         Me.txtRoundOff.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -227,37 +227,37 @@ Partial Class frmStockJournal
         Me.lblTotal.ForeColor = System.Drawing.Color.White
         Me.lblTotal.Location = New System.Drawing.Point(332, 52)
         Me.lblTotal.Name = "lblTotal"
-        Me.lblTotal.Size = New System.Drawing.Size(321, FCPer)
-        Me.lblTotal.TabIndex = CPer
+        Me.lblTotal.Size = New System.Drawing.Size(321, 32)
+        Me.lblTotal.TabIndex = 24
         Me.lblTotal.Text = "0.00"
         Me.lblTotal.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblAmount1
         '
         Me.lblAmount1.AutoSize = True
-        Me.lblAmount1.Location = New System.Drawing.Point(484, EXD)
+        Me.lblAmount1.Location = New System.Drawing.Point(484, 20)
         Me.lblAmount1.Name = "lblAmount1"
-        Me.lblAmount1.Size = New System.Drawing.Size(Slb, SRP)
-        Me.lblAmount1.TabIndex = Amt
+        Me.lblAmount1.Size = New System.Drawing.Size(43, 13)
+        Me.lblAmount1.TabIndex = 21
         Me.lblAmount1.Text = "Amount"
         '
         'lblAmount
         '
         Me.lblAmount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblAmount.Location = New System.Drawing.Point(461, CRat)
+        Me.lblAmount.Location = New System.Drawing.Point(461, 12)
         Me.lblAmount.Name = "lblAmount"
-        Me.lblAmount.Size = New System.Drawing.Size(120, CAmt)
-        Me.lblAmount.TabIndex = txbl
+        Me.lblAmount.Size = New System.Drawing.Size(120, 25)
+        Me.lblAmount.TabIndex = 22
         Me.lblAmount.Text = "0.00"
         Me.lblAmount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblQtyIn1
         '
         Me.lblQtyIn1.AutoSize = True
-        Me.lblQtyIn1.Location = New System.Drawing.Point(BCT, 6)
+        Me.lblQtyIn1.Location = New System.Drawing.Point(38, 6)
         Me.lblQtyIn1.Name = "lblQtyIn1"
-        Me.lblQtyIn1.Size = New System.Drawing.Size(SInc, SRP)
-        Me.lblQtyIn1.TabIndex = DisAmt
+        Me.lblQtyIn1.Size = New System.Drawing.Size(37, 13)
+        Me.lblQtyIn1.TabIndex = 19
         Me.lblQtyIn1.Text = "Qty IN"
         '
         'lblItemDiscount1
@@ -265,8 +265,8 @@ Partial Class frmStockJournal
         Me.lblItemDiscount1.AutoSize = True
         Me.lblItemDiscount1.Location = New System.Drawing.Point(369, 5)
         Me.lblItemDiscount1.Name = "lblItemDiscount1"
-        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, SRP)
-        Me.lblItemDiscount1.TabIndex = GroAmt
+        Me.lblItemDiscount1.Size = New System.Drawing.Size(72, 13)
+        Me.lblItemDiscount1.TabIndex = 17
         Me.lblItemDiscount1.Text = "Item Discount"
         '
         'lblTaxableAmt1
@@ -274,8 +274,8 @@ Partial Class frmStockJournal
         Me.lblTaxableAmt1.AutoSize = True
         Me.lblTaxableAmt1.Location = New System.Drawing.Point(499, 6)
         Me.lblTaxableAmt1.Name = "lblTaxableAmt1"
-        Me.lblTaxableAmt1.Size = New System.Drawing.Size(SOH, SRP)
-        Me.lblTaxableAmt1.TabIndex = SRP
+        Me.lblTaxableAmt1.Size = New System.Drawing.Size(45, 13)
+        Me.lblTaxableAmt1.TabIndex = 13
         Me.lblTaxableAmt1.Text = "Taxable"
         '
         'lblTaxAmt1
@@ -283,27 +283,27 @@ Partial Class frmStockJournal
         Me.lblTaxAmt1.AutoSize = True
         Me.lblTaxAmt1.Location = New System.Drawing.Point(603, 5)
         Me.lblTaxAmt1.Name = "lblTaxAmt1"
-        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, SRP)
-        Me.lblTaxAmt1.TabIndex = MEP
+        Me.lblTaxAmt1.Size = New System.Drawing.Size(64, 13)
+        Me.lblTaxAmt1.TabIndex = 15
         Me.lblTaxAmt1.Text = "Tax Amount"
         '
         'lblOtherExpense
         '
         Me.lblOtherExpense.AutoSize = True
-        Me.lblOtherExpense.Location = New System.Drawing.Point(745, ItTp)
+        Me.lblOtherExpense.Location = New System.Drawing.Point(745, 46)
         Me.lblOtherExpense.Name = "lblOtherExpense"
-        Me.lblOtherExpense.Size = New System.Drawing.Size(83, SRP)
-        Me.lblOtherExpense.TabIndex = IAmt
+        Me.lblOtherExpense.Size = New System.Drawing.Size(83, 13)
+        Me.lblOtherExpense.TabIndex = 29
         Me.lblOtherExpense.Text = "Other Expense :"
         '
         'txtOtherExpense
         '
         Me.txtOtherExpense.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.txtOtherExpense.Location = New System.Drawing.Point(831, Slb)
+        Me.txtOtherExpense.Location = New System.Drawing.Point(831, 43)
         Me.txtOtherExpense.MaxLength = 9
         Me.txtOtherExpense.Name = "txtOtherExpense"
-        Me.txtOtherExpense.Size = New System.Drawing.Size(153, EXD)
-        Me.txtOtherExpense.TabIndex = CSPer
+        Me.txtOtherExpense.Size = New System.Drawing.Size(153, 20)
+        Me.txtOtherExpense.TabIndex = 30
         Me.txtOtherExpense.Text = "0.00"
         Me.txtOtherExpense.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -312,8 +312,8 @@ Partial Class frmStockJournal
         Me.lblDiscount.AutoSize = True
         Me.lblDiscount.Location = New System.Drawing.Point(773, 68)
         Me.lblDiscount.Name = "lblDiscount"
-        Me.lblDiscount.Size = New System.Drawing.Size(55, SRP)
-        Me.lblDiscount.TabIndex = CSAmt
+        Me.lblDiscount.Size = New System.Drawing.Size(55, 13)
+        Me.lblDiscount.TabIndex = 31
         Me.lblDiscount.Text = "Discount :"
         '
         'txtDiscount
@@ -322,8 +322,8 @@ Partial Class frmStockJournal
         Me.txtDiscount.Location = New System.Drawing.Point(884, 65)
         Me.txtDiscount.MaxLength = 9
         Me.txtDiscount.Name = "txtDiscount"
-        Me.txtDiscount.Size = New System.Drawing.Size(100, EXD)
-        Me.txtDiscount.TabIndex = FCAmt
+        Me.txtDiscount.Size = New System.Drawing.Size(100, 20)
+        Me.txtDiscount.TabIndex = 33
         Me.txtDiscount.Text = "0.00"
         Me.txtDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -332,8 +332,8 @@ Partial Class frmStockJournal
         Me.lblSalesMan.AutoSize = True
         Me.lblSalesMan.Location = New System.Drawing.Point(0, 52)
         Me.lblSalesMan.Name = "lblSalesMan"
-        Me.lblSalesMan.Size = New System.Drawing.Size(60, SRP)
-        Me.lblSalesMan.TabIndex = CAmt
+        Me.lblSalesMan.Size = New System.Drawing.Size(60, 13)
+        Me.lblSalesMan.TabIndex = 25
         Me.lblSalesMan.Text = "SalesMan :"
         '
         'lblNarration
@@ -341,7 +341,7 @@ Partial Class frmStockJournal
         Me.lblNarration.AutoSize = True
         Me.lblNarration.Location = New System.Drawing.Point(461, 577)
         Me.lblNarration.Name = "lblNarration"
-        Me.lblNarration.Size = New System.Drawing.Size(80, SRP)
+        Me.lblNarration.Size = New System.Drawing.Size(80, 13)
         Me.lblNarration.TabIndex = 68
         Me.lblNarration.Text = "<< Narration >>"
         '
@@ -350,43 +350,43 @@ Partial Class frmStockJournal
         Me.txtNarration.Location = New System.Drawing.Point(7, 594)
         Me.txtNarration.MaxLength = 150
         Me.txtNarration.Name = "txtNarration"
-        Me.txtNarration.Size = New System.Drawing.Size(985, EXD)
-        Me.txtNarration.TabIndex = PInc
+        Me.txtNarration.Size = New System.Drawing.Size(985, 20)
+        Me.txtNarration.TabIndex = 36
         Me.txtNarration.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'cboSalesMan
         '
         Me.cboSalesMan.Location = New System.Drawing.Point(2, 68)
         Me.cboSalesMan.Name = "cboSalesMan"
-        Me.cboSalesMan.Size = New System.Drawing.Size(131, Amt)
-        Me.cboSalesMan.TabIndex = SPer
+        Me.cboSalesMan.Size = New System.Drawing.Size(131, 21)
+        Me.cboSalesMan.TabIndex = 26
         '
         'lblTotal1
         '
         Me.lblTotal1.BackColor = System.Drawing.Color.White
         Me.lblTotal1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblTotal1.ForeColor = System.Drawing.Color.White
-        Me.lblTotal1.Location = New System.Drawing.Point(329, Unt)
+        Me.lblTotal1.Location = New System.Drawing.Point(329, 48)
         Me.lblTotal1.Name = "lblTotal1"
-        Me.lblTotal1.Size = New System.Drawing.Size(327, BCT)
-        Me.lblTotal1.TabIndex = Ntxbl
+        Me.lblTotal1.Size = New System.Drawing.Size(327, 38)
+        Me.lblTotal1.TabIndex = 23
         '
         'lblItemDiscount
         '
         Me.lblItemDiscount.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblItemDiscount.Location = New System.Drawing.Point(349, CRat)
+        Me.lblItemDiscount.Location = New System.Drawing.Point(349, 12)
         Me.lblItemDiscount.Name = "lblItemDiscount"
-        Me.lblItemDiscount.Size = New System.Drawing.Size(110, CAmt)
-        Me.lblItemDiscount.TabIndex = DisPer
+        Me.lblItemDiscount.Size = New System.Drawing.Size(110, 25)
+        Me.lblItemDiscount.TabIndex = 18
         Me.lblItemDiscount.Text = "0.00"
         Me.lblItemDiscount.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblTaxAmt
         '
         Me.lblTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxAmt.Location = New System.Drawing.Point(583, CRat)
+        Me.lblTaxAmt.Location = New System.Drawing.Point(583, 12)
         Me.lblTaxAmt.Name = "lblTaxAmt"
-        Me.lblTaxAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblTaxAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblTaxAmt.TabIndex = 16
         Me.lblTaxAmt.Text = "0.00"
         Me.lblTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -394,65 +394,65 @@ Partial Class frmStockJournal
         'lblTaxableAmt
         '
         Me.lblTaxableAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblTaxableAmt.Location = New System.Drawing.Point(461, CRat)
+        Me.lblTaxableAmt.Location = New System.Drawing.Point(461, 12)
         Me.lblTaxableAmt.Name = "lblTaxableAmt"
-        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, CAmt)
-        Me.lblTaxableAmt.TabIndex = SRat
+        Me.lblTaxableAmt.Size = New System.Drawing.Size(120, 25)
+        Me.lblTaxableAmt.TabIndex = 14
         Me.lblTaxableAmt.Text = "0.00"
         Me.lblTaxableAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblQtyIn
         '
         Me.lblQtyIn.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblQtyIn.Location = New System.Drawing.Point(2, CRat)
+        Me.lblQtyIn.Location = New System.Drawing.Point(2, 12)
         Me.lblQtyIn.Name = "lblQtyIn"
-        Me.lblQtyIn.Size = New System.Drawing.Size(110, CAmt)
-        Me.lblQtyIn.TabIndex = EXD
+        Me.lblQtyIn.Size = New System.Drawing.Size(110, 25)
+        Me.lblQtyIn.TabIndex = 20
         Me.lblQtyIn.Text = "0"
         Me.lblQtyIn.TextAlign = System.Drawing.ContentAlignment.BottomCenter
         '
         'lblParty
         '
         Me.lblParty.AutoSize = True
-        Me.lblParty.Location = New System.Drawing.Point(532, CSAmt)
+        Me.lblParty.Location = New System.Drawing.Point(532, 31)
         Me.lblParty.Name = "lblParty"
-        Me.lblParty.Size = New System.Drawing.Size(51, SRP)
-        Me.lblParty.TabIndex = FreeOut
+        Me.lblParty.Size = New System.Drawing.Size(51, 13)
+        Me.lblParty.TabIndex = 10
         Me.lblParty.Text = "Supplier :"
         '
         'lblMOP
         '
         Me.lblMOP.AutoSize = True
-        Me.lblMOP.Location = New System.Drawing.Point(218, CSPer)
+        Me.lblMOP.Location = New System.Drawing.Point(218, 30)
         Me.lblMOP.Name = "lblMOP"
-        Me.lblMOP.Size = New System.Drawing.Size(SInc, SRP)
+        Me.lblMOP.Size = New System.Drawing.Size(37, 13)
         Me.lblMOP.TabIndex = 4
         Me.lblMOP.Text = "MOP :"
         '
         'lblTaxType
         '
         Me.lblTaxType.AutoSize = True
-        Me.lblTaxType.Location = New System.Drawing.Point(321, CSPer)
+        Me.lblTaxType.Location = New System.Drawing.Point(321, 30)
         Me.lblTaxType.Name = "lblTaxType"
-        Me.lblTaxType.Size = New System.Drawing.Size(58, SRP)
+        Me.lblTaxType.Size = New System.Drawing.Size(58, 13)
         Me.lblTaxType.TabIndex = 6
         Me.lblTaxType.Text = "Tax Type :"
         '
         'Label2
         '
         Me.Label2.AutoSize = True
-        Me.Label2.Location = New System.Drawing.Point(112, CSAmt)
+        Me.Label2.Location = New System.Drawing.Point(112, 31)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(PInc, SRP)
+        Me.Label2.Size = New System.Drawing.Size(36, 13)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Date :"
         '
         'Label1
         '
         Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(6, CSAmt)
+        Me.Label1.Location = New System.Drawing.Point(6, 31)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(ItTp, SRP)
+        Me.Label1.Size = New System.Drawing.Size(46, 13)
         Me.Label1.TabIndex = 0
         Me.Label1.Tag = ""
         Me.Label1.Text = "VchNo :"
@@ -464,9 +464,9 @@ Partial Class frmStockJournal
         Me.cboTaxType.Font = New System.Drawing.Font("Arial", 8.25!)
         Me.cboTaxType.FormattingEnabled = True
         Me.cboTaxType.Items.AddRange(New Object() {"<NONE>", "GST"})
-        Me.cboTaxType.Location = New System.Drawing.Point(323, ItTp)
+        Me.cboTaxType.Location = New System.Drawing.Point(323, 46)
         Me.cboTaxType.Name = "cboTaxType"
-        Me.cboTaxType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboTaxType.Size = New System.Drawing.Size(100, 22)
         Me.cboTaxType.TabIndex = 7
         '
         'cboMOP
@@ -474,27 +474,27 @@ Partial Class frmStockJournal
         Me.cboMOP.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboMOP.FormattingEnabled = True
         Me.cboMOP.Items.AddRange(New Object() {"Cash", "Credit"})
-        Me.cboMOP.Location = New System.Drawing.Point(218, ItTp)
+        Me.cboMOP.Location = New System.Drawing.Point(218, 46)
         Me.cboMOP.Name = "cboMOP"
-        Me.cboMOP.Size = New System.Drawing.Size(100, Amt)
+        Me.cboMOP.Size = New System.Drawing.Size(100, 21)
         Me.cboMOP.TabIndex = 5
         '
         'txtInvNo
         '
-        Me.txtInvNo.Location = New System.Drawing.Point(7, AQt)
+        Me.txtInvNo.Location = New System.Drawing.Point(7, 47)
         Me.txtInvNo.Name = "txtInvNo"
-        Me.txtInvNo.Size = New System.Drawing.Size(100, EXD)
+        Me.txtInvNo.Size = New System.Drawing.Size(100, 20)
         Me.txtInvNo.TabIndex = 1
         '
         'dtpDate
         '
         Me.dtpDate.CustomFormat = "dd-MMM-yyyy"
         Me.dtpDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
-        Me.dtpDate.Location = New System.Drawing.Point(113, AQt)
+        Me.dtpDate.Location = New System.Drawing.Point(113, 47)
         Me.dtpDate.Name = "dtpDate"
-        Me.dtpDate.Size = New System.Drawing.Size(100, EXD)
+        Me.dtpDate.Size = New System.Drawing.Size(100, 20)
         Me.dtpDate.TabIndex = 3
-        Me.dtpDate.Value = New Date(2009, CRat, txbl, 0, 0, 0, 0)
+        Me.dtpDate.Value = New Date(2009, 12, 22, 0, 0, 0, 0)
         '
         'grd
         '
@@ -503,7 +503,7 @@ Partial Class frmStockJournal
         Me.grd.CheckedImage = CType(resources.GetObject("grd.CheckedImage"), System.Drawing.Bitmap)
         Me.grd.Cols = 49
         Me.grd.DefaultFont = New System.Drawing.Font("Tahoma", 9.0!)
-        Me.grd.DefaultRowHeight = CType(Amt, Short)
+        Me.grd.DefaultRowHeight = CType(21, Short)
         Me.grd.DisplayRowNumber = True
         Me.grd.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.grd.GridColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
@@ -513,7 +513,7 @@ Partial Class frmStockJournal
         Me.grd.NullText = ""
         Me.grd.Rows = 2
         Me.grd.Size = New System.Drawing.Size(986, 361)
-        Me.grd.TabIndex = CRat
+        Me.grd.TabIndex = 12
         Me.ToolTip1.SetToolTip(Me.grd, "NEW [F3], EDIT [F4], DELETE [F8]")
         Me.grd.UncheckedImage = CType(resources.GetObject("grd.UncheckedImage"), System.Drawing.Bitmap)
         '
@@ -523,8 +523,8 @@ Partial Class frmStockJournal
         Me.txtDiscountPer.Location = New System.Drawing.Point(831, 65)
         Me.txtDiscountPer.MaxLength = 5
         Me.txtDiscountPer.Name = "txtDiscountPer"
-        Me.txtDiscountPer.Size = New System.Drawing.Size(50, EXD)
-        Me.txtDiscountPer.TabIndex = FCPer
+        Me.txtDiscountPer.Size = New System.Drawing.Size(50, 20)
+        Me.txtDiscountPer.TabIndex = 32
         Me.txtDiscountPer.Text = "0.00"
         Me.txtDiscountPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -533,16 +533,16 @@ Partial Class frmStockJournal
         Me.lblGrossAmt1.AutoSize = True
         Me.lblGrossAmt1.Location = New System.Drawing.Point(251, 6)
         Me.lblGrossAmt1.Name = "lblGrossAmt1"
-        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, SRP)
+        Me.lblGrossAmt1.Size = New System.Drawing.Size(73, 13)
         Me.lblGrossAmt1.TabIndex = 69
         Me.lblGrossAmt1.Text = "Gross Amount"
         '
         'lblGrossAmt
         '
         Me.lblGrossAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblGrossAmt.Location = New System.Drawing.Point(226, CRat)
+        Me.lblGrossAmt.Location = New System.Drawing.Point(226, 12)
         Me.lblGrossAmt.Name = "lblGrossAmt"
-        Me.lblGrossAmt.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblGrossAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblGrossAmt.TabIndex = 70
         Me.lblGrossAmt.Text = "0.00"
         Me.lblGrossAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -550,18 +550,18 @@ Partial Class frmStockJournal
         'lblNonTaxAmt1
         '
         Me.lblNonTaxAmt1.AutoSize = True
-        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(369, EXD)
+        Me.lblNonTaxAmt1.Location = New System.Drawing.Point(369, 20)
         Me.lblNonTaxAmt1.Name = "lblNonTaxAmt1"
-        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, SRP)
+        Me.lblNonTaxAmt1.Size = New System.Drawing.Size(68, 13)
         Me.lblNonTaxAmt1.TabIndex = 71
         Me.lblNonTaxAmt1.Text = "Non Taxable"
         '
         'lblNonTaxAmt
         '
         Me.lblNonTaxAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNonTaxAmt.Location = New System.Drawing.Point(349, CRat)
+        Me.lblNonTaxAmt.Location = New System.Drawing.Point(349, 12)
         Me.lblNonTaxAmt.Name = "lblNonTaxAmt"
-        Me.lblNonTaxAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblNonTaxAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblNonTaxAmt.TabIndex = 72
         Me.lblNonTaxAmt.Text = "0.00"
         Me.lblNonTaxAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -571,16 +571,16 @@ Partial Class frmStockJournal
         Me.lblNetAmt1.AutoSize = True
         Me.lblNetAmt1.Location = New System.Drawing.Point(722, 6)
         Me.lblNetAmt1.Name = "lblNetAmt1"
-        Me.lblNetAmt1.Size = New System.Drawing.Size(63, SRP)
+        Me.lblNetAmt1.Size = New System.Drawing.Size(63, 13)
         Me.lblNetAmt1.TabIndex = 73
         Me.lblNetAmt1.Text = "Net Amount"
         '
         'lblNetAmt
         '
         Me.lblNetAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblNetAmt.Location = New System.Drawing.Point(695, CRat)
+        Me.lblNetAmt.Location = New System.Drawing.Point(695, 12)
         Me.lblNetAmt.Name = "lblNetAmt"
-        Me.lblNetAmt.Size = New System.Drawing.Size(120, CAmt)
+        Me.lblNetAmt.Size = New System.Drawing.Size(120, 25)
         Me.lblNetAmt.TabIndex = 74
         Me.lblNetAmt.Text = "0.00"
         Me.lblNetAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -590,16 +590,16 @@ Partial Class frmStockJournal
         Me.lblFreeIn1.AutoSize = True
         Me.lblFreeIn1.Location = New System.Drawing.Point(149, 6)
         Me.lblFreeIn1.Name = "lblFreeIn1"
-        Me.lblFreeIn1.Size = New System.Drawing.Size(Exp, SRP)
+        Me.lblFreeIn1.Size = New System.Drawing.Size(42, 13)
         Me.lblFreeIn1.TabIndex = 75
         Me.lblFreeIn1.Text = "Free IN"
         '
         'lblFreeIn
         '
         Me.lblFreeIn.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFreeIn.Location = New System.Drawing.Point(114, CRat)
+        Me.lblFreeIn.Location = New System.Drawing.Point(114, 12)
         Me.lblFreeIn.Name = "lblFreeIn"
-        Me.lblFreeIn.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFreeIn.Size = New System.Drawing.Size(110, 25)
         Me.lblFreeIn.TabIndex = 76
         Me.lblFreeIn.Text = "0.00"
         Me.lblFreeIn.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -609,16 +609,16 @@ Partial Class frmStockJournal
         Me.lblFreeOut1.AutoSize = True
         Me.lblFreeOut1.Location = New System.Drawing.Point(146, 6)
         Me.lblFreeOut1.Name = "lblFreeOut1"
-        Me.lblFreeOut1.Size = New System.Drawing.Size(Unt, SRP)
+        Me.lblFreeOut1.Size = New System.Drawing.Size(48, 13)
         Me.lblFreeOut1.TabIndex = 77
         Me.lblFreeOut1.Text = "Free Out"
         '
         'lblFreeOut
         '
         Me.lblFreeOut.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFreeOut.Location = New System.Drawing.Point(114, CRat)
+        Me.lblFreeOut.Location = New System.Drawing.Point(114, 12)
         Me.lblFreeOut.Name = "lblFreeOut"
-        Me.lblFreeOut.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFreeOut.Size = New System.Drawing.Size(110, 25)
         Me.lblFreeOut.TabIndex = 78
         Me.lblFreeOut.Text = "0.00"
         Me.lblFreeOut.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -626,9 +626,9 @@ Partial Class frmStockJournal
         'lblQtyOut
         '
         Me.lblQtyOut.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblQtyOut.Location = New System.Drawing.Point(2, CRat)
+        Me.lblQtyOut.Location = New System.Drawing.Point(2, 12)
         Me.lblQtyOut.Name = "lblQtyOut"
-        Me.lblQtyOut.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblQtyOut.Size = New System.Drawing.Size(110, 25)
         Me.lblQtyOut.TabIndex = 79
         Me.lblQtyOut.Text = "0.00"
         Me.lblQtyOut.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -636,9 +636,9 @@ Partial Class frmStockJournal
         'lblQtyOut1
         '
         Me.lblQtyOut1.AutoSize = True
-        Me.lblQtyOut1.Location = New System.Drawing.Point(NetAmt, 6)
+        Me.lblQtyOut1.Location = New System.Drawing.Point(35, 6)
         Me.lblQtyOut1.Name = "lblQtyOut1"
-        Me.lblQtyOut1.Size = New System.Drawing.Size(Slb, SRP)
+        Me.lblQtyOut1.Size = New System.Drawing.Size(43, 13)
         Me.lblQtyOut1.TabIndex = 80
         Me.lblQtyOut1.Text = "Qty Out"
         '
@@ -648,9 +648,9 @@ Partial Class frmStockJournal
         Me.lblSOH.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblSOH.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblSOH.ForeColor = System.Drawing.Color.White
-        Me.lblSOH.Location = New System.Drawing.Point(818, CRat)
+        Me.lblSOH.Location = New System.Drawing.Point(818, 12)
         Me.lblSOH.Name = "lblSOH"
-        Me.lblSOH.Size = New System.Drawing.Size(150, CAmt)
+        Me.lblSOH.Size = New System.Drawing.Size(150, 25)
         Me.lblSOH.TabIndex = 82
         Me.lblSOH.Text = "0.00"
         Me.lblSOH.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -661,9 +661,9 @@ Partial Class frmStockJournal
         Me.lblSOH1.BackColor = System.Drawing.Color.Black
         Me.lblSOH1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblSOH1.ForeColor = System.Drawing.Color.White
-        Me.lblSOH1.Location = New System.Drawing.Point(822, GroAmt)
+        Me.lblSOH1.Location = New System.Drawing.Point(822, 17)
         Me.lblSOH1.Name = "lblSOH1"
-        Me.lblSOH1.Size = New System.Drawing.Size(CCAmt, SRat)
+        Me.lblSOH1.Size = New System.Drawing.Size(41, 14)
         Me.lblSOH1.TabIndex = 83
         Me.lblSOH1.Text = "SOH :"
         '
@@ -689,7 +689,7 @@ Partial Class frmStockJournal
         '
         Me.txt.Location = New System.Drawing.Point(221, 1)
         Me.txt.Name = "txt"
-        Me.txt.Size = New System.Drawing.Size(50, EXD)
+        Me.txt.Size = New System.Drawing.Size(50, 20)
         Me.txt.TabIndex = 92
         Me.txt.TabStop = False
         Me.txt.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -702,7 +702,7 @@ Partial Class frmStockJournal
         Me.btnPrev.Image = My.Resources.Resources.GotoFirstRow
         Me.btnPrev.Location = New System.Drawing.Point(190, 1)
         Me.btnPrev.Name = "btnPrev"
-        Me.btnPrev.Size = New System.Drawing.Size(CSPer, EXD)
+        Me.btnPrev.Size = New System.Drawing.Size(30, 20)
         Me.btnPrev.TabIndex = 91
         Me.btnPrev.TabStop = False
         Me.btnPrev.TextAlign = System.Drawing.ContentAlignment.TopLeft
@@ -716,7 +716,7 @@ Partial Class frmStockJournal
         Me.btnNext.Image = My.Resources.Resources.GotoLastRow
         Me.btnNext.Location = New System.Drawing.Point(272, 1)
         Me.btnNext.Name = "btnNext"
-        Me.btnNext.Size = New System.Drawing.Size(CSPer, EXD)
+        Me.btnNext.Size = New System.Drawing.Size(30, 20)
         Me.btnNext.TabIndex = 90
         Me.btnNext.TabStop = False
         Me.btnNext.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -725,18 +725,18 @@ Partial Class frmStockJournal
         'Label11
         '
         Me.Label11.AutoSize = True
-        Me.Label11.Location = New System.Drawing.Point(367, MEP)
+        Me.Label11.Location = New System.Drawing.Point(367, 15)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(69, SRP)
+        Me.Label11.Size = New System.Drawing.Size(69, 13)
         Me.Label11.TabIndex = 113
         Me.Label11.Text = "Cess Amount"
         '
         'lblCessAmt
         '
         Me.lblCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCessAmt.Location = New System.Drawing.Point(347, txbl)
+        Me.lblCessAmt.Location = New System.Drawing.Point(347, 22)
         Me.lblCessAmt.Name = "lblCessAmt"
-        Me.lblCessAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblCessAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblCessAmt.TabIndex = 112
         Me.lblCessAmt.Text = "0.00"
         Me.lblCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -744,18 +744,18 @@ Partial Class frmStockJournal
         'Label10
         '
         Me.Label10.AutoSize = True
-        Me.Label10.Location = New System.Drawing.Point(IAmt, MEP)
+        Me.Label10.Location = New System.Drawing.Point(29, 15)
         Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(71, SRP)
+        Me.Label10.Size = New System.Drawing.Size(71, 13)
         Me.Label10.TabIndex = 111
         Me.Label10.Text = "IGST Amount"
         '
         'lblIGSTAmt
         '
         Me.lblIGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblIGSTAmt.Location = New System.Drawing.Point(8, txbl)
+        Me.lblIGSTAmt.Location = New System.Drawing.Point(8, 22)
         Me.lblIGSTAmt.Name = "lblIGSTAmt"
-        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblIGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblIGSTAmt.TabIndex = 110
         Me.lblIGSTAmt.Text = "0.00"
         Me.lblIGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -763,18 +763,18 @@ Partial Class frmStockJournal
         'Label8
         '
         Me.Label8.AutoSize = True
-        Me.Label8.Location = New System.Drawing.Point(256, MEP)
+        Me.Label8.Location = New System.Drawing.Point(256, 15)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(75, SRP)
+        Me.Label8.Size = New System.Drawing.Size(75, 13)
         Me.Label8.TabIndex = 108
         Me.Label8.Text = "SGST Amount"
         '
         'lblSGSTAmt
         '
         Me.lblSGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblSGSTAmt.Location = New System.Drawing.Point(234, txbl)
+        Me.lblSGSTAmt.Location = New System.Drawing.Point(234, 22)
         Me.lblSGSTAmt.Name = "lblSGSTAmt"
-        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblSGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblSGSTAmt.TabIndex = 109
         Me.lblSGSTAmt.Text = "0.00"
         Me.lblSGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -782,18 +782,18 @@ Partial Class frmStockJournal
         'Label7
         '
         Me.Label7.AutoSize = True
-        Me.Label7.Location = New System.Drawing.Point(138, MEP)
+        Me.Label7.Location = New System.Drawing.Point(138, 15)
         Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(75, SRP)
+        Me.Label7.Size = New System.Drawing.Size(75, 13)
         Me.Label7.TabIndex = 106
         Me.Label7.Text = "CGST Amount"
         '
         'lblCGSTAmt
         '
         Me.lblCGSTAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblCGSTAmt.Location = New System.Drawing.Point(121, txbl)
+        Me.lblCGSTAmt.Location = New System.Drawing.Point(121, 22)
         Me.lblCGSTAmt.Name = "lblCGSTAmt"
-        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblCGSTAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblCGSTAmt.TabIndex = 107
         Me.lblCGSTAmt.Text = "0.00"
         Me.lblCGSTAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -805,17 +805,17 @@ Partial Class frmStockJournal
         Me.cboBillType.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cboBillType.FormattingEnabled = True
         Me.cboBillType.Items.AddRange(New Object() {"NONE", "GSTR1 B2B", "GSTR1 B2CL", "GSTR1 B2CS"})
-        Me.cboBillType.Location = New System.Drawing.Point(427, ItTp)
+        Me.cboBillType.Location = New System.Drawing.Point(427, 46)
         Me.cboBillType.Name = "cboBillType"
-        Me.cboBillType.Size = New System.Drawing.Size(100, txbl)
+        Me.cboBillType.Size = New System.Drawing.Size(100, 22)
         Me.cboBillType.TabIndex = 115
         '
         'lblBillType
         '
         Me.lblBillType.AutoSize = True
-        Me.lblBillType.Location = New System.Drawing.Point(425, CSAmt)
+        Me.lblBillType.Location = New System.Drawing.Point(425, 31)
         Me.lblBillType.Name = "lblBillType"
-        Me.lblBillType.Size = New System.Drawing.Size(56, SRP)
+        Me.lblBillType.Size = New System.Drawing.Size(56, 13)
         Me.lblBillType.TabIndex = 116
         Me.lblBillType.Text = "Bill Type : "
         '
@@ -827,7 +827,7 @@ Partial Class frmStockJournal
         Me.cboState.Items.AddRange(New Object() {"Jammu and Kashmir - 1", "Himachal Pradesh - 2", "Punjab - 3", "Chandigarh - 4", "Uttarakhand - 5", "Haryana - 6", "Delhi - 7", "Rajasthan - 8", "Uttar Pradesh - 9", "Bihar - 10", "Sikkim - 11", "Arunachal Pradesh - 12", "Nagaland - 13", "Manipur - 14", "Mizoram - 15", "Tripura - 16", "Meghalaya - 17", "Assam - 18", "West Bengal - 19", "Jharkhand - 20", "Odisha - 21", "Chattisgarh - 22", "Madhya Pradesh - 23", "Gujarat - 24", "Daman and diu - 25", "Dadra and nagar haveli - 26", "Maharashtra - 27", "Andhra pradesh(before division) - 28", "Karnataka" & vbTab & "- 29", "Goa - 30", "Lakshwadeep - 31", "Kerala - 32", "Tamil nadu - 33", "Puducherry - 34", "Andaman and nicobar islands - 35", "Telangana - 36", "Andhra pradesh (new) - 37"})
         Me.cboState.Location = New System.Drawing.Point(346, 2)
         Me.cboState.Name = "cboState"
-        Me.cboState.Size = New System.Drawing.Size(100, txbl)
+        Me.cboState.Size = New System.Drawing.Size(100, 22)
         Me.cboState.TabIndex = 117
         Me.cboState.Visible = False
         '
@@ -883,7 +883,7 @@ Partial Class frmStockJournal
         Me.tabGeneral.Controls.Add(Me.lblNetAmt)
         Me.tabGeneral.Controls.Add(Me.lblFreeIn)
         Me.tabGeneral.Controls.Add(Me.lblTotal1)
-        Me.tabGeneral.Location = New System.Drawing.Point(4, txbl)
+        Me.tabGeneral.Location = New System.Drawing.Point(4, 22)
         Me.tabGeneral.Name = "tabGeneral"
         Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
         Me.tabGeneral.Size = New System.Drawing.Size(987, 110)
@@ -897,7 +897,7 @@ Partial Class frmStockJournal
         Me.txtInvDisPer.Location = New System.Drawing.Point(831, 65)
         Me.txtInvDisPer.MaxLength = 5
         Me.txtInvDisPer.Name = "txtInvDisPer"
-        Me.txtInvDisPer.Size = New System.Drawing.Size(50, EXD)
+        Me.txtInvDisPer.Size = New System.Drawing.Size(50, 20)
         Me.txtInvDisPer.TabIndex = 100
         Me.txtInvDisPer.Text = "0.00"
         Me.txtInvDisPer.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -908,7 +908,7 @@ Partial Class frmStockJournal
         Me.txtInvDiscount.Location = New System.Drawing.Point(884, 65)
         Me.txtInvDiscount.MaxLength = 9
         Me.txtInvDiscount.Name = "txtInvDiscount"
-        Me.txtInvDiscount.Size = New System.Drawing.Size(100, EXD)
+        Me.txtInvDiscount.Size = New System.Drawing.Size(100, 20)
         Me.txtInvDiscount.TabIndex = 99
         Me.txtInvDiscount.Text = "0.00"
         Me.txtInvDiscount.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -918,7 +918,7 @@ Partial Class frmStockJournal
         Me.lblRInvNo.AutoSize = True
         Me.lblRInvNo.Location = New System.Drawing.Point(137, 52)
         Me.lblRInvNo.Name = "lblRInvNo"
-        Me.lblRInvNo.Size = New System.Drawing.Size(Exp, SRP)
+        Me.lblRInvNo.Size = New System.Drawing.Size(42, 13)
         Me.lblRInvNo.TabIndex = 85
         Me.lblRInvNo.Text = "InvNo :"
         Me.lblRInvNo.Visible = False
@@ -927,9 +927,9 @@ Partial Class frmStockJournal
         '
         Me.txtRInvNo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.txtRInvNo.Location = New System.Drawing.Point(139, 68)
-        Me.txtRInvNo.MaxLength = EXD
+        Me.txtRInvNo.MaxLength = 20
         Me.txtRInvNo.Name = "txtRInvNo"
-        Me.txtRInvNo.Size = New System.Drawing.Size(100, EXD)
+        Me.txtRInvNo.Size = New System.Drawing.Size(100, 20)
         Me.txtRInvNo.TabIndex = 84
         Me.txtRInvNo.Text = "0.00"
         Me.txtRInvNo.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
@@ -949,7 +949,7 @@ Partial Class frmStockJournal
         Me.tabDetails.Controls.Add(Me.lblIGSTAmt)
         Me.tabDetails.Controls.Add(Me.lblCessAmt)
         Me.tabDetails.Controls.Add(Me.lblCGSTAmt)
-        Me.tabDetails.Location = New System.Drawing.Point(4, txbl)
+        Me.tabDetails.Location = New System.Drawing.Point(4, 22)
         Me.tabDetails.Name = "tabDetails"
         Me.tabDetails.Padding = New System.Windows.Forms.Padding(3)
         Me.tabDetails.Size = New System.Drawing.Size(987, 110)
@@ -962,7 +962,7 @@ Partial Class frmStockJournal
         Me.lblCurrBalance.AutoSize = True
         Me.lblCurrBalance.Location = New System.Drawing.Point(396, 75)
         Me.lblCurrBalance.Name = "lblCurrBalance"
-        Me.lblCurrBalance.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblCurrBalance.Size = New System.Drawing.Size(28, 13)
         Me.lblCurrBalance.TabIndex = 117
         Me.lblCurrBalance.Text = "0.00"
         Me.lblCurrBalance.Visible = False
@@ -972,7 +972,7 @@ Partial Class frmStockJournal
         Me.lblPrevBalance.AutoSize = True
         Me.lblPrevBalance.Location = New System.Drawing.Point(349, 75)
         Me.lblPrevBalance.Name = "lblPrevBalance"
-        Me.lblPrevBalance.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblPrevBalance.Size = New System.Drawing.Size(28, 13)
         Me.lblPrevBalance.TabIndex = 116
         Me.lblPrevBalance.Text = "0.00"
         Me.lblPrevBalance.Visible = False
@@ -980,9 +980,9 @@ Partial Class frmStockJournal
         'Label3
         '
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(476, MEP)
+        Me.Label3.Location = New System.Drawing.Point(476, 15)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(77, SRP)
+        Me.Label3.Size = New System.Drawing.Size(77, 13)
         Me.Label3.TabIndex = 115
         Me.Label3.Text = "Flood CessAmt"
         Me.Label3.Visible = False
@@ -990,9 +990,9 @@ Partial Class frmStockJournal
         'lblFloodCessAmt
         '
         Me.lblFloodCessAmt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblFloodCessAmt.Location = New System.Drawing.Point(460, txbl)
+        Me.lblFloodCessAmt.Location = New System.Drawing.Point(460, 22)
         Me.lblFloodCessAmt.Name = "lblFloodCessAmt"
-        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, CAmt)
+        Me.lblFloodCessAmt.Size = New System.Drawing.Size(110, 25)
         Me.lblFloodCessAmt.TabIndex = 114
         Me.lblFloodCessAmt.Text = "0.00"
         Me.lblFloodCessAmt.TextAlign = System.Drawing.ContentAlignment.BottomCenter
@@ -1009,7 +1009,7 @@ Partial Class frmStockJournal
         Me.tabSettings.Controls.Add(Me.lblSupply)
         Me.tabSettings.Controls.Add(Me.Label14)
         Me.tabSettings.Controls.Add(Me.btnRateAutoCal)
-        Me.tabSettings.Location = New System.Drawing.Point(4, txbl)
+        Me.tabSettings.Location = New System.Drawing.Point(4, 22)
         Me.tabSettings.Name = "tabSettings"
         Me.tabSettings.Padding = New System.Windows.Forms.Padding(3)
         Me.tabSettings.Size = New System.Drawing.Size(987, 110)
@@ -1019,9 +1019,9 @@ Partial Class frmStockJournal
         '
         'txtMobileNo
         '
-        Me.txtMobileNo.Location = New System.Drawing.Point(780, SRat)
+        Me.txtMobileNo.Location = New System.Drawing.Point(780, 14)
         Me.txtMobileNo.Name = "txtMobileNo"
-        Me.txtMobileNo.Size = New System.Drawing.Size(200, EXD)
+        Me.txtMobileNo.Size = New System.Drawing.Size(200, 20)
         Me.txtMobileNo.TabIndex = 123
         Me.txtMobileNo.Visible = False
         '
@@ -1029,16 +1029,16 @@ Partial Class frmStockJournal
         '
         Me.txtPartyGSTIN.Location = New System.Drawing.Point(780, 81)
         Me.txtPartyGSTIN.Name = "txtPartyGSTIN"
-        Me.txtPartyGSTIN.Size = New System.Drawing.Size(200, EXD)
+        Me.txtPartyGSTIN.Size = New System.Drawing.Size(200, 20)
         Me.txtPartyGSTIN.TabIndex = 122
         Me.txtPartyGSTIN.Visible = False
         '
         'txtAddress
         '
-        Me.txtAddress.Location = New System.Drawing.Point(780, BCT)
+        Me.txtAddress.Location = New System.Drawing.Point(780, 38)
         Me.txtAddress.Multiline = True
         Me.txtAddress.Name = "txtAddress"
-        Me.txtAddress.Size = New System.Drawing.Size(200, CCPer)
+        Me.txtAddress.Size = New System.Drawing.Size(200, 40)
         Me.txtAddress.TabIndex = 121
         Me.txtAddress.Visible = False
         '
@@ -1047,7 +1047,7 @@ Partial Class frmStockJournal
         Me.lblFree.AutoSize = True
         Me.lblFree.Location = New System.Drawing.Point(657, 77)
         Me.lblFree.Name = "lblFree"
-        Me.lblFree.Size = New System.Drawing.Size(IPer, SRP)
+        Me.lblFree.Size = New System.Drawing.Size(28, 13)
         Me.lblFree.TabIndex = 49
         Me.lblFree.Text = "0.00"
         Me.lblFree.Visible = False
@@ -1057,8 +1057,8 @@ Partial Class frmStockJournal
         Me.lblQty.AutoSize = True
         Me.lblQty.Location = New System.Drawing.Point(607, 77)
         Me.lblQty.Name = "lblQty"
-        Me.lblQty.Size = New System.Drawing.Size(IPer, SRP)
-        Me.lblQty.TabIndex = Unt
+        Me.lblQty.Size = New System.Drawing.Size(28, 13)
+        Me.lblQty.TabIndex = 48
         Me.lblQty.Text = "0.00"
         Me.lblQty.Visible = False
         '
@@ -1070,18 +1070,18 @@ Partial Class frmStockJournal
         Me.gbxPrintDesign.Controls.Add(Me.cboPrinter)
         Me.gbxPrintDesign.Controls.Add(Me.cboPrintScheme)
         Me.gbxPrintDesign.Controls.Add(Me.btnPrintDesign)
-        Me.gbxPrintDesign.Location = New System.Drawing.Point(CCPer, 4)
+        Me.gbxPrintDesign.Location = New System.Drawing.Point(40, 4)
         Me.gbxPrintDesign.Name = "gbxPrintDesign"
         Me.gbxPrintDesign.Size = New System.Drawing.Size(287, 98)
-        Me.gbxPrintDesign.TabIndex = AQt
+        Me.gbxPrintDesign.TabIndex = 47
         Me.gbxPrintDesign.TabStop = False
         '
         'chkPrintPreview
         '
         Me.chkPrintPreview.AutoSize = True
-        Me.chkPrintPreview.Location = New System.Drawing.Point(106, SRat)
+        Me.chkPrintPreview.Location = New System.Drawing.Point(106, 14)
         Me.chkPrintPreview.Name = "chkPrintPreview"
-        Me.chkPrintPreview.Size = New System.Drawing.Size(64, GroAmt)
+        Me.chkPrintPreview.Size = New System.Drawing.Size(64, 17)
         Me.chkPrintPreview.TabIndex = 1
         Me.chkPrintPreview.Text = "Preview"
         Me.chkPrintPreview.UseVisualStyleBackColor = True
@@ -1089,9 +1089,9 @@ Partial Class frmStockJournal
         'chkAutoPrint
         '
         Me.chkAutoPrint.AutoSize = True
-        Me.chkAutoPrint.Location = New System.Drawing.Point(179, SRat)
+        Me.chkAutoPrint.Location = New System.Drawing.Point(179, 14)
         Me.chkAutoPrint.Name = "chkAutoPrint"
-        Me.chkAutoPrint.Size = New System.Drawing.Size(AQt, GroAmt)
+        Me.chkAutoPrint.Size = New System.Drawing.Size(47, 17)
         Me.chkAutoPrint.TabIndex = 2
         Me.chkAutoPrint.Text = "Print"
         Me.chkAutoPrint.UseVisualStyleBackColor = True
@@ -1101,8 +1101,8 @@ Partial Class frmStockJournal
         Me.lblPrinter.AutoSize = True
         Me.lblPrinter.Location = New System.Drawing.Point(53, 69)
         Me.lblPrinter.Name = "lblPrinter"
-        Me.lblPrinter.Size = New System.Drawing.Size(Slb, SRP)
-        Me.lblPrinter.TabIndex = CSPer
+        Me.lblPrinter.Size = New System.Drawing.Size(43, 13)
+        Me.lblPrinter.TabIndex = 30
         Me.lblPrinter.Text = "Printer :"
         '
         'cboPrinter
@@ -1110,7 +1110,7 @@ Partial Class frmStockJournal
         Me.cboPrinter.FormattingEnabled = True
         Me.cboPrinter.Location = New System.Drawing.Point(104, 65)
         Me.cboPrinter.Name = "cboPrinter"
-        Me.cboPrinter.Size = New System.Drawing.Size(146, Amt)
+        Me.cboPrinter.Size = New System.Drawing.Size(146, 21)
         Me.cboPrinter.TabIndex = 2
         '
         'cboPrintScheme
@@ -1118,16 +1118,16 @@ Partial Class frmStockJournal
         Me.cboPrintScheme.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboPrintScheme.FormattingEnabled = True
         Me.cboPrintScheme.Items.AddRange(New Object() {"STANDARD", "WHOLESALE", "Thermal Print", "Line Print", "Half A4 Print", "A4 PRINT"})
-        Me.cboPrintScheme.Location = New System.Drawing.Point(104, NetAmt)
+        Me.cboPrintScheme.Location = New System.Drawing.Point(104, 35)
         Me.cboPrintScheme.Name = "cboPrintScheme"
-        Me.cboPrintScheme.Size = New System.Drawing.Size(146, Amt)
+        Me.cboPrintScheme.Size = New System.Drawing.Size(146, 21)
         Me.cboPrintScheme.TabIndex = 1
         '
         'btnPrintDesign
         '
-        Me.btnPrintDesign.Location = New System.Drawing.Point(GroAmt, TaxAmt)
+        Me.btnPrintDesign.Location = New System.Drawing.Point(17, 34)
         Me.btnPrintDesign.Name = "btnPrintDesign"
-        Me.btnPrintDesign.Size = New System.Drawing.Size(81, Ntxbl)
+        Me.btnPrintDesign.Size = New System.Drawing.Size(81, 23)
         Me.btnPrintDesign.TabIndex = 0
         Me.btnPrintDesign.Text = "Print Design"
         Me.btnPrintDesign.UseVisualStyleBackColor = True
@@ -1135,10 +1135,10 @@ Partial Class frmStockJournal
         'lblSupply
         '
         Me.lblSupply.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.lblSupply.Location = New System.Drawing.Point(607, SOH)
+        Me.lblSupply.Location = New System.Drawing.Point(607, 45)
         Me.lblSupply.Name = "lblSupply"
-        Me.lblSupply.Size = New System.Drawing.Size(150, EXD)
-        Me.lblSupply.TabIndex = ItTp
+        Me.lblSupply.Size = New System.Drawing.Size(150, 20)
+        Me.lblSupply.TabIndex = 46
         Me.lblSupply.Text = "INTRASTATE"
         Me.lblSupply.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.lblSupply.Visible = False
@@ -1146,18 +1146,18 @@ Partial Class frmStockJournal
         'Label14
         '
         Me.Label14.AutoSize = True
-        Me.Label14.Location = New System.Drawing.Point(559, Unt)
+        Me.Label14.Location = New System.Drawing.Point(559, 48)
         Me.Label14.Name = "Label14"
-        Me.Label14.Size = New System.Drawing.Size(SOH, SRP)
-        Me.Label14.TabIndex = SOH
+        Me.Label14.Size = New System.Drawing.Size(45, 13)
+        Me.Label14.TabIndex = 45
         Me.Label14.Text = "Supply :"
         Me.Label14.Visible = False
         '
         'btnRateAutoCal
         '
-        Me.btnRateAutoCal.Location = New System.Drawing.Point(396, BCT)
+        Me.btnRateAutoCal.Location = New System.Drawing.Point(396, 38)
         Me.btnRateAutoCal.Name = "btnRateAutoCal"
-        Me.btnRateAutoCal.Size = New System.Drawing.Size(136, Ntxbl)
+        Me.btnRateAutoCal.Size = New System.Drawing.Size(136, 23)
         Me.btnRateAutoCal.TabIndex = 0
         Me.btnRateAutoCal.Text = "Price Calculator"
         Me.btnRateAutoCal.UseVisualStyleBackColor = True
@@ -1165,10 +1165,10 @@ Partial Class frmStockJournal
         '
         'txtParty
         '
-        Me.txtParty.Location = New System.Drawing.Point(533, ItTp)
+        Me.txtParty.Location = New System.Drawing.Point(533, 46)
         Me.txtParty.Name = "txtParty"
-        Me.txtParty.Size = New System.Drawing.Size(457, EXD)
-        Me.txtParty.TabIndex = PRate
+        Me.txtParty.Size = New System.Drawing.Size(457, 20)
+        Me.txtParty.TabIndex = 11
         Me.ToolTip1.SetToolTip(Me.txtParty, "NEW [F3], EDIT [F4] PARTY")
         '
         'ExcelToolStripButton
@@ -1177,13 +1177,13 @@ Partial Class frmStockJournal
         Me.ExcelToolStripButton.Image = My.Resources.Resources.Excel
         Me.ExcelToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ExcelToolStripButton.Name = "ExcelToolStripButton"
-        Me.ExcelToolStripButton.Size = New System.Drawing.Size(Ntxbl, txbl)
+        Me.ExcelToolStripButton.Size = New System.Drawing.Size(23, 22)
         Me.ExcelToolStripButton.Text = "Excel"
         '
         'ToolStripSeparator3
         '
         Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
-        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, CAmt)
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(6, 25)
         '
         'frmStockJournal
         '
