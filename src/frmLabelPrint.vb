@@ -80,12 +80,12 @@ Public Class frmLabelPrint
                 .Column(lbl).MaxLength = 10
                 .Column(lbl).Mask = FlexCell.MaskEnum.Numeric
                 .Column(lbl).DecimalLength = 0
-                .Column(Qty).Alignment = CRat
-                .Column(lbl).Alignment = CRat
-                .Column(PRate).Alignment = CRat
-                .Column(CRat).Alignment = CRat
-                .Column(SRate).Alignment = CRat
-                .Column(MRP).Alignment = CRat
+                .Column(Qty).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(lbl).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(PRate).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CRat).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(SRate).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(MRP).Alignment = FlexCell.AlignmentEnum.RightCenter
             End With
             GetWindow()
         Catch ex As Exception

@@ -103,45 +103,45 @@ Partial Public Class frmPOS
                 .Column(TaxAmt).Locked = True
                 .Column(NetAmt).Locked = True
 
-                .Column(Qty).MaxLength = prt
+                .Column(Qty).MaxLength = 10
                 .Column(Qty).Mask = (MaskEnum.ffDecimal)
                 ' Quantities use the quantity rounding and Rate uses the price rounding. Discount
                 ' entry is fixed at 2 decimals.
                 .Column(Qty).DecimalLength = GQtyRound
-                .Column(Free).MaxLength = prt
+                .Column(Free).MaxLength = 10
                 .Column(Free).Mask = (MaskEnum.ffDecimal)
                 .Column(Free).DecimalLength = GQtyRound
-                .Column(Rat).MaxLength = prt
+                .Column(Rat).MaxLength = 10
                 .Column(Rat).Mask = (MaskEnum.ffDecimal)
                 .Column(Rat).DecimalLength = GPriceRound
-                .Column(DisPer).MaxLength = prt
+                .Column(DisPer).MaxLength = 10
                 .Column(DisPer).Mask = (MaskEnum.ffDecimal)
                 .Column(DisPer).DecimalLength = 2
-                .Column(DisAmt).MaxLength = prt
+                .Column(DisAmt).MaxLength = 10
                 .Column(DisAmt).Mask = (MaskEnum.ffDecimal)
                 .Column(DisAmt).DecimalLength = 2
 
-                .Column(Qty).Alignment = prt
-                .Column(Free).Alignment = prt
-                .Column(Rat).Alignment = prt
-                .Column(MRP).Alignment = prt
-                .Column(groAmt).Alignment = prt
-                .Column(CPer).Alignment = prt
-                .Column(CAmt).Alignment = prt
-                .Column(SPer).Alignment = prt
-                .Column(SAmt).Alignment = prt
-                .Column(IPer).Alignment = prt
-                .Column(IAmt).Alignment = prt
+                .Column(Qty).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Free).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Rat).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(MRP).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(groAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(SPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(SAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(IPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(IAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
 
-                .Column(CSPer).Alignment = prt
-                .Column(CSAmt).Alignment = prt
-                .Column(TaxAmt).Alignment = prt
-                .Column(Amt).Alignment = prt
-                .Column(DisPer).Alignment = prt
-                .Column(DisAmt).Alignment = prt
-                .Column(txbl).Alignment = prt
-                .Column(Ntxbl).Alignment = prt
-                .Column(NetAmt).Alignment = prt
+                .Column(CSPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CSAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(TaxAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Amt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(DisPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(DisAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(txbl).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Ntxbl).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(NetAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 ' Barcode mode takes input through the batch code box. The category panel is
                 ' enabled only in item-code mode.
                 If BarCode = True Then

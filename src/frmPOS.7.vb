@@ -204,10 +204,10 @@ Partial Public Class frmPOS
                     If GPoleDisplay Then
                         Dim lstr As String
                         ' Each part is padded with 25 spaces before Substring, so the cut cannot
-                        ' run past the end. The first part is cut to CPer characters and the whole
+                        ' run past the end. The first part is cut to 20 characters and the whole
                         ' line to 40.
                         lstr = "Cash/Card " & (Val(lblCash.Text) + Val(lblCardAmount.Text)).ToString & Space(25)
-                        lstr = lstr.Substring(0, CPer)
+                        lstr = lstr.Substring(0, 20)
                         lstr = lstr & "Balance  " & lblBalance.Text & Space(25)
                         lstr = lstr.Substring(0, 40)
                         PoleDisplay(lstr)

@@ -59,19 +59,19 @@ Partial Public Class frmPOS
     Private Sub frmSales_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         If My.Computer.Screen.Bounds.Width > 1024 Then
-            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - taxInc - 100, Me.Height)
+            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - 30 - 100, Me.Height)
         Else
-            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - prt, Me.Height)
+            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - 10, Me.Height)
             grd.Width = 545 : txtNarration.Width = 545 : txtItemCode.Width = 545 : txtBatchCode.Width = 545
         End If
-        tabDetails.Width = Me.Width - tabDetails.Left - DisAmt
-        flpItem.Width = Me.Width - tabDetails.Left - TaxAmt
+        tabDetails.Width = Me.Width - tabDetails.Left - 15
+        flpItem.Width = Me.Width - tabDetails.Left - 28
         Dim i As Int16 = tabDetails.Width
         txtParty.Width = i - txtMobileNo.Width - 5
-        flpCategory.Width = Me.Width - IAmt
+        flpCategory.Width = Me.Width - 25
         txtMobileNo.Location = New System.Drawing.Point(txtParty.Location.X + txtParty.Width + 3, txtMobileNo.Location.Y)
         lblMobileNo.Location = New System.Drawing.Point(txtParty.Location.X + txtParty.Width + 3, lblMobileNo.Location.Y)
-        lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - prt
+        lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - 10
 
         If My.Computer.Screen.Bounds.Width > 1024 Then
             Me.Left = ((frmMain.Size.Width / 2) - (Me.Size.Width / 2)) - 60
@@ -143,7 +143,7 @@ Partial Public Class frmPOS
                 If Val(lblTaxAmt.Text) > 0 Then
                     Particulars1 = "GST COLLECTED"
                     If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
-                    LTypeTax = SPer
+                    LTypeTax = LI.GSTCollected
                     AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'" & Particulars & "','" & Particulars2 & "'," & Val(lblTaxAmt.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
@@ -158,7 +158,7 @@ Partial Public Class frmPOS
 
             If Val(txtOtherExpense.Text) > 0 Then
 
-                LTypeTax = IAmt
+                LTypeTax = LI.OtherExpense
                 Particulars1 = "OTHER EXPENSE"
                 If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
                 AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _

@@ -11,9 +11,8 @@ Partial Public Class frmPurchase
         lblAmount.Visible = grd.Column(Amt).Visible
         lblAmount1.Visible = grd.Column(Amt).Visible
         Dim i1, h As Integer
-        ' h takes the value 13 from the MEP column constant, so changing MEP also moves the totals
-        ' row.
-        i1 = 7 : h = MEP
+        ' The value labels sit at y 13.
+        i1 = 7 : h = 13
         lblQty.Location = New Point(i1, h)
         i1 += (lblQty.Width + 1)
         If lblFree.Visible Then
@@ -62,9 +61,7 @@ Partial Public Class frmPurchase
             i1 += lblNetAmt.Width + 1
         End If
         lblSOH.Location = New Point(i1, h)
-        ' The y position 18 comes from DisAmt, so changing that column constant also moves this
-        ' label.
-        lblSOH1.Location = New Point(i1 + 5, DisAmt)
+        lblSOH1.Location = New Point(i1 + 5, 18)
         lblGrossAmt1.BringToFront()
         lblAmount1.BringToFront()
     End Sub

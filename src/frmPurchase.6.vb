@@ -156,34 +156,34 @@ Partial Public Class frmPurchase
             If My.Computer.Screen.Bounds.Width > 1024 Then
                 ' The size comes from the screen, not from the user's drag, so any resize snaps
                 ' back. The second Resize this raises sees an unchanged size and settles.
-                Me.Size = New Size(My.Computer.Screen.Bounds.Width - CSAmt - 100, My.Computer.Screen.Bounds.Height - 120)
+                Me.Size = New Size(My.Computer.Screen.Bounds.Width - 30 - 100, My.Computer.Screen.Bounds.Height - 120)
             Else
-                Me.Size = New Size(My.Computer.Screen.Bounds.Width - CRat, My.Computer.Screen.Bounds.Height - 120)
+                Me.Size = New Size(My.Computer.Screen.Bounds.Width - 10, My.Computer.Screen.Bounds.Height - 120)
             End If
-            grd.Size = New Size(Me.Width - Amt, grd.Size.Height)
-            txtParty.Width = Me.Width - txtParty.Location.X - SMP
-            lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - CRat
-            tabFooter.Size = New Size(Me.Width - DisAmt, tabFooter.Height)
-            txtNarration.Width = Me.Width - txtNarration.Location.X - SMP
-            txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - CSAmt
-            txtRoundOff.Left = Me.Width - txtRoundOff.Width - CSAmt
-            txtDiscount.Left = Me.Width - txtDiscount.Width - CSAmt
+            grd.Size = New Size(Me.Width - 20, grd.Size.Height)
+            txtParty.Width = Me.Width - txtParty.Location.X - 15
+            lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - 10
+            tabFooter.Size = New Size(Me.Width - 18, tabFooter.Height)
+            txtNarration.Width = Me.Width - txtNarration.Location.X - 15
+            txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - 30
+            txtRoundOff.Left = Me.Width - txtRoundOff.Width - 30
+            txtDiscount.Left = Me.Width - txtDiscount.Width - 30
             ' Sits left of the discount box with a 3 pixel gap, so it uses txtDiscount's width,
             ' not its own offset.
-            txtDiscountPer.Left = Me.Width - txtDiscount.Width - txtDiscountPer.Width - CSAmt - 3
-            txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - CSAmt
-            txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - CSAmt - 3
-            lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - CSAmt
+            txtDiscountPer.Left = Me.Width - txtDiscount.Width - txtDiscountPer.Width - 30 - 3
+            txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - 30
+            txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - 30 - 3
+            lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - 30
             ' Labels are aligned using txtOtherExpense's width as the width shared by the
             ' right-hand boxes.
-            lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - CSAmt
-            lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - CSAmt
+            lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - 30
+            lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - 30
             lblNarration.Left = Me.Width / 2 - lblNarration.Width / 2
             lblTotal.Left = Me.Width / 2 - lblTotal.Width / 2
             lblTotal1.Left = Me.Width / 2 - lblTotal1.Width / 2
             ' Layout runs bottom-up: narration, its label, the tab, then the grid fills the gap.
             ' Each step reads the Top set just before it.
-            txtNarration.Top = Me.Height - txtNarration.Height - PInc
+            txtNarration.Top = Me.Height - txtNarration.Height - 35
             lblNarration.Top = txtNarration.Top - lblNarration.Height - 2
             tabFooter.Top = lblNarration.Top - tabFooter.Height - 2
             grd.Height = tabFooter.Top - grd.Top - 4

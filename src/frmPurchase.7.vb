@@ -60,7 +60,7 @@ Partial Public Class frmPurchase
                         Else
                             OMD = Val(txtParty.Tag)
                         End If
-                        CMD = CPer
+                        CMD = LI.GSTPaid
                     End If
                     TrType = "GST PAID"
                     If cboMOP.Text = "Cash" Then
@@ -86,7 +86,7 @@ Partial Public Class frmPurchase
                     Else
                         OMD = Val(txtParty.Tag)
                     End If
-                    CMD = SPer
+                    CMD = LI.OtherExpense
                 End If
                 TrType = "OTHER EXPENSE"
                 If cboMOP.Text = "Cash" Then
@@ -112,7 +112,7 @@ Partial Public Class frmPurchase
                     Else
                         OMD = Val(txtParty.Tag)
                     End If
-                    CMD = FCPer
+                    CMD = LI.FreightCharges
                 End If
                 TrType = "FREIGHT CHARGES"
                 If cboMOP.Text = "Cash" Then

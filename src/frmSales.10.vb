@@ -139,33 +139,33 @@ Partial Public Class frmSales
             If My.Computer.Screen.Bounds.Width > 1024 Then
                 ' Setting Size raises Resize again. The second pass computes the same size, so the
                 ' nesting stops there.
-                Me.Size = New Size(My.Computer.Screen.Bounds.Width - TaxAmt - 100, My.Computer.Screen.Bounds.Height - 120)
+                Me.Size = New Size(My.Computer.Screen.Bounds.Width - 30 - 100, My.Computer.Screen.Bounds.Height - 120)
             Else
-                Me.Size = New Size(My.Computer.Screen.Bounds.Width - Free, My.Computer.Screen.Bounds.Height - 120)
+                Me.Size = New Size(My.Computer.Screen.Bounds.Width - 10, My.Computer.Screen.Bounds.Height - 120)
             End If
-            grd.Size = New Size(Me.Width - txbl, grd.Size.Height)
-            txtParty.Width = Me.Width - txtParty.Location.X - DisPer - txtMobileNo.Width
+            grd.Size = New Size(Me.Width - 20, grd.Size.Height)
+            txtParty.Width = Me.Width - txtParty.Location.X - 15 - txtMobileNo.Width
             txtMobileNo.Location = New Point(txtParty.Location.X + txtParty.Width + 3, txtMobileNo.Location.Y)
             lblMobileNo.Location = New Point(txtParty.Location.X + txtParty.Width + 3, lblMobileNo.Location.Y)
-            lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - Free
-            tabFooter.Size = New Size(Me.Width - EXD, tabFooter.Height)
-            txtNarration.Width = Me.Width - txtNarration.Location.X - DisPer
-            txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - TaxAmt
-            txtRoundOff.Left = Me.Width - txtRoundOff.Width - TaxAmt
-            txtDiscount.Left = Me.Width - txtDiscount.Width - TaxAmt
-            txtDisPer.Left = Me.Width - txtDiscount.Width - txtDisPer.Width - TaxAmt - 1
-            txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - TaxAmt
-            txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - TaxAmt - 1
-            lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - TaxAmt
-            lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - TaxAmt
-            lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - TaxAmt
+            lblLedgerBalance.Left = txtParty.Left + txtParty.Width - lblLedgerBalance.Width - 10
+            tabFooter.Size = New Size(Me.Width - 18, tabFooter.Height)
+            txtNarration.Width = Me.Width - txtNarration.Location.X - 15
+            txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - 30
+            txtRoundOff.Left = Me.Width - txtRoundOff.Width - 30
+            txtDiscount.Left = Me.Width - txtDiscount.Width - 30
+            txtDisPer.Left = Me.Width - txtDiscount.Width - txtDisPer.Width - 30 - 1
+            txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - 30
+            txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - 30 - 1
+            lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - 30
+            lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - 30
+            lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - 30
             lblNarration.Left = Me.Width / 2 - lblNarration.Width / 2
             lblTotal.Left = Me.Width / 2 - lblTotal.Width / 2
             lblTotal1.Left = Me.Width / 2 - lblTotal1.Width / 2
             ' The order matters because each Top depends on the one above it: narration is pinned
             ' to the bottom, then its label, then the footer tabs, and the grid fills the
             ' remaining height.
-            txtNarration.Top = Me.Height - txtNarration.Height - CCPer
+            txtNarration.Top = Me.Height - txtNarration.Height - 35
             lblNarration.Top = txtNarration.Top - lblNarration.Height - 2
             tabFooter.Top = lblNarration.Top - tabFooter.Height - 2
             grd.Height = tabFooter.Top - grd.Top - 4

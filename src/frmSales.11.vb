@@ -100,7 +100,7 @@ Partial Public Class frmSales
                     Else
                         PARTIC1 = Me.txtParty.Text
                     End If
-                    DrLedger = CPer
+                    DrLedger = LI.GSTCollected
                     SET1 = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES(" & AccId & ",'" & SqlText(Me.txtInvNo.Text) & "','" & SqlText(VchType) & "','" & sTransDate & "'," & CrLedger & ",'Dr'," & DrLedger & ",'" & SqlText(DEC) & "','" & SqlText(PARTIC1) & "'," & Val(Me.lblTaxAmt.Text) & "," & CType(Me.cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & SqlText(Me.txtNarration.Text) & "'," & ID & "," & Cash & ",'To Sales')"
                     strSql = strSql & SET1 & vbCrLf
                     _strAccounts = _strAccounts & SET1 & vbCrLf
@@ -113,9 +113,9 @@ Partial Public Class frmSales
                 End If
             End If
             ' Other-expense rows are written only for a positive amount. They are posted against
-            ' ledger SAmt.
+            ' the OTHER EXPENSE ledger.
             If Val(Me.txtOtherExpense.Text) > 0 Then
-                DrLedger = SAmt
+                DrLedger = LI.OtherExpense
                 PARTIC = "OTHER EXPENSE"
                 If Me.cboMOP.Text = "Cash" Or Me.cboMOP.Text = "Mixed" Then
                     PARTIC1 = PARTIC

@@ -319,7 +319,7 @@ Partial Public Class frmSales
             ' A 12-character code is a 3-character prefix, a 4-character batch code and 5 quantity
             ' digits. For example, prefix + "1234" + "01500" gives batch "1234". With the weight
             ' prefix the quantity is "01.500". With the piece prefix it is "01500".
-            If btp.Length = prt Then
+            If btp.Length = 12 Then
                 If btp.Substring(0, 3) = GWeightPrefix Then
                     bts = True
                     bt = btp.Substring(3, 4)
@@ -341,10 +341,10 @@ Partial Public Class frmSales
                     BachLoad(bt, bts, qtyText)
                 End If
             End If
-            ' A code longer than prt must start with the 2-character QR prefix. Every occurrence
+            ' A code longer than 12 characters must start with the 2-character QR prefix. Every occurrence
             ' of that prefix becomes a space. The leading space is dropped and the rest is split
             ' on spaces, so each token is one weight or piece code loaded in turn.
-            If btp.Length > prt Then
+            If btp.Length > 12 Then
                 If btp.Substring(0, 2) = GQRPrefix Then
                     bts = True
                     btp = btp.Replace(GQRPrefix, " ")

@@ -196,9 +196,9 @@ Partial Public Class frmSales
             If GPoleDisplay = True Then
 
                 Dim PString As String = grd.Cell(Cl, 5).Text & "                         "
-                PString = PString.Substring(0, txbl)
+                PString = PString.Substring(0, 20)
                 PString = PString & Val(grd.Cell(Cl, Rat).Text).ToString() & "Rs Total " & Val(lblTotal.Text).ToString() & "                         "
-                PString = PString.Substring(0, ROL)
+                PString = PString.Substring(0, 40)
 
                 PoleDisplay(PString)
                 System.Windows.Forms.Application.DoEvents()

@@ -138,9 +138,8 @@ Partial Public Class frmSales
 
     Private Sub timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer.Tick
         interval += 1
-        ' Loading is retried at ticks 1, 3, 5, 10, 20, 40 and 55. The constants are used here only
-        ' for their values.
-        If interval = 1 Or interval = 3 Or interval = 5 Or interval = Free Or interval = txbl Or interval = ROL Or interval = 55 Then
+        ' Loading is retried at ticks 1, 3, 5, 10, 20, 40 and 55.
+        If interval = 1 Or interval = 3 Or interval = 5 Or interval = 10 Or interval = 20 Or interval = 40 Or interval = 55 Then
             If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then
                 SalesManLoad()
             End If

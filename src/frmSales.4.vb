@@ -133,9 +133,9 @@ Partial Public Class frmSales
             ' The 25-space pad keeps Substring from throwing on short names. Example: a 4-letter
             ' name becomes the name plus 16 spaces (20), then 20 more spaces (40), so the second
             ' display line is blank. Names over 20 characters are cut.
-            s = s.Substring(0, txbl)
+            s = s.Substring(0, 20)
             s = s & "                         "
-            s = s.Substring(0, ROL)
+            s = s.Substring(0, 40)
             PoleDisplay(s)
             Application.DoEvents()
         End If

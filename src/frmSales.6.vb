@@ -140,19 +140,19 @@ Partial Public Class frmSales
                 .Column(NetAmt).Locked = True
                 .Column(SOH).Locked = True
                 ' Free is 10, so these cells accept at most 10 characters.
-                .Column(Qty).MaxLength = Free
+                .Column(Qty).MaxLength = 10
                 .Column(Qty).Mask = FlexCell.MaskEnum.Numeric
                 .Column(Qty).DecimalLength = GQtyRound
-                .Column(Free).MaxLength = Free
+                .Column(Free).MaxLength = 10
                 .Column(Free).Mask = FlexCell.MaskEnum.Numeric
                 .Column(Free).DecimalLength = GQtyRound
-                .Column(Rat).MaxLength = Free
+                .Column(Rat).MaxLength = 10
                 .Column(Rat).Mask = FlexCell.MaskEnum.Numeric
                 .Column(Rat).DecimalLength = GPriceRound
-                .Column(DisPer).MaxLength = Free
+                .Column(DisPer).MaxLength = 10
                 .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric
                 .Column(DisPer).DecimalLength = 2
-                .Column(16).MaxLength = Free  'Discount
+                .Column(DisAmt).MaxLength = 10
                 .Column(16).Mask = FlexCell.MaskEnum.Numeric  'Discount
                 .Column(16).DecimalLength = 2  'Discount
 
@@ -220,8 +220,8 @@ Partial Public Class frmSales
         Me.lblAmount.Visible = Me.grd.Column(Amt).Visible
         Me.lblAmount1.Visible = Me.grd.Column(Amt).Visible
         Dim X1 As Integer = 9
-        ' Rat is 13, so the value labels sit at Y 13.
-        Dim Y1 As Integer = Rat
+        ' The value labels sit at Y 13.
+        Dim Y1 As Integer = 13
         Dim Y2 As Integer = 6
         lblQty.Location = New Point(X1, Y1)
         X1 = X1 + lblQty.Width + 1
@@ -267,10 +267,9 @@ Partial Public Class frmSales
             lblNetAmt1.Location = New Point(X1 + lblNetAmt.Width / 2 - lblNetAmt1.Width / 2, Y2)
             X1 = X1 + lblNetAmt.Width + 1
         End If
-        ' Stock on hand always goes after the last visible total. EXD is 18, so its caption sits
-        ' at Y 18.
+        ' Stock on hand always goes after the last visible total, with its caption at Y 18.
         lblSOH.Location = New Point(X1, Y1)
-        lblSOH1.Location = New Point(X1 + 5, EXD)
+        lblSOH1.Location = New Point(X1 + 5, 18)
         lblGrossAmt1.BringToFront()
         lblAmount1.BringToFront()
     End Sub

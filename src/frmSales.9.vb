@@ -228,13 +228,12 @@ Partial Public Class frmSales
                 lblBalance.Text = "0.00"
             End If
             If GPoleDisplay Then
-                ' The text is padded with spaces before each Substring, so the cut does not throw
-                ' as long as txbl is at most 36. ROL must also be no longer than the padded second
-                ' string.
+                ' The text is padded with spaces before each Substring, so cutting it to 20 and then
+                ' 40 characters cannot throw.
                 Dim LL1 As String = "Grand Total                         "
-                LL1 = LL1.Substring(0, txbl)
+                LL1 = LL1.Substring(0, 20)
                 LL1 = LL1 + "     " + lblTotal.Text + "                         "
-                LL1 = LL1.Substring(0, ROL)
+                LL1 = LL1.Substring(0, 40)
                 PoleDisplay(LL1)
                 Application.DoEvents()
             End If
@@ -257,9 +256,9 @@ Partial Public Class frmSales
                     If isCashDesk = True Then
                         If GPoleDisplay Then
                             Dim LL As String = "Cash/Card " & (Val(lblCash.Text) + Val(lblCardAmount.Text)).ToString & "                         "
-                            LL = LL.Substring(0, txbl)
+                            LL = LL.Substring(0, 20)
                             LL = LL + "Balance  " + lblBalance.Text + "                         "
-                            LL = LL.Substring(0, ROL)
+                            LL = LL.Substring(0, 40)
                             PoleDisplay(LL)
                             Application.DoEvents()
                         End If

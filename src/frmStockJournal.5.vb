@@ -152,8 +152,7 @@ Partial Public Class frmStockJournal
 
                 .Column(4).Width = 200 : .Column(5).Width = 150 : .Column(2).Width = 150
                 .Column(NetAmt).Width = 100
-                ' SRP and MEP take their width from CCPer, which is 40.
-                .Column(IPer).Width = 60 : .Column(CPer).Width = 60 : .Column(SPer).Width = 60 : .Column(CSPer).Width = 60 : .Column(SRP).Width = CCPer : .Column(MEP).Width = CCPer
+                .Column(IPer).Width = 60 : .Column(CPer).Width = 60 : .Column(SPer).Width = 60 : .Column(CSPer).Width = 60 : .Column(SRP).Width = 40 : .Column(MEP).Width = 40
                 .Column(6).Width = 130
                 .Column(Amt).Width = 100
                 ' With barcode entry the batch code column is shown and item code cannot be typed.
@@ -194,20 +193,20 @@ Partial Public Class frmStockJournal
                 .Column(TaxAmt).Locked = True
                 .Column(NetAmt).Locked = True
                 .Column(SOH).Locked = True
-                ' MaxLength takes FreeOut, which is 10, so each numeric cell accepts at most 10
+                ' Each numeric cell accepts at most 10
                 ' characters. Quantity columns round to GQtyRound decimals, rates to GPriceRound,
                 ' and percentages and discounts to 2.
-                .Column(7).MaxLength = FreeOut : .Column(7).Mask = FlexCell.MaskEnum.Numeric2 : .Column(7).DecimalLength = GQtyRound
-                .Column(8).MaxLength = FreeOut : .Column(8).Mask = FlexCell.MaskEnum.Numeric2 : .Column(8).DecimalLength = GQtyRound
-                .Column(DisPer).MaxLength = FreeOut : .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisPer).DecimalLength = 2
-                .Column(DisAmt).MaxLength = FreeOut : .Column(DisAmt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisAmt).DecimalLength = 2
-                .Column(9).MaxLength = FreeOut : .Column(9).Mask = FlexCell.MaskEnum.Numeric2 : .Column(9).DecimalLength = GQtyRound
-                .Column(FreeOut).MaxLength = FreeOut : .Column(FreeOut).Mask = FlexCell.MaskEnum.Numeric2 : .Column(FreeOut).DecimalLength = GQtyRound
-                .Column(PRate).MaxLength = FreeOut : .Column(PRate).Mask = FlexCell.MaskEnum.Numeric2 : .Column(PRate).DecimalLength = GPriceRound
-                .Column(SRat).MaxLength = FreeOut : .Column(SRat).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRat).DecimalLength = GPriceRound
-                .Column(SRP).MaxLength = FreeOut : .Column(SRP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRP).DecimalLength = 2
-                .Column(MEP).MaxLength = FreeOut : .Column(MEP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(MEP).DecimalLength = 2
-                .Column(AQt).MaxLength = FreeOut : .Column(AQt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(AQt).DecimalLength = GQtyRound
+                .Column(7).MaxLength = 10 : .Column(7).Mask = FlexCell.MaskEnum.Numeric2 : .Column(7).DecimalLength = GQtyRound
+                .Column(8).MaxLength = 10 : .Column(8).Mask = FlexCell.MaskEnum.Numeric2 : .Column(8).DecimalLength = GQtyRound
+                .Column(DisPer).MaxLength = 10 : .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisPer).DecimalLength = 2
+                .Column(DisAmt).MaxLength = 10 : .Column(DisAmt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisAmt).DecimalLength = 2
+                .Column(9).MaxLength = 10 : .Column(9).Mask = FlexCell.MaskEnum.Numeric2 : .Column(9).DecimalLength = GQtyRound
+                .Column(FreeOut).MaxLength = 10 : .Column(FreeOut).Mask = FlexCell.MaskEnum.Numeric2 : .Column(FreeOut).DecimalLength = GQtyRound
+                .Column(PRate).MaxLength = 10 : .Column(PRate).Mask = FlexCell.MaskEnum.Numeric2 : .Column(PRate).DecimalLength = GPriceRound
+                .Column(SRat).MaxLength = 10 : .Column(SRat).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRat).DecimalLength = GPriceRound
+                .Column(SRP).MaxLength = 10 : .Column(SRP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRP).DecimalLength = 2
+                .Column(MEP).MaxLength = 10 : .Column(MEP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(MEP).DecimalLength = 2
+                .Column(AQt).MaxLength = 10 : .Column(AQt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(AQt).DecimalLength = GQtyRound
 
                 .Column(7).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(8).Alignment = FlexCell.AlignmentEnum.RightCenter
@@ -365,13 +364,13 @@ Partial Public Class frmStockJournal
         lblNonTaxAmt1.BringToFront()
         lblNetAmt.Visible = grd.Column(NetAmt).Visible : lblNetAmt1.Visible = grd.Column(NetAmt).Visible
 
-        ' Packing starts at x = 7 with a 1 pixel gap. The value labels sit at y = 13 (from SRP)
+        ' Packing starts at x = 7 with a 1 pixel gap. The value labels sit at y = 13
         ' and the captions at y = 6. Each caption is centred over its value label. For example,
         ' with LeftPos 7, a value label 101 wide and a caption 40 wide, x = 7 + 50.5 - 20 = 37.5,
         ' which Point receives as 38 after Integer conversion. The next label then starts at 7 +
         ' 101 + 1 = 109.
         Dim LeftPos As Integer = 7
-        Dim TopPos As Integer = SRP
+        Dim TopPos As Integer = 13
         Dim TopPos1 As Integer = 6
         If lblQtyIn.Visible Then
             lblQtyIn.Location = New Point(LeftPos, TopPos)
@@ -431,10 +430,9 @@ Partial Public Class frmStockJournal
             lblNetAmt1.Location = New Point(LeftPos + lblNetAmt.Width / 2 - lblNetAmt1.Width / 2, TopPos1)
             LeftPos = LeftPos + lblNetAmt.Width + 1
         End If
-        ' The SOH pair always goes after the last visible total. Its caption's y of 18 comes from
-        ' DisPer.
+        ' The SOH pair always goes after the last visible total, with its caption at y 18.
         lblSOH.Location = New Point(LeftPos, TopPos)
-        lblSOH1.Location = New Point(LeftPos + 5, DisPer)
+        lblSOH1.Location = New Point(LeftPos + 5, 18)
         lblGrossAmt1.BringToFront()
         lblAmount1.BringToFront()
     End Sub

@@ -98,9 +98,9 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub txtRoundOff_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRoundOff.KeyPress
-        ' Unlike the other amount boxes, round-off also lets through the character codes SOH and
-        ' ItTp even when the text with them is not yet numeric.
-        If IsNumeric(txtRoundOff.Text & e.KeyChar) Or Asc(e.KeyChar) = 8 Or Asc(e.KeyChar) = SOH Or Asc(e.KeyChar) = ItTp Then
+        ' Unlike the other amount boxes, round-off also lets through '-' (45) and '.' (46) even
+        ' when the text with them is not yet numeric.
+        If IsNumeric(txtRoundOff.Text & e.KeyChar) Or Asc(e.KeyChar) = 8 Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
             e.Handled = False
         Else
             e.Handled = True
@@ -155,30 +155,30 @@ Partial Public Class frmStockJournal
         ' is the screen width - 130 (1366 gives 1236), otherwise width - 10. Height is always the
         ' screen height - 120.
         If My.Computer.Screen.Bounds.Width > 1024 Then
-            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - CSPer - 100, My.Computer.Screen.Bounds.Height - 120)
+            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - 30 - 100, My.Computer.Screen.Bounds.Height - 120)
         Else
-            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - FreeOut, My.Computer.Screen.Bounds.Height - 120)
+            Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - 10, My.Computer.Screen.Bounds.Height - 120)
         End If
 
-        grd.Size = New System.Drawing.Size(Me.Width - EXD, grd.Size.Height)
+        grd.Size = New System.Drawing.Size(Me.Width - 20, grd.Size.Height)
 
-        txtParty.Width = Me.Width - txtParty.Location.X - MEP
-        tabFooter.Size = New System.Drawing.Size(Me.Width - DisPer, tabFooter.Height)
-        txtNarration.Width = Me.Width - txtNarration.Location.X - MEP
+        txtParty.Width = Me.Width - txtParty.Location.X - 15
+        tabFooter.Size = New System.Drawing.Size(Me.Width - 18, tabFooter.Height)
+        txtNarration.Width = Me.Width - txtNarration.Location.X - 15
 
-        txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - CSPer
-        txtRoundOff.Left = Me.Width - txtRoundOff.Width - CSPer
-        txtDiscount.Left = Me.Width - txtDiscount.Width - CSPer
+        txtOtherExpense.Left = Me.Width - txtOtherExpense.Width - 30
+        txtRoundOff.Left = Me.Width - txtRoundOff.Width - 30
+        txtDiscount.Left = Me.Width - txtDiscount.Width - 30
         ' The percent box sits just left of the amount box with a 3-pixel gap.
-        txtDiscountPer.Left = Me.Width - txtDiscount.Width - txtDiscountPer.Width - CSPer - 3
-        txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - CSPer
-        txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - CSPer - 3
+        txtDiscountPer.Left = Me.Width - txtDiscount.Width - txtDiscountPer.Width - 30 - 3
+        txtInvDiscount.Left = Me.Width - txtInvDiscount.Width - 30
+        txtInvDisPer.Left = Me.Width - txtInvDiscount.Width - txtInvDisPer.Width - 30 - 3
 
         ' All three labels are offset by txtOtherExpense.Width, so the three boxes are expected to
         ' share one width.
-        lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - CSPer
-        lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - CSPer
-        lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - CSPer
+        lblOtherExpense.Left = Me.Width - lblOtherExpense.Width - txtOtherExpense.Width - 30
+        lblRoundOff.Left = Me.Width - lblRoundOff.Width - txtOtherExpense.Width - 30
+        lblDiscount.Left = Me.Width - lblDiscount.Width - txtOtherExpense.Width - 30
 
         lblNarration.Left = Me.Width / 2 - lblNarration.Width / 2
         lblTotal.Left = Me.Width / 2 - lblTotal.Width / 2
@@ -187,7 +187,7 @@ Partial Public Class frmStockJournal
         ' The steps run bottom-up: narration from the form bottom, its label above it, the footer
         ' tab above the label, then the grid fills what is left. Each step reads the Top set by
         ' the step before it.
-        txtNarration.Top = Me.Height - txtNarration.Height - NetAmt
+        txtNarration.Top = Me.Height - txtNarration.Height - 35
         lblNarration.Top = txtNarration.Top - lblNarration.Height - 2
         tabFooter.Top = lblNarration.Top - tabFooter.Height - 2
 
@@ -329,9 +329,7 @@ Partial Public Class frmStockJournal
                         strParticulars02 = txtParty.Text
                     End If
 
-                    ' The debit ledger here is the numeric value of the constant txbl and the
-                    ' credit ledger below is Ntxbl. Changing those constants moves these postings.
-                    DrLID = txbl
+                    DrLID = LI.GSTCollected
                 ElseIf VchType = "PurchaseReturn" Then
                     If cboMOP.Text = "Cash" Then
                         DrLID = 3
@@ -345,7 +343,7 @@ Partial Public Class frmStockJournal
                         strParticulars02 = txtParty.Text
                     End If
 
-                    CrLID = Ntxbl
+                    CrLID = LI.GSTPaid
                 End If
                 If VchType = "PurchaseReturn" Then
                     strParticulars1 = "GST PAID"
@@ -394,7 +392,7 @@ Partial Public Class frmStockJournal
 
                     ' Sales return debits ledger CAmt and purchase return credits it. The party or
                     ' cash side takes the other end.
-                    DrLID = CAmt
+                    DrLID = LI.OtherExpense
                 ElseIf VchType = "PurchaseReturn" Then
                     If cboMOP.Text = "Cash" Then
                         DrLID = 3
@@ -408,7 +406,7 @@ Partial Public Class frmStockJournal
                         strParticulars02 = txtParty.Text
                     End If
 
-                    CrLID = CAmt
+                    CrLID = LI.OtherExpense
                 End If
 
                 strParticulars1 = "OTHER EXPENSE"
@@ -471,7 +469,7 @@ Partial Public Class frmStockJournal
             ' 6 is the batch code and index 7 to 11 the quantity, as in sales and POS.
             ' Example: "222123401500" gives batch "1234" and ExpDt "01.500", while "111123401500"
             ' gives "1234" and "01500".
-            If Len(ItemCd) = CRat Then
+            If Len(ItemCd) = 12 Then
                 If ItemCd.Substring(0, 3) = "222" Then
                     IsBarcode = True
                     ItemOriginalCd = ItemCd.Substring(3, 4)

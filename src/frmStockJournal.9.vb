@@ -494,7 +494,7 @@ Partial Public Class frmStockJournal
         interval = interval + 1
         ' The salesman list is tried on a fixed set of tick counts because dtSalesMan is filled by
         ' the background worker. The timer stops at tick 60.
-        If interval = 1 Or interval = 3 Or interval = 5 Or interval = FreeOut Or interval = EXD Or interval = CCPer Or interval = 55 Then
+        If interval = 1 Or interval = 3 Or interval = 5 Or interval = 10 Or interval = 20 Or interval = 40 Or interval = 55 Then
             If dtSalesMan.Rows.Count > 0 AndAlso Not flgSalesManLoad Then SalesManLoad()
         End If
         If interval = 60 Then timer.Stop()

@@ -3,7 +3,6 @@
 
 Public Enum AlignmentEnum
     LeftCenter = 1
-    ' frmPOS gives its amount columns the value 10 where other forms write RightCenter.
     RightCenter = 10
     CellRightCenter = 11
 End Enum
