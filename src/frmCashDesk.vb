@@ -130,7 +130,7 @@ Public Class frmCashDesk
     Private Sub txtCash_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCash.KeyPress
         ' A key is kept only if the text with it appended still reads as numeric. Backspace (8)
         ' always passes.
-        If Not (IsNumeric(txtCash.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtCash.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
 
     End Sub
 
@@ -140,7 +140,7 @@ Public Class frmCashDesk
     End Sub
 
     Private Sub txtCardAmount_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCardAmount.KeyPress
-        If Not (IsNumeric(txtCardAmount.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtCardAmount.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
 
     Private Sub frmCashDesk_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -184,7 +184,7 @@ Public Class frmCashDesk
     End Sub
 
     Private Sub txtUPIAmount_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUPIAmount.KeyPress
-        If Not (IsNumeric(txtUPIAmount.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtUPIAmount.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
 
     End Sub
 

@@ -19,10 +19,10 @@ Public Class frmEOY
     Private Sub frmEOY_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' The form has KeyPreview set, so F2 and Escape reach this handler even when a child
         ' control has focus.
-        If e.KeyCode = 113 AndAlso btnApply.Enabled Then 'Function key 2
+        If e.KeyCode = Keys.F2 AndAlso btnApply.Enabled Then
             Call Apply(sender, e)
         End If
-        If e.KeyCode = 27 Then 'Escape key
+        If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
     End Sub

@@ -114,7 +114,7 @@ Public Class frmHSN
     End Sub
 
     Private Sub Rate_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtGST.KeyPress, txtCess.KeyPress, txtCCess.KeyPress
-        If Not (IsNumeric(sender.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(sender.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub

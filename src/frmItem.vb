@@ -394,17 +394,17 @@ Public Class frmItem
     Private Sub txtPRate_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPRate.KeyPress
         ' The key is tested as if appended to the end of the text, whatever the caret position.
         ' Backspace (8) always passes.
-        If Not (IsNumeric(txtPRate.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtPRate.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
     Private Sub txtSRate_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSRate.KeyPress
-        If Not (IsNumeric(txtSRate.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtSRate.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
     Private Sub txtMRP_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMRP.KeyPress
-        If Not (IsNumeric(txtMRP.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtMRP.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -439,7 +439,7 @@ Public Class frmItem
         SetFocus(e)
     End Sub
     Private Sub txtROL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtROL.KeyPress
-        If Not (IsNumeric(txtROL.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtROL.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -556,12 +556,12 @@ Public Class frmItem
         SetFocus(e)
     End Sub
     Private Sub txtSRatePer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPRatePer.KeyPress
-        If Not (IsNumeric(txtPRatePer.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtPRatePer.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
     Private Sub txtMRPPer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSRatePer.KeyPress
-        If Not (IsNumeric(txtSRatePer.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtSRatePer.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub

@@ -101,7 +101,7 @@ Public Class frmLedger
     End Sub
 
     Private Sub txtOpBalance_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOpBalance.KeyPress
-        If Not (IsNumeric(txtOpBalance.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtOpBalance.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub

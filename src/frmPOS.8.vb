@@ -23,7 +23,7 @@ Partial Public Class frmPOS
         SetFocus(e)
     End Sub
     Private Sub txtDisPer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDisPer.KeyPress
-        If Not (IsNumeric(txtDisPer.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtDisPer.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtDisPer_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtDisPer.TextChanged
         txtDiscount.Text = Math.Round(Val(lblNetAmt.Text) * Val(txtDisPer.Text) / 100, 2).ToString("0.00")
@@ -32,13 +32,13 @@ Partial Public Class frmPOS
         SetFocus(e)
     End Sub
     Private Sub txtDiscount_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDiscount.KeyPress
-        If Not (IsNumeric(txtDiscount.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtDiscount.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtDiscount_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtDiscount.TextChanged
         lblTotal.Text = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text), GBillAmtRound).ToString(FixBFormat)
     End Sub
     Private Sub txtOtherExpense_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOtherExpense.KeyPress
-        If Not (IsNumeric(txtOtherExpense.Text + e.KeyChar) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtOtherExpense.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
     Private Sub txtOtherExpense_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOtherExpense.TextChanged
         lblTotal.Text = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text), GBillAmtRound).ToString(FixBFormat)
@@ -48,7 +48,7 @@ Partial Public Class frmPOS
         SetFocus(e)
     End Sub
     Private Sub txtRoundOff_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtRoundOff.KeyPress
-        If IsNumeric(txtRoundOff.Text + e.KeyChar) Or Asc(e.KeyChar) = 8 Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
+        If IsNumeric(txtRoundOff.Text + e.KeyChar) Or Asc(e.KeyChar) = Keys.Back Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
             e.Handled = False
         Else : e.Handled = True
         End If

@@ -344,11 +344,11 @@ Partial Public Class frmPurchase
     Private Sub txtFrieghtCharge_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFreightCharge.KeyPress
         ' A key is accepted only if the text with this key appended is still numeric, or if the
         ' key is Backspace (8). The check assumes the key is typed at the end of the text.
-        If Not (IsNumeric(txtFreightCharge.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtFreightCharge.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
 
     Private Sub txtCustomsDuty_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCustomsDuty.KeyPress
-        If Not (IsNumeric(txtCustomsDuty.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = 8) Then e.Handled = True
+        If Not (IsNumeric(txtCustomsDuty.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
 
     Private Sub txtFrieghtCharge_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFreightCharge.TextChanged

@@ -76,7 +76,7 @@ Partial Public Class frmSales
     Private Sub txtDisPer_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtDisPer.KeyPress
         ' Checks the text as if the key went at the end, whatever the caret position. Backspace
         ' (8) is always let through; other control keys are blocked.
-        If Not IsNumeric(txtDisPer.Text & e.KeyChar) = True And Asc(e.KeyChar) <> 8 Then e.Handled = True
+        If Not IsNumeric(txtDisPer.Text & e.KeyChar) = True And Asc(e.KeyChar) <> Keys.Back Then e.Handled = True
     End Sub
 
     Private Sub txtDisPer_TextChanged(sender As Object, e As EventArgs) Handles txtDisPer.TextChanged
@@ -90,7 +90,7 @@ Partial Public Class frmSales
     End Sub
 
     Private Sub txtDiscount_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtDiscount.KeyPress
-        If Not IsNumeric(txtDiscount.Text & e.KeyChar) = True And Asc(e.KeyChar) <> 8 Then e.Handled = True
+        If Not IsNumeric(txtDiscount.Text & e.KeyChar) = True And Asc(e.KeyChar) <> Keys.Back Then e.Handled = True
     End Sub
 
     Private Sub txtDiscount_TextChanged(sender As Object, e As EventArgs) Handles txtDiscount.TextChanged
@@ -100,7 +100,7 @@ Partial Public Class frmSales
     End Sub
 
     Private Sub txtOtherExpense_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtOtherExpense.KeyPress
-        If Not IsNumeric(txtOtherExpense.Text & e.KeyChar) = True And Asc(e.KeyChar) <> 8 Then e.Handled = True
+        If Not IsNumeric(txtOtherExpense.Text & e.KeyChar) = True And Asc(e.KeyChar) <> Keys.Back Then e.Handled = True
     End Sub
 
     Private Sub txtOtherExpense_TextChanged(sender As Object, e As EventArgs) Handles txtOtherExpense.TextChanged
@@ -121,7 +121,7 @@ Partial Public Class frmSales
 
     Private Sub txtRoundOff_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtRoundOff.KeyPress
         ' '-' (45) and '.' (46) are always allowed, so a negative or decimal value can be started.
-        If IsNumeric(txtRoundOff.Text & e.KeyChar) = True Or Asc(e.KeyChar) = 8 Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
+        If IsNumeric(txtRoundOff.Text & e.KeyChar) = True Or Asc(e.KeyChar) = Keys.Back Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
             e.Handled = False
         Else : e.Handled = True
         End If

@@ -132,8 +132,7 @@ Partial Public Class frmSales
             End If
         End If
 
-        ' Key code 13 is Enter.
-        If e.KeyCode = 13 Or e.KeyCode = Keys.Tab Then
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then
             If BarCode Then
                 grd.Cell(grd.Rows - 1, 2).SetFocus()
             Else

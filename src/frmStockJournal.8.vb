@@ -66,7 +66,7 @@ Partial Public Class frmStockJournal
     Private Sub txtOtherExpense_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtOtherExpense.KeyPress
         ' Validates the text as it would read with the key added at the end. "12" plus "a" gives
         ' "12a", which is rejected.
-        If Not (IsNumeric(txtOtherExpense.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtOtherExpense.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -84,7 +84,7 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub txtDiscount_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtDiscount.KeyPress
-        If Not (IsNumeric(txtDiscount.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtDiscount.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -100,7 +100,7 @@ Partial Public Class frmStockJournal
     Private Sub txtRoundOff_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRoundOff.KeyPress
         ' Unlike the other amount boxes, round-off also lets through '-' (45) and '.' (46) even
         ' when the text with them is not yet numeric.
-        If IsNumeric(txtRoundOff.Text & e.KeyChar) Or Asc(e.KeyChar) = 8 Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
+        If IsNumeric(txtRoundOff.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back Or Asc(e.KeyChar) = 45 Or Asc(e.KeyChar) = 46 Then
             e.Handled = False
         Else
             e.Handled = True
@@ -134,7 +134,7 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub txtDiscountPer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDiscountPer.KeyPress
-        If Not (IsNumeric(txtDiscountPer.Text & e.KeyChar) Or Asc(e.KeyChar) = 8) Then
+        If Not (IsNumeric(txtDiscountPer.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then
             e.Handled = True
         End If
     End Sub
