@@ -5,8 +5,7 @@ Imports System.IO
 
 Public Class frmBarcodePrint
     ''' <summary>
-    ''' These are grid column indexes, and the designer sets Cols to 14 to match. The fill code uses
-    ''' the same numbers as literals, so keep both in step.
+    ''' These are grid column indexes, and the designer sets Cols to 14 to match.
     ''' </summary>
     Public Const SNo As Integer = 0
     Public Const BCo As Integer = 1
@@ -54,30 +53,30 @@ Public Class frmBarcodePrint
         Dim dt As DataTable = obj.GetDataTable(sql, False)
         Dim k As Integer = 1
         For Each row As DataRow In dt.Rows
-            grd.Cell(k, 0).Text = k.ToString("00")
-            grd.Cell(k, 2).Text = row("ItemCode").ToString
-            grd.Cell(k, 3).Text = row("ItemName").ToString
-            grd.Cell(k, 10).Text = row("BatchType").ToString
-            grd.Cell(k, 1).Text = row("BatchCode").ToString
-            grd.Cell(k, 6).Text = Math.Round(Val(row("PRate")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(k, 7).Text = Math.Round(Val(row("CRate")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(k, 8).Text = Math.Round(Val(row("SRate")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(k, 9).Text = Math.Round(Val(row("MRP")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(k, 4).Text = Math.Round(Val(row("Qty")), GQtyRound).ToString(FixQFormat)
+            grd.Cell(k, SNo).Text = k.ToString("00")
+            grd.Cell(k, ICo).Text = row("ItemCode").ToString
+            grd.Cell(k, INa).Text = row("ItemName").ToString
+            grd.Cell(k, BCT).Text = row("BatchType").ToString
+            grd.Cell(k, BCo).Text = row("BatchCode").ToString
+            grd.Cell(k, PRat).Text = Math.Round(Val(row("PRate")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(k, CRat).Text = Math.Round(Val(row("CRate")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(k, SRat).Text = Math.Round(Val(row("SRate")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(k, MRP).Text = Math.Round(Val(row("MRP")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(k, Qty).Text = Math.Round(Val(row("Qty")), GQtyRound).ToString(FixQFormat)
             ' The Label count defaults to the quantity when that is positive. Otherwise it is 1,
             ' so every line can still print one label.
             If Val(row("Qty")) > 0 Then
-                grd.Cell(k, 5).Text = Math.Round(Val(row("Qty")), GQtyRound).ToString(FixQFormat)
+                grd.Cell(k, lbl).Text = Math.Round(Val(row("Qty")), GQtyRound).ToString(FixQFormat)
             Else
-                grd.Cell(k, 5).Text = "1"
+                grd.Cell(k, lbl).Text = "1"
             End If
-            grd.Cell(k, 12).Text = row("ExpDate").ToString
+            grd.Cell(k, EXD).Text = row("ExpDate").ToString
             ' When several rows come back, the last non-null description wins.
             sql = "SELECT [Description] FROM [tblItemMaster] WHERE [ItemID]=" & row("ItemID").ToString
             Dim dt2 As DataTable = obj.GetDataTable(sql, False)
             For Each row2 As DataRow In dt2.Rows
                 If Not IsDBNull(row2("Description")) Then
-                    grd.Cell(k, 13).Text = row2("Description").ToString
+                    grd.Cell(k, Dec).Text = row2("Description").ToString
                 End If
             Next
             k += 1 : grd.Rows += 1
@@ -215,30 +214,30 @@ Public Class frmBarcodePrint
             Dim dt As DataTable = obj.GetDataTable(sSql, False)
             Dim k As Integer = 1
             For Each row As DataRow In dt.Rows
-                grd.Cell(k, 0).Text = k.ToString("00")
-                grd.Cell(k, 2).Text = row("ItemCode").ToString
-                grd.Cell(k, 3).Text = row("ItemName").ToString
-                grd.Cell(k, 10).Text = row("BatchType").ToString
-                grd.Cell(k, 1).Text = row("BatchCode").ToString
-                grd.Cell(k, 6).Text = Math.Round(Val(row("PRate")), GPriceRound).ToString(FixPFormat)
-                grd.Cell(k, 7).Text = Math.Round(Val(row("CRate")), GPriceRound).ToString(FixPFormat)
-                grd.Cell(k, 8).Text = Math.Round(Val(row("SRate")), GPriceRound).ToString(FixPFormat)
-                grd.Cell(k, 9).Text = Math.Round(Val(row("MRP")), GPriceRound).ToString(FixPFormat)
+                grd.Cell(k, SNo).Text = k.ToString("00")
+                grd.Cell(k, ICo).Text = row("ItemCode").ToString
+                grd.Cell(k, INa).Text = row("ItemName").ToString
+                grd.Cell(k, BCT).Text = row("BatchType").ToString
+                grd.Cell(k, BCo).Text = row("BatchCode").ToString
+                grd.Cell(k, PRat).Text = Math.Round(Val(row("PRate")), GPriceRound).ToString(FixPFormat)
+                grd.Cell(k, CRat).Text = Math.Round(Val(row("CRate")), GPriceRound).ToString(FixPFormat)
+                grd.Cell(k, SRat).Text = Math.Round(Val(row("SRate")), GPriceRound).ToString(FixPFormat)
+                grd.Cell(k, MRP).Text = Math.Round(Val(row("MRP")), GPriceRound).ToString(FixPFormat)
                 ' The quantity shown is the batch's stock balance, QtyIN minus QtyOut summed over
                 ' the history for this batch code, not the purchased quantity.
                 Dim dQOH As Double = obj.QOH("SELECT SUM([QtyIN]- [QtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & cboBatchCode.Text.Replace("'", "''") & "'")
-                grd.Cell(k, 4).Text = Math.Round(dQOH, GQtyRound).ToString(FixQFormat)
+                grd.Cell(k, Qty).Text = Math.Round(dQOH, GQtyRound).ToString(FixQFormat)
                 If dQOH > 0 Then
-                    grd.Cell(k, 5).Text = Math.Round(dQOH, GQtyRound).ToString(FixQFormat)
+                    grd.Cell(k, lbl).Text = Math.Round(dQOH, GQtyRound).ToString(FixQFormat)
                 Else
-                    grd.Cell(k, 5).Text = "1"
+                    grd.Cell(k, lbl).Text = "1"
                 End If
-                grd.Cell(k, 12).Text = row("ExpDate").ToString
+                grd.Cell(k, EXD).Text = row("ExpDate").ToString
                 sSql = "SELECT [Description] FROM [tblItemMaster] WHERE [ItemID]=" & row("ItemID").ToString
                 Dim dt2 As DataTable = obj.GetDataTable(sSql, False)
                 For Each row2 As DataRow In dt2.Rows
                     If Not IsDBNull(row2("Description")) Then
-                        grd.Cell(k, 13).Text = row2("Description").ToString
+                        grd.Cell(k, Dec).Text = row2("Description").ToString
                     End If
                 Next
                 k += 1 : grd.Rows += 1
@@ -266,7 +265,7 @@ Public Class frmBarcodePrint
             For Row As Integer = 1 To grd.Rows - 2
                 Dim iSplit As Integer = 0
                 Dim sPlace As Boolean = False
-                If Val(grd.Cell(Row, 5).Text) > 0 Then
+                If Val(grd.Cell(Row, lbl).Text) > 0 Then
                     For Each list As String In sList
                         Dim sTag As String = ""
                         Dim sPrint As String = ""

@@ -41,7 +41,7 @@ Public Class frmBoardRateUpdate
             .Column(INa).Width = 200
             .Column(BCo).Width = 120
             ' Holds BatchId, which the batch UPDATE uses as its key.
-            .Column(9).Visible = False ' Batch ID 
+            .Column(BId).Visible = False ' Batch ID
             .Column(IId).Visible = False
             .Column(ICo).Visible = False
             .Column(up).Visible = False
@@ -75,12 +75,12 @@ Public Class frmBoardRateUpdate
         For Each row As DataRow In dsItems.Tables(0).Rows()
             With grd
                 .Rows = grd.Rows + 1
-                .Cell(i, 9).Text = row("BatchId").ToString
+                .Cell(i, BId).Text = row("BatchId").ToString
                 .Cell(i, BCo).Text = row("BatchCode").ToString
-                .Cell(i, 1).Text = row("ItemId").ToString
-                .Cell(i, 2).Text = row("ItemCode").ToString
-                .Cell(i, 3).Text = row("ItemName").ToString
-                .Cell(i, 4).Text = row("Unit").ToString
+                .Cell(i, IId).Text = row("ItemId").ToString
+                .Cell(i, ICo).Text = row("ItemCode").ToString
+                .Cell(i, INa).Text = row("ItemName").ToString
+                .Cell(i, unt).Text = row("Unit").ToString
                 .Cell(i, PRat).Text = row("PRate").ToString
                 .Cell(i, CRat).Text = row("CRate").ToString
                 .Cell(i, SRat).Text = row("SRate").ToString

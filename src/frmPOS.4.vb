@@ -126,27 +126,27 @@ Partial Public Class frmPOS
         grd.Rows += l
         For Each r In Dt.Tables(0).Rows
             With grd
-                .Cell(i, 1).Text = r.Item("BatchId").ToString()
+                .Cell(i, BId).Text = r.Item("BatchId").ToString()
                 .Cell(i, BCT).Text = r.Item("BatchType").ToString()
-                .Cell(i, 2).Text = r.Item("BatchCode").ToString()
-                .Cell(i, 3).Text = r.Item("ItemId").ToString()
-                .Cell(i, 4).Text = r.Item("ItemCode").ToString()
-                .Cell(i, 5).Text = r.Item("ItemName").ToString()
-                .Cell(i, 5).Text = r.Item("ItemName").ToString()
+                .Cell(i, BCo).Text = r.Item("BatchCode").ToString()
+                .Cell(i, IId).Text = r.Item("ItemId").ToString()
+                .Cell(i, ICo).Text = r.Item("ItemCode").ToString()
+                .Cell(i, INa).Text = r.Item("ItemName").ToString()
+                .Cell(i, INa).Text = r.Item("ItemName").ToString()
                 .Cell(i, HSN).Text = r.Item("HSNCode").ToString()
-                .Cell(i, 7).Text = r.Item("Qty").ToString()
-                .Cell(i, 8).Text = r.Item("Free").ToString()
-                .Cell(i, 9).Text = r.Item("Unit").ToString
+                .Cell(i, Qty).Text = r.Item("Qty").ToString()
+                .Cell(i, Free).Text = r.Item("Free").ToString()
+                .Cell(i, unt).Text = r.Item("Unit").ToString
                 .Cell(i, prt).Text = r.Item("PRate").ToString()
                 .Cell(i, Rat).Text = r.Item("Rate").ToString()
-                .Cell(i, 6).Text = r.Item("MRP").ToString()
+                .Cell(i, MRP).Text = r.Item("MRP").ToString()
                 .Cell(i, CRat).Text = r.Item("CRate").ToString()
                 ' Money columns are rounded to GCurrencyRound digits, while the GST and cess
                 ' columns below always use two decimals.
                 .Cell(i, groAmt).Text = Math.Round(r.Item("GrossAmt"), GCurrencyRound)
                 .Cell(i, DisPer).Text = Val(r.Item("ItemDiscountPer")).ToString("0.00")
                 .Cell(i, DisAmt).Text = Math.Round(r.Item("ItemDiscount"), GCurrencyRound)
-                .Cell(i, 16).Text = r.Item("ExpDate").ToString()
+                .Cell(i, EXD).Text = r.Item("ExpDate").ToString()
                 .Cell(i, Amt).Text = Math.Round(r.Item("Amount"), GCurrencyRound)
                 .Cell(i, txbl).Text = Math.Round(r.Item("TaxableAmt"), GCurrencyRound)
                 .Cell(i, Ntxbl).Text = Math.Round(r.Item("NonTaxable"), GCurrencyRound)

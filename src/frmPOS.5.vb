@@ -7,14 +7,14 @@ Partial Public Class frmPOS
     Public Sub SetWindow()
         Try
             With grd
-                .Cell(0, 0).Text = "SlNo"
-                .Cell(0, 2).Text = "Batch Code"
-                .Cell(0, 4).Text = "Item Code"
-                .Cell(0, 5).Text = "Item Name"
-                .Cell(0, 6).Text = "MRP"
+                .Cell(0, SNo).Text = "SlNo"
+                .Cell(0, BCo).Text = "Batch Code"
+                .Cell(0, ICo).Text = "Item Code"
+                .Cell(0, INa).Text = "Item Name"
+                .Cell(0, MRP).Text = "MRP"
                 .Cell(0, Qty).Text = "Qty"
                 .Cell(0, Free).Text = "Free"
-                .Cell(0, 9).Text = "Unit"
+                .Cell(0, unt).Text = "Unit"
                 .Cell(0, Rat).Text = "Rate"
                 .Cell(0, groAmt).Text = "Gross Amt"
                 .Cell(0, DisPer).Text = "Dis(%)"
@@ -38,19 +38,19 @@ Partial Public Class frmPOS
                 .Cell(0, CCAmt).Text = "CCess Amt"
             End With
             With grd
-                .Column(4).Width = 200
-                .Column(5).Width = 200
-                .Column(2).Width = 150
+                .Column(ICo).Width = 200
+                .Column(INa).Width = 200
+                .Column(BCo).Width = 150
                 .Column(Qty).Width = 65
                 .Column(Rat).Width = 70
                 .Column(TaxAmt).Width = 70
                 .Column(NetAmt).Width = 80
                 .Column(DisPer).Width = 60
                 .Column(DisAmt).Width = 65
-                .Column(1).Visible = False
-                .Column(2).Visible = False
-                .Column(3).Visible = False
-                .Column(4).Visible = False
+                .Column(BId).Visible = False
+                .Column(BCo).Visible = False
+                .Column(IId).Visible = False
+                .Column(ICo).Visible = False
                 .Column(taxInc).Visible = False
                 .Column(prt).Visible = False
 
@@ -79,11 +79,11 @@ Partial Public Class frmPOS
                 .Column(CCAmt).Visible = False
                 .Column(Slb).Visible = False
                 .Column(TPer).Visible = False
-                .Column(16).Visible = False
+                .Column(EXD).Visible = False
                 .Column(Exp).Visible = False
-                .Column(9).Visible = False
+                .Column(unt).Visible = False
 
-                .Column(5).Locked = True
+                .Column(INa).Locked = True
                 .Column(MRP).Locked = True
                 ' Rate stays editable unless sale-rate locking is on. The other money and tax
                 ' columns are always locked because they are derived.
@@ -273,7 +273,7 @@ Partial Public Class frmPOS
                 ' run from 1 to Rows - 2. When no line matches, Found stays False and i is not
                 ' used.
                 For i = 1 To grd.Rows - 2
-                    If Val(grd.Cell(i, 3).Text) = ItemID Then
+                    If Val(grd.Cell(i, IId).Text) = ItemID Then
                         Found = True
                         Exit For
                     End If
@@ -287,9 +287,9 @@ Partial Public Class frmPOS
                     Calculation(i)
                 Else
 
-                    grd.Cell(grd.Rows - 1, 3).Text = ItemID.ToString
-                    grd.Cell(grd.Rows - 1, 4).Text = r.Item("ItemCode").ToString
-                    grd.Cell(grd.Rows - 1, 5).Text = r.Item("ItemName").ToString
+                    grd.Cell(grd.Rows - 1, IId).Text = ItemID.ToString
+                    grd.Cell(grd.Rows - 1, ICo).Text = r.Item("ItemCode").ToString
+                    grd.Cell(grd.Rows - 1, INa).Text = r.Item("ItemName").ToString
                     grd.Cell(grd.Rows - 1, MRP).Text = r.Item("MRP").ToString
                     grd.Cell(grd.Rows - 1, prt).Text = r.Item("PRate").ToString
                     grd.Cell(grd.Rows - 1, Rat).Text = r.Item("SRate").ToString
@@ -298,10 +298,10 @@ Partial Public Class frmPOS
                     grd.Cell(grd.Rows - 1, HSN).Text = r.Item("HSNCode").ToString
                     grd.Cell(grd.Rows - 1, Slb).Text = r.Item("Slab").ToString
                     If BarCode Then
-                        grd.Cell(grd.Rows - 1, 2).Text = r.Item("BatchCode").ToString
+                        grd.Cell(grd.Rows - 1, BCo).Text = r.Item("BatchCode").ToString
                     End If
 
-                    grd.Cell(grd.Rows - 1, 9).Text = r.Item("Unit").ToString
+                    grd.Cell(grd.Rows - 1, unt).Text = r.Item("Unit").ToString
                     ' All rates are zeroed first, so any tax type other than "GST" leaves the line
                     ' with no CGST, SGST or IGST.
                     grd.Cell(grd.Rows - 1, IPer).Text = 0
@@ -396,7 +396,7 @@ Partial Public Class frmPOS
                 ' only in barcode mode. If no batch matches, the rate already in the cell is the
                 ' base. For example, 200 with RatePer 10 gives 220.
                 If Base = "Based on S.Rate" Then
-                    dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & grd.Cell(index, 2).Text.Replace("'", "''") & "'", False)
+                    dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & grd.Cell(index, BCo).Text.Replace("'", "''") & "'", False)
                     For Each r In dt.Rows
                         grd.Cell(index, Rat).Text = r.Item("SRate").ToString
                     Next
@@ -437,7 +437,7 @@ Partial Public Class frmPOS
                 Next
             Else
                 If Base = "Based on S.Rate" Then
-                    dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & grd.Cell(index, 2).Text.Replace("'", "''") & "'", False)
+                    dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & grd.Cell(index, BCo).Text.Replace("'", "''") & "'", False)
                     For Each r In dt.Rows
                         grd.Cell(index, Rat).Text = r.Item("SRate").ToString
                     Next
@@ -455,10 +455,10 @@ Partial Public Class frmPOS
             ' The item is looked up by code. The code is added to column 4's combo list so the
             ' cell can show it before ItemLoad fills the row.
             Dim ID As Integer = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & DisplayMember.Replace("'", "''") & "'")
-            grd.ComboBox(4).Items.Add(New ValueDescriptionPair(ID, DisplayMember))
+            grd.ComboBox(ICo).Items.Add(New ValueDescriptionPair(ID, DisplayMember))
             ' Writes to the active row, which is expected to be the blank entry row that ItemLoad
             ' fills.
-            grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = DisplayMember
             ItemLoad(ID)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information)

@@ -8,7 +8,7 @@ Partial Public Class frmPOS
             Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, Rat).Text), e)
         End If
         Dim Rate As Double
-        grd.Cell(e, groAmt).Text = Math.Round(Val(grd.Cell(e, 7).Text) * Val(grd.Cell(e, Rat).Text), GCurrencyRound).ToString("0.00")
+        grd.Cell(e, groAmt).Text = Math.Round(Val(grd.Cell(e, Qty).Text) * Val(grd.Cell(e, Rat).Text), GCurrencyRound).ToString("0.00")
         ' The check is against the exact text "True" or "False". Any other value leaves Amt,
         ' TaxAmt and txbl as they were from the last calculation.
         If grd.Cell(e, taxInc).Text = "True" Then
@@ -112,8 +112,8 @@ Partial Public Class frmPOS
         For e As Integer = 1 To grd.Rows - 2
             ' Quantity includes the free quantity in column 8. Only column 7 is priced in
             ' Calculation.
-            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(e, 7).Text) + Val(grd.Cell(e, 8).Text)
-            lblFree.Text = Val(lblFree.Text) + Val(grd.Cell(e, 8).Text)
+            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(e, Qty).Text) + Val(grd.Cell(e, Free).Text)
+            lblFree.Text = Val(lblFree.Text) + Val(grd.Cell(e, Free).Text)
             lblGrossAmt.Text = Val(lblGrossAmt.Text) + Val(grd.Cell(e, groAmt).Text)
             lblItemDiscount.Text = Val(lblItemDiscount.Text) + Val(grd.Cell(e, DisAmt).Text)
             lblAmount.Text = Val(lblAmount.Text) + Val(grd.Cell(e, Amt).Text)
@@ -162,7 +162,7 @@ Partial Public Class frmPOS
     End Sub
 
     Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyDown
-        If grd.ActiveCell.Col = 4 Then
+        If grd.ActiveCell.Col = ICo Then
             If e.KeyCode = Keys.F3 Then
                 Dim frm As New frmItem
                 frm.MdiParent = frmMain
@@ -195,7 +195,7 @@ Partial Public Class frmPOS
             End If
         End If
         ' A change in DisAmt runs Calculation first and then CalculateRevDis, in that order.
-        If grd.ActiveCell.Col = 7 Or grd.ActiveCell.Col = Rat Or grd.ActiveCell.Col = DisAmt Then
+        If grd.ActiveCell.Col = Qty Or grd.ActiveCell.Col = Rat Or grd.ActiveCell.Col = DisAmt Then
             Calculation(grd.ActiveCell.Row)
         End If
         If grd.ActiveCell.Col = DisPer Then
@@ -204,7 +204,7 @@ Partial Public Class frmPOS
         If grd.ActiveCell.Col = DisAmt Then
             CalculateRevDis(grd.ActiveCell.Row)
         End If
-        If grd.ActiveCell.Col = 8 Then
+        If grd.ActiveCell.Col = Free Then
             Summation()
         End If
     End Sub
@@ -303,9 +303,9 @@ Partial Public Class frmPOS
         ' Enter or Tab jumps to the entry row: column 2 in barcode mode, column 4 otherwise.
         If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then
             If BarCode = True Then
-                grd.Cell(grd.Rows - 1, 2).SetFocus()
+                grd.Cell(grd.Rows - 1, BCo).SetFocus()
             Else
-                grd.Cell(grd.Rows - 1, 4).SetFocus()
+                grd.Cell(grd.Rows - 1, ICo).SetFocus()
             End If
         End If
     End Sub

@@ -92,14 +92,14 @@ Partial Public Class frmPOS
         ' loop below uses the same range.
         For n = 1 To grd.Rows - 2
             If BarCode = True Then
-                If grd.Cell(n, 2).Text = "" Then blnBarCode = True
+                If grd.Cell(n, BCo).Text = "" Then blnBarCode = True
             End If
             ' Val of a blank or non-numeric cell is 0, so an empty quantity is caught here as
             ' well.
-            If Val(grd.Cell(n, 7).Text) = 0 Then blnQty = True
+            If Val(grd.Cell(n, Qty).Text) = 0 Then blnQty = True
             ' Column 3 is the value saved as ItemId further down, so this flags rows where no item
             ' was chosen.
-            If Val(grd.Cell(n, 3).Text) = 0 Then blnRate = True
+            If Val(grd.Cell(n, IId).Text) = 0 Then blnRate = True
         Next
 
         If blnBarCode = True Then
@@ -370,12 +370,12 @@ Partial Public Class frmPOS
                      & "[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessPer],[CCessAmt],[TaxPer],[TaxAmount],[NetAmt],[Amount],[TaxableAmt],[NonTaxable]" _
                      & ",[blnTaxInc],[blnExp],[blnSlab]) VALUES" _
                      & "(" & "" & InvId & "," & iCount & "," _
-                     & "" & Val(grd.Cell(iCount, 1).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 2).Text, "'", "''") & "'," _
-                     & "" & Val(grd.Cell(iCount, 3).Text) & ",'" & Replace(grd.Cell(iCount, 4).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 5).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, HSN).Text, "'", "''") & "','" & "" & "'," _
-                     & "" & Val(grd.Cell(iCount, 7).Text) & "," & Val(grd.Cell(iCount, 8).Text) & ",'" & Replace(grd.Cell(iCount, 9).Text, "'", "''") & "'," _
+                     & "" & Val(grd.Cell(iCount, BId).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, BCo).Text, "'", "''") & "'," _
+                     & "" & Val(grd.Cell(iCount, IId).Text) & ",'" & Replace(grd.Cell(iCount, ICo).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, INa).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, HSN).Text, "'", "''") & "','" & "" & "'," _
+                     & "" & Val(grd.Cell(iCount, Qty).Text) & "," & Val(grd.Cell(iCount, Free).Text) & ",'" & Replace(grd.Cell(iCount, unt).Text, "'", "''") & "'," _
                      & "" & Val(grd.Cell(iCount, Rat).Text) & "," & Val(grd.Cell(iCount, prt).Text) & "," & Val(grd.Cell(iCount, CRat).Text) & "," _
-                     & "" & Val(grd.Cell(iCount, 6).Text) & "," & Val(grd.Cell(iCount, groAmt).Text) & "," _
-                     & "" & Val(grd.Cell(iCount, DisPer).Text) & "," & Val(grd.Cell(iCount, DisAmt).Text) & ",'" & Replace(grd.Cell(iCount, 16).Text, "'", "''") & "'," _
+                     & "" & Val(grd.Cell(iCount, MRP).Text) & "," & Val(grd.Cell(iCount, groAmt).Text) & "," _
+                     & "" & Val(grd.Cell(iCount, DisPer).Text) & "," & Val(grd.Cell(iCount, DisAmt).Text) & ",'" & Replace(grd.Cell(iCount, EXD).Text, "'", "''") & "'," _
                      & "" & Val(grd.Cell(iCount, CPer).Text) & "," & Val(grd.Cell(iCount, CAmt).Text) & "," _
                      & "" & Val(grd.Cell(iCount, SPer).Text) & "," & Val(grd.Cell(iCount, SAmt).Text) & "," _
                      & "" & Val(grd.Cell(iCount, IPer).Text) & "," & Val(grd.Cell(iCount, IAmt).Text) & "," _
@@ -392,10 +392,10 @@ Partial Public Class frmPOS
                 ' If one item appears twice, the later line's values are the ones kept.
                 If GUpdateItemRate Then
                     sSql = "UPDATE [tblItemMaster] SET " _
-                        & "[MRP] =" & Val(grd.Cell(iCount, 6).Text) & "," _
+                        & "[MRP] =" & Val(grd.Cell(iCount, MRP).Text) & "," _
                         & "[SRate] =" & Val(grd.Cell(iCount, Rat).Text) _
                         & " WHERE  [ItemID] = " _
-                        & "" & Val(grd.Cell(iCount, 3).Text) & ""
+                        & "" & Val(grd.Cell(iCount, IId).Text) & ""
 
                     strSql = strSql & sSql & vbCrLf
                 End If
@@ -410,9 +410,9 @@ Partial Public Class frmPOS
                 For iCount As Integer = 1 To grd.Rows - 2
                     sSql = "INSERT INTO [tblStockHistory]" _
                         & "([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyOut],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[PValue])VALUES " _
-                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & InvId & "," & Val(grd.Cell(iCount, 3).Text) & "," _
-                        & Val(grd.Cell(iCount, 1).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 2).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, 16).Text, "'", "''") & "'," & Val(grd.Cell(iCount, 7).Text) & "," & Val(grd.Cell(iCount, 8).Text) & "," _
-                        & Val(grd.Cell(iCount, prt).Text) & "," & Val(grd.Cell(iCount, Rat).Text) & "," & Val(grd.Cell(iCount, CRat).Text) & "," & Val(grd.Cell(iCount, 6).Text) & "," & Val(grd.Cell(iCount, 7).Text) * Val(grd.Cell(iCount, prt).Text) & ")"
+                        & "(" & StockHisId & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & InvId & "," & Val(grd.Cell(iCount, IId).Text) & "," _
+                        & Val(grd.Cell(iCount, BId).Text) & ",'" & Replace(grd.Cell(iCount, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(iCount, EXD).Text, "'", "''") & "'," & Val(grd.Cell(iCount, Qty).Text) & "," & Val(grd.Cell(iCount, Free).Text) & "," _
+                        & Val(grd.Cell(iCount, prt).Text) & "," & Val(grd.Cell(iCount, Rat).Text) & "," & Val(grd.Cell(iCount, CRat).Text) & "," & Val(grd.Cell(iCount, MRP).Text) & "," & Val(grd.Cell(iCount, Qty).Text) * Val(grd.Cell(iCount, prt).Text) & ")"
                     strSql = strSql & sSql & vbCrLf
                     StockHisId = StockHisId + 1
                 Next

@@ -167,7 +167,7 @@ Partial Public Class frmPOS
                 Dim ds As New DataSet
                 Dim strSQL As String
                 ' Column 3 holds the ItemID. Rates come from the item master, not from the batch.
-                strSQL = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, 3).Text)
+                strSQL = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, IId).Text)
                 ds = obj.ExcuteSelectQuery(strSQL)
                 For Each dr As DataRow In ds.Tables(0).Rows
                     ' For tax types other than GST and <NONE>, the existing rates are kept and the
@@ -277,7 +277,7 @@ Partial Public Class frmPOS
     Private Sub btnPLUS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPLUS.Click
         ' More than two rows means the header, at least one item and the blank entry row.
         If grd.Rows > 2 Then
-            grd.Cell(grd.ActiveCell.Row, 7).Text = Val(grd.Cell(grd.ActiveCell.Row, 7).Text) + 1
+            grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(grd.Cell(grd.ActiveCell.Row, Qty).Text) + 1
             Calculation(grd.ActiveCell.Row)
         End If
         plCellNumKb.Visible = False
@@ -288,8 +288,8 @@ Partial Public Class frmPOS
         If grd.Rows > 2 Then
             ' The quantity never drops below 1 through this button. A value of 1 or less is left
             ' as it is.
-            If Val(grd.Cell(grd.ActiveCell.Row, 7).Text) > 1 Then
-                grd.Cell(grd.ActiveCell.Row, 7).Text = Val(grd.Cell(grd.ActiveCell.Row, 7).Text) - 1
+            If Val(grd.Cell(grd.ActiveCell.Row, Qty).Text) > 1 Then
+                grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(grd.Cell(grd.ActiveCell.Row, Qty).Text) - 1
                 Calculation(grd.ActiveCell.Row)
             End If
         End If
@@ -311,14 +311,14 @@ Partial Public Class frmPOS
         If MultiBatchRate Then grd.Cell(_index, MRP).Text = _MRP
 
         'Apply CRate,SRate & PRate Fetched from StockHistory Table
-        Dim dt As DataTable = obj.GetDataTable("SELECT [PRate],[CRate],[SRate] FROM [tblStockHistory] WHERE [BatchCode]='" & grd.Cell(_index, 2).Text.Replace("'", "''") & "' AND [MRP]=" & grd.Cell(_index, MRP).Text & " ORDER BY [StockHisId]", False)
+        Dim dt As DataTable = obj.GetDataTable("SELECT [PRate],[CRate],[SRate] FROM [tblStockHistory] WHERE [BatchCode]='" & grd.Cell(_index, BCo).Text.Replace("'", "''") & "' AND [MRP]=" & grd.Cell(_index, MRP).Text & " ORDER BY [StockHisId]", False)
         For Each dr As DataRow In dt.Rows
             If MultiBatchRate Then grd.Cell(_index, Rat).Text = dr("SRate").ToString
             If MultiBatchRate Then grd.Cell(_index, CRat).Text = dr("CRate").ToString
             If MultiBatchRate Then grd.Cell(_index, prt).Text = dr("PRate").ToString
         Next
         'Apply Expiry Date 
-        If GExpiry Then grd.Cell(_index, 16).Text = _ExpDate
+        If GExpiry Then grd.Cell(_index, EXD).Text = _ExpDate
 
         lblSOH.Text = _SOH
         Calculation(_index)
@@ -340,12 +340,12 @@ Partial Public Class frmPOS
         Dim ds As DataSet = obj.ExcuteSelectQuery(strSQL)
         For Each dr As DataRow In ds.Tables(0).Rows
 
-            grd.Cell(grd.Rows - 1, 1).Text = dr("BatchId").ToString
-            grd.Cell(grd.Rows - 1, 2).Text = dr("BatchCode").ToString
-            grd.Cell(grd.Rows - 1, 3).Text = dr("ItemID").ToString
-            grd.Cell(grd.Rows - 1, 4).Text = dr("ItemCode").ToString
-            grd.Cell(grd.Rows - 1, 5).Text = dr("ItemName").ToString
-            grd.Cell(grd.Rows - 1, 6).Text = dr("MRP").ToString
+            grd.Cell(grd.Rows - 1, BId).Text = dr("BatchId").ToString
+            grd.Cell(grd.Rows - 1, BCo).Text = dr("BatchCode").ToString
+            grd.Cell(grd.Rows - 1, IId).Text = dr("ItemID").ToString
+            grd.Cell(grd.Rows - 1, ICo).Text = dr("ItemCode").ToString
+            grd.Cell(grd.Rows - 1, INa).Text = dr("ItemName").ToString
+            grd.Cell(grd.Rows - 1, MRP).Text = dr("MRP").ToString
             grd.Cell(grd.Rows - 1, prt).Text = dr("PRate").ToString
             grd.Cell(grd.Rows - 1, Rat).Text = dr("SRate").ToString
             grd.Cell(grd.Rows - 1, CRat).Text = dr("CRate").ToString
@@ -356,7 +356,7 @@ Partial Public Class frmPOS
             grd.Cell(grd.Rows - 1, Slb).Text = dr("Slab").ToString
 
             If cboTaxType.Text = "GST" Then grd.Cell(grd.Rows - 1, TPer).Text = dr("IGST").ToString Else grd.Cell(grd.Rows - 1, TPer).Text = 0
-            grd.Cell(grd.Rows - 1, 9).Text = dr("Unit").ToString
+            grd.Cell(grd.Rows - 1, unt).Text = dr("Unit").ToString
 
             itmID = Val(dr("ItemID"))
 
@@ -387,16 +387,16 @@ Partial Public Class frmPOS
 
             ' Quantity defaults to 1. With WMFlag it becomes Val(Wt), and Val gives 0 for
             ' non-numeric text.
-            grd.Cell(grd.Rows - 1, 7).Text = 1
-            grd.Cell(grd.Rows - 1, 7).SetFocus()
+            grd.Cell(grd.Rows - 1, Qty).Text = 1
+            grd.Cell(grd.Rows - 1, Qty).SetFocus()
 
             index = grd.Rows - 1
 
-            If WMFlag Then grd.Cell(grd.Rows - 1, 7).Text = Val(Wt)
+            If WMFlag Then grd.Cell(grd.Rows - 1, Qty).Text = Val(Wt)
             ' Weight is read from the scale on GWSPort only for WS batches whose unit is not PCS,
             ' and only when no weight came with the call.
             If WMFlag = False And GWSWithoutBarcode = True And dr("BatchType").ToString = "WS" And dr("Unit").ToString <> "PCS" Then
-                grd.Cell(grd.ActiveCell.Row, 7).Text = Val(ReadSerialData(GWSPort))
+                grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(ReadSerialData(GWSPort))
             End If
             Application.DoEvents()
 
@@ -444,7 +444,7 @@ Partial Public Class frmPOS
                     frmBatchRate.LoadWindow(BatchCode)
                     frmBatchRate.MdiParent = Me.MdiParent : frmBatchRate.Show()
                 Else
-                    If GExpiry Then grd.Cell(index, 16).Text = itmExpDate
+                    If GExpiry Then grd.Cell(index, EXD).Text = itmExpDate
                 End If
             End If
             If GPriceList Then PriceListBatchLoad(index, itmID)

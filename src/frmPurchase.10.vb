@@ -30,11 +30,11 @@ Partial Public Class frmPurchase
         Dim TaxP As Double
         For Each Dr As DataRow In Ds.Tables(0).Rows
             ItID = Dr("ItemID").ToString
-            grd.Cell(grd.ActiveCell.Row, 1).Text = ItID
-            If AdvancedSearch Then grd.Cell(grd.ActiveCell.Row, 2).Text = Dr("ItemCode").ToString
-            grd.Cell(grd.ActiveCell.Row, 3).Text = Dr("ItemName").ToString
+            grd.Cell(grd.ActiveCell.Row, IId).Text = ItID
+            If AdvancedSearch Then grd.Cell(grd.ActiveCell.Row, ICo).Text = Dr("ItemCode").ToString
+            grd.Cell(grd.ActiveCell.Row, INa).Text = Dr("ItemName").ToString
             grd.Cell(grd.ActiveCell.Row, MRP).Text = Dr("MRP").ToString
-            grd.Cell(grd.ActiveCell.Row, 9).Text = Dr("PRate").ToString
+            grd.Cell(grd.ActiveCell.Row, PRate).Text = Dr("PRate").ToString
             grd.Cell(grd.ActiveCell.Row, CRat).Text = Dr("CRate").ToString
             grd.Cell(grd.ActiveCell.Row, Rat).Text = Dr("SRate").ToString
             grd.Cell(grd.ActiveCell.Row, PInc).Text = Dr("PIncl").ToString
@@ -81,25 +81,25 @@ Partial Public Class frmPurchase
                 grd.Cell(grd.ActiveCell.Row, CSPer).Text = Dr("Cess").ToString
                 grd.Cell(grd.ActiveCell.Row, CCPer).Text = Dr("CCess").ToString
             End If
-            grd.Cell(grd.ActiveCell.Row, 4).Text = Dr("BatchId").ToString
+            grd.Cell(grd.ActiveCell.Row, BId).Text = Dr("BatchId").ToString
             grd.Cell(grd.ActiveCell.Row, BCT).Text = Dr("BarCodeType").ToString
             ' For Normal barcode items, the batch column's shared drop-down is rebuilt with every
             ' batch code of this item, in code order.
             If Dr("BarCodeType") = "Normal" Then
                 grd.Cell(grd.ActiveCell.Row, NBc).Text = "True"
                 Dim BDs As DataSet = obj.ExcuteSelectQuery("SELECT [BatchCode] FROM [tblBatch] WHERE [ItemID]=" & ItID & " ORDER BY [BatchCode]")
-                grd.ComboBox(5).Items.Clear()
+                grd.ComboBox(BCo).Items.Clear()
                 For Each BDr As DataRow In BDs.Tables(0).Rows
-                    grd.ComboBox(5).Items.Add(BDr("BatchCode").ToString)
+                    grd.ComboBox(BCo).Items.Add(BDr("BatchCode").ToString)
                 Next
             End If
-            grd.Cell(grd.ActiveCell.Row, 5).Text = Dr("BatchCode").ToString
+            grd.Cell(grd.ActiveCell.Row, BCo).Text = Dr("BatchCode").ToString
             ' Keeps one empty row at the bottom of the grid. The discount loops stop at Rows - 2
             ' so that they skip it.
             If grd.ActiveCell.Row = grd.Rows - 1 Then
                 grd.Rows = grd.Rows + 1
             End If
-            grd.Cell(grd.ActiveCell.Row, 7).SetFocus()
+            grd.Cell(grd.ActiveCell.Row, Qty).SetFocus()
             ' Stock on hand adds inward minus outward quantities, free quantities included, across
             ' all batches of the item. It is rounded to GQtyRound places.
             lblSOH.Text = Round(obj.QOH("SELECT SUM([QtyIN]- " & _

@@ -65,7 +65,7 @@ Partial Public Class frmPurchase
         SetWindow()
 
         'Popup for GridCell based on tblItemMaster
-        If AdvancedSearch = False Then FillItemData(grd.ComboBox(2), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
+        If AdvancedSearch = False Then FillItemData(grd.ComboBox(ICo), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
 
         timer.Start()
         'Function to fill text and txtID with the latest count values

@@ -95,53 +95,49 @@ Partial Public Class frmPurchase
             ' This flag is True the whole time cells are being written and is cleared once after
             ' the last row.
             flgLoad = True
-            ' The literals match the named constants. For example, 7 is Qty, 9 is PRate, 10 is
-            ' CRat, 14 is MRP, 19 is EXD (ExpDate), 35 is PInc (TaxInclusive), 41 is Exp (blnExp),
-            ' 42 is Slb (blnSlab) and 43 is TPer (TaxPer). Columns 11, 13, 15, 37 and 44 are not
-            ' filled by the load.
-            grd.Cell(i, 1).Text = dRow.Item("ItemID").ToString
-            grd.Cell(i, 2).Text = dRow.Item("ItemCode").ToString
-            grd.Cell(i, 3).Text = dRow.Item("ItemName").ToString
-            grd.Cell(i, 6).Text = dRow.Item("SerialNo").ToString
-            grd.Cell(i, 38).Text = dRow.Item("HSNCode").ToString
-            grd.Cell(i, 4).Text = dRow.Item("BatchId").ToString
-            grd.Cell(i, 36).Text = dRow.Item("BatchType").ToString
-            grd.Cell(i, 5).Text = dRow.Item("BatchCode").ToString
-            grd.Cell(i, 9).Text = Math.Round(Val(dRow.Item("Prate")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(i, 10).Text = Math.Round(Val(dRow.Item("CRate")), GPriceRound).ToString(FixPFormat)
-            ' The sale rate goes to column 12 (Rat), not to SRP.
-            grd.Cell(i, 12).Text = Math.Round(Val(dRow.Item("SRate")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(i, 14).Text = Math.Round(Val(dRow.Item("MRP")), GPriceRound).ToString(FixPFormat)
-            grd.Cell(i, 7).Text = Math.Round(Val(dRow.Item("Qty")), GQtyRound).ToString(FixQFormat)
-            grd.Cell(i, 8).Text = Math.Round(Val(dRow.Item("Free")), GQtyRound).ToString(FixQFormat)
-            grd.Cell(i, 16).Text = Math.Round(Val(dRow.Item("GrossAmt")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 17).Text = dRow.Item("DiscountPer").ToString
-            grd.Cell(i, 18).Text = Val(dRow.Item("DiscountAmt")).ToString("0.00")
-            grd.Cell(i, 19).Text = dRow.Item("ExpDate").ToString
-            grd.Cell(i, 20).Text = Math.Round(Val(dRow.Item("Amount")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 21).Text = Math.Round(Val(dRow.Item("TaxableAmt")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 22).Text = Math.Round(Val(dRow.Item("NonTaxableAmt")), GCurrencyRound).ToString(FixCFormat)
+            ' SRP, MEP, SMP, NBc and SOH are not filled by the load.
+            grd.Cell(i, IId).Text = dRow.Item("ItemID").ToString
+            grd.Cell(i, ICo).Text = dRow.Item("ItemCode").ToString
+            grd.Cell(i, INa).Text = dRow.Item("ItemName").ToString
+            grd.Cell(i, SNr).Text = dRow.Item("SerialNo").ToString
+            grd.Cell(i, HSN).Text = dRow.Item("HSNCode").ToString
+            grd.Cell(i, BId).Text = dRow.Item("BatchId").ToString
+            grd.Cell(i, BCT).Text = dRow.Item("BatchType").ToString
+            grd.Cell(i, BCo).Text = dRow.Item("BatchCode").ToString
+            grd.Cell(i, PRate).Text = Math.Round(Val(dRow.Item("Prate")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(i, CRat).Text = Math.Round(Val(dRow.Item("CRate")), GPriceRound).ToString(FixPFormat)
+            ' The sale rate goes to Rat, not to SRP.
+            grd.Cell(i, Rat).Text = Math.Round(Val(dRow.Item("SRate")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(i, MRP).Text = Math.Round(Val(dRow.Item("MRP")), GPriceRound).ToString(FixPFormat)
+            grd.Cell(i, Qty).Text = Math.Round(Val(dRow.Item("Qty")), GQtyRound).ToString(FixQFormat)
+            grd.Cell(i, Free).Text = Math.Round(Val(dRow.Item("Free")), GQtyRound).ToString(FixQFormat)
+            grd.Cell(i, GroAmt).Text = Math.Round(Val(dRow.Item("GrossAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, DisPer).Text = dRow.Item("DiscountPer").ToString
+            grd.Cell(i, DisAmt).Text = Val(dRow.Item("DiscountAmt")).ToString("0.00")
+            grd.Cell(i, EXD).Text = dRow.Item("ExpDate").ToString
+            grd.Cell(i, Amt).Text = Math.Round(Val(dRow.Item("Amount")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, txbl).Text = Math.Round(Val(dRow.Item("TaxableAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, Ntxbl).Text = Math.Round(Val(dRow.Item("NonTaxableAmt")), GCurrencyRound).ToString(FixCFormat)
             grd.Cell(i, CPer).Text = Val(dRow.Item("CGSTPer")).ToString("0.00")
             grd.Cell(i, CAmt).Text = Math.Round(Val(dRow.Item("CGSTAmt")), GCurrencyRound).ToString(FixCFormat)
             grd.Cell(i, SPer).Text = Val(dRow.Item("SGSTPer")).ToString("0.00")
             grd.Cell(i, SAmt).Text = Math.Round(Val(dRow.Item("SGSTAmt")), GCurrencyRound).ToString(FixCFormat)
             grd.Cell(i, IPer).Text = Val(dRow.Item("IGSTPer")).ToString("0.00")
             grd.Cell(i, IAmt).Text = Math.Round(Val(dRow.Item("IGSTAmt")), GCurrencyRound).ToString(FixCFormat)
-            ' Columns 29/30 are CSPer/CSAmt, 39/40 are CCPer/CCAmt and 31/32 are FCPer/FCAmt.
-            grd.Cell(i, 29).Text = Val(dRow.Item("CessPer")).ToString("0.00")
-            grd.Cell(i, 30).Text = Math.Round(Val(dRow.Item("CessAmt")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 39).Text = Val(dRow.Item("CCessPer")).ToString("0.00")
-            grd.Cell(i, 40).Text = Math.Round(Val(dRow.Item("CCessAmt")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 31).Text = Val(dRow.Item("FloodCessPer")).ToString("0.00")
-            grd.Cell(i, 32).Text = Math.Round(Val(dRow.Item("FloodCessAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, CSPer).Text = Val(dRow.Item("CessPer")).ToString("0.00")
+            grd.Cell(i, CSAmt).Text = Math.Round(Val(dRow.Item("CessAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, CCPer).Text = Val(dRow.Item("CCessPer")).ToString("0.00")
+            grd.Cell(i, CCAmt).Text = Math.Round(Val(dRow.Item("CCessAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, FCPer).Text = Val(dRow.Item("FloodCessPer")).ToString("0.00")
+            grd.Cell(i, FCAmt).Text = Math.Round(Val(dRow.Item("FloodCessAmt")), GCurrencyRound).ToString(FixCFormat)
             ' The tax percent is written as stored, unlike the other percents, which are forced to
             ' "0.00".
-            grd.Cell(i, 43).Text = dRow.Item("TaxPer").ToString
-            grd.Cell(i, 33).Text = Math.Round(Val(dRow.Item("TaxAmount")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 34).Text = Math.Round(Val(dRow.Item("NetAmt")), GCurrencyRound).ToString(FixCFormat)
-            grd.Cell(i, 35).Text = dRow.Item("TaxInclusive").ToString
-            grd.Cell(i, 41).Text = dRow.Item("blnExp").ToString
-            grd.Cell(i, 42).Text = dRow.Item("blnSlab").ToString
+            grd.Cell(i, TPer).Text = dRow.Item("TaxPer").ToString
+            grd.Cell(i, TaxAmt).Text = Math.Round(Val(dRow.Item("TaxAmount")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, NetAmt).Text = Math.Round(Val(dRow.Item("NetAmt")), GCurrencyRound).ToString(FixCFormat)
+            grd.Cell(i, PInc).Text = dRow.Item("TaxInclusive").ToString
+            grd.Cell(i, Exp).Text = dRow.Item("blnExp").ToString
+            grd.Cell(i, Slb).Text = dRow.Item("blnSlab").ToString
             grd.Cell(i, ItTp).Text = dRow.Item("ItemType").ToString
 
             i = i + 1
@@ -168,92 +164,92 @@ Partial Public Class frmPurchase
                 End If
 
                 ' Row 0 is the heading row. LoadData writes data from row 1.
-                .Cell(0, 0).Text = "SlNo"
-                .Cell(0, 5).Text = "BatchCode"
-                .Cell(0, 2).Text = "Item Code"
-                .Cell(0, 3).Text = "Item Name"
-                .Cell(0, 6).Text = "Serial No"
-                .Cell(0, 14).Text = "MRP"
-                .Cell(0, 7).Text = "Qty"
-                .Cell(0, 8).Text = "Free"
-                .Cell(0, 9).Text = "P.Rate"
-                .Cell(0, 10).Text = "C.Rate"
-                .Cell(0, 12).Text = "S.Rate"
-                .Cell(0, 16).Text = "GrossAmt"
-                .Cell(0, 17).Text = "Dis(%)"
-                .Cell(0, 18).Text = "Discount"
-                .Cell(0, 19).Text = "ExpDate"
-                .Cell(0, 20).Text = "Amount"
-                .Cell(0, 21).Text = "Taxable"
-                .Cell(0, 22).Text = "NonTax.Amt"
+                .Cell(0, SNo).Text = "SlNo"
+                .Cell(0, BCo).Text = "BatchCode"
+                .Cell(0, ICo).Text = "Item Code"
+                .Cell(0, INa).Text = "Item Name"
+                .Cell(0, SNr).Text = "Serial No"
+                .Cell(0, MRP).Text = "MRP"
+                .Cell(0, Qty).Text = "Qty"
+                .Cell(0, Free).Text = "Free"
+                .Cell(0, PRate).Text = "P.Rate"
+                .Cell(0, CRat).Text = "C.Rate"
+                .Cell(0, Rat).Text = "S.Rate"
+                .Cell(0, GroAmt).Text = "GrossAmt"
+                .Cell(0, DisPer).Text = "Dis(%)"
+                .Cell(0, DisAmt).Text = "Discount"
+                .Cell(0, EXD).Text = "ExpDate"
+                .Cell(0, Amt).Text = "Amount"
+                .Cell(0, txbl).Text = "Taxable"
+                .Cell(0, Ntxbl).Text = "NonTax.Amt"
                 .Cell(0, CPer).Text = "CGST(%)"
                 .Cell(0, CAmt).Text = "CGST Amt"
                 .Cell(0, SPer).Text = "SGST(%)"
                 .Cell(0, SAmt).Text = "SGST Amt"
                 .Cell(0, IPer).Text = "IGST(%)"
                 .Cell(0, IAmt).Text = "IGST Amt"
-                .Cell(0, 29).Text = "Cess(%)"
-                .Cell(0, 30).Text = "Cess Amt"
-                .Cell(0, 39).Text = "CCess(%)"
-                .Cell(0, 40).Text = "CCess Amt"
+                .Cell(0, CSPer).Text = "Cess(%)"
+                .Cell(0, CSAmt).Text = "Cess Amt"
+                .Cell(0, CCPer).Text = "CCess(%)"
+                .Cell(0, CCAmt).Text = "CCess Amt"
                 .Cell(0, FCPer).Text = "Flood Cess(%)"
                 .Cell(0, FCAmt).Text = "F.Cess Amt"
-                .Cell(0, 33).Text = "Tax Amt"
-                .Cell(0, 34).Text = "Net Amount"
-                .Cell(0, 36).Text = "BarCode Type"
-                .Cell(0, 37).Text = "New BatchCode"
-                .Cell(0, 35).Text = "PInc"
-                .Cell(0, 38).Text = "HSN Code"
-                .Cell(0, 11).Text = "%"
-                .Cell(0, 13).Text = "%"
-                .Cell(0, 15).Text = "-%"
-                .Cell(0, 44).Text = "SOH"
-                .Cell(0, 45).Text = "ItemType"
+                .Cell(0, TaxAmt).Text = "Tax Amt"
+                .Cell(0, NetAmt).Text = "Net Amount"
+                .Cell(0, BCT).Text = "BarCode Type"
+                .Cell(0, NBc).Text = "New BatchCode"
+                .Cell(0, PInc).Text = "PInc"
+                .Cell(0, HSN).Text = "HSN Code"
+                .Cell(0, SRP).Text = "%"
+                .Cell(0, MEP).Text = "%"
+                .Cell(0, SMP).Text = "-%"
+                .Cell(0, SOH).Text = "SOH"
+                .Cell(0, ItTp).Text = "ItemType"
 
 
-                .Column(2).Width = 200
-                .Column(3).Width = 150
-                .Column(6).Width = 130
-                .Column(5).Width = 125
+                .Column(ICo).Width = 200
+                .Column(INa).Width = 150
+                .Column(SNr).Width = 130
+                .Column(BCo).Width = 125
                 .Column(NetAmt).Width = 100
                 .Column(IPer).Width = 65
                 .Column(CPer).Width = 65
                 .Column(SPer).Width = 65
-                .Column(29).Width = 60
-                .Column(31).Width = 90
+                .Column(CSPer).Width = 60
+                .Column(FCPer).Width = 90
                 .Column(FCAmt).Width = 80
-                .Column(11).Width = 50
-                .Column(13).Width = 50
-                .Column(15).Width = 50
-                .Column(17).Width = 70
+                .Column(SRP).Width = 50
+                .Column(MEP).Width = 50
+                .Column(SMP).Width = 50
+                .Column(DisPer).Width = 70
                 ' Every optional column is hidden first. The settings checks below then turn some
                 ' back on, so they must run after this block or the blanket hide would undo them.
                 .Column(PInc).Visible = False
-                .Column(1).Visible = False
+                .Column(IId).Visible = False
                 .Column(BCT).Visible = False
                 .Column(NBc).Visible = False
-                .Column(4).Visible = False
-                .Column(16).Visible = False
-                .Column(11).Visible = False
+                .Column(BId).Visible = False
+                .Column(GroAmt).Visible = False
+                .Column(SRP).Visible = False
                 .Column(MEP).Visible = False
-                .Column(15).Visible = False
+                .Column(SMP).Visible = False
                 .Column(Ntxbl).Visible = False
-                .Column(5).Visible = False
-                .Column(20).Visible = False
-                .Column(8).Visible = False
-                .Column(17).Visible = False
-                .Column(18).Visible = False
-                .Column(33).Visible = False
+                .Column(BCo).Visible = False
+                .Column(Amt).Visible = False
+                .Column(Free).Visible = False
+                .Column(DisPer).Visible = False
+                .Column(DisAmt).Visible = False
+                .Column(TaxAmt).Visible = False
                 .Column(HSN).Visible = False
                 .Column(CCPer).Visible = False
-                .Column(40).Visible = False
-                .Column(19).Visible = False
+                .Column(CCAmt).Visible = False
+                .Column(EXD).Visible = False
                 .Column(Exp).Visible = False
                 .Column(Slb).Visible = False
                 .Column(TPer).Visible = False
                 .Column(FCPer).Visible = False
-                .Column(32).Visible = False
-                .Column(6).Visible = False
+                .Column(FCAmt).Visible = False
+                .Column(SNr).Visible = False
                 .Column(SOH).Visible = False
                 .Column(ItTp).Visible = False
                 .Column(IPer).Visible = False
@@ -261,96 +257,95 @@ Partial Public Class frmPurchase
 
                 ' With BarCode on, the batch code column becomes a visible autocomplete combo.
                 If BarCode = True Then
-                    .Column(5).Visible = True
-                    .Column(5).CellType = FlexCell.CellTypeEnum.ComboBox
-                    .ComboBox(5).AutoComplete = True
+                    .Column(BCo).Visible = True
+                    .Column(BCo).CellType = FlexCell.CellTypeEnum.ComboBox
+                    .ComboBox(BCo).AutoComplete = True
                 End If
-                .Column(8).Visible = GFree
-                .Column(17).Visible = GItemDiscount
-                .Column(18).Visible = GItemDiscount
+                .Column(Free).Visible = GFree
+                .Column(DisPer).Visible = GItemDiscount
+                .Column(DisAmt).Visible = GItemDiscount
                 ' Without advanced search, the item code is picked from an autocomplete combo.
                 If AdvancedSearch = False Then
-                    .Column(2).CellType = FlexCell.CellTypeEnum.ComboBox
-                    .ComboBox(2).AutoComplete = True
+                    .Column(ICo).CellType = FlexCell.CellTypeEnum.ComboBox
+                    .ComboBox(ICo).AutoComplete = True
                 End If
                 ' The expiry column becomes visible and uses a calendar editor only when GExpiry
                 ' is set. Otherwise it stays hidden.
                 If GExpiry = True Then
-                    .Column(19).Visible = True
-                    .Column(19).CellType = FlexCell.CellTypeEnum.Calendar
+                    .Column(EXD).Visible = True
+                    .Column(EXD).CellType = FlexCell.CellTypeEnum.Calendar
                 End If
-                .Column(6).Visible = GSerialNo
-                .Column(29).Visible = GShowCess
-                .Column(30).Visible = GShowCess
+                .Column(SNr).Visible = GSerialNo
+                .Column(CSPer).Visible = GShowCess
+                .Column(CSAmt).Visible = GShowCess
                 ' Item name and all computed amounts, rates and tax columns are locked, including
                 ' column 10 (CRate). Qty, Free, PRate, SRate and the discount columns remain
                 ' editable.
-                .Column(3).Locked = True
-                .Column(16).Locked = True
-                .Column(20).Locked = True
+                .Column(INa).Locked = True
+                .Column(GroAmt).Locked = True
+                .Column(Amt).Locked = True
                 .Column(CPer).Locked = True
                 .Column(CAmt).Locked = True
                 .Column(SPer).Locked = True
                 .Column(SAmt).Locked = True
                 .Column(IPer).Locked = True
                 .Column(IAmt).Locked = True
-                .Column(29).Locked = True
-                .Column(30).Locked = True
-                .Column(33).Locked = True
-                .Column(34).Locked = True
-                .Column(10).Locked = True
-                .Column(31).Locked = True
-                .Column(32).Locked = True
-                .Column(7).MaxLength = 10
-                .Column(7).Mask = FlexCell.MaskEnum.Decimal
+                .Column(CSPer).Locked = True
+                .Column(CSAmt).Locked = True
+                .Column(TaxAmt).Locked = True
+                .Column(NetAmt).Locked = True
+                .Column(CRat).Locked = True
+                .Column(FCPer).Locked = True
+                .Column(FCAmt).Locked = True
+                .Column(Qty).MaxLength = 10
+                .Column(Qty).Mask = FlexCell.MaskEnum.Decimal
                 ' Entry precision follows the quantity rounding setting. For example, with
                 ' GQtyRound = 3, a value like 1.250 can be typed, and the same precision is used
                 ' when LoadData formats the values.
-                .Column(7).DecimalLength = GQtyRound
-                .Column(8).MaxLength = 10
-                .Column(8).Mask = FlexCell.MaskEnum.Decimal
-                .Column(8).DecimalLength = GQtyRound
-                .Column(9).MaxLength = 10
-                .Column(9).Mask = FlexCell.MaskEnum.Decimal
-                .Column(9).DecimalLength = GPriceRound
-                .Column(12).MaxLength = 10
-                .Column(12).Mask = FlexCell.MaskEnum.Decimal
-                .Column(12).DecimalLength = GPriceRound
-                .Column(17).MaxLength = 10
-                .Column(17).Mask = FlexCell.MaskEnum.Decimal
+                .Column(Qty).DecimalLength = GQtyRound
+                .Column(Free).MaxLength = 10
+                .Column(Free).Mask = FlexCell.MaskEnum.Decimal
+                .Column(Free).DecimalLength = GQtyRound
+                .Column(PRate).MaxLength = 10
+                .Column(PRate).Mask = FlexCell.MaskEnum.Decimal
+                .Column(PRate).DecimalLength = GPriceRound
+                .Column(Rat).MaxLength = 10
+                .Column(Rat).Mask = FlexCell.MaskEnum.Decimal
+                .Column(Rat).DecimalLength = GPriceRound
+                .Column(DisPer).MaxLength = 10
+                .Column(DisPer).Mask = FlexCell.MaskEnum.Decimal
                 ' Discount entry is fixed at two decimals, matching the "0.00" format LoadData
                 ' uses for the discount columns.
-                .Column(17).DecimalLength = 2
-                .Column(18).MaxLength = 10
-                .Column(18).Mask = FlexCell.MaskEnum.Decimal
-                .Column(18).DecimalLength = 2
-                .Column(7).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(8).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(9).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(10).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(12).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(14).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(16).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(DisPer).DecimalLength = 2
+                .Column(DisAmt).MaxLength = 10
+                .Column(DisAmt).Mask = FlexCell.MaskEnum.Decimal
+                .Column(DisAmt).DecimalLength = 2
+                .Column(Qty).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Free).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(PRate).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CRat).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Rat).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(MRP).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(GroAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(CPer).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(CAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(SPer).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(SAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(IPer).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(IAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
-                ' CSPer is the same column as the literal 29 used elsewhere.
                 .Column(CSPer).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(30).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(33).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(20).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(17).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(18).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(21).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(34).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(31).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(32).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(13).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(11).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(15).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CSAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(TaxAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(Amt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(DisPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(DisAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(txbl).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(NetAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(FCPer).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(FCAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(MEP).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(SRP).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(SMP).Alignment = FlexCell.AlignmentEnum.RightCenter
 
             End With
             txtInvDisPer.Visible = GInvoiceDiscount

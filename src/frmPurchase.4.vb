@@ -2,10 +2,10 @@ Partial Public Class frmPurchase
     Inherits System.Windows.Forms.Form
 
     Public Sub SetSum()
-        lblFree.Visible = grd.Column(8).Visible
-        lblFree1.Visible = grd.Column(8).Visible
-        lblGrossAmt.Visible = grd.Column(16).Visible
-        lblGrossAmt1.Visible = grd.Column(16).Visible
+        lblFree.Visible = grd.Column(Free).Visible
+        lblFree1.Visible = grd.Column(Free).Visible
+        lblGrossAmt.Visible = grd.Column(GroAmt).Visible
+        lblGrossAmt1.Visible = grd.Column(GroAmt).Visible
         lblItemDiscount.Visible = grd.Column(DisAmt).Visible
         lblItemDiscount1.Visible = grd.Column(DisAmt).Visible
         lblAmount.Visible = grd.Column(Amt).Visible
@@ -71,14 +71,14 @@ Partial Public Class frmPurchase
     ''' </summary>
     Private Sub grd_ComboClick(ByVal Sender As Object, ByVal e As FlexCell.Grid.ComboClickEventArgs) Handles grd.ComboClick
         Try
-            If grd.ActiveCell.Col = 2 Then
+            If grd.ActiveCell.Col = ICo Then
                 Dim id As Integer
-                id = CType(grd.ComboBox(2).Items(grd.ComboBox(2).SelectedIndex), ValueDescriptionPair).Value
+                id = CType(grd.ComboBox(ICo).Items(grd.ComboBox(ICo).SelectedIndex), ValueDescriptionPair).Value
                 ItemLoad(id)
             End If
-            If grd.ActiveCell.Col = 5 Then
+            If grd.ActiveCell.Col = BCo Then
                 Dim bcode As String
-                bcode = grd.ComboBox(5).GetItemText(grd.ComboBox(5).SelectedIndex)
+                bcode = grd.ComboBox(BCo).GetItemText(grd.ComboBox(BCo).SelectedIndex)
                 BatchLoad(bcode)
             End If
         Catch ex As Exception
@@ -111,11 +111,11 @@ Partial Public Class frmPurchase
             Dim dsBatch As DataSet
             ds = obj.ExcuteSelectQuery("SELECT [ItemCode],[ItemName],[HSNCode],[MRP],[PRate],[CRate],[SRate],[IGST],[CGST],[SGST],[Cess],[CCess],[BarCodeType],[BatchCode],[PIncl],[SIncl],[Expiry],[Slab],[ItemType] FROM [tblItemMaster] WHERE [ItemID]=" & ItemID)
             For Each drw As DataRow In ds.Tables(0).Rows
-                grd.Cell(grd.ActiveCell.Row, 1).Text = ItemID
+                grd.Cell(grd.ActiveCell.Row, IId).Text = ItemID
                 If AdvancedSearch = True Then
-                    grd.Cell(grd.ActiveCell.Row, 2).Text = drw("ItemCode").ToString
+                    grd.Cell(grd.ActiveCell.Row, ICo).Text = drw("ItemCode").ToString
                 End If
-                grd.Cell(grd.ActiveCell.Row, 3).Text = drw("ItemName").ToString
+                grd.Cell(grd.ActiveCell.Row, INa).Text = drw("ItemName").ToString
                 grd.Cell(grd.ActiveCell.Row, MRP).Text = drw("MRP").ToString
                 grd.Cell(grd.ActiveCell.Row, PRate).Text = drw("PRate").ToString
                 grd.Cell(grd.ActiveCell.Row, CRat).Text = drw("CRate").ToString
@@ -187,15 +187,15 @@ Partial Public Class frmPurchase
                             ' plus the rows already flagged as new. For example, ID 25 with two
                             ' flagged rows gives prefix & 1027, so rows added before saving get
                             ' distinct codes.
-                            grd.Cell(grd.ActiveCell.Row, 5).Text = GPrefixBatch & (inc + id + cnt)
+                            grd.Cell(grd.ActiveCell.Row, BCo).Text = GPrefixBatch & (inc + id + cnt)
                             grd.Cell(grd.ActiveCell.Row, NBc).Text = "True"
                             dsBatch = obj.ExcuteSelectQuery("SELECT [BatchCode] FROM [tblBatch] WHERE [Active]='True' AND [ItemID]=" & ItemID & " ORDER BY [BatchCode]")
-                            grd.ComboBox(5).Items.Clear()
+                            grd.ComboBox(BCo).Items.Clear()
                             For Each batchdrw As DataRow In dsBatch.Tables(0).Rows
-                                grd.ComboBox(5).Items.Add(batchdrw("BatchCode").ToString)
+                                grd.ComboBox(BCo).Items.Add(batchdrw("BatchCode").ToString)
                             Next
                         Else
-                            grd.Cell(grd.ActiveCell.Row, 5).Text = drw("BatchCode").ToString
+                            grd.Cell(grd.ActiveCell.Row, BCo).Text = drw("BatchCode").ToString
                         End If
                     End If
                     ' The expiry cell is locked for items without expiry and unlocked otherwise.
@@ -210,9 +210,9 @@ Partial Public Class frmPurchase
                     grd.Rows = grd.Rows + 1
                 End If
                 If GSerialNo = True Then
-                    grd.Cell(grd.ActiveCell.Row, 6).SetFocus()
+                    grd.Cell(grd.ActiveCell.Row, SNr).SetFocus()
                 Else
-                    grd.Cell(grd.ActiveCell.Row, 7).SetFocus()
+                    grd.Cell(grd.ActiveCell.Row, Qty).SetFocus()
                 End If
                 Calculation(grd.ActiveCell.Row)
                 ' This item-wide figure replaces the batch figure in lblSOH and is also stored in
@@ -231,9 +231,9 @@ Partial Public Class frmPurchase
             ' In the normal search mode the item combo must hold this pair, so the cell text
             ' matches an entry the combo click can resolve.
             If AdvancedSearch = False Then
-                grd.ComboBox(2).Items.Add(New ValueDescriptionPair(ID, DisplayMember))
+                grd.ComboBox(ICo).Items.Add(New ValueDescriptionPair(ID, DisplayMember))
             End If
-            grd.Cell(grd.ActiveCell.Row, 2).Text = DisplayMember
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = DisplayMember
             ItemLoad(ID,TpEditMode)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -309,11 +309,11 @@ Partial Public Class frmPurchase
     End Sub
     Sub CalculateDisPer(ByVal e As Integer)
         ' The discount is taken on gross, column 16. For example, 500 at 10% gives 50.00.
-        grd.Cell(e, DisAmt).Text = Math.Round(Val(grd.Cell(e, 16).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound).ToString("0.00")
+        grd.Cell(e, DisAmt).Text = Math.Round(Val(grd.Cell(e, GroAmt).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound).ToString("0.00")
     End Sub
     Sub CalculateRevDis(ByVal e As Integer)
         ' A gross of 0 leaves the percent as it is.
-        If Val(grd.Cell(e, 16).Text) <> 0 Then grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, 16).Text), GCurrencyRound).ToString("0.00")
+        If Val(grd.Cell(e, GroAmt).Text) <> 0 Then grd.Cell(e, DisPer).Text = Math.Round(Val(grd.Cell(e, DisAmt).Text) * 100 / Val(grd.Cell(e, GroAmt).Text), GCurrencyRound).ToString("0.00")
     End Sub
     Public Sub Calculation(ByVal e As Integer)
         If grd.Cell(e, Slb).Text = "True" Then Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, PRate).Text), e)

@@ -98,17 +98,17 @@ Partial Public Class frmPurchase
 
         For i = 1 To grd.Rows - 2
             If BarCode = True Then
-                If grd.Cell(i, 5).Text = "" Then
+                If grd.Cell(i, BCo).Text = "" Then
                     BlnBlankBatch = True
                 End If
             End If
 
             ' Free quantity counts, so a line with only free quantity passes.
-            If Val(grd.Cell(i, 7).Text) + Val(grd.Cell(i, 8).Text) = 0 Then
+            If Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text) = 0 Then
                 BlnZeroQty = True
             End If
 
-            If Val(grd.Cell(i, 1).Text) = 0 Then
+            If Val(grd.Cell(i, IId).Text) = 0 Then
                 blnNoItems = True
             End If
             ' This flag is only acted on later, for Purchase and LocalPurchase when GExpiry is on.
@@ -134,12 +134,12 @@ Partial Public Class frmPurchase
                 ' With the price limit on, each line must keep CRate <= SRate <= MRP. The first
                 ' line that fails stops the save.
                 If Val(grd.Cell(i, Rat).Text) > Val(grd.Cell(i, MRP).Text) Then
-                    MsgBox("Item Name :" & grd.Cell(i, 3).Text & ";S.Rate should be less than or equal to MRP", MsgBoxStyle.OkOnly)
+                    MsgBox("Item Name :" & grd.Cell(i, INa).Text & ";S.Rate should be less than or equal to MRP", MsgBoxStyle.OkOnly)
                     Savings = False
                     Exit Sub
                 End If
                 If Val(grd.Cell(i, CRat).Text) > Val(grd.Cell(i, Rat).Text) Then
-                    MsgBox("Item Name :" & grd.Cell(i, 3).Text & ";S.Rate should be greater than or equal to C.Rate", MsgBoxStyle.OkOnly)
+                    MsgBox("Item Name :" & grd.Cell(i, INa).Text & ";S.Rate should be greater than or equal to C.Rate", MsgBoxStyle.OkOnly)
                     Savings = False
                     Exit Sub
                 End If
@@ -165,10 +165,10 @@ Partial Public Class frmPurchase
             Dim strItem As String = ""
             For i = 1 To grd.Rows - 2
                 If strItem = "" Then
-                    strItem = "'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'"
+                    strItem = "'" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'"
                 Else
-                    If strItem.Contains("'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'") = False Then
-                        strItem = strItem & ",'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'"
+                    If strItem.Contains("'" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'") = False Then
+                        strItem = strItem & ",'" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'"
                     End If
                 End If
             Next
@@ -184,7 +184,7 @@ Partial Public Class frmPurchase
             Dim blnBatchEXits As Boolean
             For i = 1 To grd.Rows - 2
                 If grd.Cell(i, BCT).Text = "Normal" Then
-                    blnBatchEXits = CheckBatchExist(grd.Cell(i, 5).Text)
+                    blnBatchEXits = CheckBatchExist(grd.Cell(i, BCo).Text)
                     If blnBatchEXits Then
                         grd.Cell(i, NBc).Text = "False"
                     Else
@@ -192,7 +192,7 @@ Partial Public Class frmPurchase
                         ' A Normal code that is not found as an existing batch is replaced here
                         ' with a generated one. The grid keeps the new code even if a later check
                         ' stops the save.
-                        grd.Cell(i, 5).Text = mdlMain.GPrefixBatch & (StartBatchaNo + BatchCnt).ToString
+                        grd.Cell(i, BCo).Text = mdlMain.GPrefixBatch & (StartBatchaNo + BatchCnt).ToString
                     End If
                 End If
             Next
@@ -200,9 +200,9 @@ Partial Public Class frmPurchase
             ' against other items too.
             For i = 1 To grd.Rows - 2
                 Dim blnDuplicateExists As Boolean
-                blnDuplicateExists = CheckDuplicateExist(grd.Cell(i, 5).Text, CInt(Val(grd.Cell(i, 1).Text)))
+                blnDuplicateExists = CheckDuplicateExist(grd.Cell(i, BCo).Text, CInt(Val(grd.Cell(i, IId).Text)))
                 If blnDuplicateExists Then
-                    MsgBox("This Batch Code (" & grd.Cell(i, 5).Text & ") assigned for another Item(SlNo:" & i.ToString("00") & ")", MsgBoxStyle.OkOnly)
+                    MsgBox("This Batch Code (" & grd.Cell(i, BCo).Text & ") assigned for another Item(SlNo:" & i.ToString("00") & ")", MsgBoxStyle.OkOnly)
                     Savings = False
                     Exit Sub
                 End If
@@ -373,11 +373,11 @@ Partial Public Class frmPurchase
                     ",[SRate],[MRP]" & _
                     ",[CGSTPer],[CGSTAmt],[SGSTPer],[SGSTAmt],[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessPer],[CCessAmt],[FloodCessPer],[FloodCessAmt],[TaxPer],[TaxAmount]" & _
                     ",[Amount],[Free],[DiscountPer],[DiscountAmt],[ExpDate],[NetAmt],[TaxInclusive],[blnExp]" & _
-                    ",[GrossAmt],[TaxableAmt],[NonTaxableAmt],[blnSlab],[ItemType]) VALUES(" & VchId & "," & i & "," & Val(grd.Cell(i, 1).Text) & _
-                    ",N'" & Replace(grd.Cell(i, 2).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, 3).Text, "'", "''") & _
-                    "','" & Replace(grd.Cell(i, 6).Text, "'", "''") & "','" & Replace(grd.Cell(i, HSN).Text, "'", "''") & "'," & Val(grd.Cell(i, 4).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'," & _
-                    Val(grd.Cell(i, 7).Text) & "," & _
-                    Val(grd.Cell(i, 9).Text) & "," & _
+                    ",[GrossAmt],[TaxableAmt],[NonTaxableAmt],[blnSlab],[ItemType]) VALUES(" & VchId & "," & i & "," & Val(grd.Cell(i, IId).Text) & _
+                    ",N'" & Replace(grd.Cell(i, ICo).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, INa).Text, "'", "''") & _
+                    "','" & Replace(grd.Cell(i, SNr).Text, "'", "''") & "','" & Replace(grd.Cell(i, HSN).Text, "'", "''") & "'," & Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'," & _
+                    Val(grd.Cell(i, Qty).Text) & "," & _
+                    Val(grd.Cell(i, PRate).Text) & "," & _
                     Val(grd.Cell(i, CRat).Text) & "," & _
                     Val(grd.Cell(i, Rat).Text) & "," & _
                     Val(grd.Cell(i, MRP).Text) & "," & _
@@ -388,9 +388,9 @@ Partial Public Class frmPurchase
                     Val(grd.Cell(i, CCPer).Text) & "," & Val(grd.Cell(i, CCAmt).Text) & "," & _
                     Val(grd.Cell(i, FCPer).Text) & "," & Val(grd.Cell(i, FCAmt).Text) & "," & _
                     Val(grd.Cell(i, TPer).Text) & "," & Val(grd.Cell(i, TaxAmt).Text) & "," & _
-                    Val(grd.Cell(i, Amt).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, DisPer).Text) & "," & Val(grd.Cell(i, DisAmt).Text) & ",'" & _
+                    Val(grd.Cell(i, Amt).Text) & "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, DisPer).Text) & "," & Val(grd.Cell(i, DisAmt).Text) & ",'" & _
                     Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, NetAmt).Text) & ",'" & _
-                    Replace(grd.Cell(i, PInc).Text, "'", "''") & "','" & Replace(grd.Cell(i, Exp).Text, "'", "''") & "'," & Val(grd.Cell(i, 16).Text) & "," & Val(grd.Cell(i, txbl).Text) & "," & Val(grd.Cell(i, Ntxbl).Text) & ",'" & Replace(grd.Cell(i, Slb).Text, "'", "''") & "','" & Replace(grd.Cell(i, ItTp).Text, "'", "''") & "')"
+                    Replace(grd.Cell(i, PInc).Text, "'", "''") & "','" & Replace(grd.Cell(i, Exp).Text, "'", "''") & "'," & Val(grd.Cell(i, GroAmt).Text) & "," & Val(grd.Cell(i, txbl).Text) & "," & Val(grd.Cell(i, Ntxbl).Text) & ",'" & Replace(grd.Cell(i, Slb).Text, "'", "''") & "','" & Replace(grd.Cell(i, ItTp).Text, "'", "''") & "')"
 
 
                 strSql = strSql & sSql & vbCrLf
@@ -400,9 +400,9 @@ Partial Public Class frmPurchase
                 If GUpdateItemRate = True Then
                     sSql = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(i, MRP).Text) & _
                     ",[SRate] =" & Val(grd.Cell(i, Rat).Text) & _
-                    ",[PRate] =" & Val(grd.Cell(i, 9).Text) & _
+                    ",[PRate] =" & Val(grd.Cell(i, PRate).Text) & _
                     ",[CRate] =" & Val(grd.Cell(i, CRat).Text) & _
-                    " " & " WHERE  [ItemID] = " & Val(grd.Cell(i, 1).Text)
+                    " " & " WHERE  [ItemID] = " & Val(grd.Cell(i, IId).Text)
 
                     strSql = strSql & sSql & vbCrLf
                 End If
@@ -418,8 +418,8 @@ Partial Public Class frmPurchase
                 For i = 1 To grd.Rows - 2
                     ' Serial numbers are separated by ":". Each serial gets its own stock row with
                     ' QtyIN 1 and PValue equal to PRate, so "S1:S2" writes two rows.
-                    If GSerialNo = True And grd.Cell(i, 6).Text.Trim <> "" Then
-                        Dim ary() As String = grd.Cell(i, 6).Text.Split(":"c)
+                    If GSerialNo = True And grd.Cell(i, SNr).Text.Trim <> "" Then
+                        Dim ary() As String = grd.Cell(i, SNr).Text.Split(":"c)
                         For Each str As String In ary
                             Dim sno As String
                             Dim iQty As Integer
@@ -429,10 +429,10 @@ Partial Public Class frmPurchase
                             ' Other item types are saved in the details only.
                             If grd.Cell(i, ItTp).Text = "STOCK ITEM" Or Trim(grd.Cell(i, ItTp).Text) = "" Then
                                 sSql = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]" & _
-                                                "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
-                                                "," & Val(grd.Cell(i, 4).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 5).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
-                                                "," & iQty & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 9).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
-                                                Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(sno, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) * iQty & ")"
+                                                "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, IId).Text) & _
+                                                "," & Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
+                                                "," & iQty & "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, PRate).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
+                                                Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(sno, "'", "''") & "'," & Val(grd.Cell(i, PRate).Text) * iQty & ")"
                                 strSql = strSql & sSql & vbCrLf
                                 StockHisID = StockHisID + 1
                             End If
@@ -440,10 +440,10 @@ Partial Public Class frmPurchase
                     Else
                         If grd.Cell(i, ItTp).Text = "STOCK ITEM" Or Trim(grd.Cell(i, ItTp).Text) = "" Then
                             sSql = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]" & _
-                                            "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, 1).Text) & _
-                                            "," & Val(grd.Cell(i, 4).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 5).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
-                                            "," & Val(grd.Cell(i, 7).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 9).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
-                                            Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(grd.Cell(i, 6).Text, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) * Val(grd.Cell(i, 7).Text) & ")"
+                                            "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, IId).Text) & _
+                                            "," & Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
+                                            "," & Val(grd.Cell(i, Qty).Text) & "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, PRate).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
+                                            Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(grd.Cell(i, SNr).Text, "'", "''") & "'," & Val(grd.Cell(i, PRate).Text) * Val(grd.Cell(i, Qty).Text) & ")"
                             strSql = strSql & sSql & vbCrLf
                             StockHisID = StockHisID + 1
                         End If
@@ -484,22 +484,22 @@ Partial Public Class frmPurchase
                         Dim blnBatchEXits As Boolean
                         ' An existing batch is updated by code alone, so its rates and expiry
                         ' change for every bill that shares that batch code.
-                        blnBatchEXits = CheckBatchExist(grd.Cell(i, 5).Text)
+                        blnBatchEXits = CheckBatchExist(grd.Cell(i, BCo).Text)
                         If blnBatchEXits Then
-                            sSql = "UPDATE [tblBatch] SET [PRate] = " & Val(grd.Cell(i, 9).Text) & _
+                            sSql = "UPDATE [tblBatch] SET [PRate] = " & Val(grd.Cell(i, PRate).Text) & _
                             ",[CRate]=" & Val(grd.Cell(i, CRat).Text) & _
                             ",[SRate] = " & Val(grd.Cell(i, Rat).Text) & _
                             ",[MRP] = " & Val(grd.Cell(i, MRP).Text) & _
-                            ",[ExpDate]='" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "' WHERE [BatchCode] ='" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'"
+                            ",[ExpDate]='" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "' WHERE [BatchCode] ='" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'"
 
                             strSql = strSql & sSql & vbCrLf
                         Else
                             sSql = "INSERT INTO [tblBatch] ([BatchId],[BatchType],[AN],[BatchCode],[ItemID],[PRate],[CRate],[SRate]" & _
                                   ",[MRP],[ExpDate],[Active],[ItemCode],[ItemName],[Rack],[iActive]) VALUES (" & BatchID & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "'," & _
-                        StartprefCode & ",'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'," & _
-                        Val(grd.Cell(i, 1).Text) & _
-                        "," & Val(grd.Cell(i, 9).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & _
-                        "," & "'" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "','True',N'" & Replace(grd.Cell(i, 2).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, 3).Text, "'", "''") & "','0','True')"
+                        StartprefCode & ",'" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'," & _
+                        Val(grd.Cell(i, IId).Text) & _
+                        "," & Val(grd.Cell(i, PRate).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & _
+                        "," & "'" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "','True',N'" & Replace(grd.Cell(i, ICo).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, INa).Text, "'", "''") & "','0','True')"
                             strSql = strSql & sSql & vbCrLf
 
                             BatchID = BatchID + 1
@@ -514,14 +514,14 @@ Partial Public Class frmPurchase
             If GSerialNo = True And (VchType = "Purchase" Or VchType = "LocalPurchase") Then
                 'TO SAVE SERIAL NO
                 For i = 1 To grd.Rows - 2
-                    If grd.Cell(i, 6).Text.Trim <> "" Then
-                        Dim ary() As String = grd.Cell(i, 6).Text.Split(":"c)
+                    If grd.Cell(i, SNr).Text.Trim <> "" Then
+                        Dim ary() As String = grd.Cell(i, SNr).Text.Split(":"c)
                         For Each str As String In ary
                             Dim SID As Integer
                             SID = obj.GetMaxID("SID", "tblSerialNo")
 
                             sSql = "INSERT INTO [tblSerialNo] ([SID],[SerialNo],[ItemId],[BatchCode],[VchID],[Active],[Out])" & _
-                                    " " & "VALUES(" & SID & ",'" & Replace(str, "'", "''") & "'," & Val(grd.Cell(i, 1).Text) & ",'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "'," & VchId & ",'True','False')"
+                                    " " & "VALUES(" & SID & ",'" & Replace(str, "'", "''") & "'," & Val(grd.Cell(i, IId).Text) & ",'" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'," & VchId & ",'True','False')"
                             strSql = strSql & sSql & vbCrLf
                         Next
                     End If

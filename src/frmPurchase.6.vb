@@ -25,7 +25,7 @@ Partial Public Class frmPurchase
             End If
         End If
         ' Enter or Tab jumps to column 2 of the last grid row, the row where new lines are typed.
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then grd.Cell(grd.Rows - 1, 2).SetFocus()
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
     End Sub
     Function CheckSM(ByVal EMPCode As String) As Boolean
         ' Expects dtSalesMan to be filled before the call. Returns True if any row matches, so
@@ -51,16 +51,16 @@ Partial Public Class frmPurchase
                 If GrossAmt > 0 Then
                     ' Each header amount is shared by this row's column 9 part of the gross. For
                     ' example, gross 1000, row 250, other expense 40 gives 10.
-                    Dim OthExp As Double = Val(txtOtherExpense.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim DiscAmt As Double = Val(txtDiscount.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim FrieChrg As Double = Val(txtFreightCharge.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim CstmDty As Double = Val(txtCustomsDuty.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
+                    Dim OthExp As Double = Val(txtOtherExpense.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim DiscAmt As Double = Val(txtDiscount.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim FrieChrg As Double = Val(txtFreightCharge.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim CstmDty As Double = Val(txtCustomsDuty.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
                     ' When PInc is "True", Amt already holds the tax, so tax is only added in the
                     ' other branch.
                     If grd.Cell(i, PInc).Text = "True" Then
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, 7).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
                     Else
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, 7).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, 7).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
                     End If
                 Else
                     grd.Cell(i, CRat).Text = 0
@@ -128,14 +128,14 @@ Partial Public Class frmPurchase
             Dim GrossAmt As Double = Val(lblGrossAmt.Text)
             For i As Integer = 1 To grd.Rows - 2
                 If GrossAmt > 0 Then
-                    Dim OthExp As Double = Val(txtOtherExpense.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim DiscAmt As Double = Val(txtDiscount.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim FrieChrg As Double = Val(txtFreightCharge.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
-                    Dim CstmDty As Double = Val(txtCustomsDuty.Text) / GrossAmt * Val(grd.Cell(i, 9).Text)
+                    Dim OthExp As Double = Val(txtOtherExpense.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim DiscAmt As Double = Val(txtDiscount.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim FrieChrg As Double = Val(txtFreightCharge.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
+                    Dim CstmDty As Double = Val(txtCustomsDuty.Text) / GrossAmt * Val(grd.Cell(i, PRate).Text)
                     If grd.Cell(i, PInc).Text = "True" Then
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, 7).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
                     Else
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, 7).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, 7).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + OthExp + FrieChrg + CstmDty - DiscAmt, GPriceRound).ToString(FixPFormat)
                     End If
                 Else
                     grd.Cell(i, CRat).Text = 0
@@ -243,7 +243,7 @@ Partial Public Class frmPurchase
         strSql = ""
 
         dtpDate.Focus()
-        If GSetFocusonItem Then grd.Cell(grd.Rows - 1, 2).SetFocus()
+        If GSetFocusonItem Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
 
         Try
             dtpDate.Value = LoginDate

@@ -162,7 +162,7 @@ Partial Public Class frmPurchase
             SetRegValue("PurchaseWindow_" & VchType, "Free", grd.Column(Free).Width)
             SetRegValue("PurchaseWindow_" & VchType, "PRate", grd.Column(PRate).Width)
             SetRegValue("PurchaseWindow_" & VchType, "SRate", grd.Column(Rat).Width)
-            SetRegValue("PurchaseWindow_" & VchType, "groAmt", grd.Column(16).Width)
+            SetRegValue("PurchaseWindow_" & VchType, "groAmt", grd.Column(GroAmt).Width)
             SetRegValue("PurchaseWindow_" & VchType, "DisPer", grd.Column(DisPer).Width)
             SetRegValue("PurchaseWindow_" & VchType, "DisAmt", grd.Column(DisAmt).Width)
             SetRegValue("PurchaseWindow_" & VchType, "MEP", grd.Column(MEP).Width)

@@ -54,7 +54,7 @@ Partial Public Class frmPurchase
             grd.Column(MEP).Width = GetRegValue("PurchaseWindow_" & VchType, "MEP")
             grd.Column(SRP).Width = GetRegValue("PurchaseWindow_" & VchType, "SRP")
             grd.Column(SMP).Width = GetRegValue("PurchaseWindow_" & VchType, "SMP")
-            grd.Column(16).Width = GetRegValue("PurchaseWindow_" & VchType, "groAmt")
+            grd.Column(GroAmt).Width = GetRegValue("PurchaseWindow_" & VchType, "groAmt")
             grd.Column(DisPer).Width = GetRegValue("PurchaseWindow_" & VchType, "DisPer")
             grd.Column(DisAmt).Width = GetRegValue("PurchaseWindow_" & VchType, "DisAmt")
             grd.Column(EXD).Width = GetRegValue("PurchaseWindow_" & VchType, "EXD")
@@ -115,8 +115,8 @@ Partial Public Class frmPurchase
                 .Column(SMP).Width = 50
                 SetRegValue("PurchaseWindow_" & VchType, "SMP", grd.Column(SMP).Width)
 
-                .Column(16).Width = 80
-                SetRegValue("PurchaseWindow_" & VchType, "groAmt", grd.Column(16).Width)
+                .Column(GroAmt).Width = 80
+                SetRegValue("PurchaseWindow_" & VchType, "groAmt", grd.Column(GroAmt).Width)
 
                 .Column(DisPer).Width = 70
                 SetRegValue("PurchaseWindow_" & VchType, "DisPer", grd.Column(DisPer).Width)
@@ -234,32 +234,30 @@ Partial Public Class frmPurchase
                                     ' fields stay aligned whatever text came before them.
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
-                                    NewText = NewText.Insert(F1, grd.Cell(i, 3).Text)
+                                    NewText = NewText.Insert(F1, grd.Cell(i, INa).Text)
                                 End If
                                 If PrintText = "<BCODE" Then
                                     ' This tag is padded only to F1 characters, so no extra
                                     ' space is left after the barcode value.
                                     NewText = NewText.PadRight(F1, " ")
                                     NewText = NewText.Substring(0, F1)
-                                    NewText = NewText.Insert(F1, grd.Cell(i, 5).Text)
+                                    NewText = NewText.Insert(F1, grd.Cell(i, BCo).Text)
                                 End If
                                 If PrintText = "<PRICE" Then
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
-                                    NewText = NewText.Insert(F1, grd.Cell(i, 12).Text)
+                                    NewText = NewText.Insert(F1, grd.Cell(i, Rat).Text)
                                 End If
                                 If PrintText = "<MRP" Then
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
-                                    NewText = NewText.Insert(F1, grd.Cell(i, 14).Text)
+                                    NewText = NewText.Insert(F1, grd.Cell(i, MRP).Text)
                                 End If
                                 If PrintText = "<N" Then
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
-                                    ' These literal column numbers match INa, BCo, Rat, MRP, Qty,
-                                    ' EXD, PRate and CRat. They will not follow if those constants
-                                    ' change. <Exp> reads column 19 (EXD), not Exp.
-                                    Dim NoItem As String = grd.Cell(i, 7).Text
+                                    ' <Exp> reads EXD, not Exp.
+                                    Dim NoItem As String = grd.Cell(i, Qty).Text
                                     If RowSplit Then
                                         Dim NewNI As Integer = 0
                                         ' Each label line for this row divides the quantity by the
@@ -267,10 +265,10 @@ Partial Public Class frmPurchase
                                         ' rounded up first. For example, Qty 7 with two splits
                                         ' gives (7+1)/2 = 4, and Qty 6 gives 3. RCount and
                                         ' RowSplit are reset for every grid row.
-                                        If Val(grd.Cell(i, 7).Text) Mod 2 = 0 Then
-                                            NewNI = CInt(Val(grd.Cell(i, 7).Text) / RCount)
+                                        If Val(grd.Cell(i, Qty).Text) Mod 2 = 0 Then
+                                            NewNI = CInt(Val(grd.Cell(i, Qty).Text) / RCount)
                                         Else
-                                            NewNI = CInt((Val(grd.Cell(i, 7).Text) + 1) / RCount)
+                                            NewNI = CInt((Val(grd.Cell(i, Qty).Text) + 1) / RCount)
                                         End If
                                         NoItem = NewNI
                                     End If
@@ -279,7 +277,7 @@ Partial Public Class frmPurchase
                                 If PrintText = "<Exp" Then
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
-                                    NewText = NewText.Insert(F1, grd.Cell(i, 19).Text)
+                                    NewText = NewText.Insert(F1, grd.Cell(i, EXD).Text)
                                 End If
                                 If PrintText = "<PRateENC" Then
                                     NewText = NewText.PadRight(F1 + 1, " ")
@@ -290,13 +288,13 @@ Partial Public Class frmPurchase
                                     ' character other than a digit or a dot makes the Integer
                                     ' conversion throw.
                                     Dim Dic As String = GBarCodeENC
-                                    Dim PRate As String = grd.Cell(i, 9).Text
+                                    Dim PRateText As String = grd.Cell(i, PRate).Text
                                     Dim EncRate As String = ""
-                                    For rc As Integer = 0 To PRate.Length - 1
-                                        If PRate.Substring(rc, 1) = "." Then
+                                    For rc As Integer = 0 To PRateText.Length - 1
+                                        If PRateText.Substring(rc, 1) = "." Then
                                             EncRate &= "."
                                         Else
-                                            Dim CNO As Integer = PRate.Substring(rc, 1)
+                                            Dim CNO As Integer = PRateText.Substring(rc, 1)
                                             EncRate &= Dic.Substring(CNO, 1)
                                         End If
                                     Next
@@ -306,7 +304,7 @@ Partial Public Class frmPurchase
                                     NewText = NewText.PadRight(F1 + 1, " ")
                                     NewText = NewText.Substring(0, F1 + 1)
                                     Dim Dic As String = GBarCodeENC
-                                    Dim BRate As String = grd.Cell(i, 10).Text
+                                    Dim BRate As String = grd.Cell(i, CRat).Text
                                     Dim EncRate As String = ""
                                     For rc As Integer = 0 To BRate.Length - 1
                                         If BRate.Substring(rc, 1) = "." Then
@@ -427,7 +425,7 @@ Partial Public Class frmPurchase
         If grd.ActiveCell.Col = INa Then
             ' The item number comes from column 1. A blank or non-numeric value gives 0, and then
             ' the double-click does nothing.
-            Dim itmNo As Integer = CInt(Val(grd.Cell(grd.ActiveCell.Row, 1).Text))
+            Dim itmNo As Integer = CInt(Val(grd.Cell(grd.ActiveCell.Row, IId).Text))
             If itmNo = 0 Then Exit Sub
             frmItem.LoadWindow(True, itmNo, True, Me)
             frmItem.MdiParent = frmMain

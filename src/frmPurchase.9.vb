@@ -21,7 +21,7 @@ Partial Public Class frmPurchase
                 ' Row 0 is the header and the last grid row is left out, so only rows 1 to Rows-2
                 ' are refreshed.
                 For i = 1 To grd.Rows - 2
-                    Dim strQuery As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, 1).Text)
+                    Dim strQuery As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, IId).Text)
                     Dim dst As DataSet = obj.ExcuteSelectQuery(strQuery)
                     ' If the item is not found, the row keeps its old rates but is still
                     ' recalculated.
@@ -44,7 +44,7 @@ Partial Public Class frmPurchase
                 grd.Column(IPer).Visible = True
                 grd.Column(IAmt).Visible = True
                 For i = 1 To grd.Rows - 2
-                    Dim strQuery As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, 1).Text)
+                    Dim strQuery As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, IId).Text)
                     Dim dst As DataSet = obj.ExcuteSelectQuery(strQuery)
                     For Each drw As DataRow In dst.Tables(0).Rows
                         ' Inter-state supply clears CGST and SGST and carries the whole rate as
@@ -117,7 +117,7 @@ Partial Public Class frmPurchase
         Try
             If AdvancedSearch Then
                 ' In column 2, a letter or digit opens the item search seeded with that key.
-                If grd.ActiveCell.Col = 2 Then
+                If grd.ActiveCell.Col = ICo Then
                     If Char.IsLetterOrDigit(e.KeyChar) Then
                         If Not e.KeyChar = " " Then
                             frmItemSearch.MdiParent = Me.MdiParent
@@ -128,7 +128,7 @@ Partial Public Class frmPurchase
                     End If
                 End If
                 If BarCode Then
-                    If grd.ActiveCell.Col = 2 Then
+                    If grd.ActiveCell.Col = ICo Then
                         ' With barcode mode on, a space in column 2 opens the batch search
                         ' instead.
                         If e.KeyChar = " " Then
@@ -141,7 +141,7 @@ Partial Public Class frmPurchase
                 End If
             End If
             ' Any key in column 6 opens the serial number window.
-            If grd.ActiveCell.Col = 6 Then
+            If grd.ActiveCell.Col = SNr Then
                 frmSerialNo.MdiParent = Me.MdiParent
                 frmSerialNo.LoadWindow(Me, e.KeyChar)
                 frmSerialNo.Show()
@@ -170,7 +170,7 @@ Partial Public Class frmPurchase
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
-                Dim strQuery As String = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, 1).Text)
+                Dim strQuery As String = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, IId).Text)
                 Dim dst As DataSet = obj.ExcuteSelectQuery(strQuery)
                 For Each drw As DataRow In dst.Tables(0).Rows
                     ' Only "GST" loads rates. For any other type the query runs but the cells stay
@@ -237,8 +237,8 @@ Partial Public Class frmPurchase
         If flgLoad Then Exit Sub
 
         If AdvancedSearch Then
-            If e.Col = 2 Then
-                Dim StrSearch As String = grd.Cell(e.Row, 2).Text
+            If e.Col = ICo Then
+                Dim StrSearch As String = grd.Cell(e.Row, ICo).Text
                 If Trim(StrSearch) = "" Then Exit Sub
                 ' The search starts only after more than three characters, for example at "ABCD",
                 ' not at "ABC".

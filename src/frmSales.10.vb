@@ -31,8 +31,8 @@ Partial Public Class frmSales
                     If J >= rc Then Exit For
                     ' In barcode mode a match needs column 2, rate, column 7 and trimmed EXD to
                     ' all be equal.
-                    If (grd.Cell(I, 2).Text = grd.Cell(J, 2).Text And (Val(grd.Cell(I, Rat).Text) = Val(grd.Cell(J, Rat).Text) And Val(grd.Cell(I, 7).Text) = Val(grd.Cell(J, 7).Text)) And Trim$(grd.Cell(I, EXD).Text) = Trim$(grd.Cell(J, EXD).Text)) Then
-                        grd.Cell(I, 9).Text = Val(grd.Cell(I, 9).Text) + Val(grd.Cell(J, 9).Text)
+                    If (grd.Cell(I, BCo).Text = grd.Cell(J, BCo).Text And (Val(grd.Cell(I, Rat).Text) = Val(grd.Cell(J, Rat).Text) And Val(grd.Cell(I, MRP).Text) = Val(grd.Cell(J, MRP).Text)) And Trim$(grd.Cell(I, EXD).Text) = Trim$(grd.Cell(J, EXD).Text)) Then
+                        grd.Cell(I, Qty).Text = Val(grd.Cell(I, Qty).Text) + Val(grd.Cell(J, Qty).Text)
                         grd.Row(J).Delete()
                         ' After a deletion the next row moves up into J. Decrementing J makes Next
                         ' check that row again, and lowering rc keeps the end bound on the
@@ -48,8 +48,8 @@ Partial Public Class frmSales
                 For J = I + 1 To rc
                     If J >= rc Then Exit For
                     ' Without barcode mode, column 4 alone decides a duplicate.
-                    If grd.Cell(I, 4).Text = grd.Cell(J, 4).Text Then
-                        grd.Cell(I, 9).Text = Val(grd.Cell(I, 9).Text) + Val(grd.Cell(J, 9).Text)
+                    If grd.Cell(I, ICo).Text = grd.Cell(J, ICo).Text Then
+                        grd.Cell(I, Qty).Text = Val(grd.Cell(I, Qty).Text) + Val(grd.Cell(J, Qty).Text)
                         grd.Row(J).Delete()
                         rc = rc - 1 : J = J - 1
                         Call Calculation(I)

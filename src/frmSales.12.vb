@@ -231,7 +231,7 @@ Partial Public Class frmSales
         If grd.ActiveCell.Col = INa Then
             ' Column 3 holds the item ID. Val gives 0 for empty or non-numeric text, and 0 means
             ' there is no item to open.
-            Dim ID As Integer = CInt(Val(grd.Cell(grd.ActiveCell.Row, 3).Text))
+            Dim ID As Integer = CInt(Val(grd.Cell(grd.ActiveCell.Row, IId).Text))
             If ID = 0 Then Exit Sub
             frmItem.LoadWindow(True, ID, True, Me)
             frmItem.MdiParent = frmMain
@@ -262,7 +262,7 @@ Partial Public Class frmSales
                 Dim sqlstr As String
                 ' ItemID comes through Val, so a row without an item queries ID 0. No rows come
                 ' back, and the cells keep their values.
-                sqlstr = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, 3).Text)
+                sqlstr = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, IId).Text)
                 Dim ds As DataSet = obj.ExcuteSelectQuery(sqlstr)
                 For Each dr As DataRow In ds.Tables(0).Rows
                     ' For a tax type other than GST and <NONE>, rates are left as they are, but

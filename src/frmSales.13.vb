@@ -34,14 +34,14 @@ Partial Public Class frmSales
             If Row("Active").ToString() <> "True" Then MsgBox("This Batch is deactivated") : Exit Sub
             If Row("iActive").ToString() <> "True" Then MsgBox("This Item is deactivated") : Exit Sub
 
-            grd.Cell(grd.ActiveCell.Row, 1).Text = Row("BatchId").ToString()
-            grd.Cell(grd.ActiveCell.Row, 3).Text = Row("ItemID").ToString()
-            grd.Cell(grd.ActiveCell.Row, 4).Text = Row("ItemCode").ToString()
-            grd.Cell(grd.ActiveCell.Row, 5).Text = Row("ItemName").ToString()
-            grd.Cell(grd.ActiveCell.Row, 7).Text = Row("MRP").ToString()
+            grd.Cell(grd.ActiveCell.Row, BId).Text = Row("BatchId").ToString()
+            grd.Cell(grd.ActiveCell.Row, IId).Text = Row("ItemID").ToString()
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = Row("ItemCode").ToString()
+            grd.Cell(grd.ActiveCell.Row, INa).Text = Row("ItemName").ToString()
+            grd.Cell(grd.ActiveCell.Row, MRP).Text = Row("MRP").ToString()
             grd.Cell(grd.ActiveCell.Row, prt).Text = Row("PRate").ToString()
             grd.Cell(grd.ActiveCell.Row, Rat).Text = Row("SRate").ToString()
-            grd.Cell(grd.ActiveCell.Row, 8).Text = Row("CRate").ToString()
+            grd.Cell(grd.ActiveCell.Row, CRat).Text = Row("CRate").ToString()
             grd.Cell(grd.ActiveCell.Row, taxInc).Text = Row("SIncl").ToString()
             grd.Cell(grd.ActiveCell.Row, BCT).Text = Row("BatchType").ToString()
             grd.Cell(grd.ActiveCell.Row, HSN).Text = Row("HSNCode").ToString()
@@ -99,16 +99,16 @@ Partial Public Class frmSales
             If GExpiry = True Then Expiry = Row("ExpDate").ToString
             ' Quantity defaults to 1. A scale weight or a serial-port reading below can replace
             ' it.
-            grd.Cell(grd.ActiveCell.Row, 9).Text = CStr(1)
+            grd.Cell(grd.ActiveCell.Row, Qty).Text = CStr(1)
 
             Cl = grd.ActiveCell.Row
 
             'Fixed Weight Scanning Barcode Program 
-            If WMFlag = True Then grd.Cell(grd.ActiveCell.Row, 9).Text = CStr(Val(Wt))
+            If WMFlag = True Then grd.Cell(grd.ActiveCell.Row, Qty).Text = CStr(Val(Wt))
 
             ' The serial port is read only when the weight did not come from the barcode, the
             ' batch type is WS and the unit is not PCS.
-            If WMFlag = False And GWSWithoutBarcode = True And Row("BatchType").ToString = "WS" And Row("Unit").ToString <> "PCS" Then grd.Cell(grd.ActiveCell.Row, 9).Text = CStr(Val(ReadSerialData(GWSPort)))
+            If WMFlag = False And GWSWithoutBarcode = True And Row("BatchType").ToString = "WS" And Row("Unit").ToString <> "PCS" Then grd.Cell(grd.ActiveCell.Row, Qty).Text = CStr(Val(ReadSerialData(GWSPort)))
 
             ' Keeps one blank row at the bottom of the grid. That is why the row loops in this
             ' form run from 1 to Rows - 2: row 0 is the header and the last row is the empty entry
@@ -120,9 +120,9 @@ Partial Public Class frmSales
             Calculation(grd.ActiveCell.Row)
 
             If GFocustoNextRow = True Then
-                grd.Cell(grd.Rows - 1, 0).SetFocus()
+                grd.Cell(grd.Rows - 1, SNo).SetFocus()
             Else
-                grd.Cell(Cl, 8).SetFocus()
+                grd.Cell(Cl, CRat).SetFocus()
             End If
 
             Flag = True
@@ -186,16 +186,16 @@ Partial Public Class frmSales
                 ' Only serial numbers with positive net stock for this item and batch are offered.
                 ' The list is cleared on every load.
                 DsSerialNo = obj.ExcuteSelectQuery("SELECT DISTINCT [SerialNo] FROM [tblStockHistory] WHERE [ItemId]=" & ItemId & " AND [BatchCode]='" & BatchCode.Replace("'", "''") & "'  GROUP BY [SerialNo] HAVING SUM([QtyIN]-[QtyOut])>0")
-                grd.ComboBox(6).Items.Clear()
+                grd.ComboBox(SNr).Items.Clear()
                 For Each Row As DataRow In DsSerialNo.Tables(0).Rows
-                    grd.ComboBox(6).Items.Add(Row("SerialNo").ToString)
+                    grd.ComboBox(SNr).Items.Add(Row("SerialNo").ToString)
                 Next
 
             End If
 
             If GPoleDisplay = True Then
 
-                Dim PString As String = grd.Cell(Cl, 5).Text & "                         "
+                Dim PString As String = grd.Cell(Cl, INa).Text & "                         "
                 PString = PString.Substring(0, 20)
                 PString = PString & Val(grd.Cell(Cl, Rat).Text).ToString() & "Rs Total " & Val(lblTotal.Text).ToString() & "                         "
                 PString = PString.Substring(0, 40)
@@ -240,7 +240,7 @@ Partial Public Class frmSales
 
                     ' A row whose ItemID is 0 or blank returns no item, so its rates stay
                     ' unchanged, but it is still recalculated.
-                    Sql = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(Cl, 3).Text)
+                    Sql = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(Cl, IId).Text)
 
                     dsItem = obj.ExcuteSelectQuery(Sql)
 
@@ -271,7 +271,7 @@ Partial Public Class frmSales
 
                     Dim dsItem As DataSet, Sql As String
 
-                    Sql = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(Cl, 3).Text)
+                    Sql = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(Cl, IId).Text)
 
                     dsItem = obj.ExcuteSelectQuery(Sql)
 
@@ -411,7 +411,7 @@ Partial Public Class frmSales
             ' opens the item search. In barcode mode, a space typed in column 2 opens the batch
             ' search instead.
             If AdvancedSearch = True Then
-                If grd.ActiveCell.Col = 4 Then
+                If grd.ActiveCell.Col = ICo Then
                     If Char.IsLetterOrDigit(e.KeyChar) Then
                         If BarCode = False Then
                             With My.Forms.frmItemSearch
@@ -426,7 +426,7 @@ Partial Public Class frmSales
             End If
 
             If BarCode = True Then
-                If grd.ActiveCell.Col = 2 Then
+                If grd.ActiveCell.Col = BCo Then
                     If e.KeyChar = " " Then
                         With My.Forms.frmBatchSearch
                             .MdiParent = Me.MdiParent
@@ -458,7 +458,7 @@ Partial Public Class frmSales
 
                         Dim Dt As DataTable
 
-                        Dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & Replace(grd.Cell(Cl, 2).Text, "'", "''") & "'", False)
+                        Dt = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & Replace(grd.Cell(Cl, BCo).Text, "'", "''") & "'", False)
 
                         For Each Row As DataRow In Dt.Rows
                             grd.Cell(Cl, Rat).Text = Row("SRate").ToString
@@ -470,7 +470,7 @@ Partial Public Class frmSales
                 Else
 
                     For Cl As Integer = 1 To grd.Rows - 2
-                        Dim ItemId As Integer = Val(grd.Cell(Cl, 3).Text)
+                        Dim ItemId As Integer = Val(grd.Cell(Cl, IId).Text)
                         PriceListBatchLoad(Cl, ItemId)
                     Next
 
@@ -482,7 +482,7 @@ Partial Public Class frmSales
 
                     For cl As Integer = 1 To grd.Rows - 2
                         Dim dtItem As DataTable
-                        dtItem = obj.GetDataTable("SELECT [SRate] FROM [tblItemMaster] WHERE [ItemID]='" & Replace(grd.Cell(cl, 3).Text, "'", "''") & "'", False)
+                        dtItem = obj.GetDataTable("SELECT [SRate] FROM [tblItemMaster] WHERE [ItemID]='" & Replace(grd.Cell(cl, IId).Text, "'", "''") & "'", False)
                         For Each Row As DataRow In dtItem.Rows
                             grd.Cell(cl, Rat).Text = Row("SRate").ToString
                         Next
@@ -494,7 +494,7 @@ Partial Public Class frmSales
                 Else
 
                     For cl As Integer = 1 To grd.Rows - 2
-                        Dim ItemId As Integer = Val(grd.Cell(cl, 3).Text)
+                        Dim ItemId As Integer = Val(grd.Cell(cl, IId).Text)
                         PriceListLoad(cl, ItemId)
                     Next
 

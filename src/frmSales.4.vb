@@ -14,9 +14,9 @@ Partial Public Class frmSales
 
     Private Sub frmSales_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
         If BarCode = True Then
-            grd.Cell(grd.Rows - 1, 2).SetFocus()
+            grd.Cell(grd.Rows - 1, BCo).SetFocus()
         Else
-            If GSetFocusonItem = True Then grd.Cell(grd.Rows - 1, 4).SetFocus()
+            If GSetFocusonItem = True Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
         End If
     End Sub
 
@@ -57,7 +57,7 @@ Partial Public Class frmSales
             If AdvancedSearch = False Then
                 ' The item code list is filled only when neither barcode entry nor advanced search
                 ' is used.
-                FillItemData(grd.ComboBox(4), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True' AND [ItemType]='" & ItemType & "'", True)
+                FillItemData(grd.ComboBox(ICo), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True' AND [ItemType]='" & ItemType & "'", True)
             End If
         End If
 

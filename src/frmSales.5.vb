@@ -135,13 +135,13 @@ Partial Public Class frmSales
         grd.Rows = grd.Rows + cnt
         With grd
             For Each dr As DataRow In ds.Tables(0).Rows
-                .Cell(i, 1).Text = dr("BatchId").ToString
+                .Cell(i, BId).Text = dr("BatchId").ToString
                 .Cell(i, BCT).Text = dr("BatchType").ToString
-                .Cell(i, 2).Text = dr("BatchCode").ToString
-                .Cell(i, 3).Text = dr("ItemId").ToString
-                .Cell(i, 4).Text = dr("ItemCode").ToString
-                .Cell(i, 5).Text = dr("ItemName").ToString
-                .Cell(i, 6).Text = dr("SerialNo").ToString
+                .Cell(i, BCo).Text = dr("BatchCode").ToString
+                .Cell(i, IId).Text = dr("ItemId").ToString
+                .Cell(i, ICo).Text = dr("ItemCode").ToString
+                .Cell(i, INa).Text = dr("ItemName").ToString
+                .Cell(i, SNr).Text = dr("SerialNo").ToString
                 .Cell(i, HSN).Text = dr("HSNCode").ToString
                 .Cell(i, Des).Text = dr("Description").ToString
                 .Cell(i, Qty).Text = Math.Round(Val(dr("Qty")), GQtyRound).ToString(FixQFormat)
@@ -151,13 +151,13 @@ Partial Public Class frmSales
                 .Cell(i, Rat).Text = Math.Round(Val(dr("Rate")), GPriceRound).ToString(FixPFormat)
                 .Cell(i, MRP).Text = Math.Round(Val(dr("MRP")), GPriceRound).ToString(FixPFormat)
                 ' Column 8 holds CRate.
-                .Cell(i, 8).Text = Math.Round(Val(dr("CRate")), GPriceRound).ToString(FixPFormat)
+                .Cell(i, CRat).Text = Math.Round(Val(dr("CRate")), GPriceRound).ToString(FixPFormat)
                 .Cell(i, groAmt).Text = Math.Round(Val(dr("GrossAmt")), GCurrencyRound).ToString(FixCFormat)
                 ' The discount percent and tax percent are copied as stored text, without the
                 ' "0.00" formatting used for the GST and cess percents.
                 .Cell(i, DisPer).Text = dr("ItemDiscountPer").ToString
                 ' Column 16 holds the item discount amount.
-                .Cell(i, 16).Text = Math.Round(Val(dr("ItemDiscount")), GCurrencyRound).ToString(FixCFormat)
+                .Cell(i, DisAmt).Text = Math.Round(Val(dr("ItemDiscount")), GCurrencyRound).ToString(FixCFormat)
                 ' The expiry date is shown in whatever text form the stored value converts to.
                 .Cell(i, EXD).Text = dr("ExpDate").ToString
                 .Cell(i, Amt).Text = Math.Round(Val(dr("Amount")), GCurrencyRound).ToString(FixCFormat)

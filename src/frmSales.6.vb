@@ -8,20 +8,20 @@ Partial Public Class frmSales
     Public Sub SetWindow()
         Try
             With Me.grd
-                .Cell(0, 0).Text = "SlNo"
-                .Cell(0, 2).Text = "Batch Code"
-                .Cell(0, 4).Text = "Item Code"
-                .Cell(0, 5).Text = "Item Name"
-                .Cell(0, 6).Text = "Serial No"
+                .Cell(0, SNo).Text = "SlNo"
+                .Cell(0, BCo).Text = "Batch Code"
+                .Cell(0, ICo).Text = "Item Code"
+                .Cell(0, INa).Text = "Item Name"
+                .Cell(0, SNr).Text = "Serial No"
                 .Cell(0, MRP).Text = "MRP"
-                .Cell(0, 8).Text = "C.Rate"
+                .Cell(0, CRat).Text = "C.Rate"
                 .Cell(0, Qty).Text = "Qty"
                 .Cell(0, Free).Text = "Free"
                 .Cell(0, unt).Text = "Unit"
                 .Cell(0, Rat).Text = "Rate"
                 .Cell(0, groAmt).Text = "Gross Amt"
                 .Cell(0, DisPer).Text = "Dis(%)"
-                .Cell(0, 16).Text = "Discount"
+                .Cell(0, DisAmt).Text = "Discount"
                 .Cell(0, EXD).Text = "ExpDate"
                 .Cell(0, Amt).Text = "Amount"
                 .Cell(0, txbl).Text = "Taxable"
@@ -52,10 +52,10 @@ Partial Public Class frmSales
             If VchType = "SalesOrder" Then Me.Text = "Sales Order"
             If VchType = "DeliveryNote" Then Me.Text = "Delivery Note"
             With Me.grd
-                .Column(4).Width = 200
-                .Column(5).Width = 150
-                .Column(6).Width = 130
-                .Column(2).Width = 150
+                .Column(ICo).Width = 200
+                .Column(INa).Width = 150
+                .Column(SNr).Width = 130
+                .Column(BCo).Width = 150
                 .Column(NetAmt).Width = 100
                 .Column(Des).Width = 150
                 .Column(IPer).Width = 70
@@ -69,19 +69,19 @@ Partial Public Class frmSales
                 .Column(CSAmt).Width = 70
                 ' Every optional column is hidden first. The option flags below turn columns back
                 ' on, so those lines must stay after this block.
-                .Column(1).Visible = False
-                .Column(2).Visible = False
-                .Column(3).Visible = False
+                .Column(BId).Visible = False
+                .Column(BCo).Visible = False
+                .Column(IId).Visible = False
                 .Column(taxInc).Visible = False
                 .Column(prt).Visible = False
                 .Column(BCT).Visible = False
                 .Column(Amt).Visible = False
                 .Column(Free).Visible = False
                 .Column(DisPer).Visible = False
-                .Column(16).Visible = False 'Discount
+                .Column(DisAmt).Visible = False
                 .Column(Ntxbl).Visible = False
                 .Column(groAmt).Visible = False
-                .Column(8).Visible = GShowCRate
+                .Column(CRat).Visible = GShowCRate
                 .Column(HSN).Visible = False
                 .Column(CCPer).Visible = False
                 .Column(CCAmt).Visible = False
@@ -93,37 +93,37 @@ Partial Public Class frmSales
                 .Column(ROL).Visible = False
                 .Column(SOH).Visible = False
                 .Column(ItTp).Visible = False
-                .Column(6).Visible = False
+                .Column(SNr).Visible = False
                 .Column(Cat).Visible = False
                 .Column(unt).Visible = False
                 .Column(TaxAmt).Visible = False
                 If BarCode Then
-                    .Column(2).Visible = True
-                    .Column(4).Locked = True
+                    .Column(BCo).Visible = True
+                    .Column(ICo).Locked = True
                 Else
                     ' Without bar codes, the item code cell becomes an autocomplete combo, unless
                     ' AdvancedSearch fills it instead.
                     If AdvancedSearch = False Then
-                        .Column(4).CellType = FlexCell.CellTypeEnum.ComboBox
-                        .ComboBox(4).AutoComplete = True
+                        .Column(ICo).CellType = FlexCell.CellTypeEnum.ComboBox
+                        .ComboBox(ICo).AutoComplete = True
                     End If
                 End If
                 .Column(Free).Visible = GFree
                 .Column(DisPer).Visible = GItemDiscount
-                .Column(16).Visible = GItemDiscount  'Discount
+                .Column(DisAmt).Visible = GItemDiscount
                 ' In a single-line If, the statements after the colon also belong to the inner If.
                 ' The expiry column is shown and made a date picker only when GExpiry is set, and
                 ' only for these voucher types.
                 If VchType = "Sales" Or VchType = "PettySales" Or VchType = "DeliveryNote" Then If GExpiry Then .Column(EXD).Visible = True : .Column(EXD).CellType = FlexCell.CellTypeEnum.DatePicker
-                If GSerialNo Then .Column(6).Visible = True : .Column(6).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(6).AutoComplete = True
+                If GSerialNo Then .Column(SNr).Visible = True : .Column(SNr).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(SNr).AutoComplete = True
                 .Column(CSPer).Visible = GShowCess
                 .Column(CSAmt).Visible = GShowCess
                 .Column(Des).Visible = GItemDescription
 
 
-                .Column(5).Locked = True
+                .Column(INa).Locked = True
                 .Column(MRP).Locked = True
-                .Column(8).Locked = True
+                .Column(CRat).Locked = True
                 .Column(Rat).Locked = GLockSaleRate
                 .Column(groAmt).Locked = True
                 .Column(txbl).Locked = True
@@ -153,14 +153,14 @@ Partial Public Class frmSales
                 .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric
                 .Column(DisPer).DecimalLength = 2
                 .Column(DisAmt).MaxLength = 10
-                .Column(16).Mask = FlexCell.MaskEnum.Numeric  'Discount
-                .Column(16).DecimalLength = 2  'Discount
+                .Column(DisAmt).Mask = FlexCell.MaskEnum.Numeric
+                .Column(DisAmt).DecimalLength = 2
 
                 .Column(Qty).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(Free).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(Rat).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(MRP).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(8).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(CRat).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(groAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(CPer).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(CAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
@@ -173,7 +173,7 @@ Partial Public Class frmSales
                 .Column(TaxAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(Amt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(DisPer).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(16).Alignment = FlexCell.AlignmentEnum.RightCenter  'Discount
+                .Column(DisAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(txbl).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(Ntxbl).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(NetAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
@@ -215,8 +215,8 @@ Partial Public Class frmSales
         Me.lblFree1.Visible = Me.grd.Column(Free).Visible
         Me.lblGrossAmt.Visible = Me.grd.Column(groAmt).Visible
         Me.lblGrossAmt1.Visible = Me.grd.Column(groAmt).Visible
-        Me.lblItemDiscount.Visible = Me.grd.Column(16).Visible
-        Me.lblItemDiscount1.Visible = Me.grd.Column(16).Visible
+        Me.lblItemDiscount.Visible = Me.grd.Column(DisAmt).Visible
+        Me.lblItemDiscount1.Visible = Me.grd.Column(DisAmt).Visible
         Me.lblAmount.Visible = Me.grd.Column(Amt).Visible
         Me.lblAmount1.Visible = Me.grd.Column(Amt).Visible
         Dim X1 As Integer = 9
@@ -275,20 +275,20 @@ Partial Public Class frmSales
     End Sub
 
     Public Sub grd_ComboClick(ByVal Sender As Object, ByVal e As FlexCell.Grid.ComboClickEventArgs) Handles grd.ComboClick
-        If grd.ActiveCell.Col = 4 Then
+        If grd.ActiveCell.Col = ICo Then
             Try
                 ' The item combo holds ValueDescriptionPair entries whose Value is the item ID. An
                 ' error, such as no selection, is ignored.
-                Dim itemID As Integer = CType(CType(grd.ComboBox(4).Items.Item(grd.ComboBox(4).SelectedIndex), ValueDescriptionPair).Value, Integer)
+                Dim itemID As Integer = CType(CType(grd.ComboBox(ICo).Items.Item(grd.ComboBox(ICo).SelectedIndex), ValueDescriptionPair).Value, Integer)
                 Call ItemLoad(itemID)
             Catch ex As Exception
             End Try
         End If
-        If grd.ActiveCell.Col = 6 Then
+        If grd.ActiveCell.Col = SNr Then
             ' Choosing a serial number sets Qty (column 9) to 1 and moves focus there before the
             ' row is recalculated.
-            grd.Cell(grd.ActiveCell.Row, 9).Text = 1
-            grd.Cell(grd.ActiveCell.Row, 9).SetFocus()
+            grd.Cell(grd.ActiveCell.Row, Qty).Text = 1
+            grd.Cell(grd.ActiveCell.Row, Qty).SetFocus()
             Call Calculation(grd.ActiveCell.Row)
         End If
     End Sub
@@ -310,12 +310,12 @@ Partial Public Class frmSales
                                      "[ItemType],[Category] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & ItemID
             Dim dt As DataTable = obj.GetDataTable(sSQL1, False)
             For Each dtr As DataRow In dt.Rows
-                grd.Cell(Index, 3).Text = ItemID.ToString
-                If AdvancedSearch = True Then grd.Cell(Index, 4).Text = dtr("ItemCode").ToString
-                grd.Cell(Index, 5).Text = dtr("ItemName").ToString
+                grd.Cell(Index, IId).Text = ItemID.ToString
+                If AdvancedSearch = True Then grd.Cell(Index, ICo).Text = dtr("ItemCode").ToString
+                grd.Cell(Index, INa).Text = dtr("ItemName").ToString
                 grd.Cell(Index, MRP).Text = dtr("MRP").ToString
                 grd.Cell(Index, prt).Text = dtr("PRate").ToString
-                grd.Cell(Index, 8).Text = dtr("CRate").ToString
+                grd.Cell(Index, CRat).Text = dtr("CRate").ToString
                 grd.Cell(Index, Rat).Text = dtr("SRate").ToString
                 grd.Cell(Index, taxInc).Text = dtr("SIncl").ToString
                 grd.Cell(Index, HSN).Text = dtr("HSNCode").ToString
@@ -354,7 +354,7 @@ Partial Public Class frmSales
 
                 End If
                 If GSerialNo Then
-                    grd.Cell(Index, 6).SetFocus()
+                    grd.Cell(Index, SNr).SetFocus()
                 Else
                     grd.Cell(Index, Qty).SetFocus()
                 End If
@@ -379,9 +379,9 @@ Partial Public Class frmSales
                     pSerialDt = obj.ExcuteSelectQuery("SELECT DISTINCT [SerialNo] FROM [tblStockHistory] WHERE [ItemId]=" & ItemID & " GROUP BY [SerialNo] HAVING SUM([QtyIN]-[QtyOut])>0")
                     ' ComboBox(6) is one list for the whole column, so it is rebuilt for each item
                     ' loaded and shows only this item's serials.
-                    grd.ComboBox(6).Items.Clear()
+                    grd.ComboBox(SNr).Items.Clear()
                     For Each dtrSerial As DataRow In pSerialDt.Tables(0).Rows
-                        grd.ComboBox(6).Items.Add(dtrSerial("SerialNo").ToString)
+                        grd.ComboBox(SNr).Items.Add(dtrSerial("SerialNo").ToString)
                     Next
                 End If
                 ' With no purchase rate in the master, the average purchase and cost rate from
@@ -394,7 +394,7 @@ Partial Public Class frmSales
                         ' AVG returns NULL when there is no purchase history, so the cells keep
                         ' the master values.
                         If IsDBNull(dtr0("PRate")) = False Then grd.Cell(Index, prt).Text = Math.Round(Val(dtr0("PRate")), GPriceRound).ToString(FixPFormat)
-                        If IsDBNull(dtr0("CRate")) = False Then grd.Cell(Index, 8).Text = Math.Round(Val(dtr0("CRate")), GPriceRound).ToString(FixPFormat)
+                        If IsDBNull(dtr0("CRate")) = False Then grd.Cell(Index, CRat).Text = Math.Round(Val(dtr0("CRate")), GPriceRound).ToString(FixPFormat)
                     Next
                 End If
                 If GPriceList Then PriceListLoad(Index, ItemID)

@@ -32,7 +32,7 @@ Partial Public Class frmSales
             Else
                 If Base = "Based on S.Rate" Then
                     Dim rData1 As DataTable
-                    rData1 = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & Replace(grd.Cell(index, 2).Text, "'", "''") & "'", False)
+                    rData1 = obj.GetDataTable("SELECT [SRate] FROM [tblBatch] WHERE [BatchCode]='" & Replace(grd.Cell(index, BCo).Text, "'", "''") & "'", False)
                     For Each row1 As DataRow In rData1.Rows
                         grd.Cell(index, Rat).Text = row1.Item("SRate").ToString
                     Next
@@ -57,8 +57,8 @@ Partial Public Class frmSales
             ItemID = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & Replace(DisplayMember, "'", "''") & "'")
 
             ' The item is added to the column's dropdown only when AdvancedSearch is off.
-            If Not AdvancedSearch Then grd.ComboBox(4).Items.Add(New ValueDescriptionPair(ItemID, DisplayMember))
-            grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
+            If Not AdvancedSearch Then grd.ComboBox(ICo).Items.Add(New ValueDescriptionPair(ItemID, DisplayMember))
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = DisplayMember
             ItemLoad(ItemID)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -115,8 +115,8 @@ Partial Public Class frmSales
         ' The slab is picked by the net unit rate after discount, before any amounts are worked
         ' out, so the percentages it writes feed the tax below. For example, rate 1100, discount
         ' 200 and quantity 2 look up 1000.
-        If grd.Cell(e, Slb).Text = "True" Then Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, Rat).Text) - Val(grd.Cell(e, DisPer + 1).Text) / Val(grd.Cell(e, 9).Text), e)
-        grd.Cell(e, groAmt).Text = (Math.Round(Val(grd.Cell(e, 9).Text) * Val(grd.Cell(e, Rat).Text), GCurrencyRound)).ToString(FixCFormat)
+        If grd.Cell(e, Slb).Text = "True" Then Slab(grd.Cell(e, HSN).Text, Val(grd.Cell(e, Rat).Text) - Val(grd.Cell(e, DisPer + 1).Text) / Val(grd.Cell(e, Qty).Text), e)
+        grd.Cell(e, groAmt).Text = (Math.Round(Val(grd.Cell(e, Qty).Text) * Val(grd.Cell(e, Rat).Text), GCurrencyRound)).ToString(FixCFormat)
         ' When the user is typing the discount amount itself, it is kept, and the percentage was
         ' already recomputed from it in the key-up handler.
         If grd.ActiveCell.Col <> DisPer + 1 Then grd.Cell(e, DisPer + 1).Text = (Math.Round(Val(grd.Cell(e, groAmt).Text) * (Val(grd.Cell(e, DisPer).Text) / 100), GCurrencyRound)).ToString("0.00")
@@ -178,7 +178,7 @@ Partial Public Class frmSales
         For i As Integer = 1 To grd.Rows - 2
             ' The quantity total includes free quantity, and the free total is also kept on its
             ' own.
-            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(i, 9).Text) + Val(grd.Cell(i, Free).Text)
+            lblQty.Text = Val(lblQty.Text) + Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text)
             lblFree.Text = Val(lblFree.Text) + Val(grd.Cell(i, Free).Text)
             lblGrossAmt.Text = Val(lblGrossAmt.Text) + Val(grd.Cell(i, groAmt).Text)
             lblItemDiscount.Text = Val(lblItemDiscount.Text) + Val(grd.Cell(i, DisPer + 1).Text)
@@ -194,7 +194,7 @@ Partial Public Class frmSales
             lblNetAmt.Text = Val(lblNetAmt.Text) + Val(grd.Cell(i, NetAmt).Text)
             ' Profit is the line amount less purchase rate times billed quantity. Free quantity is
             ' not costed.
-            lblProfit.Text = Val(lblProfit.Text) + Val(grd.Cell(i, Amt).Text) - (Val(grd.Cell(i, prt).Text) * Val(grd.Cell(i, 9).Text))
+            lblProfit.Text = Val(lblProfit.Text) + Val(grd.Cell(i, Amt).Text) - (Val(grd.Cell(i, prt).Text) * Val(grd.Cell(i, Qty).Text))
         Next
         ' The party discount is a percentage of the summed net amount and overwrites whatever
         ' discount was typed.
@@ -228,7 +228,7 @@ Partial Public Class frmSales
         Call BillType()
     End Sub
     Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyDown
-        If grd.ActiveCell.Col = 4 Then
+        If grd.ActiveCell.Col = ICo Then
             If e.KeyCode = Keys.F3 Then
                 Dim oForm As New frmItem
                 oForm.MdiParent = frmMain
@@ -237,7 +237,7 @@ Partial Public Class frmSales
                 oForm.Activate()
             End If
             If e.KeyCode = Keys.F4 Then
-                Dim ItemID As Integer = Val(grd.Cell(grd.ActiveCell.Row, 3).Text)
+                Dim ItemID As Integer = Val(grd.Cell(grd.ActiveCell.Row, IId).Text)
                 ' F4 opens the item for editing only when the row holds a non-zero item ID in
                 ' column 3.
                 If ItemID Then
@@ -264,13 +264,13 @@ Partial Public Class frmSales
             ' is set, otherwise at the item column.
             If grd.ActiveCell.Col = txbl Then
                 If BarCode Then
-                    grd.Cell(grd.Rows - 1, 2).SetFocus()
+                    grd.Cell(grd.Rows - 1, BCo).SetFocus()
                 Else
-                    grd.Cell(grd.Rows - 1, 4).SetFocus()
+                    grd.Cell(grd.Rows - 1, ICo).SetFocus()
                 End If
             End If
         End If
-        If grd.ActiveCell.Col = 9 Or grd.ActiveCell.Col = Rat Or grd.ActiveCell.Col = DisPer Then
+        If grd.ActiveCell.Col = Qty Or grd.ActiveCell.Col = Rat Or grd.ActiveCell.Col = DisPer Then
             Call Calculation(grd.ActiveCell.Row)
         End If
         If grd.ActiveCell.Col = DisPer + 1 Then
@@ -280,7 +280,7 @@ Partial Public Class frmSales
             Call Calculation(grd.ActiveCell.Row)
         End If
         If grd.ActiveCell.Col = Free Then Call Summation()
-        If grd.ActiveCell.Col = 9 Then
+        If grd.ActiveCell.Col = Qty Then
             ' Edit mode skips the reorder check.
             If Not EditMode Then ReorderLevel(grd.ActiveCell.Row)
         End If
@@ -290,17 +290,17 @@ Partial Public Class frmSales
         If GROLReminder = True Then
             ' Items with no reorder level above zero are never coloured.
             If Val((grd.Cell(e, ROL).Text)) > 0 Then
-                grd.Cell(e, 9).BackColor = Color.White
+                grd.Cell(e, Qty).BackColor = Color.White
                 ' Pink means stock left after this quantity is below 1, and it takes priority over
                 ' yellow. For example, 3 on hand and 3 billed leaves 0.
-                If Val(grd.Cell(e, SOH).Text) - Val(grd.Cell(e, 9).Text) < 1 Then
-                    grd.Cell(e, 9).BackColor = Color.LightPink
+                If Val(grd.Cell(e, SOH).Text) - Val(grd.Cell(e, Qty).Text) < 1 Then
+                    grd.Cell(e, Qty).BackColor = Color.LightPink
                     Exit Sub
                 End If
                 ' Yellow means stock left falls below the reorder level. For example, 10 on hand,
                 ' 4 billed and a level of 8 leaves 6.
-                If Val(grd.Cell(e, ROL).Text) > Val(grd.Cell(e, SOH).Text) - Val(grd.Cell(e, 9).Text) Then
-                    grd.Cell(e, 9).BackColor = Color.Yellow
+                If Val(grd.Cell(e, ROL).Text) > Val(grd.Cell(e, SOH).Text) - Val(grd.Cell(e, Qty).Text) Then
+                    grd.Cell(e, Qty).BackColor = Color.Yellow
                 End If
             End If
         End If

@@ -58,10 +58,10 @@ Partial Public Class frmSales
         ' item-focus setting moves it into the grid.
         dtpDate.Focus()
         If BarCode Then
-            grd.Cell(grd.Rows - 1, 2).SetFocus()
+            grd.Cell(grd.Rows - 1, BCo).SetFocus()
 
         Else
-            If GSetFocusonItem Then grd.Cell(grd.Rows - 1, 4).SetFocus()
+            If GSetFocusonItem Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
         End If
 
         lblCash.Text = "0.00"
@@ -134,9 +134,9 @@ Partial Public Class frmSales
 
         If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then
             If BarCode Then
-                grd.Cell(grd.Rows - 1, 2).SetFocus()
+                grd.Cell(grd.Rows - 1, BCo).SetFocus()
             Else
-                grd.Cell(grd.Rows - 1, 4).SetFocus()
+                grd.Cell(grd.Rows - 1, ICo).SetFocus()
             End If
 
             Exit Sub

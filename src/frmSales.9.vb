@@ -109,17 +109,17 @@ Partial Public Class frmSales
         ' quantity, item, expiry. Only the first failing check is shown.
         For i = 1 To grd.Rows - 2
             If BarCode = True Then
-                If grd.Cell(i, 2).Text = "" Then
+                If grd.Cell(i, BCo).Text = "" Then
                     blnEmptyCode = True
                 End If
             End If
             ' A row with zero paid quantity is accepted when it has free quantity; only paid plus
             ' free equal to zero is refused.
-            If Val(grd.Cell(i, 9).Text) + Val(grd.Cell(i, Free).Text) = 0 Then
+            If Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text) = 0 Then
                 blnZeroQty = True
             End If
 
-            If Val(grd.Cell(i, 3).Text) = 0 Then
+            If Val(grd.Cell(i, IId).Text) = 0 Then
                 blnZeroitemID = True
             End If
             If grd.Cell(i, Exp).Text = "True" And Trim(grd.Cell(i, EXD).Text) = "" Then
@@ -155,8 +155,8 @@ Partial Public Class frmSales
         ' With SOH 5 and quantity 6, the result is -1 and the save is refused.
         If GBlockNegativeStock And EditMode = False Then
             For VSI As Integer = 1 To grd.Rows - 2
-                If Val(grd.Cell(VSI, SOH).Text) - Val(grd.Cell(VSI, 9).Text) < 0 Then
-                    MsgBox("Negative Stock is not allowed;Item Name ='" & grd.Cell(VSI, 5).Text & "' Serial No:" & VSI.ToString, MsgBoxStyle.OkOnly)
+                If Val(grd.Cell(VSI, SOH).Text) - Val(grd.Cell(VSI, Qty).Text) < 0 Then
+                    MsgBox("Negative Stock is not allowed;Item Name ='" & grd.Cell(VSI, INa).Text & "' Serial No:" & VSI.ToString, MsgBoxStyle.OkOnly)
                     Savings = False
                     Exit Sub
                 End If
@@ -406,10 +406,10 @@ Partial Public Class frmSales
                 strQry = "INSERT INTO [tblSalesDetails]([InvId],[SlNo],[BatchId],[BatchType],[BatchCode],[ItemId],[ItemCode]," &
                         "[ItemName],[SerialNo],[HSNCode],[Description],[ItemType],[Qty],[Free],[Unit],[Rate],[PRate],[CRate],[MRP],[GrossAmt],[ItemDiscountPer],[ItemDiscount],[ExpDate],[CGSTPer],[CGSTAmt],[SGSTPer]," &
                         "[SGSTAmt],[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessPer],[CCessAmt],[TaxPer],[TaxAmount],[NetAmt],[Amount],[TaxableAmt],[NonTaxable],[blnTaxInc],[blnExp],[blnSlab],[Category]) VALUES(" & RefIDAN & "," & i & "," &
-                        Val(grd.Cell(i, 1).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 2).Text, "'", "''") & "'," & Val(grd.Cell(i, 3).Text) & ",N'" & Replace(grd.Cell(i, 4).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, 5).Text, "'", "''") & "','" & Replace(grd.Cell(i, 6).Text, "'", "''") & "','" &
-                        Replace(grd.Cell(i, HSN).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, Des).Text, "'", "''") & "','" & Replace(grd.Cell(i, ItTp).Text, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) & "," &
-                        Val(grd.Cell(i, Free).Text) & ",'" & Replace(grd.Cell(i, unt).Text, "'", "''") & "'," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, prt).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 7).Text) & "," & Val(grd.Cell(i, groAmt).Text) & "," & Val(grd.Cell(i, DisPer).Text) & "," &
-                        Val(grd.Cell(i, 16).Text) & ",'" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, CPer).Text) & "," & Val(grd.Cell(i, CAmt).Text) & "," &
+                        Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "'," & Val(grd.Cell(i, IId).Text) & ",N'" & Replace(grd.Cell(i, ICo).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, INa).Text, "'", "''") & "','" & Replace(grd.Cell(i, SNr).Text, "'", "''") & "','" &
+                        Replace(grd.Cell(i, HSN).Text, "'", "''") & "',N'" & Replace(grd.Cell(i, Des).Text, "'", "''") & "','" & Replace(grd.Cell(i, ItTp).Text, "'", "''") & "'," & Val(grd.Cell(i, Qty).Text) & "," &
+                        Val(grd.Cell(i, Free).Text) & ",'" & Replace(grd.Cell(i, unt).Text, "'", "''") & "'," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, prt).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & Val(grd.Cell(i, MRP).Text) & "," & Val(grd.Cell(i, groAmt).Text) & "," & Val(grd.Cell(i, DisPer).Text) & "," &
+                        Val(grd.Cell(i, DisAmt).Text) & ",'" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, CPer).Text) & "," & Val(grd.Cell(i, CAmt).Text) & "," &
                         Val(grd.Cell(i, SPer).Text) & "," & Val(grd.Cell(i, SAmt).Text) & "," & Val(grd.Cell(i, IPer).Text) & "," & Val(grd.Cell(i, IAmt).Text) & "," & Val(grd.Cell(i, CSPer).Text) & "," & Val(grd.Cell(i, CSAmt).Text) & "," & Val(grd.Cell(i, CCPer).Text) & "," & Val(grd.Cell(i, CCAmt).Text) & "," & Val(grd.Cell(i, TPer).Text) & "," & Val(grd.Cell(i, TaxAmt).Text) & "," & Val(grd.Cell(i, NetAmt).Text) & "," & Val(grd.Cell(i, Amt).Text) & "," &
                         Val(grd.Cell(i, txbl).Text) & "," & Val(grd.Cell(i, Ntxbl).Text) & ",'" & Replace(grd.Cell(i, taxInc).Text, "'", "''") & "','" & Replace(grd.Cell(i, Exp).Text, "'", "''") & "','" & Replace(grd.Cell(i, Slb).Text, "'", "''") & "','" & Replace(grd.Cell(i, Cat).Text, "'", "''") & "')"
                 strSql = strSql & strQry & vbCrLf
@@ -417,7 +417,7 @@ Partial Public Class frmSales
 
                 'Update Item Master with the New Prices
                 If GUpdateItemRate And Not GPriceList Then
-                    strQry = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(i, 7).Text) & ",[SRate] =" & Val(grd.Cell(i, Rat).Text) & " WHERE  [ItemID] = " & Val(grd.Cell(i, 3).Text)
+                    strQry = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(i, MRP).Text) & ",[SRate] =" & Val(grd.Cell(i, Rat).Text) & " WHERE  [ItemID] = " & Val(grd.Cell(i, IId).Text)
                     strSql = strSql & strQry & vbCrLf
                     InvoiceDetails = InvoiceDetails & strQry & vbCrLf
                 End If
@@ -438,9 +438,9 @@ Partial Public Class frmSales
                         If grd.Cell(i, ItTp).Text = "STOCK ITEM" Then
                             strQry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate]," & _
                                         "[QtyOut],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[SerialNo],[PValue])VALUES (" & _
-                                        StkHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RefIDAN & "," & Val(grd.Cell(i, 3).Text) & _
-                                        "," & Val(grd.Cell(i, 1).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, 2).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, 9).Text) & _
-                                        "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, prt).Text) & "," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, 8).Text) & "," & Val(grd.Cell(i, 7).Text) & ",'" & Replace(grd.Cell(i, 6).Text, "'", "''") & "'," & Val(grd.Cell(i, prt).Text) * Val(grd.Cell(i, 9).Text) & ")"
+                                        StkHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RefIDAN & "," & Val(grd.Cell(i, IId).Text) & _
+                                        "," & Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'," & Val(grd.Cell(i, Qty).Text) & _
+                                        "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, prt).Text) & "," & Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(grd.Cell(i, SNr).Text, "'", "''") & "'," & Val(grd.Cell(i, prt).Text) * Val(grd.Cell(i, Qty).Text) & ")"
                             strSql = strSql & strQry & vbCrLf
                             StockHistory = StockHistory & strQry & vbCrLf
 

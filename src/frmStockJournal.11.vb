@@ -114,13 +114,13 @@ Partial Public Class frmStockJournal
 
             flgLoad = True
             With grd
-                .Cell(i, 1).Text = eRow("BatchId").ToString
+                .Cell(i, BId).Text = eRow("BatchId").ToString
                 .Cell(i, BCT).Text = eRow("BatchType").ToString
-                .Cell(i, 2).Text = eRow("BatchCode").ToString
-                .Cell(i, 3).Text = eRow("ItemId").ToString
-                .Cell(i, 4).Text = eRow("ItemCode").ToString
-                .Cell(i, 5).Text = eRow("ItemName").ToString
-                .Cell(i, 6).Text = eRow("SerialNo").ToString
+                .Cell(i, BCo).Text = eRow("BatchCode").ToString
+                .Cell(i, IId).Text = eRow("ItemId").ToString
+                .Cell(i, ICo).Text = eRow("ItemCode").ToString
+                .Cell(i, INa).Text = eRow("ItemName").ToString
+                .Cell(i, SNr).Text = eRow("SerialNo").ToString
                 .Cell(i, HSN).Text = eRow("HSNCode").ToString
 
                 .Cell(i, Qty).Text = Math.Round(Val(eRow("Qty")), GQtyRound).ToString(FixQFormat)

@@ -52,7 +52,7 @@ Partial Public Class frmStockJournal
             If mdlMain.AdvancedSearch = False Then
                 ' The item code list is loaded only when both barcode entry and advanced search
                 ' are off.
-                mdlMain.FillItemData(Me.grd.ComboBox(4), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
+                mdlMain.FillItemData(Me.grd.ComboBox(ICo), "SELECT [ItemID],[ItemCode] FROM [tblItemMaster] WHERE [Active]='True'", True)
             End If
         End If
         Me.timer.Start()

@@ -11,15 +11,15 @@ Partial Public Class frmStockJournal
         Try
             With grd
                 ' Column 16 (MRP) is headed by literal index, and MRP is the same column.
-                .Cell(0, 0).Text = "SlNo"
-                .Cell(0, 2).Text = "BatchCode"
-                .Cell(0, 4).Text = "Item Code"
-                .Cell(0, 5).Text = "Item Name"
-                .Cell(0, 6).Text = "Serial No"
-                .Cell(0, 16).Text = "MRP"
-                .Cell(0, 7).Text = "Qty IN"
-                .Cell(0, 8).Text = "Qty Out"
-                .Cell(0, 9).Text = "Free In"
+                .Cell(0, SNo).Text = "SlNo"
+                .Cell(0, BCo).Text = "BatchCode"
+                .Cell(0, ICo).Text = "Item Code"
+                .Cell(0, INa).Text = "Item Name"
+                .Cell(0, SNr).Text = "Serial No"
+                .Cell(0, MRP).Text = "MRP"
+                .Cell(0, QtyIn).Text = "Qty IN"
+                .Cell(0, QtyOut).Text = "Qty Out"
+                .Cell(0, FreeIn).Text = "Free In"
                 .Cell(0, FreeOut).Text = "Free Out"
                 .Cell(0, PRate).Text = "P.Rate"
                 .Cell(0, SRP).Text = "%"
@@ -56,16 +56,16 @@ Partial Public Class frmStockJournal
                 ' Every optional column is hidden first. The voucher-type branches below then show
                 ' only what they need, so a branch's setting overrides both this list and the G*
                 ' option flags.
-                .Column(7).Visible = False
-                .Column(8).Visible = False
-                .Column(9).Visible = False
+                .Column(QtyIn).Visible = False
+                .Column(QtyOut).Visible = False
+                .Column(FreeIn).Visible = False
                 .Column(FreeOut).Visible = False
                 .Column(PInc).Visible = False
                 .Column(SInc).Visible = False
-                .Column(3).Visible = False
-                .Column(1).Visible = False
+                .Column(IId).Visible = False
+                .Column(BId).Visible = False
                 .Column(BCT).Visible = False
-                .Column(2).Visible = False
+                .Column(BCo).Visible = False
                 .Column(Amt).Visible = False
                 .Column(GroAmt).Visible = False
                 .Column(Ntxbl).Visible = False
@@ -85,7 +85,7 @@ Partial Public Class frmStockJournal
 
                 .Column(CSPer).Visible = GShowCess
                 .Column(CSAmt).Visible = GShowCess
-                .Column(6).Visible = GSerialNo
+                .Column(SNr).Visible = GSerialNo
                 .Column(SOH).Visible = False
                 .Column(ItTp).Visible = False
                 .Column(AQt).Visible = False
@@ -98,18 +98,18 @@ Partial Public Class frmStockJournal
                 ' quantity column and uses SOH against Act.Qty instead.
                 If VchType = "PurchaseReturn" Then
                     Me.Text = "Purchase Return"
-                    .Column(8).Visible = True
+                    .Column(QtyOut).Visible = True
                     .Column(FreeOut).Visible = GFree
                     .Column(SRat).Visible = False
                 ElseIf VchType = "SalesReturn" Then
                     Me.Text = "Sales Return"
-                    .Column(7).Visible = True
-                    .Column(9).Visible = GFree
+                    .Column(QtyIn).Visible = True
+                    .Column(FreeIn).Visible = GFree
                     .Column(PRate).Visible = False
                 ElseIf VchType = "OpeningStock" Then
                     Me.Text = "Opening Stock"
-                    .Column(7).Visible = True
-                    .Column(9).Visible = GFree
+                    .Column(QtyIn).Visible = True
+                    .Column(FreeIn).Visible = GFree
                     ' OpeningStock keeps only Amt among the money columns. This also re-hides the
                     ' cess columns that GShowCess may have shown above.
                     .Column(GroAmt).Visible = False
@@ -150,29 +150,29 @@ Partial Public Class frmStockJournal
                     Me.Text = VchType
                 End If
 
-                .Column(4).Width = 200 : .Column(5).Width = 150 : .Column(2).Width = 150
+                .Column(ICo).Width = 200 : .Column(INa).Width = 150 : .Column(BCo).Width = 150
                 .Column(NetAmt).Width = 100
                 .Column(IPer).Width = 60 : .Column(CPer).Width = 60 : .Column(SPer).Width = 60 : .Column(CSPer).Width = 60 : .Column(SRP).Width = 40 : .Column(MEP).Width = 40
-                .Column(6).Width = 130
+                .Column(SNr).Width = 130
                 .Column(Amt).Width = 100
                 ' With barcode entry the batch code column is shown and item code cannot be typed.
                 ' Without it, item code becomes an autocomplete dropdown unless AdvancedSearch is
                 ' on. That dropdown is what grd_ComboClick reads for column 4.
                 If BarCode Then
-                    .Column(2).Visible = True
-                    .Column(4).Locked = True
+                    .Column(BCo).Visible = True
+                    .Column(ICo).Locked = True
                 Else
                     If AdvancedSearch = False Then
-                        .Column(4).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(4).AutoComplete = True
+                        .Column(ICo).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(ICo).AutoComplete = True
                     End If
                 End If
                 If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
                     ' Everything after Then on these single-line Ifs runs only when the flag is
                     ' set, including the CellType and AutoComplete changes.
                     If GExpiry Then : .Column(EXD).Visible = True : .Column(EXD).CellType = FlexCell.CellTypeEnum.Calendar : End If
-                    If GSerialNo Then .Column(6).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(6).AutoComplete = True
+                    If GSerialNo Then .Column(SNr).CellType = FlexCell.CellTypeEnum.ComboBox : .ComboBox(SNr).AutoComplete = True
                 End If
-                .Column(5).Locked = True
+                .Column(INa).Locked = True
 
                 .Column(GroAmt).Locked = True
 
@@ -196,11 +196,11 @@ Partial Public Class frmStockJournal
                 ' Each numeric cell accepts at most 10
                 ' characters. Quantity columns round to GQtyRound decimals, rates to GPriceRound,
                 ' and percentages and discounts to 2.
-                .Column(7).MaxLength = 10 : .Column(7).Mask = FlexCell.MaskEnum.Numeric2 : .Column(7).DecimalLength = GQtyRound
-                .Column(8).MaxLength = 10 : .Column(8).Mask = FlexCell.MaskEnum.Numeric2 : .Column(8).DecimalLength = GQtyRound
+                .Column(QtyIn).MaxLength = 10 : .Column(QtyIn).Mask = FlexCell.MaskEnum.Numeric2 : .Column(QtyIn).DecimalLength = GQtyRound
+                .Column(QtyOut).MaxLength = 10 : .Column(QtyOut).Mask = FlexCell.MaskEnum.Numeric2 : .Column(QtyOut).DecimalLength = GQtyRound
                 .Column(DisPer).MaxLength = 10 : .Column(DisPer).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisPer).DecimalLength = 2
                 .Column(DisAmt).MaxLength = 10 : .Column(DisAmt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(DisAmt).DecimalLength = 2
-                .Column(9).MaxLength = 10 : .Column(9).Mask = FlexCell.MaskEnum.Numeric2 : .Column(9).DecimalLength = GQtyRound
+                .Column(FreeIn).MaxLength = 10 : .Column(FreeIn).Mask = FlexCell.MaskEnum.Numeric2 : .Column(FreeIn).DecimalLength = GQtyRound
                 .Column(FreeOut).MaxLength = 10 : .Column(FreeOut).Mask = FlexCell.MaskEnum.Numeric2 : .Column(FreeOut).DecimalLength = GQtyRound
                 .Column(PRate).MaxLength = 10 : .Column(PRate).Mask = FlexCell.MaskEnum.Numeric2 : .Column(PRate).DecimalLength = GPriceRound
                 .Column(SRat).MaxLength = 10 : .Column(SRat).Mask = FlexCell.MaskEnum.Numeric2 : .Column(SRat).DecimalLength = GPriceRound
@@ -208,13 +208,13 @@ Partial Public Class frmStockJournal
                 .Column(MEP).MaxLength = 10 : .Column(MEP).Mask = FlexCell.MaskEnum.Numeric2 : .Column(MEP).DecimalLength = 2
                 .Column(AQt).MaxLength = 10 : .Column(AQt).Mask = FlexCell.MaskEnum.Numeric2 : .Column(AQt).DecimalLength = GQtyRound
 
-                .Column(7).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(8).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(9).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(QtyIn).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(QtyOut).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(FreeIn).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(FreeOut).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(PRate).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(SRat).Alignment = FlexCell.AlignmentEnum.RightCenter
-                .Column(16).Alignment = FlexCell.AlignmentEnum.RightCenter
+                .Column(MRP).Alignment = FlexCell.AlignmentEnum.RightCenter
 
                 .Column(GroAmt).Alignment = FlexCell.AlignmentEnum.RightCenter
                 .Column(txbl).Alignment = FlexCell.AlignmentEnum.RightCenter
@@ -245,8 +245,8 @@ Partial Public Class frmStockJournal
                 ' edits. These must match the columns made visible in the first voucher-type
                 ' block.
                 If VchType = "SalesReturn" Then
-                    Free = 9
-                    Qty = 7
+                    Free = FreeIn
+                    Qty = QtyIn
                     Rat = SRat
                     lblParty.Text = "Customer :"
                     TaxInc = SInc
@@ -254,7 +254,7 @@ Partial Public Class frmStockJournal
 
                 End If
                 If VchType = "PurchaseReturn" Then
-                    Qty = 8
+                    Qty = QtyOut
                     Free = FreeOut
                     Rat = PRate
                     lblParty.Text = "Supplier :"
@@ -264,8 +264,8 @@ Partial Public Class frmStockJournal
                 ' Opening stock has no party, payment mode, bill type, discounts or round-off, so
                 ' those inputs are hidden. The tax type is forced to its first entry.
                 If VchType = "OpeningStock" Then
-                    Qty = 7
-                    Free = 9
+                    Qty = QtyIn
+                    Free = FreeIn
                     Rat = PRate
                     TaxInc = PInc
                     lblOtherExpense.Visible = False
@@ -292,8 +292,8 @@ Partial Public Class frmStockJournal
                     btnRateAutoCal.Visible = True
                 End If
                 If VchType = "PhysicalStock" Then
-                    Qty = 7
-                    Free = 9
+                    Qty = QtyIn
+                    Free = FreeIn
                     Rat = PRate
                     TaxInc = PInc
                     lblOtherExpense.Visible = False
@@ -345,15 +345,15 @@ Partial Public Class frmStockJournal
         ' For PhysicalStock the Qty In and Qty Out labels keep whatever visibility they already
         ' had, instead of following columns 7 and 8.
         If VchType <> "PhysicalStock" Then
-            lblQtyIn.Visible = grd.Column(7).Visible : lblQtyIn1.Visible = grd.Column(7).Visible
-            lblQtyOut.Visible = grd.Column(8).Visible : lblQtyOut1.Visible = grd.Column(8).Visible
+            lblQtyIn.Visible = grd.Column(QtyIn).Visible : lblQtyIn1.Visible = grd.Column(QtyIn).Visible
+            lblQtyOut.Visible = grd.Column(QtyOut).Visible : lblQtyOut1.Visible = grd.Column(QtyOut).Visible
         End If
 
         lblTaxAmt.Visible = False : lblTaxAmt1.Visible = False
         ' Tax amount totals are shown only for the two return types. Every other type hides them,
         ' whatever the grid shows.
         If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then lblTaxAmt.Visible = True : lblTaxAmt1.Visible = True
-        lblFreeIn.Visible = grd.Column(9).Visible : lblFreeIn1.Visible = grd.Column(9).Visible
+        lblFreeIn.Visible = grd.Column(FreeIn).Visible : lblFreeIn1.Visible = grd.Column(FreeIn).Visible
         lblFreeOut.Visible = grd.Column(FreeOut).Visible : lblFreeOut1.Visible = grd.Column(FreeOut).Visible
         lblGrossAmt.Visible = grd.Column(GroAmt).Visible : lblGrossAmt1.Visible = grd.Column(GroAmt).Visible
         lblItemDiscount.Visible = grd.Column(DisAmt).Visible : lblItemDiscount1.Visible = grd.Column(DisAmt).Visible
@@ -441,12 +441,12 @@ Partial Public Class frmStockJournal
     ''' dropdown is clicked.
     ''' </summary>
     Private Sub grd_ComboClick(Sender As Object, e As FlexCell.Grid.ComboClickEventArgs) Handles grd.ComboClick
-        If grd.ActiveCell.Col = 4 Then
+        If grd.ActiveCell.Col = ICo Then
             Try
                 ' The item id is the Value of the ValueDescriptionPair picked in the column 4
                 ' dropdown. A failed cast, or no selection (index -1), throws and is swallowed, so
                 ' no item is loaded.
-                Dim i As Integer = CInt(CType(grd.ComboBox(4).Items(grd.ComboBox(4).SelectedIndex), ValueDescriptionPair).Value)
+                Dim i As Integer = CInt(CType(grd.ComboBox(ICo).Items(grd.ComboBox(ICo).SelectedIndex), ValueDescriptionPair).Value)
                 ItemLoad(i)
             Catch ex As Exception
 
@@ -454,7 +454,7 @@ Partial Public Class frmStockJournal
         End If
         ' Picking a serial number sets the row's quantity to 1 in the column mapped to Qty for
         ' this voucher type. Focus then moves there, and the row is recalculated.
-        If grd.ActiveCell.Col = 6 Then
+        If grd.ActiveCell.Col = SNr Then
             grd.Cell(grd.ActiveCell.Row, Qty).Text = 1
             grd.Cell(grd.ActiveCell.Row, Qty).SetFocus()
             Calculation(grd.ActiveCell.Row)

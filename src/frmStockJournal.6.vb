@@ -13,10 +13,10 @@ Partial Public Class frmStockJournal
             Dim qry As String = "SELECT [ItemCode],[ItemName],[HSNCode],[MRP],[PRate],[CRate],[SRate],[IGST],[CGST],[SGST],[Cess],[PIncl],[SIncl],[CCess],[Expiry],[Slab],[ItemType],[Unit] FROM [tblItemMaster] WHERE [ItemID]=" & ItemID
             Dim mDs As DataSet = obj.ExcuteSelectQuery(qry)
             For Each mDr As DataRow In mDs.Tables(0).Rows()
-                grd.Cell(R, 3).Text = ItemID
-                If AdvancedSearch = True Then grd.Cell(R, 4).Text = mDr("ItemCode").ToString
-                grd.Cell(R, 5).Text = mDr("ItemName").ToString
-                grd.Cell(R, 16).Text = mDr("MRP").ToString
+                grd.Cell(R, IId).Text = ItemID
+                If AdvancedSearch = True Then grd.Cell(R, ICo).Text = mDr("ItemCode").ToString
+                grd.Cell(R, INa).Text = mDr("ItemName").ToString
+                grd.Cell(R, MRP).Text = mDr("MRP").ToString
                 grd.Cell(R, PRate).Text = mDr("PRate").ToString
                 grd.Cell(R, CRat).Text = mDr("CRate").ToString
                 grd.Cell(R, SRat).Text = mDr("SRate").ToString
@@ -82,7 +82,7 @@ Partial Public Class frmStockJournal
                 ' next item.
                 If grd.ActiveCell.Row = grd.Rows - 1 Then grd.Rows = grd.Rows + 1
                 If GSerialNo = True Then
-                    grd.Cell(grd.ActiveCell.Row, 6).SetFocus()
+                    grd.Cell(grd.ActiveCell.Row, SNr).SetFocus()
                 Else
                     grd.Cell(grd.ActiveCell.Row, Qty).SetFocus()
                 End If
@@ -94,9 +94,9 @@ Partial Public Class frmStockJournal
                 If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
                     If GSerialNo = True Then
                         Dim mDs1 As DataSet = obj.ExcuteSelectQuery("SELECT [SID],[SerialNo] FROM [tblSerialNo] WHERE [ItemID]=" & ItemID & " ORDER BY [SerialNo]")
-                        grd.ComboBox(6).Items.Clear()
+                        grd.ComboBox(SNr).Items.Clear()
                         For Each mDr1 As DataRow In mDs1.Tables(0).Rows()
-                            grd.ComboBox(6).Items.Add(mDr1("SerialNo").ToString)
+                            grd.ComboBox(SNr).Items.Add(mDr1("SerialNo").ToString)
                         Next
                     End If
                 End If
@@ -158,8 +158,8 @@ Partial Public Class frmStockJournal
             Dim ValueMember As Integer = obj.GetID("SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='" & Replace(DisplayMember, "'", "''") & "'")
             ' Under normal search the code is also added to the item combo so the cell can display
             ' it.
-            If AdvancedSearch = False Then grd.ComboBox(4).Items.Add(New ValueDescriptionPair(ValueMember, DisplayMember))
-            grd.Cell(grd.ActiveCell.Row, 4).Text = DisplayMember
+            If AdvancedSearch = False Then grd.ComboBox(ICo).Items.Add(New ValueDescriptionPair(ValueMember, DisplayMember))
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = DisplayMember
             ItemLoad(ValueMember)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -189,15 +189,15 @@ Partial Public Class frmStockJournal
         If Qty > 0 Then 'Positive
             grd.Cell(R, QtyOut).Text = Math.Abs(Qty)
             Me.Qty = 8
-            grd.Cell(R, 7).Text = 0
+            grd.Cell(R, QtyIn).Text = 0
             Calculation(R)
         ElseIf Qty < 0 Then 'Negative
-            grd.Cell(R, 7).Text = Math.Abs(Qty)
+            grd.Cell(R, QtyIn).Text = Math.Abs(Qty)
             Me.Qty = 7
             grd.Cell(R, QtyOut).Text = 0
             Calculation(R)
         Else
-            grd.Cell(R, 7).Text = 0
+            grd.Cell(R, QtyIn).Text = 0
             grd.Cell(R, QtyOut).Text = 0
             Calculation(R)
         End If
@@ -327,7 +327,7 @@ Partial Public Class frmStockJournal
     End Sub
 
     Private Sub grd_KeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grd.KeyDown
-        If grd.ActiveCell.Col = 4 Then
+        If grd.ActiveCell.Col = ICo Then
             If e.KeyCode = Keys.F3 Then
                 Dim frm As New frmItem
                 frm.MdiParent = frmMain
@@ -350,9 +350,9 @@ Partial Public Class frmStockJournal
             ' Enter that reaches the taxable column ends the line and goes to the blank entry row.
             If grd.ActiveCell.Col = txbl Then
                 If BarCode = True Then
-                    grd.Cell(grd.Rows - 1, 2).SetFocus()
+                    grd.Cell(grd.Rows - 1, BCo).SetFocus()
                 Else
-                    grd.Cell(grd.Rows - 1, 4).SetFocus()
+                    grd.Cell(grd.Rows - 1, ICo).SetFocus()
                 End If
             End If
         End If

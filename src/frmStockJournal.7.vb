@@ -39,14 +39,14 @@ Partial Public Class frmStockJournal
         Dim blnExd As Boolean = False
         For i As Integer = 1 To grd.Rows - 2
             If BarCode = True Then
-                If grd.Cell(i, 2).Text = "" Then blnBar = True
+                If grd.Cell(i, BCo).Text = "" Then blnBar = True
             End If
             If VchType = "OpeningStock" Or VchType = "PhysicalStock" Then
-                If Val(grd.Cell(i, 7).Text) + Val(grd.Cell(i, 8).Text) + Val(grd.Cell(i, 9).Text) + Val(grd.Cell(i, FreeOut).Text) = 0 Then blnQty = True
+                If Val(grd.Cell(i, QtyIn).Text) + Val(grd.Cell(i, QtyOut).Text) + Val(grd.Cell(i, FreeIn).Text) + Val(grd.Cell(i, FreeOut).Text) = 0 Then blnQty = True
             Else
                 If Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, Free).Text) = 0 Then blnQty = True
             End If
-            If Val(grd.Cell(i, 3).Text) = 0 Then blnRat = True
+            If Val(grd.Cell(i, IId).Text) = 0 Then blnRat = True
             If grd.Cell(i, Exp).Text = "True" And Trim(grd.Cell(i, EXD).Text) = "" Then blnExd = True
         Next
         If blnBar = True Then MsgBox("You should enter Batch Code") : Savings = False : Exit Sub
@@ -115,10 +115,10 @@ Partial Public Class frmStockJournal
                 & ",[IGSTPer],[IGSTAmt],[CessPer],[CessAmt],[CCessPer],[CCessAmt],[FloodCessPer],[FloodCessAmt],[TaxPer],[TaxAmount],[Amount]" _
                 & ",[DiscountPer],[DiscountAmt],[ExpDate],[TaxInclusive],[GrossAmt],[TaxableAmt],[NonTaxableAmt],[NetAmt],[PIncl],[SIncl]" _
                 & ",[blnExp],[blnSlab],[ItemType],[ActQty],[SOH],[Unit]) VALUES " _
-                & "(" & RID & "," & I & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "'" _
-                & "," & Val(grd.Cell(I, 3).Text) & ",N'" & Replace(grd.Cell(I, 4).Text, "'", "''") & "',N'" & Replace(grd.Cell(I, 5).Text, "'", "''") & "','" & Replace(grd.Cell(I, 6).Text, "'", "''") & "','" & Replace(grd.Cell(I, HSN).Text, "'", "''") & "'" _
-                & "," & Val(grd.Cell(I, 7).Text) & "," & Val(grd.Cell(I, 8).Text) & "," & Val(grd.Cell(I, 9).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) & "," & Val(grd.Cell(I, CRat).Text) & "" _
-                & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, 16).Text) & "," & Val(grd.Cell(I, CPer).Text) & "," & Val(grd.Cell(I, CAmt).Text) & "," & Val(grd.Cell(I, SPer).Text) & "," & Val(grd.Cell(I, SAmt).Text) & "," & Val(grd.Cell(I, IPer).Text) & "," & Val(grd.Cell(I, IAmt).Text) & "" _
+                & "(" & RID & "," & I & "," & Val(grd.Cell(I, BId).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, BCo).Text, "'", "''") & "'" _
+                & "," & Val(grd.Cell(I, IId).Text) & ",N'" & Replace(grd.Cell(I, ICo).Text, "'", "''") & "',N'" & Replace(grd.Cell(I, INa).Text, "'", "''") & "','" & Replace(grd.Cell(I, SNr).Text, "'", "''") & "','" & Replace(grd.Cell(I, HSN).Text, "'", "''") & "'" _
+                & "," & Val(grd.Cell(I, QtyIn).Text) & "," & Val(grd.Cell(I, QtyOut).Text) & "," & Val(grd.Cell(I, FreeIn).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) & "," & Val(grd.Cell(I, CRat).Text) & "" _
+                & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, MRP).Text) & "," & Val(grd.Cell(I, CPer).Text) & "," & Val(grd.Cell(I, CAmt).Text) & "," & Val(grd.Cell(I, SPer).Text) & "," & Val(grd.Cell(I, SAmt).Text) & "," & Val(grd.Cell(I, IPer).Text) & "," & Val(grd.Cell(I, IAmt).Text) & "" _
                 & "," & Val(grd.Cell(I, CSPer).Text) & "," & Val(grd.Cell(I, CSAmt).Text) & "," & Val(grd.Cell(I, CCPer).Text) & "," & Val(grd.Cell(I, CCAmt).Text) & "," & Val(grd.Cell(I, FCPer).Text) & "," & Val(grd.Cell(I, FCAmt).Text) & "," & Val(grd.Cell(I, TPer).Text) & "," & Val(grd.Cell(I, TaxAmt).Text) & "," & Val(grd.Cell(I, Amt).Text) & "" _
                 & "," & Val(grd.Cell(I, DisPer).Text) & "," & Val(grd.Cell(I, DisAmt).Text) & ",'" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "','" & Replace(grd.Cell(I, TaxInc).Text, "'", "''") & "'," & Val(grd.Cell(I, GroAmt).Text) & "," & Val(grd.Cell(I, txbl).Text) & "," & Val(grd.Cell(I, Ntxbl).Text) & "" _
                 & "," & Val(grd.Cell(I, NetAmt).Text) & ",'" & Replace(grd.Cell(I, PInc).Text, "'", "''") & "','" & Replace(grd.Cell(I, SInc).Text, "'", "''") & "','" & Replace(grd.Cell(I, Exp).Text, "'", "''") & "','" & Replace(grd.Cell(I, Slb).Text, "'", "''") & "','" & Replace(grd.Cell(I, ItTp).Text, "'", "''") & "'" _
@@ -126,7 +126,7 @@ Partial Public Class frmStockJournal
                 If obj.ExecuteQuery(Qry) = 0 Then Err = True
                 If GUpdateItemRate = True Then
                     If VchType = "OpeningStock" Then
-                        Qry = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(I, 16).Text) & ",[SRate] =" & Val(grd.Cell(I, SRat).Text) & ",[PRate] =" & Val(grd.Cell(I, PRate).Text) & ",[CRate] =" & Val(grd.Cell(I, PRate).Text) & "  WHERE  [ItemID] = " & Val(grd.Cell(I, 3).Text)
+                        Qry = "UPDATE [tblItemMaster] SET [MRP] =" & Val(grd.Cell(I, MRP).Text) & ",[SRate] =" & Val(grd.Cell(I, SRat).Text) & ",[PRate] =" & Val(grd.Cell(I, PRate).Text) & ",[CRate] =" & Val(grd.Cell(I, PRate).Text) & "  WHERE  [ItemID] = " & Val(grd.Cell(I, IId).Text)
                         obj.ExecuteQuery(Qry)
                     End If
                 End If
@@ -141,10 +141,10 @@ Partial Public Class frmStockJournal
                     Dim SLID As Integer = obj.GetMaxID("[StockHisId]", "[tblStockHistory]")
                     Qry = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode],[ExpDate],[QtyIN]" _
                                  & ",[QtyOut],[FreeQtyIn],[FreeQtyOut],[PRate],[SRate],[CRate],[MRP],[SerialNo],[PValue])  " _
-                                 & "VALUES (" & SLID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RID & "," & Val(grd.Cell(I, 3).Text) & "," & Val(grd.Cell(I, 1).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, 2).Text, "'", "''") & "','" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "'" _
-                                 & "," & Val(grd.Cell(I, 7).Text) & "," & Val(grd.Cell(I, 8).Text) & "" _
-                                 & "," & Val(grd.Cell(I, 9).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) _
-                                 & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, CRat).Text) & "," & Val(grd.Cell(I, 16).Text) & ",'" & Replace(grd.Cell(I, 6).Text, "'", "''") & "'," & (Val(grd.Cell(I, 7).Text) - Val(grd.Cell(I, 8).Text)) * Val(grd.Cell(I, PRate).Text) & ")"
+                                 & "VALUES (" & SLID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RID & "," & Val(grd.Cell(I, IId).Text) & "," & Val(grd.Cell(I, BId).Text) & ",'" & Replace(grd.Cell(I, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(I, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(I, EXD).Text, "'", "''") & "'" _
+                                 & "," & Val(grd.Cell(I, QtyIn).Text) & "," & Val(grd.Cell(I, QtyOut).Text) & "" _
+                                 & "," & Val(grd.Cell(I, FreeIn).Text) & "," & Val(grd.Cell(I, FreeOut).Text) & "," & Val(grd.Cell(I, PRate).Text) _
+                                 & "," & Val(grd.Cell(I, SRat).Text) & "," & Val(grd.Cell(I, CRat).Text) & "," & Val(grd.Cell(I, MRP).Text) & ",'" & Replace(grd.Cell(I, SNr).Text, "'", "''") & "'," & (Val(grd.Cell(I, QtyIn).Text) - Val(grd.Cell(I, QtyOut).Text)) * Val(grd.Cell(I, PRate).Text) & ")"
                     If obj.ExecuteQuery(Qry) = 0 Then Err = True
                 End If
             Next
@@ -223,9 +223,9 @@ Partial Public Class frmStockJournal
 
         dtpDate.Focus()
         If BarCode Then
-            grd.Cell(grd.Rows - 1, 2).SetFocus()
+            grd.Cell(grd.Rows - 1, BCo).SetFocus()
         Else
-            If GSetFocusonItem Then grd.Cell(grd.Rows - 1, 4).SetFocus()
+            If GSetFocusonItem Then grd.Cell(grd.Rows - 1, ICo).SetFocus()
         End If
 
         lblSupply.Text = "INTRASTATE"

@@ -50,9 +50,9 @@ Partial Public Class frmStockJournal
         ' otherwise.
         If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Tab Then
             If BarCode = True Then
-                grd.Cell(grd.Rows - 1, 2).SetFocus()
+                grd.Cell(grd.Rows - 1, BCo).SetFocus()
             Else
-                grd.Cell(grd.Rows - 1, 4).SetFocus()
+                grd.Cell(grd.Rows - 1, ICo).SetFocus()
             End If
         End If
     End Sub
@@ -459,11 +459,11 @@ Partial Public Class frmStockJournal
         If flgLoad = True Then Exit Sub
         If e.Row = 0 Then Exit Sub
 
-        If e.Col = 2 Then
+        If e.Col = BCo Then
             ' For non-barcode codes ExpDt stays "1" and the code is passed on unchanged.
             Dim ExpDt As String = "1"
-            Dim ItemCd As String = grd.Cell(e.Row, 2).Text
-            Dim ItemOriginalCd As String = grd.Cell(e.Row, 2).Text
+            Dim ItemCd As String = grd.Cell(e.Row, BCo).Text
+            Dim ItemOriginalCd As String = grd.Cell(e.Row, BCo).Text
             Dim IsBarcode As Boolean
             ' A 12-character code that starts with "222" or "111" is read as a barcode. Index 3 to
             ' 6 is the batch code and index 7 to 11 the quantity, as in sales and POS.
@@ -487,6 +487,6 @@ Partial Public Class frmStockJournal
     End Sub
 
     Public Sub BatchSearchLoad(ByVal BatchCode As String)
-        grd.Cell(grd.ActiveCell.Row, 2).Text = BatchCode
+        grd.Cell(grd.ActiveCell.Row, BCo).Text = BatchCode
     End Sub
 End Class

@@ -10,11 +10,11 @@ Partial Public Class frmStockJournal
 
         ' This must come before the query below, which filters on column 16, so the rates are read
         ' for the MRP just chosen.
-        If MultiBatchRate = True Then grd.Cell(_index, 16).Text = _MRP
+        If MultiBatchRate = True Then grd.Cell(_index, MRP).Text = _MRP
 
         ' MRP is written with the invariant culture so the SQL always gets a '.' decimal
         ' separator.
-        Dim dtBR As DataTable = obj.GetDataTable("SELECT [PRate],[CRate],[SRate] FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(grd.Cell(_index, 2).Text, "'", "''") & "' AND [MRP]=" & Val(grd.Cell(_index, 16).Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & " ORDER BY [StockHisId]", False)
+        Dim dtBR As DataTable = obj.GetDataTable("SELECT [PRate],[CRate],[SRate] FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(grd.Cell(_index, BCo).Text, "'", "''") & "' AND [MRP]=" & Val(grd.Cell(_index, MRP).Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & " ORDER BY [StockHisId]", False)
 
         ' Every row overwrites the same three cells. Because the query sorts by StockHisId, the
         ' rates of the latest history row for this batch and MRP are the ones kept.
@@ -45,12 +45,12 @@ Partial Public Class frmStockJournal
         ds = obj.ExcuteSelectQuery(Qry)
 
         For Each dr As DataRow In ds.Tables(0).Rows
-            grd.Cell(grd.ActiveCell.Row, 1).Text = dr("BatchId").ToString
+            grd.Cell(grd.ActiveCell.Row, BId).Text = dr("BatchId").ToString
             grd.Cell(grd.ActiveCell.Row, BCT).Text = dr("BatchType").ToString
-            grd.Cell(grd.ActiveCell.Row, 3).Text = dr("ItemID").ToString
-            grd.Cell(grd.ActiveCell.Row, 4).Text = dr("ItemCode").ToString
-            grd.Cell(grd.ActiveCell.Row, 5).Text = dr("ItemName").ToString
-            grd.Cell(grd.ActiveCell.Row, 16).Text = dr("MRP").ToString
+            grd.Cell(grd.ActiveCell.Row, IId).Text = dr("ItemID").ToString
+            grd.Cell(grd.ActiveCell.Row, ICo).Text = dr("ItemCode").ToString
+            grd.Cell(grd.ActiveCell.Row, INa).Text = dr("ItemName").ToString
+            grd.Cell(grd.ActiveCell.Row, MRP).Text = dr("MRP").ToString
             grd.Cell(grd.ActiveCell.Row, PRate).Text = dr("PRate").ToString
             grd.Cell(grd.ActiveCell.Row, CRat).Text = dr("CRate").ToString
             grd.Cell(grd.ActiveCell.Row, SRat).Text = dr("SRate").ToString
@@ -79,7 +79,7 @@ Partial Public Class frmStockJournal
                 ' writes the scanned code into the batch column.
                 grd.Cell(grd.ActiveCell.Row, Qty).Text = Val(Wt)
                 flgLoad = True
-                grd.Cell(grd.ActiveCell.Row, 2).Text = BatchCode
+                grd.Cell(grd.ActiveCell.Row, BCo).Text = BatchCode
                 flgLoad = False
             End If
 
@@ -149,14 +149,14 @@ Partial Public Class frmStockJournal
 
             Calculation(grd.ActiveCell.Row)
 
-            grd.Cell(grd.Rows - 1, 0).SetFocus()
+            grd.Cell(grd.Rows - 1, SNo).SetFocus()
 
             If VchType = "SalesReturn" Or VchType = "PurchaseReturn" Then
                 If GSerialNo = True Then
                     Dim ds2 As DataSet = obj.ExcuteSelectQuery("SELECT [SID],[SerialNo] FROM [tblSerialNo] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "' ORDER BY [SerialNo]")
-                    grd.ComboBox(6).Items.Clear()
+                    grd.ComboBox(SNr).Items.Clear()
                     For Each dr2 As DataRow In ds2.Tables(0).Rows
-                        grd.ComboBox(6).Items.Add(dr2("SerialNo").ToString)
+                        grd.ComboBox(SNr).Items.Add(dr2("SerialNo").ToString)
                     Next
                 End If
             End If
@@ -209,7 +209,7 @@ Partial Public Class frmStockJournal
                 ' Rows run from 1 to Rows - 2, which skips the header row and the blank entry row
                 ' at the bottom.
                 For i = 1 To grd.Rows - 2
-                    Dim Qry As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, 3).Text)
+                    Dim Qry As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, IId).Text)
                     Dim ds As DataSet = obj.ExcuteSelectQuery(Qry)
                     For Each dr As DataRow In ds.Tables(0).Rows
                         grd.Cell(i, CPer).Text = Val(dr("CGST")).ToString
@@ -228,7 +228,7 @@ Partial Public Class frmStockJournal
                 grd.Column(IPer).Visible = True
                 grd.Column(IAmt).Visible = True
                 For i = 1 To grd.Rows - 2
-                    Dim Qry As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, 3).Text)
+                    Dim Qry As String = "SELECT [IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [ItemID]=" & Val(grd.Cell(i, IId).Text)
                     Dim ds As DataSet = obj.ExcuteSelectQuery(Qry)
                     For Each dr As DataRow In ds.Tables(0).Rows
                         grd.Cell(i, CPer).Text = 0
@@ -291,7 +291,7 @@ Partial Public Class frmStockJournal
             If AdvancedSearch = True Then
                 ' Typing a letter or digit in the item code column opens item search seeded with
                 ' that key.
-                If grd.ActiveCell.Col = 4 Then
+                If grd.ActiveCell.Col = ICo Then
                     If Char.IsLetterOrDigit(e.KeyChar) Then
                         frmItemSearch.MdiParent = MdiParent
                         frmItemSearch.Search(e.KeyChar, Me, "StockJournal")
@@ -301,7 +301,7 @@ Partial Public Class frmStockJournal
                 End If
             End If
             If BarCode = True Then
-                If grd.ActiveCell.Col = 2 Then
+                If grd.ActiveCell.Col = BCo Then
                     ' In barcode mode, a space in the batch column opens batch search.
                     If e.KeyChar = " " Then
                         frmBatchSearch.MdiParent = MdiParent
@@ -331,7 +331,7 @@ Partial Public Class frmStockJournal
                 grd.Cell(i, TPer).Text = 0
                 grd.Cell(i, HSN).Text = "<NONE>"
             Else
-                Dim Qry As String = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, 3).Text)
+                Dim Qry As String = "SELECT [HSNCode],[IGST],[SGST],[CGST],[Cess],[CCess] FROM [tblItemMaster] WHERE [tblItemMaster].[ItemID]=" & Val(grd.Cell(i, IId).Text)
                 Dim ds As DataSet = obj.ExcuteSelectQuery(Qry)
                 For Each dr As DataRow In ds.Tables(0).Rows
                     If cboTaxType.Text = "GST" Then
@@ -362,8 +362,8 @@ Partial Public Class frmStockJournal
 
     Private Sub grd_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grd.MouseDoubleClick
 
-        If grd.ActiveCell.Col = 5 Then
-            Dim ItemId As Integer = Val(grd.Cell(grd.ActiveCell.Row, 3).Text)
+        If grd.ActiveCell.Col = INa Then
+            Dim ItemId As Integer = Val(grd.Cell(grd.ActiveCell.Row, IId).Text)
             ' An item id of 0 means the row is empty, so there is nothing to open.
             If ItemId = 0 Then Exit Sub
             frmItem.LoadWindow(True, ItemId, True, Me)
@@ -392,7 +392,7 @@ Partial Public Class frmStockJournal
         ' In barcode mode, focus returns to the batch column of the blank bottom row, ready for
         ' the next scan.
         If BarCode = True Then
-            grd.Cell(grd.Rows - 1, 2).SetFocus()
+            grd.Cell(grd.Rows - 1, BCo).SetFocus()
         End If
 
     End Sub
