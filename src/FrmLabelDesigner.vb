@@ -46,7 +46,7 @@ Public Class frmLabelDesigner
     ''' template folder.
     ''' </summary>
     Private Path As String = Application.StartupPath & "\Resources\" & GCompanyCode
-    Private Sub frmLaserPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmLabelDesigner_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             For Each ctl As Control In pl.Controls
                 ' The field labels are all TabIndex 0 in the designer, so only they and the
@@ -679,14 +679,14 @@ Public Class frmLabelDesigner
     Private Sub PrintPreviewToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripButton.Click
         Call PrintPreview()
     End Sub
-    Private Sub frmLaserPrint_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmLabelDesigner_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Left = ((frmMain.Size.Width / 2) - (Me.Size.Width / 2)) - 7
         Me.Top = ((frmMain.Size.Height / 2) - (Me.Size.Height / 2)) - 43
     End Sub
     ''' <summary>
     ''' KeyPreview is on, so F2 and Escape work while a text box has focus.
     ''' </summary>
-    Private Sub frmLaserPrint_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmLabelDesigner_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.F2 Then
             Call Save(sender, e)
         End If

@@ -3,7 +3,7 @@ Imports System.IO.Compression
 Public Class Test
     Dim dt As DataTable
 
-    Private Sub Form2_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub Test_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 

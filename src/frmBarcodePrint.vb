@@ -25,7 +25,7 @@ Public Class frmBarcodePrint
     ''' </summary>
     Public Const Dec As Integer = 13
     Dim obj As New clsdbConnect("")
-    Private Sub frmBarcodeSearch_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmBarcodePrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' AccessControl marshals itself to the UI thread through Invoke, so the combo fills run
         ' there. The worker only waits for them.
         bw.RunWorkerAsync()

@@ -17,12 +17,12 @@ Public Class frmBoardRateUpdate
     Public Const PNo = 10
     Public Const BCo = 11
     Public Const up = 12
-    Private Sub frmWeighingMachine_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmBoardRateUpdate_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Keeps the sync file path for the next time the form opens.
         SetRegValue("WS", "Path", txtPath.Text)
     End Sub
 
-    Private Sub frmWeighingMachine_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmBoardRateUpdate_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         With grd
             .Cell(0, SNo).Text = "SlNo"
             .Cell(0, ICo).Text = "Item Code"
@@ -320,7 +320,7 @@ Public Class frmBoardRateUpdate
     ''' The designer sets KeyPreview, so F2 and Escape reach the form even when a grid cell has
     ''' focus.
     ''' </summary>
-    Private Sub frmWeighingMachine_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmBoardRateUpdate_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F2 Then
             btnSave_Click(sender, e)
         End If
@@ -329,7 +329,7 @@ Public Class frmBoardRateUpdate
         End If
     End Sub
 
-    Private Sub frmWeighingMachine_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frmBoardRateUpdate_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         ' StartPosition is Manual, so this keeps the form centred over frmMain every time its size
         ' changes.
         Me.Left = frmMain.Size.Width / 2 - Size.Width / 2 - 7

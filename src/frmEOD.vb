@@ -14,7 +14,7 @@ Public Class frmEOD
         SetFocus(e)
     End Sub
 
-    Private Sub frmDayEnd_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmEOD_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strQry As String
         dtpDate.Value = LoginDate
         Dim edate As Date = dtpDate.Value.Date
@@ -116,13 +116,13 @@ Public Class frmEOD
         grdBank.Column(5).Locked = True
     End Sub
 
-    Private Sub frmDayEnd_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmEOD_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Reaches the form because KeyPreview is on, so Escape closes it even while a grid has
         ' focus.
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
-    Private Sub frmDayEnd_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmEOD_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' StartPosition is Manual, so this keeps the form centred over frmMain whenever it is
         ' resized.
         Me.Left = CInt((frmMain.Size.Width / 2) - (Me.Size.Width / 2))

@@ -393,7 +393,7 @@ Public Class frmGSTR1Report
     ''' 230-wide GroupBox fits beside it. Setting Me.Size raises Resize again only if the size
     ''' changes, so the second pass computes the same values and stops.
     ''' </summary>
-    Private Sub frmGSTR1_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub frmGSTR1Report_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
         If WindowState <> FormWindowState.Minimized And Not Resizing Then
             Resizing = True
             If My.Computer.Screen.Bounds.Width > 1024 Then

@@ -649,12 +649,12 @@ Public Class frmGSTReport
     ''' control has focus. F5 takes the same path as the Show button, including the permission
     ''' check.
     ''' </summary>
-    Private Sub frmSalesReport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmGSTReport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
         If e.KeyCode = Keys.F5 Then btnShow_Click(sender, e)
     End Sub
 
-    Private Sub frmVATReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmGSTReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The tax types are added here rather than in the designer, so this order decides what
         ' SelectedIndex 1 picks.
         cboTaxType.Items.Add("<ALL>")
@@ -722,7 +722,7 @@ Public Class frmGSTReport
     ''' resize. The form is centred on frmMain's outer size, less fixed offsets. For example, a main
     ''' window 1000 wide and a form 400 wide gives Left = 500 - 200 - 7 = 293.
     ''' </summary>
-    Private Sub frmVATReport_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmGSTReport_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Left = CInt((frmMain.Size.Width / 2) - (Me.Size.Width / 2) - 7)
         Me.Top = CInt((frmMain.Size.Height / 2) - (Me.Size.Height / 2) - 42)
     End Sub

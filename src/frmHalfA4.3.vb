@@ -7,7 +7,7 @@ Partial Public Class frmHalfA4
 #Region "Display Properties"
 #Region "   Declaration"
 
-    Private Sub frmLaserPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmHalfA4_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             For Each ff As FontFamily In FontFamily.Families
                 cboFont.Items.Add(ff.Name)

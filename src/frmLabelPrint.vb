@@ -171,13 +171,13 @@ Public Class frmLabelPrint
         SaveWindow()
     End Sub
 
-    Private Sub frmLaserPrint_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmLabelPrint_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The form is re-centred on frmMain every time its size changes.
         Me.Left = (frmMain.Size.Width / 2) - (Me.Size.Width / 2) - 7
         Me.Top = (frmMain.Size.Height / 2) - (Me.Size.Height / 2) - 43
     End Sub
 
-    Private Sub frmLaserPrint_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmLabelPrint_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is on, so Escape closes the form even while the grid or a combo box has
         ' focus.
         If e.KeyCode = Keys.Escape Then

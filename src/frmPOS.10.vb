@@ -142,11 +142,11 @@ Partial Public Class frmPOS
         Dim Code As String = txtBatchCode.Text.Trim
         txtBatchCode.Text = ""
         If Code.Length = 12 AndAlso Code.Substring(0, 3) = GWeightPrefix Then
-            BachLoad(Code.Substring(3, 4), True, Code.Substring(7, 2) & "." & Code.Substring(9, 3))
+            BatchLoad(Code.Substring(3, 4), True, Code.Substring(7, 2) & "." & Code.Substring(9, 3))
         ElseIf Code.Length = 12 AndAlso Code.Substring(0, 3) = GPcsPrefix Then
-            BachLoad(Code.Substring(3, 4), True, Code.Substring(7, 5))
+            BatchLoad(Code.Substring(3, 4), True, Code.Substring(7, 5))
         Else
-            BachLoad(Code)
+            BatchLoad(Code)
         End If
     End Sub
 
@@ -160,7 +160,7 @@ Partial Public Class frmPOS
     End Sub
 
     Public Sub BatchSearchLoad(ByVal BatchCode As String)
-        BachLoad(BatchCode)
+        BatchLoad(BatchCode)
     End Sub
 
     Private Sub txtItemCode_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles txtItemCode.MouseClick

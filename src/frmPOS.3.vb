@@ -36,7 +36,7 @@ Partial Public Class frmPOS
         If BarCode Then txtBatchCode.Focus() Else txtItemCode.Focus()
     End Sub
 
-    Private Sub frmSales_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmPOS_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The confirmation only appears for a new bill whose grid has more than two rows.
         ' Answering No cancels the close and skips SaveWindow, so the window layout is saved only
         ' when the form really closes.
@@ -49,13 +49,13 @@ Partial Public Class frmPOS
         SaveWindow()
     End Sub
 
-    Private Sub frmSales_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmPOS_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F2 Then Save(sender, e)
         ' Escape runs Close, so the same confirmation in FormClosing applies.
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
-    Private Sub frmSales_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPOS_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         cboMOP.SelectedIndex = 0
         cboTaxType.SelectedIndex = 1
         cboState.Text = GCompanyState

@@ -56,7 +56,7 @@ Partial Public Class frmPOS
     Private Sub txtRoundOff_TextChanged(sender As Object, e As EventArgs) Handles txtRoundOff.TextChanged
         lblTotal.Text = Math.Round(Val(lblNetAmt.Text) + Val(txtOtherExpense.Text) - Val(txtDiscount.Text) + Val(txtRoundOff.Text), GBillAmtRound).ToString(FixBFormat)
     End Sub
-    Private Sub frmSales_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frmPOS_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         If My.Computer.Screen.Bounds.Width > 1024 Then
             Me.Size = New System.Drawing.Size(My.Computer.Screen.Bounds.Width - 30 - 100, Me.Height)
@@ -86,9 +86,8 @@ Partial Public Class frmPOS
 #Region "New, Save, Delete, Close "
     Public Function VoucherInsert(ByVal ID As Integer, ByVal AccId As Integer) As Boolean
         Try
-            Dim DrLID As String = "", CrLID As String = ""
             Dim Particulars As String = "To Sales,GST Collected"
-            Dim AmountD As String = "", AmountC As String = ""
+            Dim AccountSql As String = ""
             Dim InvNoText As String = txtInvNo.Text.Replace("'", "''")
             Dim NarrationText As String = txtNarration.Text.Replace("'", "''")
             Dim PartyText As String = txtParty.Text.Replace("'", "''")
@@ -108,34 +107,34 @@ Partial Public Class frmPOS
             If cboMOP.Text = "Mixed" Then _Cash = Val(lblTotal.Text) - Val(lblTaxAmt.Text) - Val(txtOtherExpense.Text) - _Card
 
             If _Cash <> 0 Then
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales','" & Particulars2 & "'," & _Cash & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
 
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
 
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales','" & Particulars1 & "'," & _Cash & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
             End If
             If cboMOP.Text = "Mixed" Then
                 If _Card > 0 Then
                     Dim BankLedger As Integer = Val(lblBankLedger.Tag)
                     Dim LTypeBank As Integer = 5
                     Dim BankLedgerName As String = lblBankLedger.Text.Replace("'", "''")
-                    AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                    AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                  "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & BankLedger & ",'Dr'," & LTypeBank & ",'To Sales','" & BankLedgerName & "'," & _Card & "," & _
                   DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
-                    strSql &= AmountD & vbCrLf : AccId += 1
+                    strSql &= AccountSql & vbCrLf : AccId += 1
 
-                    AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                    AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                       "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeBank & ",'Cr'," & BankLedger & ",'To Sales','Sales'," & _Card & "," & _
                        DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
 
-                    strSql &= AmountD & vbCrLf : AccId += 1
+                    strSql &= AccountSql & vbCrLf : AccId += 1
                 End If
             End If
 
@@ -144,15 +143,15 @@ Partial Public Class frmPOS
                     Particulars1 = "GST COLLECTED"
                     If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
                     LTypeTax = LI.GSTCollected
-                    AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                    AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'" & Particulars & "','" & Particulars2 & "'," & Val(lblTaxAmt.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
-                    strSql &= AmountD & vbCrLf : AccId += 1
+                    strSql &= AccountSql & vbCrLf : AccId += 1
 
-                    AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                    AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'" & Particulars & "','" & Particulars1 & "'," & Val(lblTaxAmt.Text) & "," & _
                     DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
-                    strSql &= AmountD & vbCrLf : AccId += 1
+                    strSql &= AccountSql & vbCrLf : AccId += 1
                 End If
             End If
 
@@ -161,29 +160,29 @@ Partial Public Class frmPOS
                 LTypeTax = LI.OtherExpense
                 Particulars1 = "OTHER EXPENSE"
                 If cboMOP.Text = "Cash" Or cboMOP.Text = "Mixed" Then Particulars2 = Particulars1 Else Particulars2 = PartyText
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Dr'," & LTypeTax & ",'To Sales,Other Expense','" & Particulars2 & "'," & Val(txtOtherExpense.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & "," & LTypeCash & ",'To Sales')"
 
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
 
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[VchId],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Cr'," & LTypeCustomer & ",'To Sales,Other Expense','" & Particulars1 & "'," & Val(txtOtherExpense.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "'," & ID & ",1,'To Sales')"
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
             End If
             If Val(txtQuickReceipt.Text) > 0 And cboMOP.Text = "Credit" Then
                 LTypeTax = 3
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountD],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeTax & ",'Dr'," & LTypeCustomer & ",'Quick Receipt','" & Particulars2 & "'," & Val(txtQuickReceipt.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "',0,'To Sales')"
 
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
 
-                AmountD = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
+                AccountSql = "INSERT INTO [tblAccounts] ([AccountID],[VchId],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[Particulars1],[AmountC],[SalesManID],[Narration],[Set],[Particulars2]) VALUES" & _
                     "(" & AccId & "," & ID & ",'" & InvNoText & "','" & VchType & "','" & TrDate & "'," & LTypeCustomer & ",'Cr'," & LTypeTax & ",'Quick Receipt','" & Particulars1 & "'," & Val(txtQuickReceipt.Text) & "," & _
                      DirectCast(cboSalesMan.SelectedItem, ValueDescriptionPair).Value & ",'" & NarrationText & "',1,'To Sales')"
-                strSql &= AmountD & vbCrLf : AccId += 1
+                strSql &= AccountSql & vbCrLf : AccId += 1
             End If
             Return Nothing
         Catch ex As Exception

@@ -324,7 +324,7 @@ Partial Public Class frmPOS
         Calculation(_index)
     End Sub
 
-    Public Sub BachLoad(ByVal BatchCode As String, Optional ByVal WMFlag As Boolean = False, Optional ByVal Wt As String = "1")
+    Public Sub BatchLoad(ByVal BatchCode As String, Optional ByVal WMFlag As Boolean = False, Optional ByVal Wt As String = "1")
 
         ' A blank or whitespace-only batch code loads nothing and leaves the pad state as it is.
         If BatchCode.Trim = "" Then Exit Sub

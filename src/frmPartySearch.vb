@@ -90,7 +90,7 @@ Public Class frmPartySearch
             dgv.Columns(3).HeaderText = "Supplier Name"
         End If
     End Sub
-    Private Sub frmItemSearch_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmPartySearch_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Left = CInt((frmMain.Size.Width / 2) - (Me.Size.Width / 2) - 7)
         Me.Top = CInt((frmMain.Size.Height / 2) - (Me.Size.Height / 2) - 100)
     End Sub
@@ -112,7 +112,7 @@ Public Class frmPartySearch
         txtItem.Focus()
         txtItem.SelectionStart = txtItem.Text.Length
     End Sub
-    Private Sub frmItemSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmPartySearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
         If e.KeyCode = Keys.F3 Then
             Dim obj As New frmParty

@@ -100,8 +100,8 @@ Partial Public Class frmPurchase
                 ' Stock on hand counts free quantities as well as paid ones, for this batch only.
                 lblSOH.Text = Math.Round(obj.QOH("SELECT SUM([QtyIN]- [QtyOut]+[FreeQtyIn]-[FreeQtyOut]) AS Balance FROM [tblStockHistory] WHERE [BatchCode]='" & Replace(BatchCode, "'", "''") & "'"), GQtyRound).ToString(FixQFormat)
             Next drw
-        Catch exp As Exception
-            MessageBox.Show(exp.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
 
         End Try
     End Sub

@@ -421,9 +421,9 @@ Partial Public Class frmPurchase
                     If GSerialNo = True And grd.Cell(i, SNr).Text.Trim <> "" Then
                         Dim ary() As String = grd.Cell(i, SNr).Text.Split(":"c)
                         For Each str As String In ary
-                            Dim sno As String
+                            Dim SerialNo As String
                             Dim iQty As Integer
-                            sno = str
+                            SerialNo = str
                             iQty = 1
                             ' Only STOCK ITEM lines, or lines with a blank item type, move stock.
                             ' Other item types are saved in the details only.
@@ -432,7 +432,7 @@ Partial Public Class frmPurchase
                                                 "" & ",[QtyIN],[FreeQtyIn],[PRate],[CRate],[SRate],[MRP],[SerialNo],[PValue])  VALUES (" & StockHisID & ",'" & VchType & "','" & dtpDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & VchId & "," & Val(grd.Cell(i, IId).Text) & _
                                                 "," & Val(grd.Cell(i, BId).Text) & ",'" & Replace(grd.Cell(i, BCT).Text, "'", "''") & "','" & Replace(grd.Cell(i, BCo).Text, "'", "''") & "','" & Replace(grd.Cell(i, EXD).Text, "'", "''") & "'" & _
                                                 "," & iQty & "," & Val(grd.Cell(i, Free).Text) & "," & Val(grd.Cell(i, PRate).Text) & "," & Val(grd.Cell(i, CRat).Text) & "," & _
-                                                Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(sno, "'", "''") & "'," & Val(grd.Cell(i, PRate).Text) * iQty & ")"
+                                                Val(grd.Cell(i, Rat).Text) & "," & Val(grd.Cell(i, MRP).Text) & ",'" & Replace(SerialNo, "'", "''") & "'," & Val(grd.Cell(i, PRate).Text) * iQty & ")"
                                 strSql = strSql & sSql & vbCrLf
                                 StockHisID = StockHisID + 1
                             End If

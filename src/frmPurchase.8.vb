@@ -339,17 +339,17 @@ Partial Public Class frmPurchase
         L.BillPrint(cboBarcodePrinter.Text, "C:\TSDATA\Data\BarcodePrint.txt")
     End Sub
 
-    Private Sub txtFrieghtCharge_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFreightCharge.KeyPress
+    Private Sub txtFreightCharge_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFreightCharge.KeyPress
         ' A key is accepted only if the text with this key appended is still numeric, or if the
         ' key is Backspace (8). The check assumes the key is typed at the end of the text.
-        If Not (IsNumeric(txtFreightCharge.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
+        If Not (IsNumeric(txtFreightCharge.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
 
     Private Sub txtCustomsDuty_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCustomsDuty.KeyPress
-        If Not (IsNumeric(txtCustomsDuty.Text & CStr(e.KeyChar)) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
+        If Not (IsNumeric(txtCustomsDuty.Text & e.KeyChar) Or Asc(e.KeyChar) = Keys.Back) Then e.Handled = True
     End Sub
 
-    Private Sub txtFrieghtCharge_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFreightCharge.TextChanged
+    Private Sub txtFreightCharge_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFreightCharge.TextChanged
         Try
             Dim gTot As Double = Val(lblGrossAmt.Text)
             For i As Integer = 1 To grd.Rows - 2
@@ -358,15 +358,15 @@ Partial Public Class frmPurchase
                     ' to each row's purchase rate against the gross total. For example, gross
                     ' 1000, freight 50 and PRate 200 add 50/1000*200 = 10 to that row's cost rate.
                     Dim oePer As Double = (Val(txtOtherExpense.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
-                    Dim disper As Double = (Val(txtDiscount.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
+                    Dim DisShare As Double = (Val(txtDiscount.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     Dim frPer As Double = (Val(txtFreightCharge.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     Dim cdPer As Double = (Val(txtCustomsDuty.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     ' When the rate already includes tax, Amt/Qty is used as it is. Otherwise
                     ' TaxAmt/Qty is added so the cost rate carries the tax.
                     If grd.Cell(i, PInc).Text = "True" Then
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - disper, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - DisShare, GPriceRound).ToString(FixPFormat)
                     Else
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - disper, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - DisShare, GPriceRound).ToString(FixPFormat)
                     End If
                 Else
                     ' With no positive gross total there is nothing to share out, so every row's
@@ -391,15 +391,15 @@ Partial Public Class frmPurchase
             For i As Integer = 1 To grd.Rows - 2
                 If gTot > 0 Then
                     Dim oePer As Double = (Val(txtOtherExpense.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
-                    Dim disper As Double = (Val(txtDiscount.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
+                    Dim DisShare As Double = (Val(txtDiscount.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     Dim frPer As Double = (Val(txtFreightCharge.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     ' This repeats the freight handler's cost-rate calculation, so a change to the
                     ' formula belongs in both places.
                     Dim cdPer As Double = (Val(txtCustomsDuty.Text) / gTot) * Val(grd.Cell(i, PRate).Text)
                     If grd.Cell(i, PInc).Text = "True" Then
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - disper, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - DisShare, GPriceRound).ToString(FixPFormat)
                     Else
-                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - disper, GPriceRound).ToString(FixPFormat)
+                        grd.Cell(i, CRat).Text = Math.Round(Val(grd.Cell(i, Amt).Text) / Val(grd.Cell(i, Qty).Text) + Val(grd.Cell(i, TaxAmt).Text) / Val(grd.Cell(i, Qty).Text) + oePer + frPer + cdPer - DisShare, GPriceRound).ToString(FixPFormat)
                     End If
                 Else
                     grd.Cell(i, CRat).Text = 0
@@ -415,7 +415,7 @@ Partial Public Class frmPurchase
         End If
     End Sub
 
-    Private Sub txtFrieghtCharge_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFreightCharge.KeyDown
+    Private Sub txtFreightCharge_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFreightCharge.KeyDown
         SetFocus(e)
     End Sub
     Private Sub txtCustomsDuty_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCustomsDuty.KeyDown

@@ -19,10 +19,9 @@ Partial Public Class frmSales
         Dim IsError As Boolean
         Try
             Dim Cash As Short
-            Dim DEC, CEC, PARTIC, PARTIC1, SET1 As String
+            Dim DEC, PARTIC, PARTIC1, SET1 As String
             ' DEC is written as Particulars on both GST rows.
             DEC = "To Sales,GST Collected"
-            CEC = ""
             Dim DrLedger As Integer
             Dim CrLedger As Integer
             PARTIC = "Sales"

@@ -329,7 +329,7 @@ Partial Public Class frmSales
                     ' loaded.
                     grd.Cell(e.Row, BCo).Text = bt
                     iLoad = False
-                    BachLoad(bt, bts, qtyText)
+                    BatchLoad(bt, bts, qtyText)
                 End If
                 If btp.Substring(0, 3) = GPcsPrefix Then
                     bts = True
@@ -338,7 +338,7 @@ Partial Public Class frmSales
                     iLoad = True
                     grd.Cell(e.Row, BCo).Text = bt
                     iLoad = False
-                    BachLoad(bt, bts, qtyText)
+                    BatchLoad(bt, bts, qtyText)
                 End If
             End If
             ' A code longer than 12 characters must start with the 2-character QR prefix. Every occurrence
@@ -367,7 +367,7 @@ Partial Public Class frmSales
                         grd.Cell(grd.ActiveCell.Row, BCo).Text = bt
                         iLoad = False
 
-                        BachLoad(bt, bts, qtyText)
+                        BatchLoad(bt, bts, qtyText)
                     Next
                 End If
             End If
@@ -375,7 +375,7 @@ Partial Public Class frmSales
             ' Anything not recognised as a weight, piece or QR code is loaded as a plain batch
             ' code with quantity "1".
             If bts = False Then
-                BachLoad(btp, bts, qtyText)
+                BatchLoad(btp, bts, qtyText)
             End If
         End If
     End Sub

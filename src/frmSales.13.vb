@@ -11,7 +11,7 @@ Partial Public Class frmSales
     Inherits System.Windows.Forms.Form
 
 #Region "Batch Load"
-    Sub BachLoad(BatchCode As String, Optional WMFlag As Boolean = False, Optional Wt As String = "1")
+    Sub BatchLoad(BatchCode As String, Optional WMFlag As Boolean = False, Optional Wt As String = "1")
 
         If BatchCode.Trim = "" Then Exit Sub
 
@@ -140,10 +140,8 @@ Partial Public Class frmSales
                 Dim MrpCol As String = ""
                 If MultiBatchRate = True Then MrpCol = ",[MRP]"
 
-                ' Inside this block, Exp is the column-list string and not the grid column index
-                ' used earlier in the loop.
-                Dim Exp As String = ""
-                If GExpiry = True Then Exp = ",[ExpDate]"
+                Dim ExpCol As String = ""
+                If GExpiry = True Then ExpCol = ",[ExpDate]"
 
                 Dim HSQty As String
                 HSQty = ""
@@ -152,7 +150,7 @@ Partial Public Class frmSales
                 ' GShowMBRNegativeStock is on.
                 If GShowMBRNegativeStock = False Then HSQty = " HAVING SUM([QtyIN]- [QtyOut])>0"
 
-                Sql = "SELECT DISTINCT [BatchCode]" & MrpCol & Exp & " FROM [tblStockHistory] WHERE [BatchCode]='" & BatchCode.Replace("'", "''") & "' AND [BatchType]='MNF' AND ([deActMBR] IS NULL OR [deActMBR]='False') GROUP BY [BatchCode]" & MrpCol & Exp & HSQty
+                Sql = "SELECT DISTINCT [BatchCode]" & MrpCol & ExpCol & " FROM [tblStockHistory] WHERE [BatchCode]='" & BatchCode.Replace("'", "''") & "' AND [BatchType]='MNF' AND ([deActMBR] IS NULL OR [deActMBR]='False') GROUP BY [BatchCode]" & MrpCol & ExpCol & HSQty
 
                 Dim dt As DataTable = obj.GetDataTable(Sql, False)
 

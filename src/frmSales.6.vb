@@ -409,7 +409,7 @@ Partial Public Class frmSales
     ''' </summary>
     Public Sub PriceListLoad(ByVal index As Integer, ByVal ItemID As Integer)
         Dim sSQL As String = ""
-        If CType(cboPriceList.Text, String) <> "<NONE>" Then
+        If cboPriceList.Text <> "<NONE>" Then
             Dim Fix As Boolean
             Dim Bse As String
             Dim RatePer As Double

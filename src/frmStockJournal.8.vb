@@ -224,7 +224,7 @@ Partial Public Class frmStockJournal
         Dim strParticulars1 As String = ""
         Dim strParticulars02 As String = ""
         Dim DrLID, CrLID As Integer
-        Dim Cashorcredit As Int16 = Nothing
+        Dim Cashorcredit As Int16
         Try
             If cboMOP.Text = "Cash" Then
                 Cashorcredit = 0
@@ -460,29 +460,29 @@ Partial Public Class frmStockJournal
         If e.Row = 0 Then Exit Sub
 
         If e.Col = BCo Then
-            ' For non-barcode codes ExpDt stays "1" and the code is passed on unchanged.
-            Dim ExpDt As String = "1"
+            ' For non-barcode codes QtyText stays "1" and the code is passed on unchanged.
+            Dim QtyText As String = "1"
             Dim ItemCd As String = grd.Cell(e.Row, BCo).Text
             Dim ItemOriginalCd As String = grd.Cell(e.Row, BCo).Text
             Dim IsBarcode As Boolean
             ' A 12-character code that starts with "222" or "111" is read as a barcode. Index 3 to
             ' 6 is the batch code and index 7 to 11 the quantity, as in sales and POS.
-            ' Example: "222123401500" gives batch "1234" and ExpDt "01.500", while "111123401500"
+            ' Example: "222123401500" gives batch "1234" and QtyText "01.500", while "111123401500"
             ' gives "1234" and "01500".
             If Len(ItemCd) = 12 Then
                 If ItemCd.Substring(0, 3) = "222" Then
                     IsBarcode = True
                     ItemOriginalCd = ItemCd.Substring(3, 4)
-                    ExpDt = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 3)
+                    QtyText = ItemCd.Substring(7, 2) & "." & ItemCd.Substring(9, 3)
                 End If
                 If ItemCd.Substring(0, 3) = "111" Then
                     IsBarcode = True
                     ItemOriginalCd = ItemCd.Substring(3, 4)
-                    ExpDt = ItemCd.Substring(7, 5)
+                    QtyText = ItemCd.Substring(7, 5)
                 End If
             End If
             If IsBarcode Then ItemCd = ItemOriginalCd
-            BachLoad(ItemCd, IsBarcode, ExpDt)
+            BatchLoad(ItemCd, IsBarcode, QtyText)
         End If
     End Sub
 

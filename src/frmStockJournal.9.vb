@@ -33,7 +33,7 @@ Partial Public Class frmStockJournal
 
     End Sub
 
-    Public Sub BachLoad(ByVal BatchCode As String, Optional ByVal WMFlag As Boolean = False, Optional Wt As String = "1")
+    Public Sub BatchLoad(ByVal BatchCode As String, Optional ByVal WMFlag As Boolean = False, Optional Wt As String = "1")
 
         Dim ds As New DataSet
         Dim flg As Boolean

@@ -13,7 +13,7 @@ Public Class frmTTM
     Dim CGSTAmt, SGSTAmt, IGSTAmt, CessAmt As Double
     Dim OtherExpense, Discount, RoundOff As Double
 
-    Private Sub frmTTM1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTTM_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         cboSVSales.SelectedIndex = 0
         cboSVPurchase.SelectedIndex = 0
         cboDVSales.SelectedIndex = 0
@@ -52,12 +52,12 @@ Public Class frmTTM
 
     End Sub
 
-    Private Sub frmTTM1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmTTM_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Left = (frmMain.Size.Width / 2) - (Me.Size.Width / 2) - 10
         Me.Top = (frmMain.Size.Height / 2) - (Me.Size.Height / 2) - 42
     End Sub
 
-    Private Sub frmTTM1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmTTM_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If (e.KeyCode = Keys.F2) Then
             ' KeyPreview is on, so these keys reach the form before the focused control.
             btnSave_Click(sender, e)
@@ -401,8 +401,7 @@ Public Class frmTTM
                 End If
             End If
         Next j
-        Dim sql As String = "INSERT INTO [" & DBName & "].[dbo].[" & tblName & "] (" & strC & ") VALUES (" & strV & ")"
-        Return sql
+        Return "INSERT INTO [" & DBName & "].[dbo].[" & tblName & "] (" & strC & ") VALUES (" & strV & ")"
     End Function
 
     ''' <summary>
