@@ -274,6 +274,7 @@ Public Class frmLabelDesigner
         ' 155 * 2 = 347.
         CompanyX = CompanyName.Location.X + Val(txtMarginL.Text)
         ItemNameX = ItemName.Location.X + Val(txtMarginL.Text)
+        ItemCodeX = ItemCode.Location.X + Val(txtMarginL.Text)
         BatchCodeX = BatchCode.Location.X + Val(txtMarginL.Text)
         BarCodeX = BarCode.Location.X + Val(txtMarginL.Text)
         RateX = Rate.Location.X + Val(txtMarginL.Text)
@@ -282,6 +283,7 @@ Public Class frmLabelDesigner
         If StartCol > 1 Then
             CompanyX = CompanyX + (Val(txtLabelWidth.Text) * (StartCol - 1))
             ItemNameX = ItemNameX + (Val(txtLabelWidth.Text) * (StartCol - 1))
+            ItemCodeX = ItemCodeX + (Val(txtLabelWidth.Text) * (StartCol - 1))
             BatchCodeX = BatchCodeX + (Val(txtLabelWidth.Text) * (StartCol - 1))
             BarCodeX = BarCodeX + (Val(txtLabelWidth.Text) * (StartCol - 1))
             RateX = RateX + (Val(txtLabelWidth.Text) * (StartCol - 1))
@@ -292,6 +294,7 @@ Public Class frmLabelDesigner
         ' 84 = 118.
         CompanyY = CompanyName.Location.Y + Val(txtMarginT.Text)
         ItemNameY = ItemName.Location.Y + Val(txtMarginT.Text)
+        ItemCodeY = ItemCode.Location.Y + Val(txtMarginT.Text)
         BatchCodeY = BatchCode.Location.Y + Val(txtMarginT.Text)
         BarCodeY = BarCode.Location.Y + Val(txtMarginT.Text)
         RateY = Rate.Location.Y + Val(txtMarginT.Text)
@@ -300,6 +303,7 @@ Public Class frmLabelDesigner
         If StartRow > 1 Then
             CompanyY = CompanyY + (Val(txtLabelHeight.Text) * (StartRow - 1))
             ItemNameY = ItemNameY + (Val(txtLabelHeight.Text) * (StartRow - 1))
+            ItemCodeY = ItemCodeY + (Val(txtLabelHeight.Text) * (StartRow - 1))
             BatchCodeY = BatchCodeY + (Val(txtLabelHeight.Text) * (StartRow - 1))
             BarCodeY = BarCodeY + (Val(txtLabelHeight.Text) * (StartRow - 1))
             RateY = RateY + (Val(txtLabelHeight.Text) * (StartRow - 1))
@@ -322,6 +326,7 @@ Public Class frmLabelDesigner
                     QtyRow = 1
                     CompanyX = CompanyName.Location.X + Val(txtMarginL.Text)
                     ItemNameX = ItemName.Location.X + Val(txtMarginL.Text)
+                    ItemCodeX = ItemCode.Location.X + Val(txtMarginL.Text)
                     BatchCodeX = BatchCode.Location.X + Val(txtMarginL.Text)
                     BarCodeX = BarCode.Location.X + Val(txtMarginL.Text)
                     RateX = Rate.Location.X + Val(txtMarginL.Text)
@@ -329,6 +334,7 @@ Public Class frmLabelDesigner
 
                     CompanyY = CompanyY + Val(txtLabelHeight.Text)
                     ItemNameY = ItemNameY + Val(txtLabelHeight.Text)
+                    ItemCodeY = ItemCodeY + Val(txtLabelHeight.Text)
                     BatchCodeY = BatchCodeY + Val(txtLabelHeight.Text)
                     BarCodeY = BarCodeY + Val(txtLabelHeight.Text)
                     RateY = RateY + Val(txtLabelHeight.Text)
@@ -346,6 +352,7 @@ Public Class frmLabelDesigner
                     e.HasMorePages = True
                     CompanyY = CompanyName.Location.Y + Val(txtMarginT.Text)
                     ItemNameY = ItemName.Location.Y + Val(txtMarginT.Text)
+                    ItemCodeY = ItemCode.Location.Y + Val(txtMarginT.Text)
                     BatchCodeY = BatchCode.Location.Y + Val(txtMarginT.Text)
                     BarCodeY = BarCode.Location.Y + Val(txtMarginT.Text)
                     RateY = Rate.Location.Y + Val(txtMarginT.Text)
@@ -353,6 +360,7 @@ Public Class frmLabelDesigner
 
                     CompanyX = CompanyName.Location.X + Val(txtMarginL.Text)
                     ItemNameX = ItemName.Location.X + Val(txtMarginL.Text)
+                    ItemCodeX = ItemCode.Location.X + Val(txtMarginL.Text)
                     BatchCodeX = BatchCode.Location.X + Val(txtMarginL.Text)
                     BarCodeX = BarCode.Location.X + Val(txtMarginL.Text)
                     RateX = Rate.Location.X + Val(txtMarginL.Text)
@@ -381,6 +389,16 @@ Public Class frmLabelDesigner
                 End If
                 Company = frmLabelPrint.grd.Cell(ItemRow, 4).Text
                 If chkItemName.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
+                ft.Dispose()
+
+                Loc = New Point(ItemCodeX, ItemCodeY)
+                ft = New Font(ItemCode.Font.Name, ItemCode.Font.Size, FontStyle.Regular)
+                If ItemCode.Font.Bold Then
+                    ft.Dispose()
+                    ft = New Font(ItemCode.Font.Name, ItemCode.Font.Size, FontStyle.Bold)
+                End If
+                Company = frmLabelPrint.grd.Cell(ItemRow, 3).Text
+                If chkItemCode.Checked Then e.Graphics.DrawString(Company, ft, br, Loc)
                 ft.Dispose()
 
                 Loc = New Point(BatchCodeX, BatchCodeY)
@@ -427,6 +445,7 @@ Public Class frmLabelDesigner
 
                 CompanyX = CompanyX + Val(txtLabelWidth.Text)
                 ItemNameX = ItemNameX + Val(txtLabelWidth.Text)
+                ItemCodeX = ItemCodeX + Val(txtLabelWidth.Text)
                 BatchCodeX = BatchCodeX + Val(txtLabelWidth.Text)
                 BarCodeX = BarCodeX + Val(txtLabelWidth.Text)
                 RateX = RateX + Val(txtLabelWidth.Text)

@@ -137,6 +137,14 @@ Public Class BarcodeTests
     End Sub
 
     <Test>
+    Public Sub LabelPrintsTheItemCodeWhenItsBoxIsTicked()
+        Dim d As frmLabelDesigner = OpenDesigner()
+        d.chkItemCode.Checked = True
+        Dim Text As String = Run("pdftotext", "-layout """ & Printed(Sub() d.PrintToolStripButton.PerformClick()) & """ -")
+        Assert.That(Text, Does.Match("\bA" & Tag & "\b"))
+    End Sub
+
+    <Test>
     Public Sub LabelDesignerMovesTheBarcodeAndTheNextPrintPutsItThere()
         Dim d As frmLabelDesigner = OpenDesigner()
         Dim Layout As String = Application.StartupPath & "\Resources\" & GCompanyCode & "\LabelPrint.xml"
