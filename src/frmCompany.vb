@@ -7,7 +7,7 @@ Public Class frmCompany
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 
         Try
-            If CheckPermission("Company", PermissionAction.Create) = False Then Exit Sub
+            If tabMain.SelectedIndex <> 0 AndAlso CheckPermission("Company", PermissionAction.Create) = False Then Exit Sub
 
             Dim Query As String
 
@@ -67,7 +67,7 @@ Public Class frmCompany
                     End Try
 
                     Query = "INSERT INTO [tblCompanyMaster]([CompanyId],[CompanyCode],[CompanyName],[Address],[City],[State],[Country],[PinCode],[PhoneNo],[FaxNo],[FyStartDate],[FyEndDate],[GSTIN],[BatchCode]) " & _
-                           "VALUES (1,'" & txtCompanyCode.Text & "','" & Replace(txtCompanyName.Text, "'", "''") & "','" & Replace(txtAddress.Text, "'", "''") & "','','" & cboState.Text & "','India','','" & Replace(txtPhoneNo.Text, "'", "''") & "','','" & FySDate & "','" & FyEDate & "','" & Replace(txtGSTIN.Text, "'", "''") & "','False')"
+                           "VALUES (1,'" & txtCompanyCode.Text & "','" & Replace(txtCompanyName.Text, "'", "''") & "','" & Replace(txtAddress.Text, "'", "''") & "','','" & cboState.Text & "','India','','" & Replace(txtPhoneNo.Text, "'", "''") & "','','" & FySDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','" & FyEDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "','" & Replace(txtGSTIN.Text, "'", "''") & "','False')"
 
                     Dim obj1 As New clsdbConnect("BRARIMEX" & txtCompanyCode.Text)
 
@@ -123,8 +123,8 @@ Public Class frmCompany
                     "[Country] ='India'," & _
                     "[PinCode] ='',[PhoneNo] ='" & Replace(txtPhoneNo1.Text, "'", "''") & "' ," & _
                     "[FaxNo] = ''," & _
-                    "[FyStartDate] ='" & dtpFyStartDate1.Value.Date & "'," & _
-                    "[FyEndDate] ='" & FyEDate & "' " & _
+                    "[FyStartDate] ='" & dtpFyStartDate1.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & _
+                    "[FyEndDate] ='" & FyEDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' " & _
                     ",[GSTIN] = '" & Replace(txtGSTIN1.Text, "'", "''") & "'"
 
                 If objServ.ExecuteQuery(Query) = 0 Then Err = True

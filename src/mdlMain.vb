@@ -50,11 +50,11 @@ Module mdlMain
     End Sub
     Public Sub SetFocus(ByVal e As KeyEventArgs)
         ' Enter acts like Tab, moving focus to the next control.
-        If e.KeyCode = Keys.Enter Then
+        If e.KeyCode = Keys.Enter AndAlso Not e.Shift Then
             SendKeys.Send("{TAB}")
         End If
-        If e.KeyCode = Keys.Enter + Keys.Shift Then
-            SendKeys.Send("+{TAB)")
+        If e.KeyCode = Keys.Enter AndAlso e.Shift Then
+            SendKeys.Send("+{TAB}")
         End If
     End Sub
     Public Function GetSystemName() As String
@@ -869,9 +869,9 @@ Build2:
             Rec = True
         End If
         If DB.Execute("ALTER TABLE [tblSalesDetails] ADD [ItemType] [varchar](20) NULL", False) Then
-            DB.Execute("UPDATE [tblSalesDetails] SET [ItemType]='STOCK ITEM' WHERE [tblSales].[InvId]=[tblSalesDetails].[InvId] AND [tblSales].[VchType]<>'Service'", False)
+            DB.Execute("UPDATE [tblSalesDetails] SET [ItemType]='STOCK ITEM' FROM [tblSales] WHERE [tblSales].[InvId]=[tblSalesDetails].[InvId] AND [tblSales].[VchType]<>'Service'", False)
             Rec = True
-            DB.Execute("UPDATE [tblSalesDetails] SET [ItemType]='SERVICE' WHERE [tblSales].[InvId]=[tblSalesDetails].[InvId] AND [tblSales].[VchType]='Service'", False)
+            DB.Execute("UPDATE [tblSalesDetails] SET [ItemType]='SERVICE' FROM [tblSales] WHERE [tblSales].[InvId]=[tblSalesDetails].[InvId] AND [tblSales].[VchType]='Service'", False)
             Rec = True
         End If
         DB.Execute("UPDATE [tblVersion] SET [Build] = 3", False)

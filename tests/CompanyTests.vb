@@ -40,9 +40,14 @@ Public Class CompanyTests
 
     <Test>
     Public Sub NewCompanyIsListedAtLoginAndOpensWithItsOwnEmptyData()
-        Dim Code As String = NewCompany()
-        Relogin(Code)
-        Assert.That({DataBaseName, GCompanyName}, [Is].EqualTo({"BRARIMEX" & Code, "Shop " & Code}))
+        Dim Year As Date = FyStartDate
+        Dim Code As String = Nothing
+        DayFirst(Sub() Code = NewCompany())
+        Using Boxes As New MessageBoxes
+            Relogin(Code)
+            Assert.That(Boxes.Texts, [Is].Empty)
+        End Using
+        Assert.That({DataBaseName, GCompanyName, FyStartDate}, [Is].EqualTo({"BRARIMEX" & Code, "Shop " & Code, Year}))
         Dim db As New clsdbConnect("")
         Assert.That(db.GetCount("SELECT COUNT(*) FROM [tblItemMaster]") + db.GetCount("SELECT COUNT(*) FROM [tblSales]"), [Is].EqualTo(0))
     End Sub
@@ -58,13 +63,34 @@ Public Class CompanyTests
         Dim Dec31 As Date = FyStartDate.AddMonths(9).AddDays(-1)
         f.dtpFyStartDate1.Value = FyStartDate
         f.dtpFyEndDate1.Value = Dec31
+        ' Saved by a group that may edit the company but not create one.
+        Dim db As New clsdbConnect("")
+        db.ExecuteQuery("INSERT INTO [tblUserPermissions] ([UserGroupId],[Permission],[VIEW],[CREATE],[UPDATE]) VALUES (2,'Company','True','False','True')")
+        UserGroup = "CLERK" : UserGroupId = 2
         Using Boxes As New MessageBoxes
-            f.btnSave.PerformClick()
+            DayFirst(AddressOf f.btnSave.PerformClick)
             Assert.That(Boxes.Texts, [Is].EqualTo({"Successfuly Updated"}))
         End Using
-        Relogin(Code)
-        Assert.That({GCompanyName, GCompanyAddress, FyEndDate.ToString("yyyy-MM-dd HH:mm")}, [Is].EqualTo({"Renamed " & Code, "Main Road", Dec31.ToString("yyyy-MM-dd") & " 23:59"}))
+        Dim Apr1 As Date = FyStartDate
+        Using Boxes As New MessageBoxes
+            Relogin(Code)
+            Assert.That(Boxes.Texts, [Is].Empty)
+        End Using
+        Assert.That({GCompanyName, GCompanyAddress, FyStartDate.ToString("yyyy-MM-dd HH:mm"), FyEndDate.ToString("yyyy-MM-dd HH:mm")}, [Is].EqualTo({"Renamed " & Code, "Main Road", Apr1.ToString("yyyy-MM-dd") & " 00:00", Dec31.ToString("yyyy-MM-dd") & " 23:59"}))
         Assert.That(New clsdbConnect("TSGSETUP").GetValue("SELECT [CompanyName] FROM [tblCompany] WHERE [CompanyCode]='" & Code & "'"), [Is].EqualTo("Renamed " & Code))
+    End Sub
+
+    <Test>
+    Public Sub LoginUpgradesACompanyOfBuildTwoAndTypesItsSalesLinesByVoucher()
+        Dim Code As String = NewCompany()
+        Relogin(Code)
+        Dim db As New clsdbConnect("")
+        db.ExecuteQuery("INSERT INTO [tblSales] ([InvId],[InvNo],[VchType]) VALUES (1,'S1','Sales'),(2,'V1','Service')")
+        db.ExecuteQuery("INSERT INTO [tblSalesDetails] ([InvId],[SlNo]) VALUES (1,1),(2,1)")
+        db.ExecuteQuery("ALTER TABLE [tblSalesDetails] DROP COLUMN [ItemType]")
+        db.ExecuteQuery("UPDATE [tblVersion] SET [Build]=2")
+        Relogin(Code)
+        Assert.That(db.GetDataTable("SELECT [ItemType] FROM [tblSalesDetails] ORDER BY [InvId]", True).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString), [Is].EqualTo({"STOCK ITEM", "SERVICE"}))
     End Sub
 
     <Test>
@@ -354,6 +380,19 @@ Public Class CompanyTests
     ''' Makes a company of the logged-in year on the New tab of the company window and closes the
     ''' window.
     ''' </summary>
+    ''' <summary>
+    ''' Runs Act as on a machine whose dates are written day first.
+    ''' </summary>
+    Private Shared Sub DayFirst(ByVal Act As Action)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Act()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
     Private Function NewCompany() As String
         Dim Code As String = "C" & Tag & Made.Count
         Made.Add(Code)

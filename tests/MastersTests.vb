@@ -145,6 +145,40 @@ Public Class MastersTests
         Delete("Area", "NORTH EAST")
     End Sub
     <Test>
+    Public Sub EnterGoesToTheNextBoxAndShiftEnterBack()
+        Dim a As New frmArea
+        a.LoadWindow(False, 0, False, Nothing)
+        Dim Seen As New List(Of String)
+        ' Each step runs from the window's own message loop, which moves the focus on the keys
+        ' that SendKeys types. A window manager gives the window the X input focus they go to.
+        Dim Steps As New Queue(Of Action)({
+            Sub()
+                Dim Hwnd As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.Hwnd").GetMethod("ObjectFromHandle").Invoke(Nothing, {a.Handle})
+                XSetInputFocus(GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("DisplayHandle", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Hwnd.WholeWindow, 2, IntPtr.Zero)
+                a.txtArea.Focus()
+                Press(a.txtArea, Keys.Enter)
+            End Sub,
+            Sub()
+                Seen.Add(a.ActiveControl.Name)
+                Press(a.txtDescription, Keys.Enter Or Keys.Shift)
+            End Sub,
+            Sub()
+                Seen.Add(a.ActiveControl.Name)
+                a.Close()
+            End Sub})
+        Using t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub() If Steps.Count > 0 Then Steps.Dequeue()()
+            t.Start()
+            a.ShowDialog()
+        End Using
+        Assert.That(Seen, [Is].EqualTo({"txtDescription", "txtArea"}))
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XSetInputFocus(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal RevertTo As Integer, ByVal Time As IntPtr) As Integer
+    End Function
+
+    <Test>
     Public Sub ItemWithManufacturerAndHSNFromItsF3Keys()
         Forms.frmMain.ItemMasterToolStripMenuItem.PerformClick()
         Dim f = Forms.frmItem
