@@ -302,7 +302,7 @@ Public Class frmEOY
                     ' The query yields one opening row per item, batch, MRP and (when serial
                     ' numbers are on) serial number. The date is embedded as text in the current
                     ' culture's format, so the server must read that format the same way.
-                    sql = "SELECT [ItemID],[BatchId],[BatchType],[BatchCode],[MRP]" & strSerialNo & ",SUM([QtyIN]-[QtyOut]) AS Balance,SUM([FreeQtyIN]-[FreeQtyOut]) AS FreeBalance,AVG(PRate) AS [PRate],AVG(SRate) AS [SRate],AVG(CRate) AS [CRate],SUM([PValue]) AS Value  FROM [" & SourceDB & "].[dbo].[tblStockHistory] WHERE [VchDate]<='" & EndDate & "' GROUP BY [ItemID],[BatchId],[BatchType],[BatchCode],[MRP]" & strSerialNo
+                    sql = "SELECT [ItemID],[BatchId],[BatchType],[BatchCode],[MRP]" & strSerialNo & ",SUM([QtyIN]-[QtyOut]) AS Balance,SUM([FreeQtyIN]-[FreeQtyOut]) AS FreeBalance,AVG(PRate) AS [PRate],AVG(SRate) AS [SRate],AVG(CRate) AS [CRate],SUM([PValue]) AS Value  FROM [" & SourceDB & "].[dbo].[tblStockHistory] WHERE [VchDate]<='" & EndDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' GROUP BY [ItemID],[BatchId],[BatchType],[BatchCode],[MRP]" & strSerialNo
                     ds = dbRead.ExcuteSelectQuery(sql)
                     Application.DoEvents()
 
@@ -354,7 +354,7 @@ Public Class frmEOY
                                 If GSerialNo Then
                                     strSNo = " ,'" & dr("SerialNo").ToString.Replace("'", "''") & "' "
                                 End If
-                                sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate").ToString) & "," & Val(dr("SRate").ToString) & "," & Val(dr("CRate").ToString) & "," & Val(dr("MRP").ToString) & ",'',"
+                                sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]  ([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[BatchId],[BatchType],[BatchCode]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[ExpDate],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & dr("ItemID") & "," & dr("ItemID") & "," & dr("BatchId") & ",'" & dr("BatchType").ToString.Replace("'", "''") & "','" & dr("BatchCode").ToString.Replace("'", "''") & "'" & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & Val(dr("PRate").ToString) & "," & Val(dr("SRate").ToString) & "," & Val(dr("CRate").ToString) & "," & Val(dr("MRP").ToString) & ",'',"
                                 sql = sql & Val(dr("Value").ToString) & ")"
                                 db.ExecuteQuery(sql)
                                 maxStockid = maxStockid + 1
@@ -397,7 +397,7 @@ Public Class frmEOY
                     strSerialNo = ",[SerialNo]"
                 End If
 
-                sql = "SELECT [ItemID]" & strSerialNo & ",SUM([QtyIN]-[QtyOut]) AS Balance,SUM([FreeQtyIN]-[FreeQtyOut]) AS FreeBalance,AVG(PRate) AS [PRate],AVG(CRate) AS [CRate],AVG(SRate) AS [SRate],AVG(MRP) AS [MRP],SUM([PValue]) AS Value  FROM [" & SourceDB & "].[dbo].[tblStockHistory] WHERE [VchDate]<='" & EndDate & "' GROUP BY [ItemID]" & strSerialNo
+                sql = "SELECT [ItemID]" & strSerialNo & ",SUM([QtyIN]-[QtyOut]) AS Balance,SUM([FreeQtyIN]-[FreeQtyOut]) AS FreeBalance,AVG(PRate) AS [PRate],AVG(CRate) AS [CRate],AVG(SRate) AS [SRate],AVG(MRP) AS [MRP],SUM([PValue]) AS Value  FROM [" & SourceDB & "].[dbo].[tblStockHistory] WHERE [VchDate]<='" & EndDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "' GROUP BY [ItemID]" & strSerialNo
                 ds = dbRead.ExcuteSelectQuery(sql)
                 Application.DoEvents()
 
@@ -435,7 +435,7 @@ Public Class frmEOY
                         ' The check is on the combined total. Qty 5 with FreeQty -5 sums to 0 and
                         ' is skipped, even though each part is nonzero.
                         If Qty + FreeQty <> 0 Then
-                            sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date & "'," & dr("ItemID") & "," & dr("ItemID") & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & If(IsDBNull(dr("PRate")), 0, dr("PRate")) & "," & If(IsDBNull(dr("SRate")), 0, dr("SRate")) & "," & If(IsDBNull(dr("CRate")), 0, dr("CRate")) & "," & If(IsDBNull(dr("MRP")), 0, dr("MRP")) & "," & If(IsDBNull(dr("Value")), 0, dr("Value")) & ")"
+                            sql = "INSERT INTO [" & DestDB & "].[dbo].[tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID]" & strSerialNo & "," & strQty & "," & strFreeQty & ",[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES(" & maxStockid & ",'Opening','" & dtpFyStartDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & dr("ItemID") & "," & dr("ItemID") & strSNo & "," & Math.Abs(Qty) & "," & Math.Abs(FreeQty) & "," & If(IsDBNull(dr("PRate")), 0, dr("PRate")) & "," & If(IsDBNull(dr("SRate")), 0, dr("SRate")) & "," & If(IsDBNull(dr("CRate")), 0, dr("CRate")) & "," & If(IsDBNull(dr("MRP")), 0, dr("MRP")) & "," & If(IsDBNull(dr("Value")), 0, dr("Value")) & ")"
                             db.ExecuteQuery(sql)
                             maxStockid = maxStockid + 1
                             Application.DoEvents()
@@ -482,7 +482,7 @@ Public Class frmEOY
                         ' The balance is debits minus credits for rows where this ledger is the
                         ' debit ledger, up to EndDate. With no matching rows SUM gives NULL and
                         ' the ledger is skipped.
-                        sql = "SELECT SUM([AmountD])- SUM([AmountC]) AS Balance FROM [" & SourceDB & "].[dbo].[tblAccounts] WHERE [DrLID]=" & dr("LedgerID").ToString & " AND [TrDate]<='" & EndDate & "'"
+                        sql = "SELECT SUM([AmountD])- SUM([AmountC]) AS Balance FROM [" & SourceDB & "].[dbo].[tblAccounts] WHERE [DrLID]=" & dr("LedgerID").ToString & " AND [TrDate]<='" & EndDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
                         Dim BalanceDs As DataSet
                         BalanceDs = dbRead.ExcuteSelectQuery(sql)
                         For Each rw As DataRow In BalanceDs.Tables(0).Rows
@@ -500,11 +500,11 @@ Public Class frmEOY
                                             CnID = 1
                                     End Select
                                     'Move Dr Opening Balance
-                                    sql = "INSERT INTO [" & DestDB & "].[dbo].[tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[AmountD],[VchId],[Set],[SalesManID],[Narration]) VALUES(" & MaxID & ",'','OpeningBalance','" & dtpFyStartDate.Value.Date & "'," & LgID & ",'Dr'," & BsID & ",'Opening Balance'," & Val(rw("Balance")) & "," & LgID & "," & CnID & "," & "1" & ",'')"
+                                    sql = "INSERT INTO [" & DestDB & "].[dbo].[tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[AmountD],[VchId],[Set],[SalesManID],[Narration]) VALUES(" & MaxID & ",'','OpeningBalance','" & dtpFyStartDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & LgID & ",'Dr'," & BsID & ",'Opening Balance'," & Val(rw("Balance")) & "," & LgID & "," & CnID & "," & "1" & ",'')"
                                     db.ExecuteQuery(sql)
                                     MaxID = MaxID + 1
                                     'Move Cr Opening Balance
-                                    sql = "INSERT INTO [" & DestDB & "].[dbo].[tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[AmountC],[VchId],[Set],[SalesManID],[Narration]) VALUES(" & MaxID & ",'','OpeningBalance','" & dtpFyStartDate.Value.Date & "'," & BsID & ",'Cr'," & LgID & ",'Opening Balance'," & Val(rw("Balance")) & "," & LgID & "," & 0 & "," & "1" & ",'')"
+                                    sql = "INSERT INTO [" & DestDB & "].[dbo].[tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[DrCr],[CrLID],[Particulars],[AmountC],[VchId],[Set],[SalesManID],[Narration]) VALUES(" & MaxID & ",'','OpeningBalance','" & dtpFyStartDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & BsID & ",'Cr'," & LgID & ",'Opening Balance'," & Val(rw("Balance")) & "," & LgID & "," & 0 & "," & "1" & ",'')"
                                     db.ExecuteQuery(sql)
                                     MaxID = MaxID + 1
 
@@ -556,7 +556,7 @@ Public Class frmEOY
             sql = "INSERT INTO [" & DestDB & "].[dbo].[tblCompanyMaster] SELECT * FROM [" & SourceDB & "].[dbo].[tblCompanyMaster]"
             db.ExecuteQuery(sql)
 
-            sql = "UPDATE [" & DestDB & "].[dbo].[tblCompanyMaster] SET [CompanyCode] ='" & txtNewCompanyCode.Text.Replace("'", "''") & "',[FyStartDate]='" & dtpFyStartDate.Value & "',[FyEndDate]='" & dtpFyEndDate.Value & "',[EOFCompanyCode]='" & txtCompanyCode.Text.Replace("'", "''") & "',[EOFCompany]='True'"
+            sql = "UPDATE [" & DestDB & "].[dbo].[tblCompanyMaster] SET [CompanyCode] ='" & txtNewCompanyCode.Text.Replace("'", "''") & "',[FyStartDate]='" & dtpFyStartDate.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "',[FyEndDate]='" & dtpFyEndDate.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "',[EOFCompanyCode]='" & txtCompanyCode.Text.Replace("'", "''") & "',[EOFCompany]='True'"
             db.ExecuteQuery(sql)
             pbar.Value = pbar.Value + 1
             sql = "DELETE FROM [" & DestDB & "].[dbo].[tblArea]"
@@ -588,7 +588,7 @@ Public Class frmEOY
             Dim d As DataRow
             Dim dt As DataTable
             ' This is midnight of the split date, so >= includes the whole split day.
-            Dim SplitDate As DateTime = dtpSplitDate.Value.Date
+            Dim SplitDate As String = dtpSplitDate.Value.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
             DestDB = DestDB.Replace("]", "]]")
             pb2.Value = 0
             ' Each pb2 step below adds one. Maximum must stay at or above their count.

@@ -280,7 +280,7 @@ Public Class frmItem
                 ' PValue is quantity times P.Rate; for example, 10 × 25.50 = 255. RefId and ItemID
                 ' both hold the item id, and the date is the financial year start.
                 Command = "INSERT INTO [tblStockHistory]([StockHisId],[VchType],[VchDate],[RefId],[ItemID],[QtyIN],[PRate],[SRate],[CRate],[MRP],[PValue]) VALUES " & _
-                                 "(" & maxID & ",'Opening','" & FyStartDate.Date & "'," & RefId & "," & RefId & "," & Val(txtOpStock.Text) & "," & Val(txtPRate.Text) & "," & Val(txtSRate.Text) & "," & Val(txtPRate.Text) & "," & Val(txtMRP.Text) & "," & Val(txtOpStock.Text) * Val(txtPRate.Text) & ")"
+                                 "(" & maxID & ",'Opening','" & FyStartDate.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & RefId & "," & RefId & "," & Val(txtOpStock.Text) & "," & Val(txtPRate.Text) & "," & Val(txtSRate.Text) & "," & Val(txtPRate.Text) & "," & Val(txtMRP.Text) & "," & Val(txtOpStock.Text) * Val(txtPRate.Text) & ")"
                 CMDs &= Command & vbNewLine
             End If
 

@@ -283,11 +283,11 @@ Public Class frmParty
             BC = "[AmountD]"
         End If
         Dim i As Integer = obj.GetMaxID("[AccountID]", "[tblAccounts]")
-        Dim SQL As String = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1]," & AC & ",[VchId],[Set],[Particulars2]) VALUES(" & i & ",'','OpeningBalance','" & FyStartDate.Date & "'," & DrID & "," & CrID & ",'" & Ql & "','" & Replace(txtCode.Text, "'", "''") & "'," & Val(txtOpBalance.Text) & "," & ID & ",0,'" & Pt & "')"
+        Dim SQL As String = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1]," & AC & ",[VchId],[Set],[Particulars2]) VALUES(" & i & ",'','OpeningBalance','" & FyStartDate.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & DrID & "," & CrID & ",'" & Ql & "','" & Replace(txtCode.Text, "'", "''") & "'," & Val(txtOpBalance.Text) & "," & ID & ",0,'" & Pt & "')"
         If obj.ExecuteQuery(SQL) = 0 Then Result = True
 
         i = i + 1
-        SQL = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1]," & BC & ",[VchId],[Set],[Particulars2]) VALUES(" & i & ",'','OpeningBalance','" & FyStartDate.Date & "'," & CrID & "," & DrID & ",'" & Pt & "','" & Replace(txtCode.Text, "'", "''") & "'," & Val(txtOpBalance.Text) & "," & ID & ",0,'" & Pt & "')"
+        SQL = "INSERT INTO [tblAccounts] ([AccountID],[VchNo],[TrType],[TrDate],[DrLID],[CrLID],[Particulars],[Particulars1]," & BC & ",[VchId],[Set],[Particulars2]) VALUES(" & i & ",'','OpeningBalance','" & FyStartDate.Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'," & CrID & "," & DrID & ",'" & Pt & "','" & Replace(txtCode.Text, "'", "''") & "'," & Val(txtOpBalance.Text) & "," & ID & ",0,'" & Pt & "')"
         If obj.ExecuteQuery(SQL) = 0 Then Result = True
         Return Result
     End Function

@@ -191,10 +191,13 @@ Public Class CompanyTests
         f.txtNewCompanyCode.Text = NewCode
         Made.Add(f.txtNewCompanyCode.Text)
         Using Boxes As New MessageBoxes
-            f.btnApply.PerformClick()
+            DayFirst(AddressOf f.btnApply.PerformClick)
             Assert.That(Boxes.Texts, [Is].EqualTo({"End of year completed"}))
         End Using
-        Relogin(NewCode)
+        Using Boxes As New MessageBoxes
+            Relogin(NewCode)
+            Assert.That(Boxes.Texts, [Is].Empty)
+        End Using
         Assert.That({FyStartDate, EOFCompanyCode}, [Is].EqualTo({Next1, Code}))
         Assert.That(db.GetAmount("SELECT SUM([QtyIN]) FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=7 AND [VchDate]='" & Next1 & "'"), [Is].EqualTo(7))
         Assert.That({db.GetAmount("SELECT SUM([AmountD]) FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [DrLID]=3"),
@@ -380,19 +383,6 @@ Public Class CompanyTests
     ''' Makes a company of the logged-in year on the New tab of the company window and closes the
     ''' window.
     ''' </summary>
-    ''' <summary>
-    ''' Runs Act as on a machine whose dates are written day first.
-    ''' </summary>
-    Private Shared Sub DayFirst(ByVal Act As Action)
-        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-        Try
-            Act()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Culture
-        End Try
-    End Sub
-
     Private Function NewCompany() As String
         Dim Code As String = "C" & Tag & Made.Count
         Made.Add(Code)

@@ -224,6 +224,22 @@ Public Class MastersTests
     End Sub
 
     <Test>
+    Public Sub OpeningBalanceAndStockAreDatedTheFirstDayOfTheYear()
+        Forms.frmMain.CustomerToolStripMenuItem.PerformClick()
+        Forms.frmParty.txtName.Text = "Opening Customer"
+        Forms.frmParty.txtOpBalance.Text = "100"
+        DayFirst(Sub() Assert.That(Save(Forms.frmParty.txtCode, "OPENING CUSTOMER"), [Is].Empty))
+        Forms.frmParty.Close()
+        Assert.That(db.GetDataTable("SELECT DISTINCT [TrDate] FROM [tblAccounts] WHERE [TrType]='OpeningBalance' AND [VchId]=(SELECT [LedgerID] FROM [tblLedger] WHERE [LedgerName]='OPENING CUSTOMER')", True).Rows.Cast(Of DataRow).Select(Function(r) r(0)), [Is].EqualTo({FyStartDate.Date}))
+        Forms.frmMain.ItemMasterToolStripMenuItem.PerformClick()
+        Forms.frmItem.txtItemName.Text = "OPENING ITEM"
+        Forms.frmItem.txtOpStock.Text = "4"
+        DayFirst(Sub() Assert.That(Save(Forms.frmItem.txtItemCode, "OP01"), [Is].Empty))
+        Forms.frmItem.Close()
+        Assert.That(db.GetDataTable("SELECT [VchDate],[QtyIN] FROM [tblStockHistory] WHERE [VchType]='Opening' AND [ItemID]=(SELECT [ItemID] FROM [tblItemMaster] WHERE [ItemCode]='OP01')", True).Rows(0).ItemArray, [Is].EqualTo({FyStartDate.Date, 4}))
+    End Sub
+
+    <Test>
     Public Sub PriceListGivesAnItemItsRate()
         Forms.frmMain.ItemMasterToolStripMenuItem.PerformClick()
         Forms.frmItem.txtItemName.Text = "PRICED ITEM"

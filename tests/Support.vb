@@ -62,6 +62,19 @@ Public Module Session
     End Property
 
     ''' <summary>
+    ''' Runs Act as on a machine whose dates are written day first.
+    ''' </summary>
+    Public Sub DayFirst(ByVal Act As Action)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Act()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Logs in the way a user does: the login window's own Load, fields and Login button.
     ''' </summary>
     Public Sub Login(Optional ByVal User As String = "admin", Optional ByVal Pass As String = "admin", Optional ByVal Company As String = "DEMO")
